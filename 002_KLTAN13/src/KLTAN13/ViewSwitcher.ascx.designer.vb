@@ -1,0 +1,5 @@
+Namespace KLTAN13
+Partial Public Class ViewSwitcher
+
+End Class
+End Namespace

@@ -1,0 +1,723 @@
+Imports System.Data.SqlClient
+Imports System.Web.UI.WebControls
+
+Namespace OBVATRA
+Partial Public Class 別V画面11
+    Inherits System.Web.UI.Page
+
+    ''' <summary>
+    ''' Normalizes every amount box in place and reports whether all of them were numeric. It never
+    ''' stops at the first error: every field is narrowed and then formatted or zeroed in one pass,
+    ''' and only after that is the user warned. The page text is rewritten whichever result is
+    ''' returned, so after the call the boxes hold the formatted or zeroed values.
+    ''' </summary>
+    Private Function Gamen_Check() As Boolean
+        ' Once True, this flag is never reset within the call, so any single invalid amount makes
+        ' the whole check fail.
+        Dim ErrFlag As Boolean = False
+        ' Stays Nothing while ErrFlag is False. The two are always set together, so ErrTextBox is
+        ' never Nothing when the focus call below runs.
+        Dim ErrTextBox As TextBox = Nothing
+
+        ' StrConv with vbNarrow turns full-width characters into half-width ones, so "１２３４５"
+        ' becomes "12345" before IsNumeric sees it. Without this step, digits typed through a
+        ' Japanese input method would be rejected. The narrowed text is written back to the box
+        ' even when the value then turns out invalid.
+        V_1.Text = StrConv(V_1.Text, vbNarrow)
+        ' An empty or blank box is not numeric and counts as an error. Every amount field must
+        ' therefore hold a value, at least 0, before the check passes.
+        If Not IsNumeric(V_1.Text) Then
+            ' An invalid entry is replaced with 0 in the page itself, so the user's original text
+            ' is gone once the check runs. The integer is converted implicitly to the string "0".
+            V_1.Text = 0
+            ' Only the first failing box is remembered, so the order of these blocks decides where
+            ' the cursor lands. Later failures are still reset to 0 but do not move the focus
+            ' target. Moving or inserting a block changes which field the user is sent to.
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_1
+            End If
+        Else
+            ' Decimal.Parse reads the current culture. The custom format groups the integer part
+            ' by threes and drops the fraction with rounding: "1234567" shows as "1,234,567",
+            ' "1234.6" as "1,235", and "-5000" as "-5,000". The closing 0 placeholder makes zero
+            ' show as "0" rather than an empty string. IsNumeric and Decimal.Parse both accept
+            ' group separators, so an already formatted "1,234,567" passes this check again
+            ' unchanged on the next postback.
+            V_1.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_1.Text))
+        End If
+        V_3.Text = StrConv(V_3.Text, vbNarrow)
+        If Not IsNumeric(V_3.Text) Then
+            V_3.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_3
+            End If
+        Else
+            V_3.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_3.Text))
+        End If
+        V_4.Text = StrConv(V_4.Text, vbNarrow)
+        If Not IsNumeric(V_4.Text) Then
+            V_4.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_4
+            End If
+        Else
+            V_4.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_4.Text))
+        End If
+        V_5.Text = StrConv(V_5.Text, vbNarrow)
+        If Not IsNumeric(V_5.Text) Then
+            V_5.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_5
+            End If
+        Else
+            V_5.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_5.Text))
+        End If
+        V_111.Text = StrConv(V_111.Text, vbNarrow)
+        If Not IsNumeric(V_111.Text) Then
+            V_111.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_111
+            End If
+        Else
+            V_111.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_111.Text))
+        End If
+        V_6.Text = StrConv(V_6.Text, vbNarrow)
+        If Not IsNumeric(V_6.Text) Then
+            V_6.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_6
+            End If
+        Else
+            V_6.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_6.Text))
+        End If
+        V_12.Text = StrConv(V_12.Text, vbNarrow)
+        If Not IsNumeric(V_12.Text) Then
+            V_12.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_12
+            End If
+        Else
+            V_12.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_12.Text))
+        End If
+        V_14.Text = StrConv(V_14.Text, vbNarrow)
+        If Not IsNumeric(V_14.Text) Then
+            V_14.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_14
+            End If
+        Else
+            V_14.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_14.Text))
+        End If
+        V_15.Text = StrConv(V_15.Text, vbNarrow)
+        If Not IsNumeric(V_15.Text) Then
+            V_15.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_15
+            End If
+        Else
+            V_15.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_15.Text))
+        End If
+        V_16.Text = StrConv(V_16.Text, vbNarrow)
+        If Not IsNumeric(V_16.Text) Then
+            V_16.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_16
+            End If
+        Else
+            V_16.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_16.Text))
+        End If
+        V_113.Text = StrConv(V_113.Text, vbNarrow)
+        If Not IsNumeric(V_113.Text) Then
+            V_113.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_113
+            End If
+        Else
+            V_113.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_113.Text))
+        End If
+        V_17.Text = StrConv(V_17.Text, vbNarrow)
+        If Not IsNumeric(V_17.Text) Then
+            V_17.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_17
+            End If
+        Else
+            V_17.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_17.Text))
+        End If
+        V_23.Text = StrConv(V_23.Text, vbNarrow)
+        If Not IsNumeric(V_23.Text) Then
+            V_23.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_23
+            End If
+        Else
+            V_23.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_23.Text))
+        End If
+        V_25.Text = StrConv(V_25.Text, vbNarrow)
+        If Not IsNumeric(V_25.Text) Then
+            V_25.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_25
+            End If
+        Else
+            V_25.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_25.Text))
+        End If
+        V_26.Text = StrConv(V_26.Text, vbNarrow)
+        If Not IsNumeric(V_26.Text) Then
+            V_26.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_26
+            End If
+        Else
+            V_26.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_26.Text))
+        End If
+        V_27.Text = StrConv(V_27.Text, vbNarrow)
+        If Not IsNumeric(V_27.Text) Then
+            V_27.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_27
+            End If
+        Else
+            V_27.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_27.Text))
+        End If
+        V_115.Text = StrConv(V_115.Text, vbNarrow)
+        If Not IsNumeric(V_115.Text) Then
+            V_115.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_115
+            End If
+        Else
+            V_115.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_115.Text))
+        End If
+        V_28.Text = StrConv(V_28.Text, vbNarrow)
+        If Not IsNumeric(V_28.Text) Then
+            V_28.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_28
+            End If
+        Else
+            V_28.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_28.Text))
+        End If
+        V_34.Text = StrConv(V_34.Text, vbNarrow)
+        If Not IsNumeric(V_34.Text) Then
+            V_34.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_34
+            End If
+        Else
+            V_34.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_34.Text))
+        End If
+        V_36.Text = StrConv(V_36.Text, vbNarrow)
+        If Not IsNumeric(V_36.Text) Then
+            V_36.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_36
+            End If
+        Else
+            V_36.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_36.Text))
+        End If
+        V_37.Text = StrConv(V_37.Text, vbNarrow)
+        If Not IsNumeric(V_37.Text) Then
+            V_37.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_37
+            End If
+        Else
+            V_37.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_37.Text))
+        End If
+        V_38.Text = StrConv(V_38.Text, vbNarrow)
+        If Not IsNumeric(V_38.Text) Then
+            V_38.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_38
+            End If
+        Else
+            V_38.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_38.Text))
+        End If
+        V_117.Text = StrConv(V_117.Text, vbNarrow)
+        If Not IsNumeric(V_117.Text) Then
+            V_117.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_117
+            End If
+        Else
+            V_117.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_117.Text))
+        End If
+        V_39.Text = StrConv(V_39.Text, vbNarrow)
+        If Not IsNumeric(V_39.Text) Then
+            V_39.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_39
+            End If
+        Else
+            V_39.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_39.Text))
+        End If
+        V_45.Text = StrConv(V_45.Text, vbNarrow)
+        If Not IsNumeric(V_45.Text) Then
+            V_45.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_45
+            End If
+        Else
+            V_45.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_45.Text))
+        End If
+        V_47.Text = StrConv(V_47.Text, vbNarrow)
+        If Not IsNumeric(V_47.Text) Then
+            V_47.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_47
+            End If
+        Else
+            V_47.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_47.Text))
+        End If
+        V_48.Text = StrConv(V_48.Text, vbNarrow)
+        If Not IsNumeric(V_48.Text) Then
+            V_48.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_48
+            End If
+        Else
+            V_48.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_48.Text))
+        End If
+        V_49.Text = StrConv(V_49.Text, vbNarrow)
+        If Not IsNumeric(V_49.Text) Then
+            V_49.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_49
+            End If
+        Else
+            V_49.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_49.Text))
+        End If
+        V_119.Text = StrConv(V_119.Text, vbNarrow)
+        If Not IsNumeric(V_119.Text) Then
+            V_119.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_119
+            End If
+        Else
+            V_119.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_119.Text))
+        End If
+        V_50.Text = StrConv(V_50.Text, vbNarrow)
+        If Not IsNumeric(V_50.Text) Then
+            V_50.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_50
+            End If
+        Else
+            V_50.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_50.Text))
+        End If
+        V_300.Text = StrConv(V_300.Text, vbNarrow)
+        If Not IsNumeric(V_300.Text) Then
+            V_300.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_300
+            End If
+        Else
+            V_300.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_300.Text))
+        End If
+        V_301.Text = StrConv(V_301.Text, vbNarrow)
+        If Not IsNumeric(V_301.Text) Then
+            V_301.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_301
+            End If
+        Else
+            V_301.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_301.Text))
+        End If
+        V_302.Text = StrConv(V_302.Text, vbNarrow)
+        If Not IsNumeric(V_302.Text) Then
+            V_302.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_302
+            End If
+        Else
+            V_302.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_302.Text))
+        End If
+        V_303.Text = StrConv(V_303.Text, vbNarrow)
+        If Not IsNumeric(V_303.Text) Then
+            V_303.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_303
+            End If
+        Else
+            V_303.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_303.Text))
+        End If
+        V_304.Text = StrConv(V_304.Text, vbNarrow)
+        If Not IsNumeric(V_304.Text) Then
+            V_304.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_304
+            End If
+        Else
+            V_304.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_304.Text))
+        End If
+        V_305.Text = StrConv(V_305.Text, vbNarrow)
+        If Not IsNumeric(V_305.Text) Then
+            V_305.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_305
+            End If
+        Else
+            V_305.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_305.Text))
+        End If
+        V_56.Text = StrConv(V_56.Text, vbNarrow)
+        If Not IsNumeric(V_56.Text) Then
+            V_56.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_56
+            End If
+        Else
+            V_56.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_56.Text))
+        End If
+        V_58.Text = StrConv(V_58.Text, vbNarrow)
+        If Not IsNumeric(V_58.Text) Then
+            V_58.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_58
+            End If
+        Else
+            V_58.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_58.Text))
+        End If
+        V_59.Text = StrConv(V_59.Text, vbNarrow)
+        If Not IsNumeric(V_59.Text) Then
+            V_59.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_59
+            End If
+        Else
+            V_59.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_59.Text))
+        End If
+        V_60.Text = StrConv(V_60.Text, vbNarrow)
+        If Not IsNumeric(V_60.Text) Then
+            V_60.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_60
+            End If
+        Else
+            V_60.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_60.Text))
+        End If
+        V_121.Text = StrConv(V_121.Text, vbNarrow)
+        If Not IsNumeric(V_121.Text) Then
+            V_121.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_121
+            End If
+        Else
+            V_121.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_121.Text))
+        End If
+        V_61.Text = StrConv(V_61.Text, vbNarrow)
+        If Not IsNumeric(V_61.Text) Then
+            V_61.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_61
+            End If
+        Else
+            V_61.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_61.Text))
+        End If
+        V_67.Text = StrConv(V_67.Text, vbNarrow)
+        If Not IsNumeric(V_67.Text) Then
+            V_67.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_67
+            End If
+        Else
+            V_67.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_67.Text))
+        End If
+        V_69.Text = StrConv(V_69.Text, vbNarrow)
+        If Not IsNumeric(V_69.Text) Then
+            V_69.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_69
+            End If
+        Else
+            V_69.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_69.Text))
+        End If
+        V_70.Text = StrConv(V_70.Text, vbNarrow)
+        If Not IsNumeric(V_70.Text) Then
+            V_70.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_70
+            End If
+        Else
+            V_70.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_70.Text))
+        End If
+        V_71.Text = StrConv(V_71.Text, vbNarrow)
+        If Not IsNumeric(V_71.Text) Then
+            V_71.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_71
+            End If
+        Else
+            V_71.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_71.Text))
+        End If
+        V_123.Text = StrConv(V_123.Text, vbNarrow)
+        If Not IsNumeric(V_123.Text) Then
+            V_123.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_123
+            End If
+        Else
+            V_123.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_123.Text))
+        End If
+        V_72.Text = StrConv(V_72.Text, vbNarrow)
+        If Not IsNumeric(V_72.Text) Then
+            V_72.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_72
+            End If
+        Else
+            V_72.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_72.Text))
+        End If
+        V_51A.Text = StrConv(V_51A.Text, vbNarrow)
+        If Not IsNumeric(V_51A.Text) Then
+            V_51A.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_51A
+            End If
+        Else
+            V_51A.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_51A.Text))
+        End If
+        V_52A.Text = StrConv(V_52A.Text, vbNarrow)
+        If Not IsNumeric(V_52A.Text) Then
+            V_52A.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_52A
+            End If
+        Else
+            V_52A.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_52A.Text))
+        End If
+        V_53A.Text = StrConv(V_53A.Text, vbNarrow)
+        If Not IsNumeric(V_53A.Text) Then
+            V_53A.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_53A
+            End If
+        Else
+            V_53A.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_53A.Text))
+        End If
+        V_54A.Text = StrConv(V_54A.Text, vbNarrow)
+        If Not IsNumeric(V_54A.Text) Then
+            V_54A.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_54A
+            End If
+        Else
+            V_54A.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_54A.Text))
+        End If
+        V_55A.Text = StrConv(V_55A.Text, vbNarrow)
+        If Not IsNumeric(V_55A.Text) Then
+            V_55A.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_55A
+            End If
+        Else
+            V_55A.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_55A.Text))
+        End If
+        V_56A.Text = StrConv(V_56A.Text, vbNarrow)
+        If Not IsNumeric(V_56A.Text) Then
+            V_56A.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_56A
+            End If
+        Else
+            V_56A.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_56A.Text))
+        End If
+        V_57A.Text = StrConv(V_57A.Text, vbNarrow)
+        If Not IsNumeric(V_57A.Text) Then
+            V_57A.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_57A
+            End If
+        Else
+            V_57A.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_57A.Text))
+        End If
+        V_58A.Text = StrConv(V_58A.Text, vbNarrow)
+        If Not IsNumeric(V_58A.Text) Then
+            V_58A.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_58A
+            End If
+        Else
+            V_58A.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_58A.Text))
+        End If
+        V_59A.Text = StrConv(V_59A.Text, vbNarrow)
+        If Not IsNumeric(V_59A.Text) Then
+            V_59A.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_59A
+            End If
+        Else
+            V_59A.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_59A.Text))
+        End If
+        V_60A.Text = StrConv(V_60A.Text, vbNarrow)
+        If Not IsNumeric(V_60A.Text) Then
+            V_60A.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_60A
+            End If
+        Else
+            V_60A.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_60A.Text))
+        End If
+        V_89.Text = StrConv(V_89.Text, vbNarrow)
+        If Not IsNumeric(V_89.Text) Then
+            V_89.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_89
+            End If
+        Else
+            V_89.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_89.Text))
+        End If
+        V_91.Text = StrConv(V_91.Text, vbNarrow)
+        If Not IsNumeric(V_91.Text) Then
+            V_91.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_91
+            End If
+        Else
+            V_91.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_91.Text))
+        End If
+        V_92.Text = StrConv(V_92.Text, vbNarrow)
+        If Not IsNumeric(V_92.Text) Then
+            V_92.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_92
+            End If
+        Else
+            V_92.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_92.Text))
+        End If
+        V_93.Text = StrConv(V_93.Text, vbNarrow)
+        If Not IsNumeric(V_93.Text) Then
+            V_93.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_93
+            End If
+        Else
+            V_93.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_93.Text))
+        End If
+        V_127.Text = StrConv(V_127.Text, vbNarrow)
+        If Not IsNumeric(V_127.Text) Then
+            V_127.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_127
+            End If
+        Else
+            V_127.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_127.Text))
+        End If
+        V_94.Text = StrConv(V_94.Text, vbNarrow)
+        If Not IsNumeric(V_94.Text) Then
+            V_94.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_94
+            End If
+        Else
+            V_94.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_94.Text))
+        End If
+        ' These three boxes are free text. They skip the narrowing and the numeric check and never
+        ' set ErrFlag, so they cannot make the function return False. Each is passed its own
+        ' MaxLength because TextBox.MaxLength is only rendered as a browser attribute, and the
+        ' posted value can still be longer.
+        V_901.Text = cm.StrCut(V_901.Text, V_901.MaxLength)
+        V_902.Text = cm.StrCut(V_902.Text, V_902.MaxLength)
+        V_903.Text = cm.StrCut(V_903.Text, V_903.MaxLength)
+        ' These two amount boxes follow the same rule as the others. Because they come last, they
+        ' receive focus only when every earlier amount is valid.
+        V_97A.Text = StrConv(V_97A.Text, vbNarrow)
+        If Not IsNumeric(V_97A.Text) Then
+            V_97A.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_97A
+            End If
+        Else
+            V_97A.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_97A.Text))
+        End If
+        V_98A.Text = StrConv(V_98A.Text, vbNarrow)
+        If Not IsNumeric(V_98A.Text) Then
+            V_98A.Text = 0
+            If ErrFlag = False Then
+                ErrFlag = True
+                ErrTextBox = V_98A
+            End If
+        Else
+            V_98A.Text = String.Format("{0:###,###,###,##0}", Decimal.Parse(V_98A.Text))
+        End If
+        ' Runs only after every field has been processed, so the message appears once however many
+        ' boxes were wrong.
+        If ErrFlag = True Then
+            JMsgBox("データチェック", "入力内容を確認して下さい。")
+            ' Focus marks the control that gets focus when the page is rendered back to the
+            ' browser, pointing the user at the first zeroed field.
+            ErrTextBox.Focus()
+            ' False means at least one amount now reads 0 in place of what was typed.
+            Return False
+        End If
+        Return True
+    End Function
+
+
+End Class
+End Namespace
