@@ -13,6 +13,7 @@ Module Module1
     If Not (args.Length = 0) AndAlso args.Count() >= 0 Then
       MsgBox(args(0))
     End If
+    Application.Run(New frmExeSql())
   End Sub
 
   Public Function Inifile_Read(ByVal pFile As String, ByVal pApp As String, ByVal pKey As String) As String
