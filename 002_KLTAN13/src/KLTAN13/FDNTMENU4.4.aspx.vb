@@ -11,15 +11,6 @@ Partial Public Class FDNTMENU4
 
 
     'Structure 定義
-    Structure tag_FILE
-        Dim PATH As String         'ファイルパス
-        Dim FNAME As String        'ファイル名
-        Dim MOTO As String
-        Sub Initialize()
-            PATH = ""
-            FNAME = ""
-        End Sub
-    End Structure
 
     ''' <summary>
     ''' Validates the chosen file, saves it under WorkPath with a timestamped name and stores its

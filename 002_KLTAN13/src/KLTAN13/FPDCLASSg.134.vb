@@ -264,13 +264,6 @@ Partial Public Class FPDCLASSg
 
     End Function
 
-    ''' <summary>
-    ''' Doubling each single quote keeps the value inside its quoted SQL literal.
-    ''' </summary>
-    Private Shared Function SqlText(ByVal value As String) As String
-        If value Is Nothing Then Return ""
-        Return value.Replace("'", "''")
-    End Function
 
     ''' <summary>
     ''' The result is placed in the SQL without quotes, so only an ASCII-digit string passes after

@@ -8,15 +8,6 @@ Imports System.IO
 
 Namespace KLTAN13
 Partial Public Class FPDCLASSg
-    Public db As Object
-    ''' <summary>
-    ''' Number of lines written by the most recent call. It is reset at the start of each call.
-    ''' </summary>
-    Public OUTCNT As Long
-    ''' <summary>
-    ''' Running total of lines across calls. Nothing here ever resets it.
-    ''' </summary>
-    Public TANCNT As Long
 #Region "Ｎ下（１）ＣＳＶ抽出"
     ''' <summary>
     ''' Appends one CSV line per N01_01 row with DIV fixed at 4 that matches the month, prefecture,

@@ -7,7 +7,6 @@ Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
     '総数
-    Public DCNT%
 
     Public Function DNFOS15_A(g開始年度$, g終了年度$, gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ$, gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ$) As Boolean
         Dim rd As OdbcDataReader = Nothing

@@ -48,7 +48,7 @@ Partial Public Class FPDCLASSnH30
             sql = sql & " where " _
                     & " tb1.NENDO between '" & SqlText(g開始年度) & "' and '" & SqlText(g終了年度) & "' " _
                     & "  and " _
-                    & "  tb1.TCD=" & SqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString) _
+                    & "  tb1.TCD=" & SqlNumber_87(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString) _
                     & " and " _
                     & "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " _
                     & " and " _
@@ -74,9 +74,9 @@ Partial Public Class FPDCLASSnH30
             sql = sql & " where " _
         & " tb1.NENDO between '" & SqlText(g開始年度) & "' and '" & SqlText(g終了年度) & "' " _
         & "  and " _
-        & "  tb1.TCD=" & SqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString) & " " _
+        & "  tb1.TCD=" & SqlNumber_87(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString) & " " _
         & "  and " _
-        & "  tb1.HCD=" & SqlNumber(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString) _
+        & "  tb1.HCD=" & SqlNumber_87(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString) _
         & " and " _
         & "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " _
         & " and " _
@@ -212,23 +212,13 @@ SUCCEED:
 
     End Function
 
-    ''' <summary>
-    ''' Doubles single quotes so the value can sit inside a quoted SQL literal. Nothing becomes an
-    ''' empty string.
-    ''' </summary>
-    Private Shared Function SqlText(ByVal value As String) As String
-        If value Is Nothing Then
-            Return ""
-        End If
-        Return value.Replace("'", "''")
-    End Function
 
     ''' <summary>
     ''' Only validates: text that fails an invariant-culture integer parse raises ArgumentException.
     ''' Accepted text is returned unchanged, including any sign or surrounding whitespace allowed by
     ''' NumberStyles.Integer.
     ''' </summary>
-    Private Shared Function SqlNumber(ByVal value As String) As String
+    Private Shared Function SqlNumber_87(ByVal value As String) As String
         Dim n As Long
         If Not Long.TryParse(value, System.Globalization.NumberStyles.Integer, System.Globalization.CultureInfo.InvariantCulture, n) Then
             Throw New ArgumentException("数値ではありません")

@@ -203,16 +203,6 @@ Partial Public Class FPDCLASSnH30
 
     End Function
 
-    ''' <summary>
-    ''' Doubles single quotes so the value stays inside its quoted literal. Nothing becomes an empty
-    ''' string.
-    ''' </summary>
-    Private Shared Function SqlText(ByVal value As String) As String
-        If value Is Nothing Then
-            Return ""
-        End If
-        Return value.Replace("'", "''")
-    End Function
 
     ''' <summary>
     ''' Normalizes the value through Int32, so "013" becomes "13". Empty, non-numeric or

@@ -17,14 +17,6 @@ Partial Public Class F_02画面2
     Private gskbn3 As String
 
     Private gchkkey As String
-    ''' <summary>
-    ''' Slot 0 receives the new stamp before each update, and slot 1 is set to that stamp only after
-    ''' the update succeeds. The array comes from the session and stays Nothing when the session has
-    ''' no "UpdChk" entry.
-    ''' </summary>
-    Private gupdchk() As String
-    Private cm As ClsCommon
-    Private pm As ClsCommon.Param_Struct
 
     Protected WithEvents 表題区分 As System.Web.UI.WebControls.Label
     Protected WithEvents ﾈﾝﾄﾞ As System.Web.UI.WebControls.Label

@@ -222,12 +222,5 @@ Partial Public Class V02画面02
     Dim gskbn2 As String
     Dim gskbn3 As String
     Dim gchkkey As String
-    ''' <summary>
-    ''' The array is Nothing until ReDim or an assignment gives it elements. Reading its Length or
-    ''' any index before then throws NullReferenceException.
-    ''' </summary>
-    Dim gupdchk() As String
-    Dim cm As ClsCommon 'セッション情報
-    Dim pm As ClsCommon.Param_Struct
 End Class
 End Namespace

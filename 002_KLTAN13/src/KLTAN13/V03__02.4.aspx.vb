@@ -157,13 +157,7 @@ Partial Public Class V03画面02
 
     Private gmenu As String
 
-    ''' <summary>
-    ''' Index 0 is the stamp to write and index 1 the stamp expected in the database. The same array
-    ''' is kept in Session("UpdChk").
-    ''' </summary>
-    Private gupdchk() As String
 
-    Private cm As ClsCommon
 
     '#############################################################################
     ' 機能：「登録ボタン」押下時の処理

@@ -17,14 +17,7 @@ Partial Public Class V04画面02
     Private gdiv As Integer
     Private gmenu As String
     Private gikbn1 As Integer
-    ''' <summary>
-    ''' Update-check values kept between requests through Session("UpdChk"). Slot 0 holds the new
-    ''' value to write, slot 1 the value expected in V04_01 and slot 2 the value expected in V04_02.
-    ''' Nine slots are copied as one block.
-    ''' </summary>
-    Private gupdchk() As String
 
-    Private cm As ClsCommon
 
     Protected WithEvents DIV As Global.System.Web.UI.WebControls.TextBox
     Protected WithEvents 区分 As Global.System.Web.UI.WebControls.Label

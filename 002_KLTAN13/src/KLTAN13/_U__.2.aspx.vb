@@ -34,7 +34,7 @@ Partial Class 別U画面
         If Session("Param") Is Nothing Then
             Response.Redirect("../KLKYO/login.aspx?mode=timeout")
         Else
-            pm = CType(Session("Param"), KLcm.ClsCommon.Param_Struct)
+            pm = CType(Session("Param"), ClsCommon.Param_Struct)
         End If
 
         guserid = pm.guserid

@@ -10,8 +10,6 @@ Partial Public Class 別V画面年11
     Dim gﾈﾝﾄﾞ As DateTime
     Dim gmenu As String
     Dim gikbn1 As Integer
-    Dim gupdchk() As String
-    Dim cm As ClsCommon
 
     Protected WithEvents V_1 As Global.System.Web.UI.WebControls.TextBox
     Protected WithEvents V_3 As Global.System.Web.UI.WebControls.TextBox

@@ -242,13 +242,6 @@ Partial Public Class 別V画面年21
     Protected WithEvents Label169 As Global.System.Web.UI.WebControls.Label
 
     '○画面共通        '共通クラス
-    Dim cm As ClsCommon
-    ''' <summary>
-    ''' This field, like every field below, lives for one request only, because a new page object is
-    ''' created for each request, including postbacks. Anything needed on the next postback has to
-    ''' be stored elsewhere and reloaded.
-    ''' </summary>
-    Dim pm As ClsCommon.Param_Struct
 
 
     '★変数
@@ -282,7 +275,6 @@ Partial Public Class 別V画面年21
     Dim gskbn2 As String
     Dim gskbn3 As String
     Dim gchkkey As String
-    Dim gupdchk() As String             '排他制御用配列
 
 
 End Class

@@ -4,7 +4,7 @@ Imports System.Web.UI.WebControls
 Imports System.Web.Configuration
 Imports System.Data.SqlClient '←追加
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class F_01画面2
     Inherits System.Web.UI.Page
 

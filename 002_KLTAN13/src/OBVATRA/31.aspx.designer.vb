@@ -1,7 +1,7 @@
 Option Strict On
 Option Explicit On
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class 別V画面31
 
     '''<summary>

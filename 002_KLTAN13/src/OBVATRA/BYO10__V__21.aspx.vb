@@ -1,44 +1,10 @@
 Imports System.Drawing
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class 別V画面21
     Inherits System.Web.UI.Page
 
-    ''' <summary>
-    ''' Supplies both the processing month (via "MM") and the year the fiscal year is compared
-    ''' against (via "yyyy"). At its default value, 0001-01-01, the month is "01", so no flag is
-    ''' raised and no box is locked.
-    ''' </summary>
-    Private gﾈﾝｹﾞﾂ As DateTime
-    ''' <summary>
-    ''' Only its year is read, and it is compared with the year of gﾈﾝｹﾞﾂ. Its month and day have no
-    ''' effect on which boxes lock.
-    ''' </summary>
-    Private gﾈﾝﾄﾞ As DateTime
 
-    Protected WithEvents V_1 As System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_3 As System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_4 As System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_5 As System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_111 As System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_6 As System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_12 As System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_14 As System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_15 As System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_16 As System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_113 As System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_17 As System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_23 As System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_25 As System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_26 As System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_27 As System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_115 As System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_28 As System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_34 As System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_36 As System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_37 As System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_38 As System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_117 As System.Web.UI.WebControls.TextBox
 
     ''' <summary>
     ''' 画面設定

@@ -2,7 +2,7 @@ Option Strict On
 Option Explicit On
 
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class C_01画面2
     Inherits Global.System.Web.UI.Page
 

@@ -1,15 +1,8 @@
 Imports System.Data.Odbc
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class ClsCheckTan
 
-    Public dbj As Object
-    Public OUTCNT As Integer
-    Public gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As Integer
-    Public gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As Integer
-    Public gﾈﾝﾄﾞ As Date
-    Public gﾈﾝｹﾞﾂ As Date
-    Public ERRCHK(,) As String
 
     ''' <summary>
     ''' The parameters shadow the class fields of the same names, so those fields are neither read

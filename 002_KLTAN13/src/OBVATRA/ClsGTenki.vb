@@ -3,16 +3,9 @@ Imports System.Data.SqlClient
 Imports System.Runtime.InteropServices
 Imports System.Data.Odbc
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class ClsGTenki
 
-    ''' <summary>
-    ''' These three must be set before GF_42更新2 is called, since they form the row filter.
-    ''' </summary>
-    Public gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As Integer
-    Public gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As Integer
-    Public gﾈﾝｹﾞﾂ As Date
-    Dim db
 
     'DBアクセス関連
     Public Function GF_42更新2() As Boolean

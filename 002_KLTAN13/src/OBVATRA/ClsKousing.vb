@@ -3,7 +3,7 @@ Imports Microsoft.VisualBasic
 Imports System
 Imports System.Data.Odbc
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class ClsKousing
     ''' <summary>
     ''' Sums the FC_01 figures of categories 1 to 3 for one division and writes them into the FC_01W

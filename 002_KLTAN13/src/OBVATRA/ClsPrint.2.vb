@@ -6,7 +6,7 @@ Imports System.Data.SqlClient
 
 Imports System.Drawing.Printing
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class ClsPrint
     Inherits System.Web.UI.Page
 

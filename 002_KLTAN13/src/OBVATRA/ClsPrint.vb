@@ -9,23 +9,9 @@ Imports System.Web.HttpContext
 Imports iTextSharp.text
 Imports iTextSharp.text.pdf
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class ClsPrint
     Inherits System.Web.UI.Page
-    ''' <summary>
-    ''' These public fields are the inputs of both print functions and must be set before calling.
-    ''' An insurer number of 0 falls in the three-month group used for the aggregation month.
-    ''' </summary>
-    Public gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As Integer
-    Public gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As Integer
-    Public gﾈﾝｹﾞﾂ As Date
-    Public gﾈﾝﾄﾞ As Date
-    Public gikbn1 As Integer
-    ''' <summary>
-    ''' Not created in this class; it must be assigned before either print function runs, or the
-    ''' first GetWarekiR call throws.
-    ''' </summary>
-    Dim cm As ClsCommon2
     ''' <summary>
     ''' Builds the query for form V3帳票03 from V03_01 for one prefecture, insurer, month and
     ''' category, then hands it to PrintExec. Returns False unless printing succeeds.

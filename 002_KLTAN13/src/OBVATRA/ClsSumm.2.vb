@@ -3,7 +3,7 @@ Option Explicit On
 
 Imports OBVATRA.Const_Renamed
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class ClsSumm
 
     ''' <summary>

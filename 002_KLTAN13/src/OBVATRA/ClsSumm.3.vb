@@ -1,7 +1,7 @@
 Imports System.Data.Common
 Imports System.Data.SqlClient
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class ClsSumm
 
     '----------------------------------------------------------------------

@@ -3,7 +3,7 @@ Imports OBVATRA.MainModule
 Imports OBVATRA.DBUtil
 
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class ClsSumm
 
     'ある年月で集計して別表集に書き込む

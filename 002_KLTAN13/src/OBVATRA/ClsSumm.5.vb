@@ -2,7 +2,7 @@ Imports System.Data.Odbc
 Imports System.Web
 Imports OBVATRA.ClsCommon
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class ClsSumm
     ''' <summary>
     ''' Sums the 別表U values for every month from g開始月 to g終了月, both inclusive, per TCD, HCD and 区分,

@@ -15,7 +15,7 @@ Imports System.Drawing
 
 Imports System.Net.HttpListener
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class ClsSumm
 
 

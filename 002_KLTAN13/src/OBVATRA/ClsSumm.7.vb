@@ -6,7 +6,7 @@ Imports System.Web.UI.Page
 
 Imports System.Web.UI.WebControls
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class ClsSumm
 
   ' 集V集計

@@ -1,7 +1,7 @@
 Option Explicit On
 Imports System.Data.SqlClient
 Imports System.Data.Odbc
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class ClsSumm
 #Region "集V集計"
     ''' <summary>

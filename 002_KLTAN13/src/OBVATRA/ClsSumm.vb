@@ -3,9 +3,8 @@ Imports OBVATRA.ClsComFunc
 Imports System.Data.OleDb
 Imports System.Data.Odbc
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class ClsSumm
-    Dim db As OdbcDbIf
 
     ''************************************************************************************************
     '引数：  g中区分：　０：共通、１：一般、２：選挙

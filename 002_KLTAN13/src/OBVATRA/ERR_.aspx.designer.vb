@@ -1,4 +1,4 @@
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class ERR様
 
     '''<summary>

@@ -1,6 +1,6 @@
 Imports OBVATRA.modString
 
-Namespace OBVATRA
+Namespace KLTAN13
 ''' <summary>
 ''' This page lists, per form, whether the check found errors for one prefecture and insurer. It
 ''' opens the error print window and returns to a menu.

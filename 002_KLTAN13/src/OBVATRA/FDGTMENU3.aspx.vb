@@ -3,30 +3,11 @@ Imports System.Net.Mail
 Imports iTextSharp.text.pdf
 Imports iTextSharp.text
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FDGTMENU3
     Inherits System.Web.UI.Page
 
-    Protected WithEvents TCD As Global.System.Web.UI.WebControls.Label
-    Protected WithEvents FileUp県 As Global.System.Web.UI.WebControls.FileUpload
-    Protected WithEvents HCD As Global.System.Web.UI.WebControls.Label
-    Protected WithEvents 圧縮ファイル As Global.System.Web.UI.WebControls.CheckBox
-    Protected WithEvents ﾈｯﾄﾜｰｸ報告 As Global.System.Web.UI.WebControls.CheckBox
-    Protected WithEvents 開始年月 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents 終了年月 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents 入出1 As Global.System.Web.UI.WebControls.RadioButton
-    Protected WithEvents 確認YesNo As Global.AjaxControlToolkit.ModalPopupExtender
-    Protected WithEvents 確認MES1 As Global.System.Web.UI.WebControls.Label
-    Protected WithEvents 確認MES2 As Global.System.Web.UI.WebControls.Label
-    Protected WithEvents 運用 As Global.System.Web.UI.WebControls.HiddenField
-    Protected WithEvents 処理 As Global.System.Web.UI.WebControls.HiddenField
-    Protected WithEvents YES処理 As Global.System.Web.UI.WebControls.HiddenField
-    Protected WithEvents 確認番号 As Global.System.Web.UI.WebControls.HiddenField
-    Protected WithEvents ﾌﾛｯﾋﾟｨF As Global.System.Web.UI.WebControls.HiddenField
-    Protected WithEvents MSG_STR As Global.System.Web.UI.WebControls.HiddenField
-    Protected WithEvents MSG_KBN As Global.System.Web.UI.WebControls.HiddenField
 
-    Dim UPFILE() As tag_FILE
 
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
 

@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Configuration
 Imports System.Data.SqlClient
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FDNTMENU4
     Inherits System.Web.UI.Page
 

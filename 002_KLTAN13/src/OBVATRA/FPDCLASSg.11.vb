@@ -3,7 +3,7 @@ Imports OBVATRA.CmnMod
 Imports System.Data.OleDb
 Imports System.Data.SqlClient
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSg
 
 

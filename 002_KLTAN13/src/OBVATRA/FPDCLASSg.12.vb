@@ -8,7 +8,7 @@ Imports System.Web
 Imports System.Web.UI
 Imports Microsoft.Reporting.WebForms
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSg
 
     ' *****************************************************************************************

@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 Imports System.Web.HttpContext
 Imports OBVATRA.CaptionKeisan
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSg
     '--------------------------------
     Public Function DGCOS37(ByVal g開始年月 As String,

@@ -7,7 +7,7 @@ Imports OBVATRA.GlobalClass
 Imports OBVATRA.FPDCLASS
 Imports OBVATRA.SQLData
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSg
     ''' <summary>
     ''' Appends one fixed-width record per GETUE0 row for the month range and prefecture (and
@@ -264,13 +264,6 @@ Partial Public Class FPDCLASSg
         DGEOS05_A = True
     End Function
 
-    ''' <summary>
-    ''' Turns a string into a plain integer literal for the SQL text. "013" becomes "13", and a
-    ''' value that is empty, non-numeric or outside the Long range throws.
-    ''' </summary>
-    Private Shared Function ToNumericLiteral(value As String) As String
-        Return Long.Parse(value, System.Globalization.NumberStyles.Integer, System.Globalization.CultureInfo.InvariantCulture).ToString(System.Globalization.CultureInfo.InvariantCulture)
-    End Function
 
 End Class
 

@@ -4,7 +4,7 @@ Imports System.Data.Odbc
 Imports Microsoft.Win32
 Imports System.Security.Cryptography
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSg
 
     ''' <summary>

@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 Imports System.Web
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSg
 #Region "集計ETC FUNCTION"
 

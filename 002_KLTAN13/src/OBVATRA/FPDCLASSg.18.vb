@@ -1,21 +1,8 @@
 Imports System.Data.SqlClient
 Imports Microsoft.Reporting.WebForms
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSg
-    ''' <summary>
-    ''' Filled by DGFIS001, with one row per kept record.
-    ''' </summary>
-    Public GETUFS(,) As String
-    ''' <summary>
-    ''' Filled by DGFIS002 with the same rows as GETUFS. Today's date goes in column 109 and the
-    ''' optional date in column 110.
-    ''' </summary>
-    Public GETUFS2(,) As String
-    ''' <summary>
-    ''' Filled by DGFIS003, with the same rows and layout as GETUFS2.
-    ''' </summary>
-    Public GETUFS3(,) As String
     ''' <summary>
     ''' Builds GETUFS from the SRTWK records with codes "F " and "01" that pass the display check
     ''' and whose column 30 lies within the two bounds.

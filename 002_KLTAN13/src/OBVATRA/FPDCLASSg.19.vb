@@ -4,7 +4,7 @@ Option Explicit On
 Imports System.Data.SqlClient
 Imports System.Text.RegularExpressions
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSg
 
     Function DGFOS04(ByVal g開始年月 As String, ByVal g終了年月 As String, ByVal gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As String, ByVal gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As String) As Boolean

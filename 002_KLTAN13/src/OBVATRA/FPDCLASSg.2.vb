@@ -1,4 +1,4 @@
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSg
     ''' <summary>
     ''' Adds one fixed-width record and its sort keys for each matching row to ary and keys1–keys5.

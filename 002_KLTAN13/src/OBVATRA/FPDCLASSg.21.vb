@@ -1,7 +1,7 @@
 Imports OBVATRA.KLCONST
 Imports OBVATRA.CAIRO_SOH
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSg
 
     '保険者番号を数字のみの値として返す

@@ -2,7 +2,7 @@ Imports OBVATRA.FPDCLASS
 Imports OBVATRA.CMCLASS
 Imports OBVATRA.MenuClass
 Imports System.Web
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSg
 
     ''' <summary>

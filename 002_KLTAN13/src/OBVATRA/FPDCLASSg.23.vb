@@ -7,18 +7,9 @@ Imports System.Web.HttpContext
 Imports System.Web.HttpServerUtility
 Imports System.Web
 Imports System.Net.Mail '新らしいネームスペース
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSg
     '*メンバー変数
-    ''' <summary>
-    ''' Rows written by the most recent call. Reset at the start of each call.
-    ''' </summary>
-    Public OUTCNT As Long
-    ''' <summary>
-    ''' Running total across calls. It is never reset in this class, and rows are added on every
-    ''' path except when a newly created empty file is deleted.
-    ''' </summary>
-    Public TANCNT As Long
     '*************************************************************************************************
     '　機能：別表Vデータ出力（詳細用）
     '　引数：pPATH          (INP)出力CSVファイルパス

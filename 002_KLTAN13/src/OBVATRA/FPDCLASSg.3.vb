@@ -1,15 +1,7 @@
 Imports System.Data.OleDb
 Imports System.Data.SqlClient
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSg
-    ''' <summary>
-    ''' SRTWK holds the source rows and GETUBS the summary rows, both as text. Each month code
-    ''' writes its own block of GETUBS columns, and overlapping blocks would let one month overwrite
-    ''' another.
-    ''' </summary>
-    Public SRTWK(,) As String
-    Public inBufCnt1 As Integer
-    Public GETUBS(,) As String
     ''' <summary>
     ''' Copies rows of type "B " with month code 04 whose column 30 date lies in the given period.
     ''' Source columns 13-16 and 18-27 go into GETUBS columns 51-64, and source columns 10 and 11

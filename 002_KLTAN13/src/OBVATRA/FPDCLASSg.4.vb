@@ -1,9 +1,5 @@
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSg
-    ''' <summary>
-    ''' Column 0 holds a date string that is compared as text against "2018/01/01".
-    ''' </summary>
-    Public GETUBS2(,) As String
 
     Public Function DGBIS20(ByVal g開始年月 As String, ByVal g終了年月 As String) As Boolean
         'ＥＧ：新規取得

@@ -2,7 +2,7 @@ Imports System
 Imports System.Data.Odbc
 Imports Microsoft.VisualBasic
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSg
     '*******************************
     'DG-BOS19

@@ -3,7 +3,7 @@ Imports System.Data.Odbc
 Imports OBVATRA.FPDCLASS
 Imports OBVATRA.KillDontUseMs6Cls
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSg
     Public Function DGBOS20(ByVal g開始年月 As String, ByVal g終了年月 As String, ByVal gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As String, ByVal gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As String) As Boolean
         Dim myReader As OdbcDataReader = Nothing

@@ -1,13 +1,6 @@
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSg
 
-    Public GETUCS As String(,)
-    ''' <summary>
-    ''' This array is not allocated here. DGCIS01 to DGCIS05 write its columns 6 to 76 at the row
-    ''' that HYOU_SEARCH_FPD returns.
-    ''' </summary>
-    Public GETUCS4 As String(,)
-    Public GETUCS5 As String(,)
 
     ''' <summary>
     ''' Builds one GETUCS4 row for each in-range SRTWK row with code "C " and category "01". Each

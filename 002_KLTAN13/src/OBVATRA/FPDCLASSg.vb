@@ -7,15 +7,12 @@ Imports iTextSharp.text.pdf
 Imports iTextSharp.text.html
 
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSg
 
 
-    Public gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As String
-    Public gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As String
 
 
-    Public db As Object
 
 
     '-------------------------------------
@@ -23,15 +20,7 @@ Partial Public Class FPDCLASSg
     '-------------------------------------
 
     ''---- ファイルに書込  保険者 ----
-    Public ary() As String
 
-    Public keys0() As String
-    Public keys1() As String
-    Public keys2() As String
-    Public keys3() As String
-    Public keys4() As String
-    Public keys5() As String
-    Public DCNT As Integer
 
 
 
@@ -71,7 +60,7 @@ Partial Public Class FPDCLASSg
 
             W_SQL = W_SQL + " where " _
             & " tb1.TUKI between '" & SqlText(g開始年月) & "' and '" & SqlText(g終了年月) & "'  " _
-            & " and   tb1.TCD=" & SqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & "" _
+            & " and   tb1.TCD=" & SqlNumber_FPDCLASSg(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & "" _
             & " and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " _
             & " and   (select G_FPD from 報告マスタ where  TCD=tb1.TCD " _
             & "  and   HCD=tb1.HCD)=1" _
@@ -81,8 +70,8 @@ Partial Public Class FPDCLASSg
             ' 単一
             W_SQL = W_SQL + " where " _
             & " tb1.TUKI between '" & SqlText(g開始年月) & "' and '" & SqlText(g終了年月) & "'  " _
-            & " and   tb1.TCD=" & SqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & "" _
-            & "   and   tb1.HCD=" & SqlNumber(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & "" _
+            & " and   tb1.TCD=" & SqlNumber_FPDCLASSg(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & "" _
+            & "   and   tb1.HCD=" & SqlNumber_FPDCLASSg(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & "" _
             & " and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " _
             & " and   (select G_FPD from 報告マスタ where  TCD=tb1.TCD " _
             & "  and   HCD=tb1.HCD)=1" _
@@ -217,21 +206,12 @@ Partial Public Class FPDCLASSg
 
     End Function
 
-    ''' <summary>
-    ''' Doubles single quotes for use inside a quoted SQL literal. Nothing becomes an empty literal.
-    ''' </summary>
-    Private Shared Function SqlText(value As String) As String
-        If value Is Nothing Then
-            Return ""
-        End If
-        Return value.Replace("'", "''")
-    End Function
 
     ''' <summary>
     ''' Throws on an empty or non-numeric code. Only the parsed digits reach the SQL text, so the
     ''' prefecture and insurer codes must be whole numbers.
     ''' </summary>
-    Private Shared Function SqlNumber(value As String) As String
+    Private Shared Function SqlNumber_FPDCLASSg(value As String) As String
         Return Long.Parse(value, System.Globalization.CultureInfo.InvariantCulture).ToString(System.Globalization.CultureInfo.InvariantCulture)
     End Function
     ' FPD 06

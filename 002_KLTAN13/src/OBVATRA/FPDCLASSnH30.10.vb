@@ -1,6 +1,6 @@
 Imports System.Data.Odbc
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
     ' データ格納部分()

@@ -2,7 +2,7 @@ Option Strict Off
 Imports System.Data.Odbc
 Imports System.IO.Path
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
     '高額以外

@@ -1,7 +1,7 @@
 Imports OBVATRA.Common
 Imports System.Data.Odbc
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
     ''' <summary>
@@ -167,15 +167,5 @@ Partial Public Class FPDCLASSnH30
         DNB4OS02 = True
     End Function
 
-    ''' <summary>
-    ''' Doubles each single quote so the value stays inside a SQL string literal. Nothing becomes an
-    ''' empty string.
-    ''' </summary>
-    Private Shared Function QuoteLiteral(ByVal value As String) As String
-        If value Is Nothing Then
-            Return ""
-        End If
-        Return value.Replace("'", "''")
-    End Function
 End Class
 End Namespace

@@ -5,7 +5,7 @@ Imports System.Math
 Imports Microsoft.VisualBasic
 
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
 #Region "JIK_1B4"

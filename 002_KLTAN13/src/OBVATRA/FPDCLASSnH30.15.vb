@@ -1,8 +1,5 @@
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
-    Public SRTWK(,) As String
-    Public inBufCnt1 As Integer
-    Public NENBS県(,) As String
 
     ''' <summary>
     ''' Copies item codes "B " and "26" into columns 90-104 of NENBS県, one block of 15 columns per

@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 Imports System.Data.Odbc
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
 

@@ -4,7 +4,7 @@ Imports OBVATRA.FUNCTION1
 Imports System.Data.Odbc
 Imports System.Web.UI.WebControls
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
 

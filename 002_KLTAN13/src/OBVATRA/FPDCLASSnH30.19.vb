@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 Imports System.Data.Odbc
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
 #Region "B_bc* B_明細レイアウト"

@@ -1,7 +1,7 @@
 Imports OBVATRA.KyoutuuModule
 Imports System.Data.Odbc
 
-Namespace OBVATRA
+Namespace KLTAN13
     Partial Public Class FPDCLASSnH30
 
 

@@ -2,7 +2,7 @@ Imports System.Data.OleDb
 Imports System.Data.SqlClient
 Imports System.Web.HttpServerUtility
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
     Public Function DNBOS30(ByVal g開始年度 As String, ByVal g終了年度 As String,

@@ -1,5 +1,5 @@
 Imports System.Data.Odbc
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
     '★総括票KEYデータ抽出作成

@@ -6,7 +6,7 @@ Imports System.Data.Odbc
 Imports Microsoft.VisualBasic
 Imports System.Math
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
     Function DNBOSK35(ByVal g開始年度 As String, _
                      ByVal g終了年度 As String, _

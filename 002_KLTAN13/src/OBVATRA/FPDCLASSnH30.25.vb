@@ -1,19 +1,6 @@
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
-    ''' <summary>
-    ''' Target of DNCIS001, with 261 columns per row. Matching rows are packed from row 0 with no
-    ''' gaps. Rows after the last match stay Nothing in every column, and the number of copied rows
-    ''' is kept only in a local counter.
-    ''' </summary>
-    Public NENCS(,) As String
-    ''' <summary>
-    ''' NENCS2 and NENCS3 are the targets of DNCIS002 and DNCIS003 and get the same layout. NENCS4,
-    ''' the target of DNCIS004, has its fixed columns at 105 to 107 instead of 113 to 115.
-    ''' </summary>
-    Public NENCS2(,) As String
-    Public NENCS3(,) As String
-    Public NENCS4(,) As String
     ''' <summary>
     ''' Copies into NENCS every SRTWK row whose column 4 is "C ", whose column 5 is "01", for which
     ''' DSPFLG is true, and whose column 29 lies within the year range.

@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 Imports System.Net.Mail
 Imports Microsoft.Reporting.WebForms
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
     ''' <summary>

@@ -2,9 +2,8 @@ Imports Microsoft.VisualBasic
 Imports System.Math
 Imports System.Data.SqlClient
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
-    Public NENCS5(,) As String
 
     ''' <summary>
     ''' Copies the fifteen amounts in SRTWK columns 13 to 27 of records with code "C "/"36" into

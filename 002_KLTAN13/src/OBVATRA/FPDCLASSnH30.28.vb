@@ -6,7 +6,7 @@ Imports System.Data.Odbc
 Imports System.Web.UI.WebControls
 Imports System.Web.UI
 Imports Microsoft.Reporting.WebForms
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
     Public Function DNCOS08(ByVal g開始年度 As String, ByVal g終了年度 As String _

@@ -1,7 +1,7 @@
 Imports System.Data.Odbc
 Imports System.Math
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
     ''' <summary>
     ''' データセット（１５）
@@ -161,12 +161,5 @@ Check_END:
         Return RTN
     End Function
 
-    ''' <summary>
-    ''' Parses with the invariant culture so only an integer reaches the SQL text; an empty or
-    ''' non-numeric value throws before the query runs.
-    ''' </summary>
-    Private Shared Function ToSqlIntegerLiteral(ByVal value As String) As String
-        Return Long.Parse(value, Globalization.NumberStyles.Integer, Globalization.CultureInfo.InvariantCulture).ToString(Globalization.CultureInfo.InvariantCulture)
-    End Function
 End Class
 End Namespace

@@ -1,4 +1,4 @@
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
     '団体単位データ作成(19) 

@@ -2,7 +2,7 @@ Imports OBVATRA.fmCmn
 Imports OBVATRA.clsBatch
 Imports System.Text.Encoding
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
     '**************************************************

@@ -7,7 +7,7 @@ Imports System.Web.UI
 Imports Microsoft.Reporting.WebForms
 
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
     '   総括表（その他）

@@ -1,6 +1,6 @@
 Option Explicit On
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
     ''' <summary>国保：歯科レセプトＣ＠データレイアウト（４０）</summary>

@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 Imports System.Data.Odbc
 Imports System.Web.UI.WebControls
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
     ''' <summary>

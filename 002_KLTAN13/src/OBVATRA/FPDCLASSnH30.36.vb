@@ -12,10 +12,9 @@ Imports Microsoft.ReportingServices.RdlExpressions.ExpressionHostObjectModel
 Imports Microsoft.Reporting.WebForms
 Imports OBVATRA.FPDCLASSCS
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
-    Public NENE2S(,) As String
 
     ''' <summary>
     ''' Copies 14 counters from SRTWK columns 13–26 into NENE2S columns 25–38. Only rows of kind

@@ -1,6 +1,6 @@
 Imports System.Data.Odbc
 Imports CLASSLIB
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
     ''' <summary>

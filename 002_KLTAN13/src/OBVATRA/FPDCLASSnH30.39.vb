@@ -1,11 +1,6 @@
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
-    ''' <summary>
-    ''' Summary table written as text. Column 0 is compared with eight-digit date strings in DNEIS06
-    ''' and DNEIS11.
-    ''' </summary>
-    Public NENES(,) As String
 
     '2.02 } 直接固定費（人件費を除く）
     Public Function DNEIS02(ByVal g開始年度 As String, ByVal g終了年度 As String) As Boolean

@@ -1,4 +1,4 @@
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
     '************************************************
@@ -210,13 +210,5 @@ Partial Public Class FPDCLASSnH30
         Exit Function
     End Function
 
-    ''' <summary>
-    ''' Accepts an optional sign and surrounding whitespace. Empty or non-numeric input throws
-    ''' FormatException, and values outside the Long range throw OverflowException. The result is
-    ''' unquoted, so it enters the SQL as a numeric literal.
-    ''' </summary>
-    Private Shared Function ToSqlNumber(value As String) As String
-        Return Long.Parse(value, System.Globalization.NumberStyles.Integer, System.Globalization.CultureInfo.InvariantCulture).ToString(System.Globalization.CultureInfo.InvariantCulture)
-    End Function
 End Class
 End Namespace

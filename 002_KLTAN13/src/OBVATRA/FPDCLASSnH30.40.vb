@@ -12,7 +12,7 @@ Imports Microsoft.Reporting.WebForms
 Imports Microsoft.VisualBasic
 Imports System.Web.HttpContext
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
 

@@ -1,10 +1,5 @@
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
-    ''' <summary>
-    ''' The DNFIS methods write NENFS only at row b_no and columns 36 to 195, as zero-padded
-    ''' strings. Other columns of that row are left as they are.
-    ''' </summary>
-    Public NENFS(,) As String
 
     ' ************************************************************************************************
     '   機能：年度推移表の年集計単位の金額を退避させていたデータをNENFSテーブルにコピーする処理 

@@ -1,10 +1,7 @@
-Namespace OBVATRA
+Namespace KLTAN13
 
     Partial Public Class FPDCLASSnH30
 
-        Public NENFS2 As String(,)
-        Public NENFS3 As String(,)
-        Public NENFS4 As String(,)
 
         ''' <summary>
         ''' Copies the fifteen amounts (columns 13 to 27) of each matching SRTWK row into NENFS4

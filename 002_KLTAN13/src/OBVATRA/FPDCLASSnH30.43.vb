@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 Imports System.Data.Odbc
 '
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
     ' 配列定義

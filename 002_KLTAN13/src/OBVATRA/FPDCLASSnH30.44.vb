@@ -1,6 +1,6 @@
 Imports System.Data.Odbc
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
     '平成30年以降用（データ形式が変わった）

@@ -7,7 +7,7 @@ Imports OBVATRA.FPUTIL
 Imports System.Math
 
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
     '-------------------------------------------------------------

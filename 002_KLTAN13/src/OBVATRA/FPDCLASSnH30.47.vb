@@ -1,6 +1,6 @@
 Imports System.Data.Odbc
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
     '----------------------------------------------------------------------------------------------------
@@ -177,14 +177,6 @@ Partial Public Class FPDCLASSnH30
         Return value.Replace("'", "''")
     End Function
 
-    ''' <summary>
-    ''' Parses with invariant culture and writes the number back out, so only plain digits reach the
-    ''' SQL. For example, "013" becomes "13". Empty or non-numeric input throws before the query
-    ''' runs.
-    ''' </summary>
-    Private Shared Function ToSqlNumber(ByVal value As String) As String
-        Return Long.Parse(value, Globalization.NumberStyles.Integer, Globalization.CultureInfo.InvariantCulture).ToString(Globalization.CultureInfo.InvariantCulture)
-    End Function
 
 End Class
 End Namespace

@@ -3,7 +3,7 @@ Imports Microsoft.VisualBasic
 Imports System.Math
 Imports System.Data.Odbc
 Imports System.Data.SqlClient
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
 
@@ -140,13 +140,6 @@ Partial Public Class FPDCLASSnH30
         DNFOS23 = True
     End Function
 
-    ''' <summary>
-    ''' Doubles single quotes for use inside a quoted SQL literal. Nothing becomes an empty string.
-    ''' </summary>
-    Private Shared Function SqlText(ByVal value As String) As String
-        If value Is Nothing Then Return ""
-        Return value.Replace("'", "''")
-    End Function
 
 End Class
 End Namespace

@@ -8,7 +8,7 @@ Imports System.Data.SqlClient
 Imports System.Data.Odbc
 Imports OBVATRA.CmnDB
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
 #Region "04表"

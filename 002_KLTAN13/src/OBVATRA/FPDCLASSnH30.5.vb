@@ -12,7 +12,7 @@ Imports Microsoft.VisualBasic
 Imports Microsoft.VisualBasic.FileIO
 Imports System.Linq
 Imports System.Web.HttpContext
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
     '交換情報ファイル

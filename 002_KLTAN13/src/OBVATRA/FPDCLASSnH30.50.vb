@@ -4,7 +4,7 @@ Imports System.Data.Odbc
 Imports iTextSharp.text
 Imports iTextSharp.text.pdf
 Imports Microsoft.Reporting.WebForms
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
     Public Function DNFOS39(g開始年度 As String, g終了年度 As String, gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As String, gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As String) As Boolean
         Dim RET As Boolean

@@ -3,11 +3,10 @@ Imports System.Data.Odbc
 Imports System.Math
 
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
 
-  Public 別表M年(,) As String
 
 
   ''' <summary>

@@ -7,10 +7,9 @@ Imports System.Runtime.InteropServices       '   DllImport
 Imports System.Text.Encoding
 Imports System.Math
 Imports System.Web.HttpServerUtility
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
-    Public 別表N年(,) As String
 
     ''' <summary>
     ''' For rows with form code N to N5, code "05" and a date in column 29 inside the period, copies

@@ -5,7 +5,7 @@ Imports System.Data.OleDb
 Imports System.Data.Odbc
 Imports System.Web.HttpApplication
 Imports System.Math
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
     ''' <summary>

@@ -7,16 +7,12 @@ Imports OBVATRA.FPDCLASSnH30
 Imports System.Text.RegularExpressions
 Imports System.Net.Mail
 Imports System.Web.UI.WebControls
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
 
 
 #Region "提供データ"
-    ''' <summary>
-    ''' 健康保険組合用　特定健康診査・特定保健指導実施状況
-    ''' </summary>
-    Public 別表U年 As String(,)
 
 #End Region
 

@@ -11,12 +11,8 @@ Imports System.Web.UI.WebControls
 Imports System.Web.UI.WebControls.Table
 
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
-    ''' <summary>
-    ''' Rebuilt by FDNWIS001 and then completed by FDNWIS002 to FDNWIS007.
-    ''' </summary>
-    Public 入所老人S(,) As String
 
     '<remarks>
     'ﾃﾞｰﾀﾌｧｲﾙ差換処理(振替時)_1.出力処理

@@ -1,7 +1,7 @@
 Imports System.Web
 Imports System.Data.Odbc
 Imports Microsoft.VisualBasic
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
     ''' <summary>

@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 Imports System.Data.Odbc
 Imports System.IO.Path
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
     '============================

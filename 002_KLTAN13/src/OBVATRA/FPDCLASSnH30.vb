@@ -8,32 +8,11 @@ Imports System.Data.SqlClient
 Imports System.Net.Http
 Imports System.Web.Http
 Imports OBVATRA.FPDCLASSBASE2
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
-    ''' <summary>
-    ''' One fixed-width record per entry, filled from index 1; index 0 is never set because DCNT is
-    ''' raised before each ReDim.
-    ''' </summary>
-    Public ary() As String 'ファイル出力データ用変数
 
     'キー項目データ格納用変数群
-    Public keys0() As String
-    ''' <summary>
-    ''' Sort keys run parallel to ary at the same index; keys0 is resized with them but never
-    ''' assigned here.
-    ''' </summary>
-    Public keys1() As String
-    Public keys2() As String
-    Public keys3() As String
-    Public keys4() As String
-    Public keys5() As String
-    ''' <summary>
-    ''' Index of the last filled entry. It is not reset here, so each call appends after earlier
-    ''' results.
-    ''' </summary>
-    Public DCNT As Integer '配列の件数
-    Public db As OdbcDbIf
 
 
     '******************************************

@@ -1,54 +1,10 @@
 Imports System.Drawing
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class F_01画面2
     Inherits System.Web.UI.Page
 
 
-    ''' <summary>
-    ''' ASP.NET creates a new page instance for each request, so this holds nothing from an earlier
-    ''' postback. At its starting value of 0 it matches none of the screen values tested in
-    ''' ReadOnlySet. The fields ending in 5 then stay unlocked, the fields ending in 9 stay shown,
-    ''' and the heading becomes 減免金額.
-    ''' </summary>
-    Private gdiv As Integer                 '画面区分
-    ''' <summary>
-    ''' Starts at 0 like any Integer field, and 0 is the value that locks the fields, so a request
-    ''' that never assigns it gets a read-only screen. Values 2 and 3 hide the fields ending in 5.
-    ''' Any other value leaves every field editable.
-    ''' </summary>
-    Private gikbn1 As Integer               '異動区分
 
-    ''' <summary>
-    ''' Heading of the amount column. ReadOnlySet always overwrites its text with one of two
-    ''' captions, whichever branch runs.
-    ''' </summary>
-    Protected WithEvents Text001 As Global.System.Web.UI.WebControls.Label
-    Protected WithEvents FC1_011 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents FC1_012 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents FC1_013 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents FC1_019 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents FC1_018 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents FC1_014 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents FC1_015 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents FC1_016 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents FC1_020 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents FC1_021 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents FC1_022 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents FC1_023 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents FC1_029 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents FC1_028 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents FC1_024 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents FC1_025 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents FC1_026 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents FC1_030 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents FC1_031 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents FC1_032 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents FC1_033 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents FC1_039 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents FC1_038 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents FC1_034 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents FC1_035 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents FC1_036 As Global.System.Web.UI.WebControls.TextBox
 
     ''' <summary>
     ''' Applies the entry rules for gdiv and gikbn1 to the amount fields and the column heading. It

@@ -2,7 +2,7 @@ Imports iTextSharp.text.pdf
 Imports iTextSharp.text
 Imports System.Data.SqlClient
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class F_02画面2
     Inherits System.Web.UI.Page
 

@@ -1,7 +1,7 @@
 Imports System.Data.OleDb
 Imports System.Web.UI.WebControls
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class F_02画面2
     Inherits System.Web.UI.Page
 

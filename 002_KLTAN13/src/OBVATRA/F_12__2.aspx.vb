@@ -6,7 +6,7 @@ Imports iTextSharp.text
 Imports iTextSharp.text.pdf
 Imports System.Web.UI
 Imports System.Web.UI.HtmlControls
-Namespace OBVATRA
+Namespace KLTAN13
 ''' <summary>
 ''' This page builds one PDF from FC_01 rows for the session's prefecture, insurer, month and
 ''' category, and writes it straight to the response.

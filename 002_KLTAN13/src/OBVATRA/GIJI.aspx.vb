@@ -6,9 +6,8 @@ Imports System.Web.UI
 Imports System.Web.UI.WebControls
 Imports System.Data.SqlClient
 
-Namespace OBVATRA
+Namespace KLTAN13
     Partial Public Class FPDCLASSg
-        Public 別表VS(,) As String
 
 
         ''2014/10/03 別表V設定更新 

@@ -1,4 +1,4 @@
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class KB_1画面
     Inherits System.Web.UI.Page
 

@@ -1,5 +1,5 @@
 Imports System.Data.Odbc
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSg
 
     '2019/05/23 タスク】No.274

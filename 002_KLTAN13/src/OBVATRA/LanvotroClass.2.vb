@@ -7,7 +7,7 @@ Imports System.Web.Mail
 Imports System.Data.Odbc
 Imports Microsoft.ReportingServices.RdlExpressions.ExpressionHostObjectModel
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class LanvotroClass
     Inherits System.Web.UI.Page
 

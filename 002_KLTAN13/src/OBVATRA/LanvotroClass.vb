@@ -4,7 +4,7 @@ Imports System.Web.UI
 Imports System.Web.UI.WebControls
 Imports ConnOracle
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class LanvotroClass
     Inherits System.Web.UI.Page
     ''' <summary>

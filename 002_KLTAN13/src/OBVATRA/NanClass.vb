@@ -4,7 +4,7 @@ Imports System.Web.UI.HtmlControls
 Imports System.Web.UI.WebControls
 Imports System.Web.UI
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class NanClass
     Inherits System.Web.UI.Page
 

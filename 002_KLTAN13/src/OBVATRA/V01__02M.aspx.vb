@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class V01画面02M : Inherits System.Web.UI.Page
 
 #Region "〓〓〓 変数／定数 〓〓〓"

@@ -4,7 +4,7 @@ Option Explicit On
 Imports System.Data.Odbc
 Imports System.Data.SqlClient
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class V02画面02
     Inherits System.Web.UI.Page
 

@@ -2,7 +2,7 @@ Option Strict On
 Option Explicit On
 
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class V02画面02
     Inherits Global.System.Web.UI.Page
 

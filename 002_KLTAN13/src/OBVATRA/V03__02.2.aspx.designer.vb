@@ -1,15 +1,7 @@
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class V03画面02
     Inherits Global.System.Web.UI.Page
 
-    '''<summary>
-    '''VN3_178 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_178 As Global.System.Web.UI.WebControls.TextBox
 
     '''<summary>
     '''Label152 控制項。
@@ -92,86 +84,14 @@ Partial Public Class V03画面02
     '''</remarks>
     Protected WithEvents Label160 As Global.System.Web.UI.WebControls.Label
 
-    '''<summary>
-    '''VN3_180 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_180 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_181 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_181 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_182 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_182 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_183 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_183 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_184 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_184 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_185 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_185 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_186 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_186 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_187 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_187 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_188 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_188 As Global.System.Web.UI.WebControls.TextBox
 
     '''<summary>
     '''Label170 控制項。
@@ -254,86 +174,14 @@ Partial Public Class V03画面02
     '''</remarks>
     Protected WithEvents Label178 As Global.System.Web.UI.WebControls.Label
 
-    '''<summary>
-    '''VN3_190 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_190 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_191 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_191 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_192 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_192 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_193 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_193 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_194 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_194 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_195 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_195 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_196 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_196 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_197 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_197 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_198 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_198 As Global.System.Web.UI.WebControls.TextBox
 
     '''<summary>
     '''Label188 控制項。
@@ -416,86 +264,14 @@ Partial Public Class V03画面02
     '''</remarks>
     Protected WithEvents Label196 As Global.System.Web.UI.WebControls.Label
 
-    '''<summary>
-    '''VN3_200 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_200 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_201 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_201 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_202 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_202 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_203 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_203 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_204 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_204 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_205 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_205 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_206 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_206 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_207 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_207 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_208 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_208 As Global.System.Web.UI.WebControls.TextBox
 
     '''<summary>
     '''Label206 控制項。
@@ -578,86 +354,14 @@ Partial Public Class V03画面02
     '''</remarks>
     Protected WithEvents Label214 As Global.System.Web.UI.WebControls.Label
 
-    '''<summary>
-    '''VN3_210 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_210 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_211 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_211 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_212 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_212 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_213 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_213 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_214 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_214 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_215 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_215 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_216 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_216 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_217 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_217 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN3_218 控制項。
-    '''</summary>
-    '''<remarks>
-    '''自動產生的欄位。
-    '''修改欄位宣告位置從設計工具移至程式碼後置檔。
-    '''</remarks>
-    Protected WithEvents VN3_218 As Global.System.Web.UI.WebControls.TextBox
 
     '''<summary>
     '''Label224 控制項。

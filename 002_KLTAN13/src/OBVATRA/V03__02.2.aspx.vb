@@ -2,7 +2,7 @@ Imports System.Data.OleDb
 Imports System.Data.Common
 Imports System.Data.SqlClient
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class V03画面02
     Inherits System.Web.UI.Page
 

@@ -8,7 +8,7 @@ Imports OBVATRA.SprCls
 Imports OBVATRA.ViewCls
 Imports OBVATRA.ComClass
 
-Namespace OBVATRA
+Namespace KLTAN13
 
     Partial Public Class V03画面02
         Inherits System.Web.UI.Page

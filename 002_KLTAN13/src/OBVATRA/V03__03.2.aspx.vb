@@ -3,7 +3,7 @@ Imports Microsoft.Ajax.Utilities
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class V03画面03
     Inherits System.Web.UI.Page
 

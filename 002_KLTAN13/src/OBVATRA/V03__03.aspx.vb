@@ -1,4 +1,4 @@
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class V03画面03
     Inherits System.Web.UI.Page
 

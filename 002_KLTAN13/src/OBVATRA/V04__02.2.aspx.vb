@@ -1,4 +1,4 @@
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class V04画面02
     Inherits System.Web.UI.Page
 

@@ -2,7 +2,7 @@ Option Strict On
 Option Explicit On
 
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class V04画面02
     Inherits System.Web.UI.Page
 
@@ -78,86 +78,14 @@ Partial Public Class V04画面02
     '''</remarks>
     Protected WithEvents Label193 As Global.System.Web.UI.WebControls.Label
 
-    '''<summary>
-    '''VN4_180 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_180 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_181 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_181 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_182 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_182 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_183 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_183 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_184 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_184 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_185 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_185 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_186 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_186 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_187 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_187 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_188 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_188 As Global.System.Web.UI.WebControls.TextBox
 
     '''<summary>
     '''Label203 コントロール。
@@ -240,86 +168,14 @@ Partial Public Class V04画面02
     '''</remarks>
     Protected WithEvents Label211 As Global.System.Web.UI.WebControls.Label
 
-    '''<summary>
-    '''VN4_190 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_190 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_191 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_191 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_192 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_192 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_193 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_193 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_194 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_194 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_195 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_195 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_196 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_196 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_197 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_197 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_198 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_198 As Global.System.Web.UI.WebControls.TextBox
 
     '''<summary>
     '''Label221 コントロール。
@@ -402,86 +258,14 @@ Partial Public Class V04画面02
     '''</remarks>
     Protected WithEvents Label229 As Global.System.Web.UI.WebControls.Label
 
-    '''<summary>
-    '''VN4_200 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_200 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_201 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_201 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_202 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_202 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_203 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_203 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_204 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_204 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_205 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_205 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_206 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_206 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_207 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_207 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_208 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_208 As Global.System.Web.UI.WebControls.TextBox
 
     '''<summary>
     '''Label239 コントロール。
@@ -564,86 +348,14 @@ Partial Public Class V04画面02
     '''</remarks>
     Protected WithEvents Label247 As Global.System.Web.UI.WebControls.Label
 
-    '''<summary>
-    '''VN4_210 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_210 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_211 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_211 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_212 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_212 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_213 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_213 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_214 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_214 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_215 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_215 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_216 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_216 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_217 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_217 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''VN4_218 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents VN4_218 As Global.System.Web.UI.WebControls.TextBox
 
     '''<summary>
     '''Label257 コントロール。

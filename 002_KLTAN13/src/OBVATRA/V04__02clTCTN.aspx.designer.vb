@@ -1,42 +1,10 @@
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class V04画面02
     Inherits System.Web.UI.Page
     
-    '''<summary>
-    '''VN4_135 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_135 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_136 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_136 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_137 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_137 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_138 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_138 As Global.System.Web.UI.WebControls.TextBox
     
     '''<summary>
     '''Label113 control.
@@ -119,86 +87,14 @@ Partial Public Class V04画面02
     '''</remarks>
     Protected WithEvents Label121 As Global.System.Web.UI.WebControls.Label
     
-    '''<summary>
-    '''VN4_140 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_140 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_141 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_141 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_142 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_142 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_143 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_143 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_144 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_144 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_145 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_145 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_146 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_146 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_147 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_147 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_148 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_148 As Global.System.Web.UI.WebControls.TextBox
     
     '''<summary>
     '''Label131 control.
@@ -281,86 +177,14 @@ Partial Public Class V04画面02
     '''</remarks>
     Protected WithEvents Label139 As Global.System.Web.UI.WebControls.Label
     
-    '''<summary>
-    '''VN4_150 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_150 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_151 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_151 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_152 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_152 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_153 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_153 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_154 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_154 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_155 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_155 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_156 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_156 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_157 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_157 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_158 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_158 As Global.System.Web.UI.WebControls.TextBox
     
     '''<summary>
     '''Label149 control.
@@ -443,86 +267,14 @@ Partial Public Class V04画面02
     '''</remarks>
     Protected WithEvents Label157 As Global.System.Web.UI.WebControls.Label
     
-    '''<summary>
-    '''VN4_160 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_160 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_161 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_161 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_162 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_162 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_163 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_163 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_164 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_164 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_165 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_165 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_166 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_166 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_167 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_167 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_168 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_168 As Global.System.Web.UI.WebControls.TextBox
     
     '''<summary>
     '''Label167 control.
@@ -605,86 +357,14 @@ Partial Public Class V04画面02
     '''</remarks>
     Protected WithEvents Label175 As Global.System.Web.UI.WebControls.Label
     
-    '''<summary>
-    '''VN4_170 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_170 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_171 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_171 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_172 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_172 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_173 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_173 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_174 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_174 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_175 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_175 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_176 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_176 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_177 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_177 As Global.System.Web.UI.WebControls.TextBox
     
-    '''<summary>
-    '''VN4_178 control.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents VN4_178 As Global.System.Web.UI.WebControls.TextBox
     
     '''<summary>
     '''Label185 control.

@@ -2,7 +2,7 @@ Option Strict On
 Option Explicit On
 
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class 別M画面年2
     Inherits System.Web.UI.Page
 

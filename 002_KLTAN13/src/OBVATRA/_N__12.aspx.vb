@@ -6,7 +6,7 @@ Imports System.Web.UI
 Imports System.Web.UI.WebControls
 Imports Microsoft.Reporting.WebForms
 
-Namespace OBVATRA
+Namespace KLTAN13
 Public Class 別N印刷12
     Inherits System.Web.UI.Page
     ''' <summary>

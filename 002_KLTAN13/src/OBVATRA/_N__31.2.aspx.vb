@@ -1,4 +1,4 @@
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class 別N画面31
     Inherits System.Web.UI.Page
 

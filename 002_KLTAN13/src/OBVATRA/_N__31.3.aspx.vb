@@ -4,7 +4,7 @@ Imports System.Web
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class 別N画面31
     Inherits System.Web.UI.Page
 

@@ -1,6 +1,6 @@
 Imports OBVATRA.ClsCommon
 
-Namespace OBVATRA
+Namespace KLTAN13
 ''' <summary>
 ''' Renders the fee-reduction report for the month and category in the session parameters and
 ''' returns it to the browser as a PDF.

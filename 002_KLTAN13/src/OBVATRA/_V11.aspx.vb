@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 Imports System.Web.UI.WebControls
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class 別V画面11
     Inherits System.Web.UI.Page
 

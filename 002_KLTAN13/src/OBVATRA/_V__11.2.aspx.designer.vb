@@ -1,7 +1,7 @@
 Option Strict On
 Option Explicit On
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class 別V画面11
     Inherits System.Web.UI.Page
 

@@ -2,7 +2,7 @@ Option Strict On
 Option Explicit On
 
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class 別V画面11
     Inherits Global.System.Web.UI.Page
 

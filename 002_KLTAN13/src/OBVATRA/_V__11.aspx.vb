@@ -1,40 +1,11 @@
 Option Strict On
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class 別V画面11
     Inherits System.Web.UI.Page
 
     'ﾈﾝﾌﾟｰ
-    Private gﾈﾝｹﾞﾂ, gﾈﾝﾄﾞ As Date
 
-    ''' <summary>
-    ''' Each TextBox field is matched by name to the control with the same ID in the page markup. If
-    ''' one is renamed on only one side, the field stays Nothing and ReadOnlySet fails with a
-    ''' NullReferenceException at its first use.
-    ''' </summary>
-    Protected WithEvents V_1 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_3 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_4 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_5 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_111 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_6 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_12 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_14 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_15 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_16 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_113 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_17 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_23 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_25 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_26 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_27 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_115 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_28 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_34 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_36 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_37 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_38 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_117 As Global.System.Web.UI.WebControls.TextBox
 
 #Region "ReadOnlySet"
     ''' <summary>

@@ -1,4 +1,4 @@
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class 別V画面31
     Inherits System.Web.UI.Page
 
@@ -7,35 +7,7 @@ Partial Public Class 別V画面31
     ''' has set them before ReadOnlySet runs, they keep the Date default of year 1, January. Month
     ''' "01" matches no branch, so no field is locked.
     ''' </summary>
-    Dim gﾈﾝｹﾞﾂ, gﾈﾝﾄﾞ As Date
 
-    ''' <summary>
-    ''' Each field here is locked by at least one of the four branches in ReadOnlySet. A field added
-    ''' to the page is left editable until it is added to the right branch lists.
-    ''' </summary>
-    Protected WithEvents V_1 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_3 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_4 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_5 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_111 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_6 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_12 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_14 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_15 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_16 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_113 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_17 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_23 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_25 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_26 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_27 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_115 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_28 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_34 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_36 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_37 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_38 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_117 As Global.System.Web.UI.WebControls.TextBox
 
     ''' <summary>
     ''' Locks input fields and tints them pale yellow, based on the month of gﾈﾝｹﾞﾂ (only April and

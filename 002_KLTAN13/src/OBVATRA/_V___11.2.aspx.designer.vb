@@ -1,4 +1,4 @@
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class 別V画面年11
     Inherits Global.System.Web.UI.Page
 
@@ -47,59 +47,11 @@ Partial Public Class 別V画面年11
     '''</remarks>
     Protected WithEvents Label84 As Global.System.Web.UI.WebControls.Label
 
-    '''<summary>
-    '''V_45 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_45 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_47 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_47 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_48 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_48 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_49 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_49 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_119 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_119 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_50 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_50 As Global.System.Web.UI.WebControls.TextBox
 
     '''<summary>
     '''Label91 コントロール。
@@ -182,59 +134,11 @@ Partial Public Class 別V画面年11
     '''</remarks>
     Protected WithEvents Label99 As Global.System.Web.UI.WebControls.Label
 
-    '''<summary>
-    '''V_300 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_300 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_301 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_301 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_302 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_302 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_303 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_303 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_304 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_304 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_305 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_305 As Global.System.Web.UI.WebControls.TextBox
 
     '''<summary>
     '''Label106 コントロール。
@@ -308,59 +212,11 @@ Partial Public Class 別V画面年11
     '''</remarks>
     Protected WithEvents Label113 As Global.System.Web.UI.WebControls.Label
 
-    '''<summary>
-    '''V_56 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_56 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_58 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_58 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_59 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_59 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_60 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_60 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_121 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_121 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_61 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_61 As Global.System.Web.UI.WebControls.TextBox
 
     '''<summary>
     '''Label120 コントロール。
@@ -443,59 +299,11 @@ Partial Public Class 別V画面年11
     '''</remarks>
     Protected WithEvents Label128 As Global.System.Web.UI.WebControls.Label
 
-    '''<summary>
-    '''V_67 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_67 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_69 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_69 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_70 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_70 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_71 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_71 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_123 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_123 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_72 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_72 As Global.System.Web.UI.WebControls.TextBox
 
     '''<summary>
     '''Label135 コントロール。
@@ -560,50 +368,10 @@ Partial Public Class 別V画面年11
     '''</remarks>
     Protected WithEvents Label141 As Global.System.Web.UI.WebControls.Label
 
-    '''<summary>
-    '''V_51A コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_51A As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_52A コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_52A As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_53A コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_53A As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_54A コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_54A As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_55A コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_55A As Global.System.Web.UI.WebControls.TextBox
 
     '''<summary>
     '''Label147 コントロール。
@@ -668,40 +436,8 @@ Partial Public Class 別V画面年11
     '''</remarks>
     Protected WithEvents Label153 As Global.System.Web.UI.WebControls.Label
 
-    '''<summary>
-    '''V_56A コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_56A As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_57A コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_57A As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_58A コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_58A As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_59A コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_59A As Global.System.Web.UI.WebControls.TextBox
 End Class
 End Namespace

@@ -1,7 +1,7 @@
 Imports System.Data.Odbc
 Imports System.Web
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class 別V画面年11
     Inherits System.Web.UI.Page
 

@@ -1,4 +1,4 @@
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class 別V画面年11
 
     '''<summary>
@@ -235,59 +235,11 @@ Partial Public Class 別V画面年11
     '''</remarks>
     Protected WithEvents Label28 As Global.System.Web.UI.WebControls.Label
 
-    '''<summary>
-    '''V_1 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルからコード ビハインド ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_1 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_3 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルからコード ビハインド ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_3 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_4 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルからコード ビハインド ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_4 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_5 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルからコード ビハインド ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_5 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_111 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルからコード ビハインド ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_111 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_6 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルからコード ビハインド ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_6 As Global.System.Web.UI.WebControls.TextBox
 
     '''<summary>
     '''Label35 コントロール。
@@ -361,59 +313,11 @@ Partial Public Class 別V画面年11
     '''</remarks>
     Protected WithEvents Label42 As Global.System.Web.UI.WebControls.Label
 
-    '''<summary>
-    '''V_12 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルからコード ビハインド ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_12 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_14 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルからコード ビハインド ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_14 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_15 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルからコード ビハインド ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_15 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_16 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルからコード ビハインド ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_16 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_113 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルからコード ビハインド ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_113 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_17 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルからコード ビハインド ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_17 As Global.System.Web.UI.WebControls.TextBox
 
     '''<summary>
     '''Label49 コントロール。
@@ -487,59 +391,11 @@ Partial Public Class 別V画面年11
     '''</remarks>
     Protected WithEvents Label56 As Global.System.Web.UI.WebControls.Label
 
-    '''<summary>
-    '''V_23 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルからコード ビハインド ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_23 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_25 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルからコード ビハインド ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_25 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_26 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルからコード ビハインド ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_26 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_27 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルからコード ビハインド ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_27 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_115 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルからコード ビハインド ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_115 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_28 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルからコード ビハインド ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_28 As Global.System.Web.UI.WebControls.TextBox
 
     '''<summary>
     '''Label63 コントロール。
@@ -613,59 +469,11 @@ Partial Public Class 別V画面年11
     '''</remarks>
     Protected WithEvents Label70 As Global.System.Web.UI.WebControls.Label
 
-    '''<summary>
-    '''V_34 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルからコード ビハインド ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_34 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_36 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルからコード ビハインド ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_36 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_37 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルからコード ビハインド ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_37 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_38 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルからコード ビハインド ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_38 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_117 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルからコード ビハインド ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_117 As Global.System.Web.UI.WebControls.TextBox
 
-    '''<summary>
-    '''V_39 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルからコード ビハインド ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents V_39 As Global.System.Web.UI.WebControls.TextBox
 
     '''<summary>
     '''Label77 コントロール。

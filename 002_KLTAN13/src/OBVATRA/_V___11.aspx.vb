@@ -1,4 +1,4 @@
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Class 別V画面年11
     Inherits System.Web.UI.Page
 

@@ -1,7 +1,7 @@
 Imports System.Data.Odbc
 Imports System.Web.UI.WebControls
 
-Namespace OBVATRA
+Namespace KLTAN13
 ''' <summary>
 ''' Entry screen for one row of 別表V年, keyed by TCD, HCD, NENDO and 区分 (gikbn1). The row is only
 ''' updated or deleted here, never inserted. The four key columns must match in the select, update

@@ -1,4 +1,4 @@
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class 別M画面年2
     Inherits Global.System.Web.UI.Page
 

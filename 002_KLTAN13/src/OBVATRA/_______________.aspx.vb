@@ -5,45 +5,11 @@ Imports System.Data.OleDb     'アップロードに必要
 Imports System.Web.UI.Page
 Imports System.Drawing.Color
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class 別V画面32
     Inherits System.Web.UI.Page
 
-    ''' <summary>
-    ''' Gamen_Check calls StrCut through this field without checking it, so cm must be set before
-    ''' the check runs.
-    ''' </summary>
-    Private cm As ClsCommon                             '共通宣言クラス
 
-    ''' <summary>
-    ''' V_12 to V_94, including V_61A to V_65A and V_300 to V_305, are amount fields that must hold
-    ''' numbers. V_901 to V_903 are free-text fields that are only limited by their MaxLength.
-    ''' </summary>
-    Protected WithEvents V_12 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_14 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_15 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_16 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_17 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_23 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_25 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_26 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_27 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_28 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_34 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_36 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_37 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_38 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_39 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_45 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_47 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_89 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_91 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_92 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_93 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_94 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_901 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_902 As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents V_903 As Global.System.Web.UI.WebControls.TextBox
 
     '
     '項目チェック

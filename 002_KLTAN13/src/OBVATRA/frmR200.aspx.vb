@@ -6,7 +6,7 @@ Imports System.Web.UI
 Imports System.Web.UI.WebControls
 Imports Microsoft.Reporting.WebForms
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class 別V画面21
     Inherits System.Web.UI.Page
 
