@@ -44,6 +44,7 @@ Public Class frmExeSql
         LogPath = System.IO.Path.GetTempPath()
 
         KlkyoSql = Application.StartupPath & "\klkyosql"
+        Init_set()
 
         txtSQL.Text = SqlPath
         txtLOG.Text = LogPath
@@ -395,7 +396,7 @@ Public Class frmExeSql
                         Sql_Read = Sql_Read & SqlTxt & " "
                     End If
 
-                    If SqlTxt.IndexOf("*/") > 0 Then
+                    If SqlTxt.IndexOf("*/") >= 0 Then
                         RFlg = False
                     End If
                 End If
