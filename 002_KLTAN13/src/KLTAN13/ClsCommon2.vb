@@ -37,6 +37,9 @@ Public Class ClsCommon2
         Public gCd3 As Integer
         Public gCd4 As Integer
         Public gCd5 As Integer
+        Public g年月1 As Date
+        Public g年月2 As Date
+        Public g種別 As String
     End Structure
 
     Public Function GetWareki(ByVal pDate As String) As String

@@ -218,8 +218,8 @@ End Class
 ''' データベース操作クラスです
 ''' </summary>
 Public Class OdbcDbIf2
-    Dim _con As OdbcConnection                  'コネクション
-    Dim _trn As OdbcTransaction                 'トランザクション
+    Protected _con As OdbcConnection            'コネクション
+    Protected _trn As OdbcTransaction           'トランザクション
     Public Sub New()
         _con = Nothing
         _trn = Nothing

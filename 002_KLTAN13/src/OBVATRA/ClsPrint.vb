@@ -1,7 +1,7 @@
-Imports OBVATRA.ClsMain
-Imports OBVATRA.ClsCommon2
-Imports OBVATRA.ClsDB44
-Imports OBVATRA.ClsUtil1
+Imports KLTAN13.ClsMain
+Imports KLTAN13.ClsCommon2
+Imports KLTAN13.ClsDB44
+Imports KLTAN13.ClsUtil1
 
 Imports Microsoft.Reporting.WebForms
 Imports System.Web.HttpContext

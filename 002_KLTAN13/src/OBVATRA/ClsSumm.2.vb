@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Imports OBVATRA.Const_Renamed
+Imports KLTAN13.Const_Renamed
 
 Namespace KLTAN13
 Partial Public Class ClsSumm

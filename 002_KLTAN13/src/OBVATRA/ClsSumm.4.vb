@@ -1,6 +1,6 @@
 Imports System.Data.Odbc
-Imports OBVATRA.MainModule
-Imports OBVATRA.DBUtil
+Imports KLTAN13.MainModule
+Imports KLTAN13.DBUtil
 
 
 Namespace KLTAN13

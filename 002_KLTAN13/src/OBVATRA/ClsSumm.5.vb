@@ -1,6 +1,6 @@
 Imports System.Data.Odbc
 Imports System.Web
-Imports OBVATRA.ClsCommon
+Imports KLTAN13.ClsCommon
 
 Namespace KLTAN13
 Partial Public Class ClsSumm

@@ -1,5 +1,5 @@
-Imports OBVATRA.Const_Renamed
-Imports OBVATRA.ClsComFunc
+Imports KLTAN13.Const_Renamed
+Imports KLTAN13.ClsComFunc
 Imports System.Data.OleDb
 Imports System.Data.Odbc
 

@@ -1,4 +1,4 @@
-Imports OBVATRA.modString
+Imports KLTAN13.modString
 
 Namespace KLTAN13
 ''' <summary>

@@ -1,5 +1,5 @@
 Imports System.Data.Odbc
-Imports OBVATRA.CmnMod
+Imports KLTAN13.CmnMod
 Imports System.Data.OleDb
 Imports System.Data.SqlClient
 

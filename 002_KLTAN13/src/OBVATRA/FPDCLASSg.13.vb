@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
 Imports System.Web.HttpContext
-Imports OBVATRA.CaptionKeisan
+Imports KLTAN13.CaptionKeisan
 
 Namespace KLTAN13
 Partial Public Class FPDCLASSg

@@ -2,10 +2,10 @@ Imports System.Data.OleDb
 Imports System.Web
 Imports System.Web.HttpContext
 Imports System.Web.UI.Page
-Imports OBVATRA.CLDeclares
-Imports OBVATRA.GlobalClass
-Imports OBVATRA.FPDCLASS
-Imports OBVATRA.SQLData
+Imports KLTAN13.CLDeclares
+Imports KLTAN13.GlobalClass
+Imports KLTAN13.FPDCLASS
+Imports KLTAN13.SQLData
 
 Namespace KLTAN13
 Partial Public Class FPDCLASSg

@@ -1,5 +1,5 @@
-Imports OBVATRA.KLCONST
-Imports OBVATRA.CAIRO_SOH
+Imports KLTAN13.KLCONST
+Imports KLTAN13.CAIRO_SOH
 
 Namespace KLTAN13
 Partial Public Class FPDCLASSg

@@ -1,6 +1,6 @@
-Imports OBVATRA.FPDCLASS
-Imports OBVATRA.CMCLASS
-Imports OBVATRA.MenuClass
+Imports KLTAN13.FPDCLASS
+Imports KLTAN13.CMCLASS
+Imports KLTAN13.MenuClass
 Imports System.Web
 Namespace KLTAN13
 Partial Public Class FPDCLASSg

@@ -1,7 +1,7 @@
 Imports System.Security.Cryptography
 Imports System.Data.Odbc
-Imports OBVATRA.FPDCLASS
-Imports OBVATRA.KillDontUseMs6Cls
+Imports KLTAN13.FPDCLASS
+Imports KLTAN13.KillDontUseMs6Cls
 
 Namespace KLTAN13
 Partial Public Class FPDCLASSg

@@ -1,4 +1,4 @@
-Imports OBVATRA.Common
+Imports KLTAN13.Common
 Imports System.Data.Odbc
 
 Namespace KLTAN13

@@ -1,6 +1,6 @@
-Imports OBVATRA.APPENV
+Imports KLTAN13.APPENV
 Imports System.Text.RegularExpressions
-Imports OBVATRA.FUNCTION1
+Imports KLTAN13.FUNCTION1
 Imports System.Data.Odbc
 Imports System.Web.UI.WebControls
 

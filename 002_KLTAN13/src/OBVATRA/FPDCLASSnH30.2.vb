@@ -1,4 +1,4 @@
-Imports OBVATRA.KyoutuuModule
+Imports KLTAN13.KyoutuuModule
 Imports System.Data.Odbc
 
 Namespace KLTAN13

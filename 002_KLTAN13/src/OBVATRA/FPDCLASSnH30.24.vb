@@ -1,4 +1,4 @@
-Imports OBVATRA
+Imports KLTAN13
 Imports System.Data.Common
 Imports System.Data.OleDb
 Imports System.Data.SqlClient

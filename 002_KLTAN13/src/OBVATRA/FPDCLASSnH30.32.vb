@@ -1,5 +1,5 @@
-Imports OBVATRA.fmCmn
-Imports OBVATRA.clsBatch
+Imports KLTAN13.fmCmn
+Imports KLTAN13.clsBatch
 Imports System.Text.Encoding
 
 Namespace KLTAN13

@@ -10,7 +10,7 @@ Imports System.Web.HttpUtility
 Imports System.Web.UI
 Imports Microsoft.ReportingServices.RdlExpressions.ExpressionHostObjectModel
 Imports Microsoft.Reporting.WebForms
-Imports OBVATRA.FPDCLASSCS
+Imports KLTAN13.FPDCLASSCS
 
 Namespace KLTAN13
 Partial Public Class FPDCLASSnH30

@@ -3,7 +3,7 @@ Imports System.Data.Odbc
 Imports System.Text.RegularExpressions
 Imports System.Net.Mail
 Imports System.Web
-Imports OBVATRA.FPUTIL
+Imports KLTAN13.FPUTIL
 Imports System.Math
 
 

@@ -1,12 +1,12 @@
 Imports System.Math
 Imports System.Web.UI.WebControls
-Imports OBVATRA.DB30
+Imports KLTAN13.DB30
 Imports System.Web
 Imports System.Web.UI
 Imports System.Web.UI.WebControls.Expressions
 Imports System.Data.SqlClient
 Imports System.Data.Odbc
-Imports OBVATRA.CmnDB
+Imports KLTAN13.CmnDB
 
 Namespace KLTAN13
 Partial Public Class FPDCLASSnH30

@@ -1,4 +1,4 @@
-Imports OBVATRA.CLASS1
+Imports KLTAN13.CLASS1
 Imports System.Data.SqlClient
 Imports System.Data.Odbc
 Imports iTextSharp.text

@@ -1,9 +1,9 @@
-Imports OBVATRA.authNset
+Imports KLTAN13.authNset
 Imports Microsoft.Reporting.WebForms
 
 Imports iTextSharp.text
 Imports iTextSharp.text.pdf
-Imports OBVATRA.FPDCLASSnH30
+Imports KLTAN13.FPDCLASSnH30
 Imports System.Text.RegularExpressions
 Imports System.Net.Mail
 Imports System.Web.UI.WebControls

@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
 Imports System.Data.Odbc
-Imports OBVATRA.Common
+Imports KLTAN13.Common
 
 Namespace KLTAN13
 Partial Public Class FPDCLASSnH30

@@ -1,4 +1,4 @@
-Imports OBVATRA.ModPublic
+Imports KLTAN13.ModPublic
 Imports System.Data.Odbc
 Imports System.Web
 Imports System.Web.Mvc
@@ -7,7 +7,7 @@ Imports System.Data.SqlClient
 
 Imports System.Net.Http
 Imports System.Web.Http
-Imports OBVATRA.FPDCLASSBASE2
+Imports KLTAN13.FPDCLASSBASE2
 Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 

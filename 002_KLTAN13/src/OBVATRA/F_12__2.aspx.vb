@@ -1,5 +1,5 @@
 Imports System.Math
-Imports OBVATRA.CLASS_KOKUHO
+Imports KLTAN13.CLASS_KOKUHO
 Imports KoyoIf
 Imports System.Net.Mail
 Imports iTextSharp.text

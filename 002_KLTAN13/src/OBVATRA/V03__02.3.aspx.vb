@@ -4,9 +4,9 @@ Imports Microsoft.ReportingServices.RdlExpressions.ExpressionHostObjectModel
 Imports Microsoft.SqlServer
 Imports Microsoft.Reporting.WebForms
 Imports System.Data.SqlClient
-Imports OBVATRA.SprCls
-Imports OBVATRA.ViewCls
-Imports OBVATRA.ComClass
+Imports KLTAN13.SprCls
+Imports KLTAN13.ViewCls
+Imports KLTAN13.ComClass
 
 Namespace KLTAN13
 

@@ -1,5 +1,5 @@
 Imports System.Data.SqlClient
-Imports OBVATRA.ClsMain
+Imports KLTAN13.ClsMain
 Imports Microsoft.ReportingServices
 
 Namespace KLTAN13

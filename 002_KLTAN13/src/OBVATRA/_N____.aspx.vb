@@ -1,4 +1,4 @@
-Imports OBVATRA.ClsCommon
+Imports KLTAN13.ClsCommon
 
 Namespace KLTAN13
 ''' <summary>
