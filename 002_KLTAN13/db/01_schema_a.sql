@@ -9,14 +9,17 @@
 --                compared NENDO = '" & gﾈﾝﾄﾞ & "', NENDO >= '2018/01/01', to_char(NENDO,'YYYY'))
 --   TUKI   date  the first day of the month (TUKI = '" & gﾈﾝｹﾞﾂ & "', TUKI between '..' and '..')
 --   TCD, HCD integer (compared unquoted: TCD = 13, HCD between 001 and 887, to_char(hcd,'FM000'))
---   DIV    integer, except text where the code writes letters ('G', 'N', 'B': 状況F, 状況県F, ﾈｯﾄﾜｰｸＦ)
+--   DIV    integer, except varchar where the code writes letters ('G', 'N', 'B': 状況F, 状況県F, ﾈｯﾄﾜｰｸＦ)
 --   区分, 大区分, 中区分, KBN, 帳票区分, SEL: integer
---   UPDCHK text: the lock stamp pages write (Now.ToString("yyyy/MM/dd HH:mm:ss") & ms, cut to 20)
+--   UPDCHK varchar: the lock stamp pages write (Now.ToString("yyyy/MM/dd HH:mm:ss") & ms, cut to 20)
 --          and compare (AND UPDCHK = '" & gupdchk(1) & "')
---   CHKKEY text (yyyy & yyyyMM & TCD 00 & HCD 000 & "00")
+--   CHKKEY varchar (yyyy & yyyyMM & TCD 00 & HCD 000 & "00")
 --   amounts numeric DEFAULT 0 and 0/1 flags integer DEFAULT 0: rows are first created with only
 --          their key columns and the code then adds the values it reads back (Rd("FLG01") + ...)
---   X_901..X_903 and V_200/N_200 and the 基礎 label columns are text (written '...SanitizeSQL...')
+--   X_901..X_903 and V_200/N_200 and the 基礎 label columns are varchar (written '...SanitizeSQL...')
+--   text columns are varchar: the Refer copies (ClsSumm, ClsSummn, ClsKousin, ClsGTenki, FPDCLASSg,
+--          FPDCLASSnH30) take a column for text only when its ODBC TYPE_NAME holds char/date/time,
+--          and answer "0" instead of "" for a NULL or missing row of any other type
 -- Names are unquoted like the code's SQL (PostgreSQL folds ASCII letters only).
 -- Keys: a primary key where the code's UPDATE/DELETE WHERE and its update-else-insert steps keep one
 -- row per key and no key column is ever NULL. The status and 有無 tables have none: monthly rows
@@ -37,15 +40,15 @@ CREATE TABLE 保険者マスタ (
   OLDHCD integer,
   DIV integer,
   SEL integer,
-  TNM text,
-  HNM text,
+  TNM varchar,
+  HNM varchar,
   PRIMARY KEY (TCD, HCD)
 );
 
 -- Prefectures (TMENU: Refer("都道府県ﾏｽﾀ", "TNM", "TCD = " & TCD.Text)).
 CREATE TABLE 都道府県ﾏｽﾀ (
   TCD integer,
-  TNM text,
+  TNM varchar,
   PRIMARY KEY (TCD)
 );
 
@@ -66,16 +69,16 @@ CREATE TABLE 報告マスタ (
 -- SYSTEM is compared as a number (Refer(...) = 2); NETREPORT/NETWORK are "1" or empty.
 CREATE TABLE 運用環境 (
   SYSTEM integer,
-  NETSELECT text,
-  NETREPORT text,
-  NETWORK text
+  NETSELECT varchar,
+  NETREPORT varchar,
+  NETWORK varchar
 );
 
 -- Eras for GetWareki/GetWarekiR/GetGengou: SELECT * FROM GENGO Where SDATE <= 'date' AND EDATE >=
 -- 'date', reading GENGO (the era name) and SDATE (its first 4 characters give the year). Callers pass
 -- both 'yyyyMMdd' and 'yyyy/MM/dd' text, so SDATE/EDATE are dates.
 CREATE TABLE GENGO (
-  GENGO text,
+  GENGO varchar,
   SDATE date,
   EDATE date,
   PRIMARY KEY (SDATE)
@@ -84,8 +87,8 @@ CREATE TABLE GENGO (
 -- GetSeireki: SELECT * FROM GENGO2 Where SDATE <= 'yyMMdd' AND EDATE >= 'yyMMdd' (era-relative text),
 -- then era year + ADDNEN.
 CREATE TABLE GENGO2 (
-  SDATE text,
-  EDATE text,
+  SDATE varchar,
+  EDATE varchar,
   ADDNEN integer,
   PRIMARY KEY (SDATE)
 );
@@ -93,14 +96,14 @@ CREATE TABLE GENGO2 (
 -- Names of the 一覧表 groups, left-joined by the prints (ClsPrint.27: dkb.名称, ckb.名称).
 CREATE TABLE 大区分M (
   大区分 integer,
-  名称 text,
+  名称 varchar,
   PRIMARY KEY (大区分)
 );
 
 CREATE TABLE 中区分M (
   大区分 integer,
   中区分 integer,
-  名称 text,
+  名称 varchar,
   PRIMARY KEY (大区分, 中区分)
 );
 
@@ -120,14 +123,14 @@ CREATE TABLE ﾈｯﾄﾜｰｸＦ (
   TUKI date,
   TCD integer,
   HCD integer,
-  DIV text,
-  圧縮ファイル text,
+  DIV varchar,
+  圧縮ファイル varchar,
   存在有無 integer,
   圧縮有無 integer,
   読込Ｆ integer,
   読込SEQ integer,
-  NENDOW text,
-  TUKIW text
+  NENDOW varchar,
+  TUKIW varchar
 );
 
 -- ---------------------------------------------------------------------------------------------
@@ -153,9 +156,9 @@ CREATE TABLE 東単状況F (
   ＦＤF integer DEFAULT 0,
   完了F integer DEFAULT 0,
   ﾁｪｯｸ日付 date,
-  ﾁｪｯｸ時間 text,
+  ﾁｪｯｸ時間 varchar,
   印刷日付 date,
-  印刷時間 text
+  印刷時間 varchar
 );
 
 -- Which forms of an insurer hold data: one row per TUKI (monthly groups) or NENDO (annual groups),
@@ -211,7 +214,7 @@ CREATE TABLE 状況F (
   TUKI date,
   TCD integer,
   HCD integer,
-  DIV text,
+  DIV varchar,
   前処理F integer DEFAULT 0,
   画面F integer DEFAULT 0,
   更新F integer DEFAULT 0,
@@ -222,11 +225,11 @@ CREATE TABLE 状況F (
   ﾌﾛｯﾋﾟｨF integer DEFAULT 0,
   完了F integer DEFAULT 0,
   ﾁｪｯｸ日付 date,
-  ﾁｪｯｸ時間 text,
+  ﾁｪｯｸ時間 varchar,
   印刷日付 date,
-  印刷時間 text,
+  印刷時間 varchar,
   報告日付 date,
-  報告時間 text
+  報告時間 varchar
 );
 
 -- The same for the prefecture as a whole (HCD 0), DIV 'G'/'N' (LanvotroClass GSK作/GSKCL, nan.2).
@@ -235,7 +238,7 @@ CREATE TABLE 状況県F (
   TUKI date,
   TCD integer,
   HCD integer,
-  DIV text,
+  DIV varchar,
   保険者F integer DEFAULT 0,
   ﾁｪｯｸF integer DEFAULT 0,
   ﾁｪｯｸ未F integer DEFAULT 0,
@@ -244,9 +247,9 @@ CREATE TABLE 状況県F (
   ﾌﾛｯﾋﾟｨF integer DEFAULT 0,
   完了F integer DEFAULT 0,
   ﾁｪｯｸ日付 date,
-  ﾁｪｯｸ時間 text,
+  ﾁｪｯｸ時間 varchar,
   印刷日付 date,
-  印刷時間 text
+  印刷時間 varchar
 );
 
 -- Scratch list of the insurers a print run covers (deleted, then filled).
@@ -305,13 +308,13 @@ CREATE TABLE 月年有無表 (
 -- 備考); GS画/NS画 delete the '県への報告（成功）' rows of a month/year again.
 CREATE TABLE log情報 (
   日時 timestamp,
-  USERID text,
+  USERID varchar,
   NENDO date,
   TUKI date,
-  保険者名 text,
-  業務 text,
-  動作内容 text,
-  備考 text
+  保険者名 varchar,
+  業務 varchar,
+  動作内容 varchar,
+  備考 varchar
 );
 
 -- ---------------------------------------------------------------------------------------------
@@ -326,17 +329,17 @@ CREATE TABLE ERR (
   TCD integer,
   HCD integer,
   KBN integer,
-  様式 text,
-  ERRCD text,
-  ﾁｪｯｸ内容 text,
-  左辺 text,
-  右辺 text,
-  正誤 text
+  様式 varchar,
+  ERRCD varchar,
+  ﾁｪｯｸ内容 varchar,
+  左辺 varchar,
+  右辺 varchar,
+  正誤 varchar
 );
 
 -- Cleared by ERRCD削 (ClsKousin, ClsSumm, ClsSummn: Delete From GNERR where ERRCD = '').
 CREATE TABLE GNERR (
-  ERRCD text
+  ERRCD varchar
 );
 
 -- ---------------------------------------------------------------------------------------------
@@ -353,11 +356,11 @@ CREATE TABLE V01_01 (
   HCD integer,
   DIV integer,
   区分 integer,
-  CHKKEY text,
+  CHKKEY varchar,
   帳票区分 integer,
   SEL integer,
   CDATE timestamp,
-  UPDCHK text,
+  UPDCHK varchar,
   VN1_101 numeric DEFAULT 0,
   VN1_102 numeric DEFAULT 0,
   VN1_104 numeric DEFAULT 0,
@@ -380,7 +383,7 @@ CREATE TABLE V01_01 (
   VN1_127 numeric DEFAULT 0,
   VN1_128 numeric DEFAULT 0,
   VN1_129 numeric DEFAULT 0,
-  VN1_130 text,
+  VN1_130 varchar,
   VN1_131 numeric DEFAULT 0,
   VN1_132 numeric DEFAULT 0,
   VN1_133 numeric DEFAULT 0,
@@ -390,7 +393,7 @@ CREATE TABLE V01_01 (
   VN1_137 numeric DEFAULT 0,
   VN1_138 numeric DEFAULT 0,
   VN1_139 numeric DEFAULT 0,
-  VN1_140 text,
+  VN1_140 varchar,
   VN1_141 numeric DEFAULT 0,
   VN1_142 numeric DEFAULT 0,
   VN1_143 numeric DEFAULT 0,
@@ -400,7 +403,7 @@ CREATE TABLE V01_01 (
   VN1_147 numeric DEFAULT 0,
   VN1_148 numeric DEFAULT 0,
   VN1_149 numeric DEFAULT 0,
-  VN1_150 text,
+  VN1_150 varchar,
   VN1_151 numeric DEFAULT 0,
   VN1_152 numeric DEFAULT 0,
   VN1_153 numeric DEFAULT 0,
@@ -410,7 +413,7 @@ CREATE TABLE V01_01 (
   VN1_157 numeric DEFAULT 0,
   VN1_158 numeric DEFAULT 0,
   VN1_159 numeric DEFAULT 0,
-  VN1_160 text,
+  VN1_160 varchar,
   VN1_161 numeric DEFAULT 0,
   VN1_162 numeric DEFAULT 0,
   VN1_163 numeric DEFAULT 0,
@@ -420,7 +423,7 @@ CREATE TABLE V01_01 (
   VN1_167 numeric DEFAULT 0,
   VN1_168 numeric DEFAULT 0,
   VN1_169 numeric DEFAULT 0,
-  VN1_170 text,
+  VN1_170 varchar,
   VN1_171 numeric DEFAULT 0,
   VN1_172 numeric DEFAULT 0,
   VN1_173 numeric DEFAULT 0,
@@ -430,7 +433,7 @@ CREATE TABLE V01_01 (
   VN1_177 numeric DEFAULT 0,
   VN1_178 numeric DEFAULT 0,
   VN1_179 numeric DEFAULT 0,
-  VN1_180 text,
+  VN1_180 varchar,
   VN1_181 numeric DEFAULT 0,
   VN1_182 numeric DEFAULT 0,
   VN1_183 numeric DEFAULT 0,
@@ -440,7 +443,7 @@ CREATE TABLE V01_01 (
   VN1_187 numeric DEFAULT 0,
   VN1_188 numeric DEFAULT 0,
   VN1_189 numeric DEFAULT 0,
-  VN1_190 text,
+  VN1_190 varchar,
   VN1_191 numeric DEFAULT 0,
   VN1_192 numeric DEFAULT 0,
   VN1_193 numeric DEFAULT 0,
@@ -450,7 +453,7 @@ CREATE TABLE V01_01 (
   VN1_197 numeric DEFAULT 0,
   VN1_198 numeric DEFAULT 0,
   VN1_199 numeric DEFAULT 0,
-  VN1_200 text,
+  VN1_200 varchar,
   VN1_201 numeric DEFAULT 0,
   VN1_202 numeric DEFAULT 0,
   VN1_203 numeric DEFAULT 0,
@@ -460,7 +463,7 @@ CREATE TABLE V01_01 (
   VN1_207 numeric DEFAULT 0,
   VN1_208 numeric DEFAULT 0,
   VN1_209 numeric DEFAULT 0,
-  VN1_210 text,
+  VN1_210 varchar,
   VN1_211 numeric DEFAULT 0,
   VN1_212 numeric DEFAULT 0,
   VN1_213 numeric DEFAULT 0,
@@ -489,11 +492,11 @@ CREATE TABLE V01_05 (
   HCD integer,
   DIV integer,
   区分 integer,
-  CHKKEY text,
+  CHKKEY varchar,
   帳票区分 integer,
   SEL integer,
   CDATE timestamp,
-  UPDCHK text,
+  UPDCHK varchar,
   VN1_501 numeric DEFAULT 0,
   VN1_502 numeric DEFAULT 0,
   VN1_503 numeric DEFAULT 0,
@@ -513,11 +516,11 @@ CREATE TABLE V02_01 (
   HCD integer,
   DIV integer,
   区分 integer,
-  CHKKEY text,
+  CHKKEY varchar,
   帳票区分 integer,
   SEL integer,
   CDATE timestamp,
-  UPDCHK text,
+  UPDCHK varchar,
   VN2_101 numeric DEFAULT 0,
   VN2_102 numeric DEFAULT 0,
   VN2_104 numeric DEFAULT 0,
@@ -540,7 +543,7 @@ CREATE TABLE V02_01 (
   VN2_127 numeric DEFAULT 0,
   VN2_128 numeric DEFAULT 0,
   VN2_129 numeric DEFAULT 0,
-  VN2_130 text,
+  VN2_130 varchar,
   VN2_131 numeric DEFAULT 0,
   VN2_132 numeric DEFAULT 0,
   VN2_133 numeric DEFAULT 0,
@@ -550,7 +553,7 @@ CREATE TABLE V02_01 (
   VN2_137 numeric DEFAULT 0,
   VN2_138 numeric DEFAULT 0,
   VN2_139 numeric DEFAULT 0,
-  VN2_140 text,
+  VN2_140 varchar,
   VN2_141 numeric DEFAULT 0,
   VN2_142 numeric DEFAULT 0,
   VN2_143 numeric DEFAULT 0,
@@ -560,7 +563,7 @@ CREATE TABLE V02_01 (
   VN2_147 numeric DEFAULT 0,
   VN2_148 numeric DEFAULT 0,
   VN2_149 numeric DEFAULT 0,
-  VN2_150 text,
+  VN2_150 varchar,
   VN2_151 numeric DEFAULT 0,
   VN2_152 numeric DEFAULT 0,
   VN2_153 numeric DEFAULT 0,
@@ -570,7 +573,7 @@ CREATE TABLE V02_01 (
   VN2_157 numeric DEFAULT 0,
   VN2_158 numeric DEFAULT 0,
   VN2_159 numeric DEFAULT 0,
-  VN2_160 text,
+  VN2_160 varchar,
   VN2_161 numeric DEFAULT 0,
   VN2_162 numeric DEFAULT 0,
   VN2_163 numeric DEFAULT 0,
@@ -580,7 +583,7 @@ CREATE TABLE V02_01 (
   VN2_167 numeric DEFAULT 0,
   VN2_168 numeric DEFAULT 0,
   VN2_169 numeric DEFAULT 0,
-  VN2_170 text,
+  VN2_170 varchar,
   VN2_171 numeric DEFAULT 0,
   VN2_172 numeric DEFAULT 0,
   VN2_173 numeric DEFAULT 0,
@@ -590,7 +593,7 @@ CREATE TABLE V02_01 (
   VN2_177 numeric DEFAULT 0,
   VN2_178 numeric DEFAULT 0,
   VN2_179 numeric DEFAULT 0,
-  VN2_180 text,
+  VN2_180 varchar,
   VN2_181 numeric DEFAULT 0,
   VN2_182 numeric DEFAULT 0,
   VN2_183 numeric DEFAULT 0,
@@ -600,7 +603,7 @@ CREATE TABLE V02_01 (
   VN2_187 numeric DEFAULT 0,
   VN2_188 numeric DEFAULT 0,
   VN2_189 numeric DEFAULT 0,
-  VN2_190 text,
+  VN2_190 varchar,
   VN2_191 numeric DEFAULT 0,
   VN2_192 numeric DEFAULT 0,
   VN2_193 numeric DEFAULT 0,
@@ -610,7 +613,7 @@ CREATE TABLE V02_01 (
   VN2_197 numeric DEFAULT 0,
   VN2_198 numeric DEFAULT 0,
   VN2_199 numeric DEFAULT 0,
-  VN2_200 text,
+  VN2_200 varchar,
   VN2_201 numeric DEFAULT 0,
   VN2_202 numeric DEFAULT 0,
   VN2_203 numeric DEFAULT 0,
@@ -620,7 +623,7 @@ CREATE TABLE V02_01 (
   VN2_207 numeric DEFAULT 0,
   VN2_208 numeric DEFAULT 0,
   VN2_209 numeric DEFAULT 0,
-  VN2_210 text,
+  VN2_210 varchar,
   VN2_211 numeric DEFAULT 0,
   VN2_212 numeric DEFAULT 0,
   VN2_213 numeric DEFAULT 0,
@@ -649,11 +652,11 @@ CREATE TABLE V03_01 (
   HCD integer,
   DIV integer,
   区分 integer,
-  CHKKEY text,
+  CHKKEY varchar,
   帳票区分 integer,
   SEL integer,
   CDATE timestamp,
-  UPDCHK text,
+  UPDCHK varchar,
   VN3_101 numeric DEFAULT 0,
   VN3_102 numeric DEFAULT 0,
   VN3_104 numeric DEFAULT 0,
@@ -676,7 +679,7 @@ CREATE TABLE V03_01 (
   VN3_127 numeric DEFAULT 0,
   VN3_128 numeric DEFAULT 0,
   VN3_129 numeric DEFAULT 0,
-  VN3_130 text,
+  VN3_130 varchar,
   VN3_131 numeric DEFAULT 0,
   VN3_132 numeric DEFAULT 0,
   VN3_133 numeric DEFAULT 0,
@@ -686,7 +689,7 @@ CREATE TABLE V03_01 (
   VN3_137 numeric DEFAULT 0,
   VN3_138 numeric DEFAULT 0,
   VN3_139 numeric DEFAULT 0,
-  VN3_140 text,
+  VN3_140 varchar,
   VN3_141 numeric DEFAULT 0,
   VN3_142 numeric DEFAULT 0,
   VN3_143 numeric DEFAULT 0,
@@ -696,7 +699,7 @@ CREATE TABLE V03_01 (
   VN3_147 numeric DEFAULT 0,
   VN3_148 numeric DEFAULT 0,
   VN3_149 numeric DEFAULT 0,
-  VN3_150 text,
+  VN3_150 varchar,
   VN3_151 numeric DEFAULT 0,
   VN3_152 numeric DEFAULT 0,
   VN3_153 numeric DEFAULT 0,
@@ -706,7 +709,7 @@ CREATE TABLE V03_01 (
   VN3_157 numeric DEFAULT 0,
   VN3_158 numeric DEFAULT 0,
   VN3_159 numeric DEFAULT 0,
-  VN3_160 text,
+  VN3_160 varchar,
   VN3_161 numeric DEFAULT 0,
   VN3_162 numeric DEFAULT 0,
   VN3_163 numeric DEFAULT 0,
@@ -716,7 +719,7 @@ CREATE TABLE V03_01 (
   VN3_167 numeric DEFAULT 0,
   VN3_168 numeric DEFAULT 0,
   VN3_169 numeric DEFAULT 0,
-  VN3_170 text,
+  VN3_170 varchar,
   VN3_171 numeric DEFAULT 0,
   VN3_172 numeric DEFAULT 0,
   VN3_173 numeric DEFAULT 0,
@@ -726,7 +729,7 @@ CREATE TABLE V03_01 (
   VN3_177 numeric DEFAULT 0,
   VN3_178 numeric DEFAULT 0,
   VN3_179 numeric DEFAULT 0,
-  VN3_180 text,
+  VN3_180 varchar,
   VN3_181 numeric DEFAULT 0,
   VN3_182 numeric DEFAULT 0,
   VN3_183 numeric DEFAULT 0,
@@ -736,7 +739,7 @@ CREATE TABLE V03_01 (
   VN3_187 numeric DEFAULT 0,
   VN3_188 numeric DEFAULT 0,
   VN3_189 numeric DEFAULT 0,
-  VN3_190 text,
+  VN3_190 varchar,
   VN3_191 numeric DEFAULT 0,
   VN3_192 numeric DEFAULT 0,
   VN3_193 numeric DEFAULT 0,
@@ -746,7 +749,7 @@ CREATE TABLE V03_01 (
   VN3_197 numeric DEFAULT 0,
   VN3_198 numeric DEFAULT 0,
   VN3_199 numeric DEFAULT 0,
-  VN3_200 text,
+  VN3_200 varchar,
   VN3_201 numeric DEFAULT 0,
   VN3_202 numeric DEFAULT 0,
   VN3_203 numeric DEFAULT 0,
@@ -756,7 +759,7 @@ CREATE TABLE V03_01 (
   VN3_207 numeric DEFAULT 0,
   VN3_208 numeric DEFAULT 0,
   VN3_209 numeric DEFAULT 0,
-  VN3_210 text,
+  VN3_210 varchar,
   VN3_211 numeric DEFAULT 0,
   VN3_212 numeric DEFAULT 0,
   VN3_213 numeric DEFAULT 0,
@@ -785,11 +788,11 @@ CREATE TABLE V04_01 (
   HCD integer,
   DIV integer,
   区分 integer,
-  CHKKEY text,
+  CHKKEY varchar,
   帳票区分 integer,
   SEL integer,
   CDATE timestamp,
-  UPDCHK text,
+  UPDCHK varchar,
   VN4_101 numeric DEFAULT 0,
   VN4_102 numeric DEFAULT 0,
   VN4_104 numeric DEFAULT 0,
@@ -812,7 +815,7 @@ CREATE TABLE V04_01 (
   VN4_127 numeric DEFAULT 0,
   VN4_128 numeric DEFAULT 0,
   VN4_129 numeric DEFAULT 0,
-  VN4_130 text,
+  VN4_130 varchar,
   VN4_131 numeric DEFAULT 0,
   VN4_132 numeric DEFAULT 0,
   VN4_133 numeric DEFAULT 0,
@@ -822,7 +825,7 @@ CREATE TABLE V04_01 (
   VN4_137 numeric DEFAULT 0,
   VN4_138 numeric DEFAULT 0,
   VN4_139 numeric DEFAULT 0,
-  VN4_140 text,
+  VN4_140 varchar,
   VN4_141 numeric DEFAULT 0,
   VN4_142 numeric DEFAULT 0,
   VN4_143 numeric DEFAULT 0,
@@ -832,7 +835,7 @@ CREATE TABLE V04_01 (
   VN4_147 numeric DEFAULT 0,
   VN4_148 numeric DEFAULT 0,
   VN4_149 numeric DEFAULT 0,
-  VN4_150 text,
+  VN4_150 varchar,
   VN4_151 numeric DEFAULT 0,
   VN4_152 numeric DEFAULT 0,
   VN4_153 numeric DEFAULT 0,
@@ -842,7 +845,7 @@ CREATE TABLE V04_01 (
   VN4_157 numeric DEFAULT 0,
   VN4_158 numeric DEFAULT 0,
   VN4_159 numeric DEFAULT 0,
-  VN4_160 text,
+  VN4_160 varchar,
   VN4_161 numeric DEFAULT 0,
   VN4_162 numeric DEFAULT 0,
   VN4_163 numeric DEFAULT 0,
@@ -852,7 +855,7 @@ CREATE TABLE V04_01 (
   VN4_167 numeric DEFAULT 0,
   VN4_168 numeric DEFAULT 0,
   VN4_169 numeric DEFAULT 0,
-  VN4_170 text,
+  VN4_170 varchar,
   VN4_171 numeric DEFAULT 0,
   VN4_172 numeric DEFAULT 0,
   VN4_173 numeric DEFAULT 0,
@@ -862,7 +865,7 @@ CREATE TABLE V04_01 (
   VN4_177 numeric DEFAULT 0,
   VN4_178 numeric DEFAULT 0,
   VN4_179 numeric DEFAULT 0,
-  VN4_180 text,
+  VN4_180 varchar,
   VN4_181 numeric DEFAULT 0,
   VN4_182 numeric DEFAULT 0,
   VN4_183 numeric DEFAULT 0,
@@ -872,7 +875,7 @@ CREATE TABLE V04_01 (
   VN4_187 numeric DEFAULT 0,
   VN4_188 numeric DEFAULT 0,
   VN4_189 numeric DEFAULT 0,
-  VN4_190 text,
+  VN4_190 varchar,
   VN4_191 numeric DEFAULT 0,
   VN4_192 numeric DEFAULT 0,
   VN4_193 numeric DEFAULT 0,
@@ -882,7 +885,7 @@ CREATE TABLE V04_01 (
   VN4_197 numeric DEFAULT 0,
   VN4_198 numeric DEFAULT 0,
   VN4_199 numeric DEFAULT 0,
-  VN4_200 text,
+  VN4_200 varchar,
   VN4_201 numeric DEFAULT 0,
   VN4_202 numeric DEFAULT 0,
   VN4_203 numeric DEFAULT 0,
@@ -892,7 +895,7 @@ CREATE TABLE V04_01 (
   VN4_207 numeric DEFAULT 0,
   VN4_208 numeric DEFAULT 0,
   VN4_209 numeric DEFAULT 0,
-  VN4_210 text,
+  VN4_210 varchar,
   VN4_211 numeric DEFAULT 0,
   VN4_212 numeric DEFAULT 0,
   VN4_213 numeric DEFAULT 0,
@@ -921,11 +924,11 @@ CREATE TABLE V04_02 (
   HCD integer,
   DIV integer,
   区分 integer,
-  CHKKEY text,
+  CHKKEY varchar,
   帳票区分 integer,
   SEL integer,
   CDATE timestamp,
-  UPDCHK text,
+  UPDCHK varchar,
   VN4_631 numeric DEFAULT 0,
   VN4_632 numeric DEFAULT 0,
   VN4_633 numeric DEFAULT 0,
@@ -954,7 +957,7 @@ CREATE TABLE N01_01 (
   HCD integer,
   DIV integer,
   区分 integer,
-  CHKKEY text,
+  CHKKEY varchar,
   帳票区分 integer,
   SEL integer,
   CDATE timestamp,
@@ -963,49 +966,49 @@ CREATE TABLE N01_01 (
   NN1_103 numeric DEFAULT 0,
   NN1_104 numeric DEFAULT 0,
   NN1_105 numeric DEFAULT 0,
-  NN1_110 text,
+  NN1_110 varchar,
   NN1_111 numeric DEFAULT 0,
   NN1_112 numeric DEFAULT 0,
   NN1_113 numeric DEFAULT 0,
   NN1_114 numeric DEFAULT 0,
   NN1_115 numeric DEFAULT 0,
-  NN1_120 text,
+  NN1_120 varchar,
   NN1_121 numeric DEFAULT 0,
   NN1_122 numeric DEFAULT 0,
   NN1_123 numeric DEFAULT 0,
   NN1_124 numeric DEFAULT 0,
   NN1_125 numeric DEFAULT 0,
-  NN1_130 text,
+  NN1_130 varchar,
   NN1_131 numeric DEFAULT 0,
   NN1_132 numeric DEFAULT 0,
   NN1_133 numeric DEFAULT 0,
   NN1_134 numeric DEFAULT 0,
   NN1_135 numeric DEFAULT 0,
-  NN1_140 text,
+  NN1_140 varchar,
   NN1_141 numeric DEFAULT 0,
   NN1_142 numeric DEFAULT 0,
   NN1_143 numeric DEFAULT 0,
   NN1_144 numeric DEFAULT 0,
   NN1_145 numeric DEFAULT 0,
-  NN1_150 text,
+  NN1_150 varchar,
   NN1_151 numeric DEFAULT 0,
   NN1_152 numeric DEFAULT 0,
   NN1_153 numeric DEFAULT 0,
   NN1_154 numeric DEFAULT 0,
   NN1_155 numeric DEFAULT 0,
-  NN1_160 text,
+  NN1_160 varchar,
   NN1_161 numeric DEFAULT 0,
   NN1_162 numeric DEFAULT 0,
   NN1_163 numeric DEFAULT 0,
   NN1_164 numeric DEFAULT 0,
   NN1_165 numeric DEFAULT 0,
-  NN1_170 text,
+  NN1_170 varchar,
   NN1_171 numeric DEFAULT 0,
   NN1_172 numeric DEFAULT 0,
   NN1_173 numeric DEFAULT 0,
   NN1_174 numeric DEFAULT 0,
   NN1_175 numeric DEFAULT 0,
-  NN1_180 text,
+  NN1_180 varchar,
   NN1_181 numeric DEFAULT 0,
   NN1_182 numeric DEFAULT 0,
   NN1_183 numeric DEFAULT 0,
@@ -1016,7 +1019,7 @@ CREATE TABLE N01_01 (
   NN1_193 numeric DEFAULT 0,
   NN1_194 numeric DEFAULT 0,
   NN1_195 numeric DEFAULT 0,
-  UPDCHK text
+  UPDCHK varchar
 );
 
 CREATE TABLE N01_05 (
@@ -1027,7 +1030,7 @@ CREATE TABLE N01_05 (
   HCD integer,
   DIV integer,
   区分 integer,
-  CHKKEY text,
+  CHKKEY varchar,
   帳票区分 integer,
   SEL integer,
   CDATE timestamp,
@@ -1036,7 +1039,7 @@ CREATE TABLE N01_05 (
   NN1_503 numeric DEFAULT 0,
   NN1_504 numeric DEFAULT 0,
   NN1_505 numeric DEFAULT 0,
-  UPDCHK text
+  UPDCHK varchar
 );
 
 CREATE TABLE N02_01 (
@@ -1047,7 +1050,7 @@ CREATE TABLE N02_01 (
   HCD integer,
   DIV integer,
   区分 integer,
-  CHKKEY text,
+  CHKKEY varchar,
   帳票区分 integer,
   SEL integer,
   CDATE timestamp,
@@ -1056,49 +1059,49 @@ CREATE TABLE N02_01 (
   NN2_103 numeric DEFAULT 0,
   NN2_104 numeric DEFAULT 0,
   NN2_105 numeric DEFAULT 0,
-  NN2_110 text,
+  NN2_110 varchar,
   NN2_111 numeric DEFAULT 0,
   NN2_112 numeric DEFAULT 0,
   NN2_113 numeric DEFAULT 0,
   NN2_114 numeric DEFAULT 0,
   NN2_115 numeric DEFAULT 0,
-  NN2_120 text,
+  NN2_120 varchar,
   NN2_121 numeric DEFAULT 0,
   NN2_122 numeric DEFAULT 0,
   NN2_123 numeric DEFAULT 0,
   NN2_124 numeric DEFAULT 0,
   NN2_125 numeric DEFAULT 0,
-  NN2_130 text,
+  NN2_130 varchar,
   NN2_131 numeric DEFAULT 0,
   NN2_132 numeric DEFAULT 0,
   NN2_133 numeric DEFAULT 0,
   NN2_134 numeric DEFAULT 0,
   NN2_135 numeric DEFAULT 0,
-  NN2_140 text,
+  NN2_140 varchar,
   NN2_141 numeric DEFAULT 0,
   NN2_142 numeric DEFAULT 0,
   NN2_143 numeric DEFAULT 0,
   NN2_144 numeric DEFAULT 0,
   NN2_145 numeric DEFAULT 0,
-  NN2_150 text,
+  NN2_150 varchar,
   NN2_151 numeric DEFAULT 0,
   NN2_152 numeric DEFAULT 0,
   NN2_153 numeric DEFAULT 0,
   NN2_154 numeric DEFAULT 0,
   NN2_155 numeric DEFAULT 0,
-  NN2_160 text,
+  NN2_160 varchar,
   NN2_161 numeric DEFAULT 0,
   NN2_162 numeric DEFAULT 0,
   NN2_163 numeric DEFAULT 0,
   NN2_164 numeric DEFAULT 0,
   NN2_165 numeric DEFAULT 0,
-  NN2_170 text,
+  NN2_170 varchar,
   NN2_171 numeric DEFAULT 0,
   NN2_172 numeric DEFAULT 0,
   NN2_173 numeric DEFAULT 0,
   NN2_174 numeric DEFAULT 0,
   NN2_175 numeric DEFAULT 0,
-  NN2_180 text,
+  NN2_180 varchar,
   NN2_181 numeric DEFAULT 0,
   NN2_182 numeric DEFAULT 0,
   NN2_183 numeric DEFAULT 0,
@@ -1109,7 +1112,7 @@ CREATE TABLE N02_01 (
   NN2_193 numeric DEFAULT 0,
   NN2_194 numeric DEFAULT 0,
   NN2_195 numeric DEFAULT 0,
-  UPDCHK text
+  UPDCHK varchar
 );
 
 CREATE TABLE N03_01 (
@@ -1120,7 +1123,7 @@ CREATE TABLE N03_01 (
   HCD integer,
   DIV integer,
   区分 integer,
-  CHKKEY text,
+  CHKKEY varchar,
   帳票区分 integer,
   SEL integer,
   CDATE timestamp,
@@ -1129,49 +1132,49 @@ CREATE TABLE N03_01 (
   NN3_103 numeric DEFAULT 0,
   NN3_104 numeric DEFAULT 0,
   NN3_105 numeric DEFAULT 0,
-  NN3_110 text,
+  NN3_110 varchar,
   NN3_111 numeric DEFAULT 0,
   NN3_112 numeric DEFAULT 0,
   NN3_113 numeric DEFAULT 0,
   NN3_114 numeric DEFAULT 0,
   NN3_115 numeric DEFAULT 0,
-  NN3_120 text,
+  NN3_120 varchar,
   NN3_121 numeric DEFAULT 0,
   NN3_122 numeric DEFAULT 0,
   NN3_123 numeric DEFAULT 0,
   NN3_124 numeric DEFAULT 0,
   NN3_125 numeric DEFAULT 0,
-  NN3_130 text,
+  NN3_130 varchar,
   NN3_131 numeric DEFAULT 0,
   NN3_132 numeric DEFAULT 0,
   NN3_133 numeric DEFAULT 0,
   NN3_134 numeric DEFAULT 0,
   NN3_135 numeric DEFAULT 0,
-  NN3_140 text,
+  NN3_140 varchar,
   NN3_141 numeric DEFAULT 0,
   NN3_142 numeric DEFAULT 0,
   NN3_143 numeric DEFAULT 0,
   NN3_144 numeric DEFAULT 0,
   NN3_145 numeric DEFAULT 0,
-  NN3_150 text,
+  NN3_150 varchar,
   NN3_151 numeric DEFAULT 0,
   NN3_152 numeric DEFAULT 0,
   NN3_153 numeric DEFAULT 0,
   NN3_154 numeric DEFAULT 0,
   NN3_155 numeric DEFAULT 0,
-  NN3_160 text,
+  NN3_160 varchar,
   NN3_161 numeric DEFAULT 0,
   NN3_162 numeric DEFAULT 0,
   NN3_163 numeric DEFAULT 0,
   NN3_164 numeric DEFAULT 0,
   NN3_165 numeric DEFAULT 0,
-  NN3_170 text,
+  NN3_170 varchar,
   NN3_171 numeric DEFAULT 0,
   NN3_172 numeric DEFAULT 0,
   NN3_173 numeric DEFAULT 0,
   NN3_174 numeric DEFAULT 0,
   NN3_175 numeric DEFAULT 0,
-  NN3_180 text,
+  NN3_180 varchar,
   NN3_181 numeric DEFAULT 0,
   NN3_182 numeric DEFAULT 0,
   NN3_183 numeric DEFAULT 0,
@@ -1182,7 +1185,7 @@ CREATE TABLE N03_01 (
   NN3_193 numeric DEFAULT 0,
   NN3_194 numeric DEFAULT 0,
   NN3_195 numeric DEFAULT 0,
-  UPDCHK text
+  UPDCHK varchar
 );
 
 CREATE TABLE N04_01 (
@@ -1193,7 +1196,7 @@ CREATE TABLE N04_01 (
   HCD integer,
   DIV integer,
   区分 integer,
-  CHKKEY text,
+  CHKKEY varchar,
   帳票区分 integer,
   SEL integer,
   CDATE timestamp,
@@ -1202,49 +1205,49 @@ CREATE TABLE N04_01 (
   NN4_103 numeric DEFAULT 0,
   NN4_104 numeric DEFAULT 0,
   NN4_105 numeric DEFAULT 0,
-  NN4_110 text,
+  NN4_110 varchar,
   NN4_111 numeric DEFAULT 0,
   NN4_112 numeric DEFAULT 0,
   NN4_113 numeric DEFAULT 0,
   NN4_114 numeric DEFAULT 0,
   NN4_115 numeric DEFAULT 0,
-  NN4_120 text,
+  NN4_120 varchar,
   NN4_121 numeric DEFAULT 0,
   NN4_122 numeric DEFAULT 0,
   NN4_123 numeric DEFAULT 0,
   NN4_124 numeric DEFAULT 0,
   NN4_125 numeric DEFAULT 0,
-  NN4_130 text,
+  NN4_130 varchar,
   NN4_131 numeric DEFAULT 0,
   NN4_132 numeric DEFAULT 0,
   NN4_133 numeric DEFAULT 0,
   NN4_134 numeric DEFAULT 0,
   NN4_135 numeric DEFAULT 0,
-  NN4_140 text,
+  NN4_140 varchar,
   NN4_141 numeric DEFAULT 0,
   NN4_142 numeric DEFAULT 0,
   NN4_143 numeric DEFAULT 0,
   NN4_144 numeric DEFAULT 0,
   NN4_145 numeric DEFAULT 0,
-  NN4_150 text,
+  NN4_150 varchar,
   NN4_151 numeric DEFAULT 0,
   NN4_152 numeric DEFAULT 0,
   NN4_153 numeric DEFAULT 0,
   NN4_154 numeric DEFAULT 0,
   NN4_155 numeric DEFAULT 0,
-  NN4_160 text,
+  NN4_160 varchar,
   NN4_161 numeric DEFAULT 0,
   NN4_162 numeric DEFAULT 0,
   NN4_163 numeric DEFAULT 0,
   NN4_164 numeric DEFAULT 0,
   NN4_165 numeric DEFAULT 0,
-  NN4_170 text,
+  NN4_170 varchar,
   NN4_171 numeric DEFAULT 0,
   NN4_172 numeric DEFAULT 0,
   NN4_173 numeric DEFAULT 0,
   NN4_174 numeric DEFAULT 0,
   NN4_175 numeric DEFAULT 0,
-  NN4_180 text,
+  NN4_180 varchar,
   NN4_181 numeric DEFAULT 0,
   NN4_182 numeric DEFAULT 0,
   NN4_183 numeric DEFAULT 0,
@@ -1255,7 +1258,7 @@ CREATE TABLE N04_01 (
   NN4_193 numeric DEFAULT 0,
   NN4_194 numeric DEFAULT 0,
   NN4_195 numeric DEFAULT 0,
-  UPDCHK text
+  UPDCHK varchar
 );
 
 CREATE TABLE N04_05 (
@@ -1266,7 +1269,7 @@ CREATE TABLE N04_05 (
   HCD integer,
   DIV integer,
   区分 integer,
-  CHKKEY text,
+  CHKKEY varchar,
   帳票区分 integer,
   SEL integer,
   CDATE timestamp,
@@ -1280,7 +1283,7 @@ CREATE TABLE N04_05 (
   NN4_603 numeric DEFAULT 0,
   NN4_604 numeric DEFAULT 0,
   NN4_605 numeric DEFAULT 0,
-  UPDCHK text
+  UPDCHK varchar
 );
 
 -- ---------------------------------------------------------------------------------------------
@@ -1295,9 +1298,9 @@ CREATE TABLE 別表V年 (
   HCD integer,
   DIV integer,
   区分 integer,
-  CHKKEY text,
+  CHKKEY varchar,
   SEL integer,
-  UPDCHK text,
+  UPDCHK varchar,
   V_1 numeric DEFAULT 0,
   V_3 numeric DEFAULT 0,
   V_4 numeric DEFAULT 0,
@@ -1440,7 +1443,7 @@ CREATE TABLE 別表V年 (
   V_128 numeric DEFAULT 0,
   V_129 numeric DEFAULT 0,
   V_130 numeric DEFAULT 0,
-  V_200 text,
+  V_200 varchar,
   V_300 numeric DEFAULT 0,
   V_301 numeric DEFAULT 0,
   V_302 numeric DEFAULT 0,
@@ -1448,9 +1451,9 @@ CREATE TABLE 別表V年 (
   V_304 numeric DEFAULT 0,
   V_305 numeric DEFAULT 0,
   V_900 numeric DEFAULT 0,
-  V_901 text,
-  V_902 text,
-  V_903 text,
+  V_901 varchar,
+  V_902 varchar,
+  V_903 varchar,
   PRIMARY KEY (NENDO, TCD, HCD, 区分)
 );
 
@@ -1461,7 +1464,7 @@ CREATE TABLE 別表N年 (
   HCD integer,
   DIV integer,
   区分 integer,
-  CHKKEY text,
+  CHKKEY varchar,
   SEL integer,
   N_1 numeric DEFAULT 0,
   N_2 numeric DEFAULT 0,
@@ -1596,12 +1599,12 @@ CREATE TABLE 別表N年 (
   N_114 numeric DEFAULT 0,
   N_115 numeric DEFAULT 0,
   N_116 numeric DEFAULT 0,
-  N_200 text,
+  N_200 varchar,
   N_900 numeric DEFAULT 0,
-  N_901 text,
-  N_902 text,
-  N_903 text,
-  UPDCHK text,
+  N_901 varchar,
+  N_902 varchar,
+  N_903 varchar,
+  UPDCHK varchar,
   PRIMARY KEY (NENDO, TCD, HCD, 区分)
 );
 
@@ -1612,7 +1615,7 @@ CREATE TABLE 別表U年 (
   HCD integer,
   DIV integer,
   区分 integer,
-  CHKKEY text,
+  CHKKEY varchar,
   SEL integer,
   U_1 numeric DEFAULT 0,
   U_2 numeric DEFAULT 0,
@@ -1666,10 +1669,10 @@ CREATE TABLE 別表U年 (
   U_93 numeric DEFAULT 0,
   U_94 numeric DEFAULT 0,
   U_95 numeric DEFAULT 0,
-  U_901 text,
-  U_902 text,
-  U_903 text,
-  UPDCHK text,
+  U_901 varchar,
+  U_902 varchar,
+  U_903 varchar,
+  UPDCHK varchar,
   PRIMARY KEY (NENDO, TCD, HCD, 区分)
 );
 
@@ -1680,7 +1683,7 @@ CREATE TABLE 別表M年 (
   HCD integer,
   DIV integer,
   区分 integer,
-  CHKKEY text,
+  CHKKEY varchar,
   SEL integer,
   M_1 numeric DEFAULT 0,
   M_2 numeric DEFAULT 0,
@@ -1774,10 +1777,10 @@ CREATE TABLE 別表M年 (
   M_104 numeric DEFAULT 0,
   M_105 numeric DEFAULT 0,
   M_106 numeric DEFAULT 0,
-  M_901 text,
-  M_902 text,
-  M_903 text,
-  UPDCHK text,
+  M_901 varchar,
+  M_902 varchar,
+  M_903 varchar,
+  UPDCHK varchar,
   PRIMARY KEY (NENDO, TCD, HCD, 区分)
 );
 
@@ -1787,9 +1790,9 @@ CREATE TABLE 入所老人年 (
   TCD integer,
   HCD integer,
   DIV integer,
-  CHKKEY text,
+  CHKKEY varchar,
   SEL integer,
-  UPDCHK text,
+  UPDCHK varchar,
   W1 numeric DEFAULT 0,
   W4 numeric DEFAULT 0,
   W5 numeric DEFAULT 0,
@@ -1821,9 +1824,9 @@ CREATE TABLE 入所老人年 (
   W65 numeric DEFAULT 0,
   W97 numeric DEFAULT 0,
   W900 numeric DEFAULT 0,
-  W901 text,
-  W902 text,
-  W903 text,
+  W901 varchar,
+  W902 varchar,
+  W903 varchar,
   PRIMARY KEY (NENDO, TCD, HCD)
 );
 
@@ -1838,7 +1841,7 @@ CREATE TABLE 別表集V (
   HCD integer,
   DIV integer,
   区分 integer,
-  CHKKEY text,
+  CHKKEY varchar,
   SEL integer,
   V_1 numeric DEFAULT 0,
   V_3 numeric DEFAULT 0,
@@ -1992,7 +1995,7 @@ CREATE TABLE 別表集V (
   V_129A numeric DEFAULT 0,
   V_130 numeric DEFAULT 0,
   V_130A numeric DEFAULT 0,
-  V_200 text,
+  V_200 varchar,
   V_300 numeric DEFAULT 0,
   V_301 numeric DEFAULT 0,
   V_302 numeric DEFAULT 0,
@@ -2000,9 +2003,9 @@ CREATE TABLE 別表集V (
   V_304 numeric DEFAULT 0,
   V_305 numeric DEFAULT 0,
   V_900 numeric DEFAULT 0,
-  V_901 text,
-  V_902 text,
-  V_903 text
+  V_901 varchar,
+  V_902 varchar,
+  V_903 varchar
 );
 
 CREATE TABLE 別表集N (
@@ -2092,7 +2095,7 @@ CREATE TABLE 別表集U (
   HCD integer,
   DIV integer,
   区分 integer,
-  CHKKEY text,
+  CHKKEY varchar,
   U_1 numeric DEFAULT 0,
   U_2 numeric DEFAULT 0,
   U_3 numeric DEFAULT 0,
@@ -2148,9 +2151,9 @@ CREATE TABLE 別表集U (
   U_96 numeric DEFAULT 0,
   U_111 numeric DEFAULT 0,
   U_900 numeric DEFAULT 0,
-  U_901 text,
-  U_902 text,
-  U_903 text
+  U_901 varchar,
+  U_902 varchar,
+  U_903 varchar
 );
 
 CREATE TABLE V一覧表 (
