@@ -1289,6 +1289,7 @@ CREATE TABLE N04_05 (
 -- ---------------------------------------------------------------------------------------------
 -- Annual forms: one row per NENDO, TCD, HCD and 区分 (入所老人年 has no 区分): the pages update
 -- WHERE NENDO, TCD, HCD[, 区分] and UPDCHK; the file import updates, and inserts when no row matched.
+-- Their header is that of the monthly forms (NENDO .. CDATE), which ClsMae.TAN前_別年 writes.
 -- ---------------------------------------------------------------------------------------------
 
 CREATE TABLE 別表V年 (
@@ -1300,6 +1301,7 @@ CREATE TABLE 別表V年 (
   区分 integer,
   CHKKEY varchar,
   SEL integer,
+  CDATE timestamp,
   UPDCHK varchar,
   V_1 numeric DEFAULT 0,
   V_3 numeric DEFAULT 0,
@@ -1466,6 +1468,7 @@ CREATE TABLE 別表N年 (
   区分 integer,
   CHKKEY varchar,
   SEL integer,
+  CDATE timestamp,
   N_1 numeric DEFAULT 0,
   N_2 numeric DEFAULT 0,
   N_3 numeric DEFAULT 0,
@@ -1617,6 +1620,7 @@ CREATE TABLE 別表U年 (
   区分 integer,
   CHKKEY varchar,
   SEL integer,
+  CDATE timestamp,
   U_1 numeric DEFAULT 0,
   U_2 numeric DEFAULT 0,
   U_3 numeric DEFAULT 0,
@@ -1685,6 +1689,7 @@ CREATE TABLE 別表M年 (
   区分 integer,
   CHKKEY varchar,
   SEL integer,
+  CDATE timestamp,
   M_1 numeric DEFAULT 0,
   M_2 numeric DEFAULT 0,
   M_3 numeric DEFAULT 0,
@@ -1792,6 +1797,7 @@ CREATE TABLE 入所老人年 (
   DIV integer,
   CHKKEY varchar,
   SEL integer,
+  CDATE timestamp,
   UPDCHK varchar,
   W1 numeric DEFAULT 0,
   W4 numeric DEFAULT 0,
