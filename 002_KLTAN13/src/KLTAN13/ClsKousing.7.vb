@@ -237,6 +237,16 @@ Partial Public Class ClsKousing
             strsql += "," & 0
             strsql += "," & 0
             strsql += "," & 0
+            strsql += ",''"
+            strsql += "," & 0
+            strsql += "," & 0
+            strsql += "," & 0
+            strsql += "," & 0
+            strsql += "," & 0
+            strsql += "," & 0
+            strsql += "," & 0
+            strsql += "," & 0
+            strsql += "," & 0
             strsql += "," & 0
             strsql += "," & 0
             strsql += "," & 0
