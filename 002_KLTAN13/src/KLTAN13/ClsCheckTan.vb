@@ -57,10 +57,9 @@ Partial Public Class ClsCheckTan
 #End Region
 
     ''' <summary>
-    ''' WORK_SET writes up to FDWFLD(1, 4) without redimensioning, so the array must already be at
-    ''' least that size when WORK_SET runs.
+    ''' ワークテーブルのレイアウト（WORK_SET が 0：ERRCHK、1：保険者マスタ を設定）
     ''' </summary>
-    Private FDWFLD(,) As Object
+    Private FDWFLD(1, 5) As Object
 
     ''' <summary>
     ''' ワークテーブル設定 ( ClsCheckTan 向け )

@@ -8,7 +8,7 @@ Partial Public Class LanvotroClass
     ''' This field is shared by every function below; each one connects on entry and disposes it in
     ''' Finally.
     ''' </summary>
-    Dim db As OdbcDbIf
+    Dim db As New OdbcDbIf
 
     '-------------------------------------------------------------------------------
     '   月報内部作成

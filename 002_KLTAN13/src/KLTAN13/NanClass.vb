@@ -10,7 +10,7 @@ Namespace KLTAN13
 Partial Public Class NanClass
     Inherits System.Web.UI.Page
 
-    Dim db As OdbcDbIf
+    Dim db As New OdbcDbIf
 
     ''' <summary>
     ''' Recomputes the DIV=2 year rows for one fiscal year and one TCD. It sets each FLG01–FLG21 to
