@@ -89,4 +89,18 @@ Public Class KousingTests
         Assert.Equal(4D, CDec(値("CC_01", "CC_011", "HCD", H, "DIV", 1, "区分", 0)))
         Assert.Equal("", 値("CC_01", "CC_020", "HCD", H, "DIV", 2, "区分", 0))   '一般の行が無い DIV は空に
     End Sub
+
+    <Fact>
+    Public Sub F_02COPY_reads_category_1_inside_the_screen_transaction()
+        Const H As Integer = 964
+        行("FC_02", "TUKI", 年月, "HCD", H, "DIV", 1, "区分", 1, "FC2_020", "古い")
+        行("FC_02", "TUKI", 年月, "HCD", H, "DIV", 1, "区分", 0)
+
+        登録(Sub()
+               db.ExecuteSql5("UPDATE FC_02 SET FC2_020 = 'O''Hara医院' WHERE TCD = ? AND HCD = ? AND 区分 = 1", New Object() {TCD, H})
+               画面の(H, New Date(2019, 1, 1)).F_02COPY()
+           End Sub)
+
+        Assert.Equal("O'Hara医院", 値("FC_02", "FC2_020", "HCD", H, "区分", 0))
+    End Sub
 End Class

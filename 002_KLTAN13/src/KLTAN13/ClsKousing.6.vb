@@ -41,14 +41,14 @@ Partial Public Class ClsKousing
                     ' Each column is read from the category-1 row with the same prefecture,
                     ' insurer, month and DIV as the current row, so values are copied only within
                     ' one division.
-                    sql = sql & " FC2_020 = " & " '" & Refer("FC_02", "FC2_020", "TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And TUKI = '" & gﾈﾝｹﾞﾂ & "' And 区分 = 1 And DIV = " & tb.Item("tb1_DIV"), "") & "'"
-                    sql = sql & ",FC2_030 = " & " '" & Refer("FC_02", "FC2_030", "TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And TUKI = '" & gﾈﾝｹﾞﾂ & "' And 区分 = 1 And DIV = " & tb.Item("tb1_DIV"), "") & "'"
-                    sql = sql & ",FC2_040 = " & " '" & Refer("FC_02", "FC2_040", "TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And TUKI = '" & gﾈﾝｹﾞﾂ & "' And 区分 = 1 And DIV = " & tb.Item("tb1_DIV"), "") & "'"
-                    sql = sql & ",FC2_050 = " & " '" & Refer("FC_02", "FC2_050", "TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And TUKI = '" & gﾈﾝｹﾞﾂ & "' And 区分 = 1 And DIV = " & tb.Item("tb1_DIV"), "") & "'"
-                    sql = sql & ",FC2_060 = " & " '" & Refer("FC_02", "FC2_060", "TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And TUKI = '" & gﾈﾝｹﾞﾂ & "' And 区分 = 1 And DIV = " & tb.Item("tb1_DIV"), "") & "'"
-                    sql = sql & ",FC2_070 = " & " '" & Refer("FC_02", "FC2_070", "TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And TUKI = '" & gﾈﾝｹﾞﾂ & "' And 区分 = 1 And DIV = " & tb.Item("tb1_DIV"), "") & "'"
-                    sql = sql & ",FC2_080 = " & " '" & Refer("FC_02", "FC2_080", "TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And TUKI = '" & gﾈﾝｹﾞﾂ & "' And 区分 = 1 And DIV = " & tb.Item("tb1_DIV"), "") & "'"
-                    sql = sql & ",FC2_090 = " & " '" & Refer("FC_02", "FC2_090", "TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And TUKI = '" & gﾈﾝｹﾞﾂ & "' And 区分 = 1 And DIV = " & tb.Item("tb1_DIV"), "") & "'"
+                    sql = sql & " FC2_020 = " & " '" & SqlLiteral(Refer("FC_02", "FC2_020", "TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And TUKI = '" & gﾈﾝｹﾞﾂ & "' And 区分 = 1 And DIV = " & tb.Item("tb1_DIV"), "")) & "'"
+                    sql = sql & ",FC2_030 = " & " '" & SqlLiteral(Refer("FC_02", "FC2_030", "TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And TUKI = '" & gﾈﾝｹﾞﾂ & "' And 区分 = 1 And DIV = " & tb.Item("tb1_DIV"), "")) & "'"
+                    sql = sql & ",FC2_040 = " & " '" & SqlLiteral(Refer("FC_02", "FC2_040", "TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And TUKI = '" & gﾈﾝｹﾞﾂ & "' And 区分 = 1 And DIV = " & tb.Item("tb1_DIV"), "")) & "'"
+                    sql = sql & ",FC2_050 = " & " '" & SqlLiteral(Refer("FC_02", "FC2_050", "TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And TUKI = '" & gﾈﾝｹﾞﾂ & "' And 区分 = 1 And DIV = " & tb.Item("tb1_DIV"), "")) & "'"
+                    sql = sql & ",FC2_060 = " & " '" & SqlLiteral(Refer("FC_02", "FC2_060", "TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And TUKI = '" & gﾈﾝｹﾞﾂ & "' And 区分 = 1 And DIV = " & tb.Item("tb1_DIV"), "")) & "'"
+                    sql = sql & ",FC2_070 = " & " '" & SqlLiteral(Refer("FC_02", "FC2_070", "TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And TUKI = '" & gﾈﾝｹﾞﾂ & "' And 区分 = 1 And DIV = " & tb.Item("tb1_DIV"), "")) & "'"
+                    sql = sql & ",FC2_080 = " & " '" & SqlLiteral(Refer("FC_02", "FC2_080", "TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And TUKI = '" & gﾈﾝｹﾞﾂ & "' And 区分 = 1 And DIV = " & tb.Item("tb1_DIV"), "")) & "'"
+                    sql = sql & ",FC2_090 = " & " '" & SqlLiteral(Refer("FC_02", "FC2_090", "TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And TUKI = '" & gﾈﾝｹﾞﾂ & "' And 区分 = 1 And DIV = " & tb.Item("tb1_DIV"), "")) & "'"
 
                     ' Matching on PKSEQ changes only the category-0 row just read, not other rows
                     ' of the same division.
