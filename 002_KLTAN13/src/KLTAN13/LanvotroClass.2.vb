@@ -348,7 +348,7 @@ Partial Public Class LanvotroClass : Inherits System.Web.UI.Page
         Try
             strsql = ""
             strsql += " SELECT * FROM 状況F as t1"
-            strsql += "  WHERE TUKI = '" & gTUKI & "' AND TCD=" & gTCD & "AND ((HCD=" & gHCD & " AND " & g選択 & "=0) OR ((SELECT SEL FROM 保険者マスタ WHERE TCD=t1.TCD AND HCD=t1.HCD)=1 AND " & g選択 & "=1)) AND t1.DIV='G' AND t1.HCD between " & gSTRHCD & " AND " & gENDHCD
+            strsql += "  WHERE TUKI = '" & gTUKI & "' AND TCD=" & gTCD & " AND ((HCD=" & gHCD & " AND " & g選択 & "=0) OR ((SELECT SEL FROM 保険者マスタ WHERE TCD=t1.TCD AND HCD=t1.HCD)=1 AND " & g選択 & "=1)) AND t1.DIV='G' AND t1.HCD between " & gSTRHCD & " AND " & gENDHCD
 
             'SQL実行
             db.Connect("kokuho", "kokuho", "kokuho", -1)

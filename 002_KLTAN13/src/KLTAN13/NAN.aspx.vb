@@ -96,14 +96,14 @@ Partial Public Class NanClass
                         sqlstr += "0"
                     End If
                     sqlstr += "      ,FLG03 = "
-                    If Exist(1, "NENB2", "HCD", "NENDO = '" + daNendo + "' And TCD = " + Integer.Parse(CStr(dr("TCD"))).ToString + "And HCD = " + Integer.Parse(CStr(dr("HCD"))).ToString) = True Then
+                    If Exist(1, "NENB2", "HCD", "NENDO = '" + daNendo + "' And TCD = " + Integer.Parse(CStr(dr("TCD"))).ToString + " And HCD = " + Integer.Parse(CStr(dr("HCD"))).ToString) = True Then
                         sqlstr += "1"
                         lwTotal += 1
                     Else
                         sqlstr += "0"
                     End If
                     sqlstr += "      ,FLG04 = "
-                    If Exist(1, "NENC0", "HCD", "NENDO = '" + daNendo + "' And TCD = " + Integer.Parse(CStr(dr("TCD"))).ToString + "And HCD = " + Integer.Parse(CStr(dr("HCD"))).ToString) = True Then
+                    If Exist(1, "NENC0", "HCD", "NENDO = '" + daNendo + "' And TCD = " + Integer.Parse(CStr(dr("TCD"))).ToString + " And HCD = " + Integer.Parse(CStr(dr("HCD"))).ToString) = True Then
                         sqlstr += "1"
                         lwTotal += 1
                     Else
@@ -316,13 +316,13 @@ Partial Public Class NanClass
                         Else
                             sqlstr += ",0"
                         End If
-                        If Exist(1, "NENB2", "HCD", "NENDO = '" + daNendo + "' And TCD = " + Integer.Parse(CStr(dr("TCD"))).ToString + "And HCD = " + Integer.Parse(CStr(dr("HCD"))).ToString) = True Then
+                        If Exist(1, "NENB2", "HCD", "NENDO = '" + daNendo + "' And TCD = " + Integer.Parse(CStr(dr("TCD"))).ToString + " And HCD = " + Integer.Parse(CStr(dr("HCD"))).ToString) = True Then
                             sqlstr += ",1"
                             lwTotal += 1
                         Else
                             sqlstr += ",0"
                         End If
-                        If Exist(1, "NENC0", "HCD", "NENDO = '" + daNendo + "' And TCD = " + Integer.Parse(CStr(dr("TCD"))).ToString + "And HCD = " + Integer.Parse(CStr(dr("HCD"))).ToString) = True Then
+                        If Exist(1, "NENC0", "HCD", "NENDO = '" + daNendo + "' And TCD = " + Integer.Parse(CStr(dr("TCD"))).ToString + " And HCD = " + Integer.Parse(CStr(dr("HCD"))).ToString) = True Then
                             sqlstr += ",1"
                             lwTotal += 1
                         Else

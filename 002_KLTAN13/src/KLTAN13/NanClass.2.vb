@@ -89,14 +89,14 @@ Partial Public Class NanClass
                     End If
 
                     strSQL += "      ,FLG03 = "
-                    If Exist(1, "NENB2", "HCD", "NENDO = '" & NENDO & "' And TCD = " & r("TCD") & "And HCD = " & r("HCD")) = True Then
+                    If Exist(1, "NENB2", "HCD", "NENDO = '" & NENDO & "' And TCD = " & r("TCD") & " And HCD = " & r("HCD")) = True Then
                         strSQL += "1"
                         i += 1
                     Else
                         strSQL += "0"
                     End If
                     strSQL += "      ,FLG04 = "
-                    If Exist(1, "NENC0", "HCD", "NENDO = '" & NENDO & "' And TCD = " & r("TCD") & "And HCD = " & r("HCD")) = True Then
+                    If Exist(1, "NENC0", "HCD", "NENDO = '" & NENDO & "' And TCD = " & r("TCD") & " And HCD = " & r("HCD")) = True Then
                         strSQL += "1"
                         i += 1
                     Else
@@ -347,13 +347,13 @@ Partial Public Class NanClass
                         Else
                             strSQL += ",0"
                         End If
-                        If Exist(1, "NENB2", "HCD", "NENDO = '" & NENDO & "' And TCD = " & r("TCD") & "And HCD = " & r("HCD")) = True Then
+                        If Exist(1, "NENB2", "HCD", "NENDO = '" & NENDO & "' And TCD = " & r("TCD") & " And HCD = " & r("HCD")) = True Then
                             strSQL += ",1"
                             i += 1
                         Else
                             strSQL += ",0"
                         End If
-                        If Exist(1, "NENC0", "HCD", "NENDO = '" & NENDO & "' And TCD = " & r("TCD") & "And HCD = " & r("HCD")) = True Then
+                        If Exist(1, "NENC0", "HCD", "NENDO = '" & NENDO & "' And TCD = " & r("TCD") & " And HCD = " & r("HCD")) = True Then
                             strSQL += ",1"
                             i += 1
                         Else

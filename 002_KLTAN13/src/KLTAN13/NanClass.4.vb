@@ -274,7 +274,7 @@ Partial Public Class NanClass
                     End If
                     sSql += "      ,FLG03 = "
                     If Exist(1, "NENB2",
-                             "HCD", "NENDO = '" & dr("NENDO") & "' And TCD = " & dr("TCD") & "And HCD = " & dr("HCD")
+                             "HCD", "NENDO = '" & dr("NENDO") & "' And TCD = " & dr("TCD") & " And HCD = " & dr("HCD")
                              ) = True Then
                         sSql += "1"
                         intTOTAL = intTOTAL + 1
@@ -283,7 +283,7 @@ Partial Public Class NanClass
                     End If
                     sSql += "      ,FLG04 = "
                     If Exist(1, "NENC0",
-                             "HCD", "NENDO = '" & dr("NENDO") & "' And TCD = " & dr("TCD") & "And HCD = " & dr("HCD")
+                             "HCD", "NENDO = '" & dr("NENDO") & "' And TCD = " & dr("TCD") & " And HCD = " & dr("HCD")
                              ) = True Then
                         sSql += "1"
                         intTOTAL = intTOTAL + 1

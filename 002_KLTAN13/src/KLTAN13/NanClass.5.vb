@@ -96,7 +96,7 @@ Partial Public Class NanClass
                     End If
 
                     s = s & "      ,FLG03 = "
-                    If Exist(Db, 1, "NENB2", "HCD", "NENDO = '" & drM("NENDO") & "' And " & "TCD = " & drM("TCD") & "And HCD = " & drM("HCD")) Then
+                    If Exist(Db, 1, "NENB2", "HCD", "NENDO = '" & drM("NENDO") & "' And " & "TCD = " & drM("TCD") & " And HCD = " & drM("HCD")) Then
                         s = s & "1"
                         うち受診者 = うち受診者 + 1
                     Else
@@ -105,7 +105,7 @@ Partial Public Class NanClass
 
                     'S01項目
                     s = s & "      ,FLG04 = "
-                    If Exist(Db, 1, "NENC0", "HCD", "NENDO = '" & drM("NENDO") & "' And " & "TCD = " & drM("TCD") & "And HCD = " & drM("HCD")) Then
+                    If Exist(Db, 1, "NENC0", "HCD", "NENDO = '" & drM("NENDO") & "' And " & "TCD = " & drM("TCD") & " And HCD = " & drM("HCD")) Then
                         s = s & "1"
                         うち受診者 = うち受診者 + 1
                     Else

@@ -165,7 +165,7 @@ Partial Public Class ClsKousin
         ' The filter value comes from the three public fields, so they must be set before the
         ' call. The month is turned into text in the current culture's date format, and that text
         ' must match TUKI as the database reads it.
-        sql = sql & "  where tb1.TCD =  " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & "  and  tb1.HCD =  " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString & "  and  tb1.TUKI =  '" & gﾈﾝｹﾞﾂ & "' and  tb1.区分 =  " & gikbn1.ToString & "and  tb1.TCD = tb2.TCD  and  tb1.HCD = tb2.HCD  and  tb1.TUKI = tb2.TUKI  and  tb1.区分 = tb2.区分"
+        sql = sql & "  where tb1.TCD =  " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & "  and  tb1.HCD =  " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString & "  and  tb1.TUKI =  '" & gﾈﾝｹﾞﾂ & "' and  tb1.区分 =  " & gikbn1.ToString & " and  tb1.TCD = tb2.TCD  and  tb1.HCD = tb2.HCD  and  tb1.TUKI = tb2.TUKI  and  tb1.区分 = tb2.区分"
 
         Try
 

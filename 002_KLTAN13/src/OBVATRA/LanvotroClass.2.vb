@@ -97,14 +97,14 @@ Partial Public Class LanvotroClass
                         wSQL &= "0"
                     End If
                     wSQL &= "      ,FLG03 = "
-                    If Exist(1, "GETUC0", "HCD", "TUKI = '" & wTuki & "' And TCD = " & wDbRead("TCD") & "And HCD = " & wDbRead("HCD")) = True Then
+                    If Exist(1, "GETUC0", "HCD", "TUKI = '" & wTuki & "' And TCD = " & wDbRead("TCD") & " And HCD = " & wDbRead("HCD")) = True Then
                         wSQL &= "1"
                         wTotalCnt += 1
                     Else
                         wSQL &= "0"
                     End If
                     wSQL &= "      ,FLG04 = "
-                    If Exist(1, "GETUD0", "HCD", "TUKI = '" & wTuki & "' And TCD = " & wDbRead("TCD") & "And HCD = " & wDbRead("HCD")) = True Then
+                    If Exist(1, "GETUD0", "HCD", "TUKI = '" & wTuki & "' And TCD = " & wDbRead("TCD") & " And HCD = " & wDbRead("HCD")) = True Then
                         wSQL &= "1"
                         wTotalCnt += 1
                     Else
@@ -296,13 +296,13 @@ Partial Public Class LanvotroClass
                         Else
                             wSQL &= ",0"
                         End If
-                        If Exist(1, "GETUC0", "HCD", "TUKI = '" & wTuki & "' And TCD = " & wDbRead("TCD") & "And HCD = " & wDbRead("HCD")) = True Then
+                        If Exist(1, "GETUC0", "HCD", "TUKI = '" & wTuki & "' And TCD = " & wDbRead("TCD") & " And HCD = " & wDbRead("HCD")) = True Then
                             wSQL &= ",1"
                             wTotalCnt += 1
                         Else
                             wSQL &= ",0"
                         End If
-                        If Exist(1, "GETUD0", "HCD", "TUKI = '" & wTuki & "' And TCD = " & wDbRead("TCD") & "And HCD = " & wDbRead("HCD")) = True Then
+                        If Exist(1, "GETUD0", "HCD", "TUKI = '" & wTuki & "' And TCD = " & wDbRead("TCD") & " And HCD = " & wDbRead("HCD")) = True Then
                             wSQL &= ",1"
                             wTotalCnt += 1
                         Else
