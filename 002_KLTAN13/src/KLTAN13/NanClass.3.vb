@@ -451,7 +451,7 @@ Partial Public Class NanClass
 
 
             SQLstr &= " SELECT * FROM 状況F as t1"
-            SQLstr &= "  WHERE NENDO = '" & gNENDO & "' AND TCD=" & gTCD & "AND ((HCD=" & gHCD & " AND " & g選択 & "=0)" & " OR " & "((SELECT SEL FROM 保険者マスタ WHERE TCD=t1.TCD AND HCD=t1.HCD)=1 AND " & g選択 & "=1))" & " AND t1.DIV='N' AND t1.HCD between " & gSTRHCD & " And " & gENDHCD
+            SQLstr &= "  WHERE NENDO = '" & gNENDO & "' AND TCD=" & gTCD & " AND ((HCD=" & gHCD & " AND " & g選択 & "=0)" & " OR " & "((SELECT SEL FROM 保険者マスタ WHERE TCD=t1.TCD AND HCD=t1.HCD)=1 AND " & g選択 & "=1))" & " AND t1.DIV='N' AND t1.HCD between " & gSTRHCD & " And " & gENDHCD
             db.Connect("kokuho", "kokuho", "kokuho", -1)
             dr = db.ExecuteSql2(SQLstr, -1)
 
