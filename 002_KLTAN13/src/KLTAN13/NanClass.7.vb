@@ -525,13 +525,7 @@ Public Class OdbcDbIf2
     Public Function GetSchema(ByVal table As String) As DataTable
         Dim myDt As New DataTable
         Try
-            ' 列名と型名（COLUMN_NAME・TYPE_NAME）。Mono の Odbc は GetSchema("Columns") を持たないので同じ 2 列を表の定義から読みます
-            Using myCmd As New OdbcCommand("SELECT column_name, udt_name AS type_name FROM information_schema.columns WHERE table_name = ? ORDER BY ordinal_position", _con, _trn)
-                myCmd.Parameters.AddWithValue("", table)
-                Using myDa As New OdbcDataAdapter(myCmd)
-                    myDa.Fill(myDt)
-                End Using
-            End Using
+            myDt = _con.GetSchema("Columns", New String() {Nothing, Nothing, table})
         Catch ex As OdbcException
             Dim myError As String = ""
             For i As Integer = 0 To ex.Errors.Count - 1
