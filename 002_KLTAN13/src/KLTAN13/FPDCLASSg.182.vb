@@ -19,8 +19,6 @@ Partial Public Class FPDCLASSg
         Dim iRtn As Boolean
 
         Dim fs As System.IO.StreamWriter = Nothing   '追加オープン
-        Dim cn2 As CUSTOMER = Nothing
-        Dim rn2 As RECEIPT = Nothing
 
         Dim Sql As String = ""
 
@@ -303,8 +301,6 @@ Partial Public Class FPDCLASSg
         Dim iRtn As Boolean
 
         Dim fs As System.IO.StreamWriter = Nothing   '追加オープン
-        Dim cn2 As CUSTOMER = Nothing
-        Dim rn2 As RECEIPT = Nothing
 
         Dim Sql As String = ""
 

@@ -267,7 +267,7 @@ Partial Public Class FPDCLASSg
     ''' leading zeros drop out ("013" becomes "13"). Non-numeric or out-of-range text throws.
     ''' </summary>
     Private Shared Function ToNumericLiteral(ByVal value As String) As String
-        Return Long.Parse(value, Globalization.NumberStyles.Integer, Globalization.CultureInfo.InvariantCulture).ToString(Globalization.CultureInfo.InvariantCulture)
+        Return Long.Parse(value, System.Globalization.NumberStyles.Integer, System.Globalization.CultureInfo.InvariantCulture).ToString(System.Globalization.CultureInfo.InvariantCulture)
     End Function
 
 End Class
