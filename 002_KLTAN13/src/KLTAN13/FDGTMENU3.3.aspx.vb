@@ -420,6 +420,7 @@ Partial Public Class FDGTMENU3
                 System.Text.Encoding.GetEncoding(932)
             ' False overwrites any existing file at this path.
             Dim sw As New System.IO.StreamWriter(strWORKPATH & "\" & strOUTPUTFILENAME.ToString() & strTEMPFILENAME1, False, Mwe)
+            sw.NewLine = vbCrLf                                 'レコードの区切りは CRLF（読込みは CRLF で分ける）
 
 
             For mj1 = 1 To wCLASS.DCNT

@@ -130,7 +130,6 @@ Partial Public Class FPDCLASSg
                     wCOLUMN1 += "0000000000000"
                     wCOLUMN1 += "0000000000000"
                     wCOLUMN1 += "0000000000000"
-                    wCOLUMN1 += "0000000000000"
 
                     If IsDBNull(wTuki) = True Then
                         keys1(DCNT) = wNENDO.ToString("yyyy")

@@ -96,9 +96,9 @@ Partial Public Class FPDCLASSg
             Dim strALL As String = sr.ReadToEnd()
             sr.Close()
 
-            '固定レングス txtファイルレングス（レコードの区切りは CRLF または LF）
+            '固定レングス txtファイルレングス
             inBufCnt2 = 32
-            aryDATA = Split(strALL.Replace(vbCrLf, vbLf), vbLf)
+            aryDATA = Split(strALL, vbCrLf)
             inBufCnt1 = UBound(aryDATA)
             ReDim SRTWK(inBufCnt1, inBufCnt2)
 
