@@ -1,7 +1,5 @@
-Imports System.Globalization
 Imports System.IO
 Imports System.Text
-Imports System.Threading
 Imports KLTAN13
 
 ''' <summary>
@@ -13,14 +11,11 @@ Public Class FpdMonthlyTests
 
     Private Const TCD As Integer = 99
     Private Const 年月 As String = "2023/06/01"
-    Private ReadOnly 元の文化 As CultureInfo = Thread.CurrentThread.CurrentCulture
     Private ReadOnly 作業 As String = Path.Combine(Path.GetTempPath(), "fpdg_" & Guid.NewGuid().ToString("N"))
     Private ReadOnly sjis As Encoding = Encoding.GetEncoding(932)
     Private ReadOnly fd As New FPDCLASSg
 
     Public Sub New()
-        '画面と同じ日本の書式（和暦・日付は文字列から読む）
-        Thread.CurrentThread.CurrentCulture = New CultureInfo("ja-JP")
         Directory.CreateDirectory(作業)
         fd.Open()
     End Sub
@@ -31,7 +26,6 @@ Public Class FpdMonthlyTests
         Next
         fd.Close()
         Directory.Delete(作業, True)
-        Thread.CurrentThread.CurrentCulture = 元の文化
     End Sub
 
     Private Sub 保険者(ByVal hcd As Integer)
@@ -43,43 +37,25 @@ Public Class FpdMonthlyTests
     Public Sub A表を出力して読み込むと同じ行に戻る()
         Const HCD As Integer = 871
         保険者(HCD)
-        '2002/10 以降の様式に無い欄(0 で出力される)は 0、ほかは欄毎に違う値（1つは負）
-        Dim 旧欄() As String = {"g0a005", "g0a006", "g0a007", "g0a013", "g0a014", "g0a015", "g0a033", "g0a034", "g0a035", "g0a110", "g0a111", "g0a112"}
+        '欄毎に違う値（1つは負）
         Dim 列 As New List(Of String)
         Dim 値 As New List(Of Object)(New Object() {"2023/01/01", 年月, TCD, HCD, "2023202306" & TCD & HCD & "00"})
         For Each r As DataRow In fd.db.ExecuteSql("SELECT column_name FROM information_schema.columns WHERE table_name = 'getua0' AND column_name LIKE 'g0a%' ORDER BY column_name", New Object() {}).Rows
             列.Add(r(0).ToString)
-            値.Add(If(旧欄.Contains(r(0).ToString), 0, (列.Count * 1000 + 7) * If(列.Count = 3, -1, 1)))
+            値.Add((列.Count * 1000 + 7) * If(列.Count = 4, -1, 1))
         Next
         fd.db.ExecuteSql5("INSERT INTO GETUA0 (NENDO, TUKI, TCD, HCD, CHKKEY, DIV, SEL, " & String.Join(",", 列) & ") VALUES (?,?,?,?,?,0,0" & String.Concat(Enumerable.Repeat(",?", 列.Count)) & ")", 値.ToArray())
-        Dim 元 As DataRow = 行(HCD, 列)
 
-        '出力市町村：A表の DGAOS01～15、並べ替えてデータファイルへ
-        Dim ファイル As String = Path.Combine(作業, "DATA")
-        fd.DCNT = 0
-        ReDim fd.ary(0) : ReDim fd.keys0(0) : ReDim fd.keys1(0) : ReDim fd.keys2(0) : ReDim fd.keys3(0) : ReDim fd.keys4(0) : ReDim fd.keys5(0)
-        For n As Integer = 1 To 15
-            CallByName(fd, "DGAOS" & n.ToString("00"), CallType.Method, 年月, 年月, TCD.ToString("00"), HCD.ToString("000"))
-        Next
-        For i As Integer = 1 To fd.DCNT
-            fd.keys0(i) = fd.keys0(i) & fd.keys1(i) & fd.ary(i).Substring(2, 4) & fd.keys2(i) & fd.keys3(i) & fd.keys4(i) & fd.keys5(i)
-        Next
-        Array.Sort(fd.keys0, fd.ary)
-        Using sw As New StreamWriter(ファイル, False, sjis)
-            For i As Integer = 1 To fd.DCNT
-                sw.WriteLine(fd.ary(i))
-            Next
-        End Using
-        Assert.Equal(15, fd.DCNT)
-        Assert.All(File.ReadAllLines(ファイル, sjis), Sub(l) Assert.Equal(256, l.Length))
-
+        Dim 出力() As String = A表出力(HCD)
+        Assert.Equal(15, 出力.Length)
+        Assert.All(出力, Sub(l) Assert.Equal(256, l.Length))
         fd.db.ExecuteSql5("DELETE FROM GETUA0 WHERE TCD = ?", New Object() {TCD})
 
         '入力市町村：読込み、画面の都道府県に揃え、A表を作って GETUA0 へ
         fd.db.BeginTransaction()
         fd.DCNT = 0
         fd.WORK_SET()
-        fd.DIWKTXT(ファイル, 1)
+        fd.DIWKTXT(Path.Combine(作業, "DATA"), 1)
         fd.SRTWKYM()
         fd.SRTDPYM()
         For i As Integer = 0 To fd.SRTWK.GetLength(0) - 1
@@ -91,19 +67,58 @@ Public Class FpdMonthlyTests
         Next
         fd.DGASIA0()
         fd.db.CommitTransaction()
-
         Assert.Equal(15, fd.DCNT)
-        Dim 戻り As DataRow = 行(HCD, 列)
-        For Each c As String In {"nendo", "tuki", "tcd", "hcd", "chkkey"}.Concat(列)
-            Assert.True(元(c).Equals(戻り(c)), c & ": " & 元(c).ToString & " <> " & 戻り(c).ToString)
-        Next
+
+        '読み込んだ行はファイルにある値を全て持つ（出し直すと作成日のほかは同じファイル）
+        Dim dt As DataTable = fd.db.ExecuteSql("SELECT * FROM GETUA0 WHERE TCD = ? AND HCD = ?", New Object() {TCD, HCD})
+        Assert.Equal(1, dt.Rows.Count)
+        Assert.Equal("2023202306" & TCD & HCD & "00", dt.Rows(0)("chkkey"))
+        Assert.Equal(CDate("2023/01/01"), dt.Rows(0)("nendo"))
+        Assert.Equal(-4007D, dt.Rows(0)(列(3)))
+        Assert.Equal(CDec((列.IndexOf("g0a150") + 1) * 1000 + 7), dt.Rows(0)("g0a150"))
+        Assert.Equal(出力.Select(Function(l) l.Remove(16, 6)), A表出力(HCD).Select(Function(l) l.Remove(16, 6)))
     End Sub
 
-    Private Function 行(ByVal hcd As Integer, ByVal 列 As List(Of String)) As DataRow
-        Dim dt As DataTable = fd.db.ExecuteSql("SELECT NENDO, TUKI, TCD, HCD, CHKKEY, " & String.Join(",", 列) & " FROM GETUA0 WHERE TCD = ? AND HCD = ?", New Object() {TCD, hcd})
-        Assert.Equal(1, dt.Rows.Count)
-        Return dt.Rows(0)
+    '出力市町村：A表の DGAOS01～15、並べ替えてデータファイルへ
+    Private Function A表出力(ByVal hcd As Integer) As String()
+        Dim ファイル As String = Path.Combine(作業, "DATA")
+        fd.DCNT = 0
+        ReDim fd.ary(0) : ReDim fd.keys0(0) : ReDim fd.keys1(0) : ReDim fd.keys2(0) : ReDim fd.keys3(0) : ReDim fd.keys4(0) : ReDim fd.keys5(0)
+        For n As Integer = 1 To 15
+            CallByName(fd, "DGAOS" & n.ToString("00"), CallType.Method, 年月, 年月, TCD.ToString("00"), hcd.ToString("000"))
+        Next
+        For i As Integer = 1 To fd.DCNT
+            fd.keys0(i) = fd.keys0(i) & fd.keys1(i) & fd.ary(i).Substring(2, 4) & fd.keys2(i) & fd.keys3(i) & fd.keys4(i) & fd.keys5(i)
+        Next
+        Array.Sort(fd.keys0, fd.ary)
+        Using sw As New StreamWriter(ファイル, False, sjis) With {.NewLine = vbCrLf}
+            For i As Integer = 1 To fd.DCNT
+                sw.WriteLine(fd.ary(i))
+            Next
+        End Using
+        Return File.ReadAllLines(ファイル, sjis)
     End Function
+
+    <Fact>
+    Public Sub 読込みは月報のレコードだけを旧保険者番号を読み替えて取り込む()
+        保険者(873)
+        fd.db.ExecuteSql5("UPDATE 保険者マスタ SET OLDHCD = 870 WHERE TCD = ? AND HCD = 873", New Object() {TCD})
+        Dim 金額 As String = String.Concat(Enumerable.Repeat("0000000000012", 15))
+        Dim ファイル As String = Path.Combine(作業, "DATA")
+        File.WriteAllText(ファイル, "05050699870A 01126121505063" & Space(34) & 金額 & vbCrLf &
+                                    "05000099870A 01226121500003" & Space(34) & 金額 & vbCrLf, sjis)
+        fd.DCNT = 0
+        fd.WORK_SET()
+        fd.DIWKTXT(ファイル, 1)
+
+        Assert.Equal(1, fd.DCNT)
+        Assert.Equal({"05", "0506", "99", "873", "A ", "01", "1"}, Enumerable.Range(0, 7).Select(Function(i) fd.SRTWK(0, i)))
+        Assert.Equal("12", fd.SRTWK(0, 27))
+        Assert.Equal("2023/01/01", fd.SRTWK(0, 29))
+        Assert.Equal("2023/06/01", fd.SRTWK(0, 30))
+        Assert.Equal({"05", "0506", "99", "873", " ", "1", "3", "1", "2023/01/01", "2023/06/01"}, Enumerable.Range(0, 10).Select(Function(i) fd.SRTWKDSP(0, i)))
+        Assert.Null(fd.SRTWKDSP(1, 0))
+    End Sub
 
     <Fact>
     Public Sub C表のＣＳＶに表の行が出る()
