@@ -525,7 +525,16 @@ Public Class OdbcDbIf2
     Public Function GetSchema(ByVal table As String) As DataTable
         Dim myDt As New DataTable
         Try
-            myDt = _con.GetSchema("Columns", New String() {Nothing, Nothing, table})
+            ' 列名（COLUMN_NAME）と型名（TYPE_NAME）を空の SELECT の結果から取る（Mono の ODBC は GetSchema の列情報を持たない）
+            myDt.Columns.Add("COLUMN_NAME")
+            myDt.Columns.Add("TYPE_NAME")
+            Using myCmd As New OdbcCommand("SELECT * FROM " & table & " WHERE 1 = 0", _con, _trn)
+                Using myRd As OdbcDataReader = myCmd.ExecuteReader()
+                    For i As Integer = 0 To myRd.FieldCount - 1
+                        myDt.Rows.Add(myRd.GetName(i), myRd.GetDataTypeName(i))
+                    Next
+                End Using
+            End Using
         Catch ex As OdbcException
             Dim myError As String = ""
             For i As Integer = 0 To ex.Errors.Count - 1
