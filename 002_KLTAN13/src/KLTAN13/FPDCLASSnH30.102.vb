@@ -153,7 +153,6 @@ Partial Public Class FPDCLASSnH30
                     dheader_ = dheader_ & "0000000000000" '⑬帳票ID
                     dheader_ = dheader_ & "0000000000000" '⑭帳票ID
                     dheader_ = dheader_ & "0000000000000" '⑮帳票ID
-                    dheader_ = dheader_ & "0000000000000" '⑯帳票ID
                     'H36.4 CHNGE
                     If g月度 = New Date() Then
                         keys1(DCNT) = g年度.ToString("yyyy")
@@ -313,7 +312,6 @@ Partial Public Class FPDCLASSnH30
                     dheader_ = dheader_ & "0000000000000" '⑬帳票ID
                     dheader_ = dheader_ & "0000000000000" '⑭帳票ID
                     dheader_ = dheader_ & "0000000000000" '⑮帳票ID
-                    dheader_ = dheader_ & "0000000000000" '⑯帳票ID
                     'H36.4 CHNGE
                     If g月度 = New Date() Then
                         keys1(DCNT) = g年度.ToString("yyyy")
@@ -468,7 +466,6 @@ Partial Public Class FPDCLASSnH30
                     dheader_ = dheader_ & "0000000000000" '⑬帳票ID
                     dheader_ = dheader_ & "0000000000000" '⑭帳票ID
                     dheader_ = dheader_ & "0000000000000" '⑮帳票ID
-                    dheader_ = dheader_ & "0000000000000" '⑯帳票ID
                     'H36.4 CHNGE
                     If g月度 = New Date() Then
                         keys1(DCNT) = g年度.ToString("yyyy")

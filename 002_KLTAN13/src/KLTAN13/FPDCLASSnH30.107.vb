@@ -305,7 +305,6 @@ Partial Public Class FPDCLASSnH30
                     dt = dt & "0000000000000"
                     dt = dt & "0000000000000"
                     dt = dt & "0000000000000"
-                    dt = dt & "0000000000000"
 
                     If wTUKI = #12:00:00 AM# Then
                         keys1(DCNT) = wNENDO.ToString("yyyy")

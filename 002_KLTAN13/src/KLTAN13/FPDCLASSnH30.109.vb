@@ -104,12 +104,13 @@ Partial Public Class FPDCLASSnH30
                     ' lookup still runs for those codes.
                     strWrite &= IIf(rd("tb1_HCD") = 0 Or rd("tb1_HCD") = 888 Or rd("tb1_HCD") = 999, "0", CDbl(Refer("保険者マスタ", "DIV", "TCD=" & rd("tb1_TCD") & " And " & "HCD" & "=" & rd("tb1_HCD")) + 0).ToString("0").ToString)
 
-                    ' The fixed tail is 34 blanks (13+13+8) and then 14 zero fields of 13 digits
-                    ' (182 characters). With a one-digit division, a record is 26+1+34+182 = 243
+                    ' The fixed tail is 34 blanks (13+13+8) and then 15 zero fields of 13 digits
+                    ' (195 characters). With a one-digit division, a record is 26+1+34+195 = 256
                     ' characters.
                     strWrite &= "             "
                     strWrite &= "             "
                     strWrite &= "        "
+                    strWrite &= "0000000000000"
                     strWrite &= "0000000000000"
                     strWrite &= "0000000000000"
                     strWrite &= "0000000000000"
@@ -241,6 +242,7 @@ Partial Public Class FPDCLASSnH30
                     strWrite &= "             "
                     strWrite &= "             "
                     strWrite &= "        "
+                    strWrite &= "0000000000000"
                     strWrite &= "0000000000000"
                     strWrite &= "0000000000000"
                     strWrite &= "0000000000000"

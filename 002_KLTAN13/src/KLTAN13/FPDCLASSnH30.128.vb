@@ -131,12 +131,11 @@ Partial Public Class FPDCLASSnH30
                     ' the insurer master, rounded to a whole number, so "2" gives "2". A DIV of
                     ' two or more digits lengthens the record.
                     vcstr &= IIf(rs("tb1_HCD") = 0 Or rs("tb1_HCD") = 888 Or rs("tb1_HCD") = 999, "0", CDbl(Refer("保険者マスタ", "DIV", "TCD=" & rs("tb1_TCD") & " And " & "HCD" & "=" & rs("tb1_HCD")) + 0).ToString("0").ToString)
-                    ' After the DIV digit come 34 blanks, then 16 zero fields of 13 characters
-                    ' each. With a one-digit DIV the record is 269 characters long.
+                    ' After the DIV digit come 34 blanks, then 15 zero fields of 13 characters
+                    ' each. With a one-digit DIV the record is 256 characters long.
                     vcstr += "             "
                     vcstr += "             "
                     vcstr += "        "
-                    vcstr += "0000000000000"
                     vcstr += "0000000000000"
                     vcstr += "0000000000000"
                     vcstr += "0000000000000"
@@ -290,7 +289,6 @@ Partial Public Class FPDCLASSnH30
                     vcstr += "             "
                     vcstr += "             "
                     vcstr += "        "
-                    vcstr += "0000000000000"
                     vcstr += "0000000000000"
                     vcstr += "0000000000000"
                     vcstr += "0000000000000"

@@ -92,13 +92,13 @@ Partial Public Class FPDCLASSnH30
                     w_record &= Date.Today().ToString("yyMMdd").ToString       '作成年月日
                     w_record &= "0000"                               '予備2
                     ' HCD 0, 888 and 999 get "0" without a master lookup. Other insurers take DIV
-                    ' rounded to a whole number, so "2" gives "2". The line is 269 characters when
+                    ' rounded to a whole number, so "2" gives "2". The line is 256 characters when
                     ' this field is one digit.
                     w_record &= IIf((rd("tb1_HCD") = 0 Or rd("tb1_HCD") = 888 Or rd("tb1_HCD") = 999), "0", (CDbl(Refer("保険者マスタ", "DIV", "TCD=" & rd("tb1_TCD") & " And " & "HCD" & "=" & rd("tb1_HCD"))) + 0).ToString("0").ToString) ' 医療保険者区分　保険者区分
                     w_record &= "             "                      '予備３
                     w_record &= "             "                      '予備４
                     w_record &= "        "                           '空白
-                    ' All sixteen count fields are written as 13-digit zeros here.
+                    ' All fifteen count fields are written as 13-digit zeros here.
                     w_record &= "0000000000000"          '加入者総数
                     w_record &= "0000000000000"          '被保険者本人総数
                     w_record &= "0000000000000"          '                  本人外来数
@@ -114,7 +114,6 @@ Partial Public Class FPDCLASSnH30
                     w_record &= "0000000000000"          '                  未就学者外来数
                     w_record &= "0000000000000"          '                  未就学者入院数
                     w_record &= "0000000000000"          '                  未就学者歯科数
-                    w_record &= "0000000000000"          '                  未就学者調剤数
 
                     ' wdate was reset to Nothing (Date.MinValue), so a missing TUKI falls back to
                     ' the NENDO year.

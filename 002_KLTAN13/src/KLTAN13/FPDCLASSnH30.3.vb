@@ -38,7 +38,8 @@ Partial Public Class FPDCLASSnH30
                 ' kept.
                 DIWKTXT(gPath & gFname, semnnki)
                 If KEN = "0" Then
-                    DIWKTXT(g開始年度, g終了年度)
+                    SRTWKYM()
+                    SRTDPYM()
                     ' DNAIS01 re-creates NENAS, so it has to stay first in this group.
                     DNAIS01(g開始年度, g終了年度)
                     DNAIS02(g開始年度, g終了年度)
@@ -207,12 +208,14 @@ Partial Public Class FPDCLASSnH30
                     DNEISK16(g開始年度, g終了年度)
                     DNESIE0K()
 
+                    DNE2IS01(g開始年度, g終了年度)
                     DNE2IS07(g開始年度, g終了年度)
                     DNE2IS08(g開始年度, g終了年度)
                     DNE2IS09(g開始年度, g終了年度)
                     DNE2IS12(g開始年度, g終了年度)
                     DNE2SIE2()
 
+                    DNE3IS01(g開始年度, g終了年度)
                     DNE3IS07(g開始年度, g終了年度)
                     DNE3IS08(g開始年度, g終了年度)
                     DNE3IS09(g開始年度, g終了年度)

@@ -123,6 +123,7 @@ Partial Public Class FPDCLASSnH30
                     OutString += "0000000000000"                                                        '現年度分_自費分_件数（13)
                     OutString += "0000000000000"                                                        '現年度分_自費分_決定金額（13)
                     OutString += "0000000000000"                                                        '現年度分_自費分_一部負担金相当額等（13)
+                    OutString += "0000000000000"
                     '
                     If dtmTUKI = Nothing Then
                         keys1(DCNT) = dtmNENDO.ToString("yyyy")    '集計期間（ 4）yyyy

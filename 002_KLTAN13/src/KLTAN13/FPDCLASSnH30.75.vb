@@ -203,7 +203,7 @@ Partial Public Class FPDCLASSnH30
     ''' " 007" becomes "7". Nothing or non-numeric input throws.
     ''' </summary>
     Private Shared Function DNCOS12Number(ByVal value As String) As String
-        Return Long.Parse(value.ToString(), Globalization.NumberStyles.Integer, Globalization.CultureInfo.InvariantCulture).ToString(Globalization.CultureInfo.InvariantCulture)
+        Return Long.Parse(value.ToString(), System.Globalization.NumberStyles.Integer, System.Globalization.CultureInfo.InvariantCulture).ToString(System.Globalization.CultureInfo.InvariantCulture)
     End Function
 
 End Class

@@ -826,6 +826,7 @@ Partial Public Class FPDCLASSnH30
             Dim enc As Text.Encoding = System.Text.Encoding.GetEncoding(932)
             'ファイルオープン
             Dim sw As New System.IO.StreamWriter(gPath & gFname, False, enc)
+            sw.NewLine = vbCrLf
 
             ' keys0の内容を比較キーとしてaryをソート
             For i = 1 To DCNT
@@ -844,8 +845,8 @@ Partial Public Class FPDCLASSnH30
 
             ' Only indexes 1 through DCNT are written. Index 0 is never written.
             For i = 1 To DCNT
-                ' WriteLine ends each row with Environment.NewLine, which is CR LF on Windows, and
-                ' the text is encoded in Shift-JIS as it is written.
+                ' Each row ends with CR LF (sw.NewLine), which DIWKTXT splits on, and the text is
+                ' encoded in Shift-JIS as it is written.
                 sw.WriteLine(ary(i))
             Next
 
