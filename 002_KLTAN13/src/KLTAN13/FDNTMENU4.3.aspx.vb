@@ -211,7 +211,7 @@ Partial Public Class FDNTMENU4
             ReDim Preserve td.keys4(0)
             ReDim Preserve td.keys5(0)
 
-            td.db.Connect("<DB_USER>", "<DB_PASSWORD>", "<DB_SOURCE>", -1)
+            td.db.Connect("kokuho", "kokuho", "kokuho", -1)
             TDflg = True
 
             '事業年報Ａ表
@@ -544,6 +544,7 @@ Partial Public Class FDNTMENU4
             Dim f As Encoding = Encoding.GetEncoding(932)
             Dim sw As StreamWriter
             sw = New StreamWriter(StrWorkPath & "\" & StrPath & StrDirName, False, f)
+            sw.NewLine = vbCrLf
 
 
             For i = 1 To td.DCNT

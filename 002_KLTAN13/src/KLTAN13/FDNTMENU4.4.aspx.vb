@@ -34,7 +34,7 @@ Partial Public Class FDNTMENU4
         WK_NENDO1 = 開始年度.Text & "/01/01"
         WK_NENDO2 = 終了年度.Text & "/01/01"
 
-        Dim WORKPATH As String = Configuration.ConfigurationManager.AppSettings("WorkPath")
+        Dim WORKPATH As String = System.Configuration.ConfigurationManager.AppSettings("WorkPath")
 
         Try
 
@@ -454,9 +454,9 @@ Partial Public Class FDNTMENU4
             WK_NENDO1 = 開始年度.Text & "/01/01"
             WK_NENDO2 = 終了年度.Text & "/01/01"
 
-            Dim UPFILE_PATH As String = Configuration.ConfigurationManager.AppSettings("UpPath")
-            Dim COMP_FILE_PATH As String = Configuration.ConfigurationManager.AppSettings("CompPath")
-            Dim WORKPATH As String = Configuration.ConfigurationManager.AppSettings("WorkPath")
+            Dim UPFILE_PATH As String = System.Configuration.ConfigurationManager.AppSettings("UpPath")
+            Dim COMP_FILE_PATH As String = System.Configuration.ConfigurationManager.AppSettings("CompPath")
+            Dim WORKPATH As String = System.Configuration.ConfigurationManager.AppSettings("WorkPath")
 
 
             Dim FNAME As String

@@ -7,6 +7,9 @@ Partial Public Class FDNTMENU4
     Inherits System.Web.UI.Page
 
     Private Structure tag_FILE
+        Dim PATH As String 'ファイルパス
+        Dim FNAME As String 'ファイル名称
+        Dim MOTO As String '元のファイル名称
         Public Sub Initialize()
             Me.PATH = ""
             Me.FNAME = ""
