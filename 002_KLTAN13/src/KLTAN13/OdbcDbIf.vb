@@ -32,22 +32,6 @@ Public Class OdbcDbIf
         Return myCmd
     End Function
 
-    ''' <summary>
-    ''' テーブルの列情報（COLUMN_NAME, TYPE_NAME）を取得します。Mono の OdbcConnection.GetSchema は
-    ''' メタデータを持たないため、列情報は結果セットの型から作ります。
-    ''' </summary>
-    Public Shadows Function GetSchema(ByVal table As String) As DataTable
-        Dim myDt As New DataTable
-        myDt.Columns.Add("COLUMN_NAME")
-        myDt.Columns.Add("TYPE_NAME")
-        Using myRd As OdbcDataReader = ExecuteSql2("SELECT * FROM " & table & " WHERE 1 = 0", -1)
-            For i As Integer = 0 To myRd.FieldCount - 1
-                myDt.Rows.Add(myRd.GetName(i), myRd.GetDataTypeName(i))
-            Next
-        End Using
-        Return myDt
-    End Function
-
     ''' <summary>接続を閉じます</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         If _con IsNot Nothing Then _con.Dispose()
