@@ -1780,3 +1780,9 @@ CREATE TABLE SRTWKDSP (
     年度 date,
     年月 date
 );
+
+-- FPDCLASSg need (branch fpdg): the A sheet's item 10 (DGAOS10 exports it, DGAIS10 reads it into
+-- GETUAS 88-91, DGASIA0 writes it back); the items' 15 fields are numbered G0A(15*(item-1)+1+field),
+-- so item 10's fields 12-15 are G0A147-G0A150.
+ALTER TABLE GETUA0 ADD COLUMN IF NOT EXISTS G0A147 numeric DEFAULT 0, ADD COLUMN IF NOT EXISTS G0A148 numeric DEFAULT 0,
+    ADD COLUMN IF NOT EXISTS G0A149 numeric DEFAULT 0, ADD COLUMN IF NOT EXISTS G0A150 numeric DEFAULT 0;
