@@ -479,7 +479,8 @@ CREATE TABLE GETUA0 (
     G0A131 numeric DEFAULT 0, G0A132 numeric DEFAULT 0, G0A151 numeric DEFAULT 0, G0A152 numeric DEFAULT 0, G0A153 numeric DEFAULT 0,
     G0A170 numeric DEFAULT 0, G0A171 numeric DEFAULT 0, G0A172 numeric DEFAULT 0, G0A174 numeric DEFAULT 0, G0A176 numeric DEFAULT 0,
     G0A178 numeric DEFAULT 0, G0A179 numeric DEFAULT 0, G0A180 numeric DEFAULT 0, G0A181 numeric DEFAULT 0, G0A182 numeric DEFAULT 0,
-    G0A183 numeric DEFAULT 0
+    G0A183 numeric DEFAULT 0,
+    G0A147 numeric DEFAULT 0, G0A148 numeric DEFAULT 0, G0A149 numeric DEFAULT 0, G0A150 numeric DEFAULT 0
 );
 
 CREATE TABLE GETUB0 (
@@ -1780,9 +1781,3 @@ CREATE TABLE SRTWKDSP (
     年度 date,
     年月 date
 );
-
--- FPDCLASSg need (branch fpdg): the A sheet's item 10 (DGAOS10 exports it, DGAIS10 reads it into
--- GETUAS 88-91, DGASIA0 writes it back); the items' 15 fields are numbered G0A(15*(item-1)+1+field),
--- so item 10's fields 12-15 are G0A147-G0A150.
-ALTER TABLE GETUA0 ADD COLUMN IF NOT EXISTS G0A147 numeric DEFAULT 0, ADD COLUMN IF NOT EXISTS G0A148 numeric DEFAULT 0,
-    ADD COLUMN IF NOT EXISTS G0A149 numeric DEFAULT 0, ADD COLUMN IF NOT EXISTS G0A150 numeric DEFAULT 0;
