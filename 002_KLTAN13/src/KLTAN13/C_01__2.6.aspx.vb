@@ -189,7 +189,7 @@ Partial Public Class C_01画面2
             Cn.RollbackTransaction()
             Dim ipAdd As String = System.Web.HttpContext.Current.Request.UserHostAddress
             Dim brws As String = Request.Browser.Browser & Request.Browser.Version
-            LogWrite(String.Format(ErrorLogMessageFormat, ipAdd, brws, guserid, "C_01画面2", pSTR, ex.Source, ex.Message))
+            cm.LogWrite(String.Format(cm.ErrorLogMessageFormat, ipAdd, brws, guserid, "C_01画面2", pSTR, ex.Source, ex.Message))
             JMsgBox(pSTR, ex.Message)
         Finally
             ' Runs after both commit and rollback.
@@ -265,7 +265,7 @@ Partial Public Class C_01画面2
         If 戻るボタン.OnClientClick = "" Then
             Dim TanC As New TanClass
             Call TanC.TTS画(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ, gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ, gﾈﾝｹﾞﾂ, 0)
-            Call Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, Me.HNM.Text, "地単月報", LOG_SYORI, "")
+            Call cm.Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, Me.HNM.Text, "地単月報", LOG_SYORI, "")
         Else
             Dim Cn As New OdbcDbIf
             Dim DelSQL As String
@@ -281,7 +281,7 @@ Partial Public Class C_01画面2
             ' The draft is deleted only when Refer2 returns 0 for the STR_DIV flag column. The row
             ' is chosen by LOG_DIV (the category), not by gdiv. STR_DIV is empty when gdiv is
             ' outside 1 to 8.
-            If Refer2("東単有無表", STR_DIV, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And " &
+            If cm.Refer2("東単有無表", STR_DIV, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And " &
                             "TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And " &
                             "HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And " &
                             "DIV = " & LOG_DIV, "") = 0 Then
@@ -292,7 +292,7 @@ Partial Public Class C_01画面2
                 Cn.Dispose()
             End If
             ' A cancel is logged whether or not the draft was deleted.
-            Call Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, Me.HNM.Text, "地単月報", LOG_SYORI & "（キャンセル）", "")
+            Call cm.Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, Me.HNM.Text, "地単月報", LOG_SYORI & "（キャンセル）", "")
         End If
         ' With no stored menu, control returns to TGMENU.aspx.
         If gmenu = "" Then

@@ -169,7 +169,7 @@ Partial Public Class F_02画面2
 
             Dim AgentStr As String = Request.Browser.Browser + Request.Browser.Version
 
-            LogWrite(String.Format(ErrorLogMessageFormat, ipadr, AgentStr, guserid, "F_02画面2", procName, ex.Source, ex.Message))
+            cm.LogWrite(String.Format(cm.ErrorLogMessageFormat, ipadr, AgentStr, guserid, "F_02画面2", procName, ex.Source, ex.Message))
 
             JMsgBox(procName, ex.Message)
 
@@ -241,7 +241,7 @@ Partial Public Class F_02画面2
             Dim dao As New TanClass
             dao.TTS画(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ, gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ, gﾈﾝｹﾞﾂ, 0)
 
-            Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, HNM.Text, "地単月報", strTit, "")
+            cm.Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, HNM.Text, "地単月報", strTit, "")
 
         Else
             Dim cn As New OdbcDbIf
@@ -253,7 +253,7 @@ Partial Public Class F_02画面2
             strSQL += " And DIV = " & gdiv & ""
             strSQL += " And 区分 = " & gikbn1 & ";"
 
-            If Refer2("東単有無表", pgID, "TUKI ='" & gﾈﾝｹﾞﾂ & "'" & " And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & sMode, "") = 0 Then
+            If cm.Refer2("東単有無表", pgID, "TUKI ='" & gﾈﾝｹﾞﾂ & "'" & " And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & sMode, "") = 0 Then
 
                 cn.Connect("kokuho", "kokuho", "kokuho", -1)
 
@@ -264,7 +264,7 @@ Partial Public Class F_02画面2
             End If
 
             'データを更新せず終了
-            Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, HNM.Text, "地単月報", strTit & "（キャンセル）", "")
+            cm.Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, HNM.Text, "地単月報", strTit & "（キャンセル）", "")
 
         End If
 

@@ -288,8 +288,7 @@ Partial Public Class V01画面02M
 
             ' 入力中止のデータ「キープデータ」を削除する
             Dim mTS As New TanClass
-            ' Key_mode removes the kept draft for this prefecture, insurer and month.
-            mTS.TKS画(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ, gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ, gﾈﾝｹﾞﾂ, Processing_Mode.Key_mode)
+            mTS.TKS画(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ, gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ, gﾈﾝｹﾞﾂ, 0)
 
             ' 標準のログを出力する
             cm.Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, HNM.Text, "地単月報基礎", i_msg, "")

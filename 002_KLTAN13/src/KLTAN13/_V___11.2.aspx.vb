@@ -126,11 +126,11 @@ Partial Public Class 別V画面年11
         項目98.Text = If(gikbn1 = 0, "#V_98", "")
 
         '都道府県と保険者名称の表示
-        Dim tcdValue As String = Long.Parse(TCD.Text, Globalization.CultureInfo.InvariantCulture).ToString(Globalization.CultureInfo.InvariantCulture)
+        Dim tcdValue As String = Long.Parse(TCD.Text, System.Globalization.CultureInfo.InvariantCulture).ToString(System.Globalization.CultureInfo.InvariantCulture)
         ' Both codes are parsed as Long and written back out before use, so only an integer
         ' reaches the filter text below. For example, "013" becomes "13". Empty or non-numeric
         ' text throws a FormatException here, before any lookup runs.
-        Dim hcdValue As String = Long.Parse(HCD.Text, Globalization.CultureInfo.InvariantCulture).ToString(Globalization.CultureInfo.InvariantCulture)
+        Dim hcdValue As String = Long.Parse(HCD.Text, System.Globalization.CultureInfo.InvariantCulture).ToString(System.Globalization.CultureInfo.InvariantCulture)
         ' The key is passed unquoted, in the form "TCD=13".
         TNM.Text = cm.Refer("都道府県ﾏｽﾀ", "TNM", "TCD=" & tcdValue, "")
         ' The insurer lookup filters on both codes, because an HCD value is matched only together
