@@ -17,6 +17,11 @@ Public Class OdbcDbIf
         Return myDt
     End Function
 
+    ''' <summary>SQL の ? に pValues を順に渡して実行します(OdbcDataReader)</summary>
+    Public Overloads Function ExecuteSql2(ByVal sql As String, ByVal pValues() As Object) As OdbcDataReader
+        Return Command(sql, pValues).ExecuteReader()
+    End Function
+
     ''' <summary>SQL の ? に pValues を順に渡して実行し、処理件数を返します</summary>
     Public Overloads Function ExecuteSql5(ByVal sql As String, ByVal pValues() As Object) As Integer
         Using myCmd As OdbcCommand = Command(sql, pValues)
