@@ -17,6 +17,11 @@ Public Class OdbcDbIf
         Return myDt
     End Function
 
+    ''' <summary>SQL の ? に pValues を順に渡して実行します(OdbcDataReader)</summary>
+    Public Overloads Function ExecuteSql2(ByVal sql As String, ByVal pValues() As Object) As OdbcDataReader
+        Return Command(sql, pValues).ExecuteReader()
+    End Function
+
     ''' <summary>SQL の ? に pValues を順に渡して実行し、処理件数を返します</summary>
     Public Overloads Function ExecuteSql5(ByVal sql As String, ByVal pValues() As Object) As Integer
         Using myCmd As OdbcCommand = Command(sql, pValues)
@@ -30,22 +35,6 @@ Public Class OdbcDbIf
             myCmd.Parameters.AddWithValue("", If(v, DBNull.Value))
         Next
         Return myCmd
-    End Function
-
-    ''' <summary>
-    ''' テーブルの列情報（COLUMN_NAME, TYPE_NAME）を取得します。Mono の OdbcConnection.GetSchema は
-    ''' メタデータを持たないため、列情報は結果セットの型から作ります。
-    ''' </summary>
-    Public Shadows Function GetSchema(ByVal table As String) As DataTable
-        Dim myDt As New DataTable
-        myDt.Columns.Add("COLUMN_NAME")
-        myDt.Columns.Add("TYPE_NAME")
-        Using myRd As OdbcDataReader = ExecuteSql2("SELECT * FROM " & table & " WHERE 1 = 0", -1)
-            For i As Integer = 0 To myRd.FieldCount - 1
-                myDt.Rows.Add(myRd.GetName(i), myRd.GetDataTypeName(i))
-            Next
-        End Using
-        Return myDt
     End Function
 
     ''' <summary>接続を閉じます</summary>
