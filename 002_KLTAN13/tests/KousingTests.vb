@@ -10,7 +10,7 @@ Public Class KousingTests
     Private ReadOnly 年月 As New Date(2019, 5, 1)
 
     Public Sub New()
-        MyBase.New("FC_02", "CC_01", "別表V")
+        MyBase.New("FC_02", "CC_01", "別表V", "CC_01W", "FC_02W")
     End Sub
 
     Private Function 画面の(ByVal hcd As Integer, ByVal 年度 As Date) As ClsKousing
@@ -102,5 +102,55 @@ Public Class KousingTests
            End Sub)
 
         Assert.Equal("O'Hara医院", 値("FC_02", "FC2_020", "HCD", H, "区分", 0))
+    End Sub
+    <Fact>
+    Public Sub C_01_save_sums_categories_1_to_4_into_the_total_row()
+        Const H As Integer = 864                  'TAN前_調 が総計行を作る範囲（1～887）
+        For Each k As Integer In {1, 2, 3, 4, 5}
+            行("CC_01", "NENDO", New Date(2018, 1, 1), "TUKI", 年月, "HCD", H, "DIV", 2, "区分", k,
+               "CC_011", CDec(k), "CC_013", 10.4D * k, "CC_018", 3D, "CC_019", 2D, "CC_020", "名" & k)
+        Next
+
+        ' C_01画面2 の登録：区分ごとの C_01更新2 の後、集1～集3 と（一般なら）COPY
+        登録(Sub()
+               Dim c As ClsKousing = 画面の(H, New Date(2018, 1, 1))
+               For k As Integer = 1 To 4
+                   c.C_01更新2(k)
+               Next
+               c.C_01集1(2)
+               c.C_01集2(2)
+               c.C_01集3(2)
+               c.C_01COPY()
+           End Sub)
+
+        Dim f = Function(col As String) 値("CC_01", col, "HCD", H, "DIV", 2, "区分", 0)
+        Assert.Equal(10D, CDec(f("CC_011")))     '区分 5 は入らない
+        Assert.Equal(104D, CDec(f("CC_013")))
+        Assert.Equal(20D, CDec(f("CC_014")))
+        Assert.Equal("名1", f("CC_020"))
+    End Sub
+
+    <Fact>
+    Public Sub F_02_save_sums_categories_1_to_4_into_the_total_row()
+        Const H As Integer = 265                  '（1～299）
+        For Each k As Integer In {1, 2, 3, 4, 5}
+            行("FC_02", "NENDO", New Date(2018, 1, 1), "TUKI", 年月, "HCD", H, "DIV", 7, "区分", k,
+               "FC2_011", CDec(k), "FC2_013", 100D, "FC2_018", 30D)
+        Next
+
+        登録(Sub()
+               Dim c As ClsKousing = 画面の(H, New Date(2018, 1, 1))
+               For k As Integer = 1 To 4
+                   c.F_02更新2(k)
+               Next
+               c.F_02集1(7)
+               c.F_02集2(7)
+               c.F_02集3(7)
+           End Sub)
+
+        Dim f = Function(col As String) CDec(値("FC_02", col, "HCD", H, "DIV", 7, "区分", 0))
+        Assert.Equal(10D, f("FC2_011"))
+        Assert.Equal(280D, f("FC2_014"))
+        Assert.Equal(280D, f("FC2_104"))
     End Sub
 End Class
