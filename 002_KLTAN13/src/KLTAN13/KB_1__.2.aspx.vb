@@ -694,13 +694,13 @@ Partial Public Class KB_1画面
     ''' it one. Until then, UBound, Length or any index throws. A ReDim without Preserve discards
     ''' the entries already held.
     ''' </summary>
-    Dim gupdchk() As String
+    Dim gupdchk() As String = {"", "", "", "", "", "", "", "", ""}
 
     ''' <summary>
     ''' cm is declared without New, so it stays Nothing until an instance is assigned. Any member
     ''' access before that throws.
     ''' </summary>
-    Dim cm As ClsCommon
+    Dim cm As New ClsCommon
     Dim pm As ClsCommon.Param_Struct
 
 End Class

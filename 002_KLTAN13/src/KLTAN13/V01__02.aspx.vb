@@ -195,10 +195,10 @@ Partial Public Class V01画面02
     ''' Reading Length or an element before that throws NullReferenceException, and ReDim without
     ''' Preserve discards earlier contents.
     ''' </summary>
-    Private gupdchk() As String
+    Private gupdchk() As String = {"", "", "", "", "", "", "", "", ""}
 
     '共通クラス
-    Private cm As ClsCommon
+    Private cm As New ClsCommon
     Private pm As ClsCommon.Param_Struct
 End Class
 End Namespace

@@ -316,13 +316,13 @@ Partial Public Class V03画面03 : Inherits System.Web.UI.Page
     ''' until it is assigned or ReDim'd. Length or UBound on it before then throws, and a ReDim
     ''' without Preserve discards what it held.
     ''' </summary>
-    Dim gupdchk() As String
+    Dim gupdchk() As String = {"", "", "", "", "", "", "", "", ""}
 
     ''' <summary>
     ''' cm is Nothing until an instance is assigned, so any call through it before that throws.
     ''' </summary>
-    Dim cm As ClsCommon
-    Dim pm As ClsCommon.Param_Struct
+    Dim cm As New ClsCommon
+    Dim pm As ClsCommon.Param_Struct = New ClsCommon.Param_Struct
 
 End Class
 End Namespace

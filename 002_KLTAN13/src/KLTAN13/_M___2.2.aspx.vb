@@ -393,9 +393,9 @@ Partial Public Class 別M画面年2
     ''' with ReDim. Reading its Length or any element before then throws a NullReferenceException. A
     ''' ReDim without Preserve throws away whatever it held before.
     ''' </summary>
-    Private gupdchk() As String
+    Private gupdchk() As String = {"", "", "", "", "", "", "", "", ""}
 
-    Private cm As ClsCommon
-    Private pm As ClsCommon.Param_Struct
+    Private cm As New ClsCommon
+    Private pm As New ClsCommon.Param_Struct
 End Class
 End Namespace
