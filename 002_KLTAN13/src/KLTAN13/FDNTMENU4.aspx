@@ -1,0 +1,135 @@
+<%@ Page Language="C#" AutoEventWireup="false" Inherits="KLTAN13.FDNTMENU4" %>
+<!DOCTYPE html>
+<html>
+<head runat="server">
+  <meta charset="utf-8" />
+  <title>FDNTMENU4</title>
+</head>
+<body id="bodyid" runat="server">
+<form id="form1" runat="server">
+  <asp:Label ID="Label1" runat="server" />
+  <asp:Label ID="Label5" runat="server" />
+  <asp:Label ID="年度" runat="server" />
+  <asp:Label ID="Label6" runat="server" />
+  <asp:Label ID="TCD" runat="server" />
+  <asp:TextBox ID="TNAME" runat="server" />
+  <asp:ScriptManager ID="ScriptManager1" runat="server" />
+  <asp:UpdatePanel ID="UpdatePanel2" runat="server">
+    <ContentTemplate>
+      <asp:Label ID="Label20" runat="server" />
+      <asp:FileUpload ID="FileUp市" runat="server" />
+      <asp:FileUpload ID="FileUp県" runat="server" />
+    </ContentTemplate>
+  </asp:UpdatePanel>
+  <asp:UpdatePanel ID="UpdatePanel1" runat="server">
+    <ContentTemplate>
+      <asp:Label ID="Label9" runat="server" />
+      <asp:Label ID="HCD" runat="server" />
+      <asp:TextBox ID="HNAME" runat="server" />
+      <asp:Label ID="Label12" runat="server" />
+      <asp:CheckBox ID="圧縮ファイル" runat="server" AutoPostBack="true" />
+      <asp:CheckBox ID="ﾈｯﾄﾜｰｸ報告" runat="server" AutoPostBack="true" />
+      <asp:Label ID="Label4" runat="server" />
+      <asp:Label ID="Label7" runat="server" />
+      <asp:Label ID="処理1" runat="server" />
+      <asp:Label ID="Label22" runat="server" />
+      <asp:TextBox ID="開始年度" runat="server" />
+      <asp:Label ID="Label25" runat="server" />
+      <asp:TextBox ID="終了年度" runat="server" />
+      <asp:Label ID="Label23" runat="server" />
+      <asp:RadioButton ID="入出1" runat="server" GroupName="入出" AutoPostBack="true" />
+      <asp:RadioButton ID="入出2" runat="server" GroupName="入出" AutoPostBack="true" />
+      <asp:Label ID="Label37" runat="server" />
+      <asp:RadioButton ID="出力先1" runat="server" GroupName="出力先" />
+      <asp:RadioButton ID="出力先2" runat="server" GroupName="出力先" />
+      <asp:Label ID="Label31" runat="server" />
+      <asp:RadioButton ID="保険者1" runat="server" GroupName="保険者" AutoPostBack="true" />
+      <asp:RadioButton ID="保険者2" runat="server" GroupName="保険者" AutoPostBack="true" />
+      <asp:Label ID="Label36" runat="server" />
+      <asp:RadioButton ID="様式1" runat="server" GroupName="様式" AutoPostBack="true" />
+      <asp:RadioButton ID="様式2" runat="server" GroupName="様式" AutoPostBack="true" />
+      <asp:CheckBox ID="年報Ａ表" runat="server" />
+      <asp:CheckBox ID="年報Ｂ１表" runat="server" />
+      <asp:CheckBox ID="年報Ｂ２表" runat="server" />
+      <asp:CheckBox ID="年報Ｂ３表" runat="server" />
+      <asp:CheckBox ID="年報Ｂ４表" runat="server" />
+      <asp:CheckBox ID="年報Ｃ表" runat="server" />
+      <asp:CheckBox ID="年報Ｅ１表" runat="server" />
+      <asp:CheckBox ID="年報Ｅ２表" runat="server" />
+      <asp:CheckBox ID="年報Ｅ３表" runat="server" />
+      <asp:CheckBox ID="年報Ｆ表" runat="server" />
+      <asp:CheckBox ID="年報Ｖ表" runat="server" />
+      <asp:CheckBox ID="年報Ｎ表" runat="server" />
+      <asp:CheckBox ID="年報Ｕ表" runat="server" />
+      <asp:CheckBox ID="年報Ｗ表" runat="server" />
+      <asp:CheckBox ID="年報Ｍ表" runat="server" />
+      <asp:Button ID="事業年報保険者" runat="server" Text="事業年報保険者" />
+      <asp:Button ID="報告ボタン" runat="server" Text="報告ボタン" />
+      <asp:Button ID="条件ボタン" runat="server" Text="条件ボタン" />
+      <asp:Button ID="終了" runat="server" Text="終了" />
+    </ContentTemplate>
+  </asp:UpdatePanel>
+  <asp:UpdatePanel ID="UpdatePanel3" runat="server">
+    <ContentTemplate>
+      <asp:Button ID="DummyButton" runat="server" Text="DummyButton" />
+      <ajaxToolkit:ModalPopupExtender ID="確認YesNo" runat="server" TargetControlID="DummyButton" PopupControlID="pnl確認YesNo" />
+      <ajaxToolkit:ModalPopupExtender ID="実行中" runat="server" TargetControlID="DummyButton" PopupControlID="実行中Dialog" />
+      <ajaxToolkit:ModalPopupExtender ID="終了確認" runat="server" TargetControlID="DummyButton" PopupControlID="pnl終了確認" />
+      <asp:Panel ID="pnl確認YesNo" runat="server">
+        <asp:Panel ID="Panel9" runat="server">
+          <asp:Panel ID="Panel5" runat="server">
+            <asp:Label ID="Label21" runat="server" />
+          </asp:Panel>
+        </asp:Panel>
+        <asp:Panel ID="Panel7" runat="server">
+          <asp:Label ID="確認MES1" runat="server" />
+          <asp:Label ID="確認MES2" runat="server" />
+          <asp:Button ID="確認YES" runat="server" Text="確認YES" />
+          <asp:Button ID="確認NO" runat="server" Text="確認NO" />
+        </asp:Panel>
+      </asp:Panel>
+      <asp:Panel ID="実行中Dialog" runat="server">
+        <asp:Panel ID="panel99" runat="server">
+          <asp:Image ID="Image2" runat="server" />
+        </asp:Panel>
+      </asp:Panel>
+      <asp:Panel ID="pnl終了確認" runat="server">
+        <asp:Panel ID="Panel2" runat="server">
+          <asp:Panel ID="Panel3" runat="server">
+            <asp:Label ID="Label27" runat="server" />
+          </asp:Panel>
+        </asp:Panel>
+        <asp:Panel ID="Panel4" runat="server">
+          <asp:Label ID="確認MES21" runat="server" />
+          <asp:Label ID="確認MES22" runat="server" />
+          <asp:Button ID="Button1" runat="server" Text="Button1" />
+        </asp:Panel>
+      </asp:Panel>
+      <asp:Button ID="Button2" runat="server" Text="Button2" />
+      <asp:Button ID="Button3" runat="server" Text="Button3" />
+      <asp:Button ID="Button4" runat="server" Text="Button4" />
+      <asp:HiddenField ID="userid" runat="server" />
+      <asp:HiddenField ID="menu" runat="server" />
+      <asp:HiddenField ID="ｽｳﾁ16" runat="server" />
+      <asp:HiddenField ID="ｽｳﾁ18" runat="server" />
+      <asp:HiddenField ID="運用" runat="server" />
+      <asp:HiddenField ID="ﾈｯﾄ選択" runat="server" />
+      <asp:HiddenField ID="NETWORK" runat="server" />
+      <asp:HiddenField ID="NETREPORT" runat="server" />
+      <asp:HiddenField ID="処理" runat="server" />
+      <asp:HiddenField ID="YES処理" runat="server" />
+      <asp:HiddenField ID="確認番号" runat="server" />
+      <asp:HiddenField ID="DWNAME" runat="server" />
+      <asp:HiddenField ID="DWPATH" runat="server" />
+      <asp:HiddenField ID="TCD_SV" runat="server" />
+      <asp:HiddenField ID="HCD_SV" runat="server" />
+      <asp:HiddenField ID="MSG_STR" runat="server" />
+      <asp:HiddenField ID="MSG_KBN" runat="server" />
+    </ContentTemplate>
+    <Triggers>
+      <asp:PostBackTrigger ControlID="Button3" />
+    </Triggers>
+  </asp:UpdatePanel>
+</form>
+</body>
+</html>
