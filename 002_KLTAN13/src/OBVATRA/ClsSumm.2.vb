@@ -1,9 +1,9 @@
 Option Strict Off
 Option Explicit On
 
-Imports OBVATRA.Const_Renamed
+Imports KLTAN13.Const_Renamed
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class ClsSumm
 
     ''' <summary>

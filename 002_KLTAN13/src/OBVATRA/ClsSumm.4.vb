@@ -1,9 +1,9 @@
 Imports System.Data.Odbc
-Imports OBVATRA.MainModule
-Imports OBVATRA.DBUtil
+Imports KLTAN13.MainModule
+Imports KLTAN13.DBUtil
 
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class ClsSumm
 
     'ある年月で集計して別表集に書き込む

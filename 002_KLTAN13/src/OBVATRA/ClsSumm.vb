@@ -1,11 +1,10 @@
-Imports OBVATRA.Const_Renamed
-Imports OBVATRA.ClsComFunc
+Imports KLTAN13.Const_Renamed
+Imports KLTAN13.ClsComFunc
 Imports System.Data.OleDb
 Imports System.Data.Odbc
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class ClsSumm
-    Dim db As OdbcDbIf
 
     ''************************************************************************************************
     '引数：  g中区分：　０：共通、１：一般、２：選挙

@@ -1,9 +1,9 @@
 Imports System.Data.Odbc
-Imports OBVATRA.CmnMod
+Imports KLTAN13.CmnMod
 Imports System.Data.OleDb
 Imports System.Data.SqlClient
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSg
 
 

@@ -1,8 +1,8 @@
-Imports OBVATRA.FPDCLASS
-Imports OBVATRA.CMCLASS
-Imports OBVATRA.MenuClass
+Imports KLTAN13.FPDCLASS
+Imports KLTAN13.CMCLASS
+Imports KLTAN13.MenuClass
 Imports System.Web
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSg
 
     ''' <summary>

@@ -1,10 +1,10 @@
-Imports OBVATRA.APPENV
+Imports KLTAN13.APPENV
 Imports System.Text.RegularExpressions
-Imports OBVATRA.FUNCTION1
+Imports KLTAN13.FUNCTION1
 Imports System.Data.Odbc
 Imports System.Web.UI.WebControls
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
 

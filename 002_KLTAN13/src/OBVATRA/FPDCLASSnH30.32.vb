@@ -1,8 +1,8 @@
-Imports OBVATRA.fmCmn
-Imports OBVATRA.clsBatch
+Imports KLTAN13.fmCmn
+Imports KLTAN13.clsBatch
 Imports System.Text.Encoding
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
     '**************************************************

@@ -10,12 +10,11 @@ Imports System.Web.HttpUtility
 Imports System.Web.UI
 Imports Microsoft.ReportingServices.RdlExpressions.ExpressionHostObjectModel
 Imports Microsoft.Reporting.WebForms
-Imports OBVATRA.FPDCLASSCS
+Imports KLTAN13.FPDCLASSCS
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
-    Public NENE2S(,) As String
 
     ''' <summary>
     ''' Copies 14 counters from SRTWK columns 13–26 into NENE2S columns 25–38. Only rows of kind

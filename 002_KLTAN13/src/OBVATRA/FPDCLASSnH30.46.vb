@@ -3,11 +3,11 @@ Imports System.Data.Odbc
 Imports System.Text.RegularExpressions
 Imports System.Net.Mail
 Imports System.Web
-Imports OBVATRA.FPUTIL
+Imports KLTAN13.FPUTIL
 Imports System.Math
 
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
     '-------------------------------------------------------------

@@ -1,14 +1,14 @@
 Imports System.Math
 Imports System.Web.UI.WebControls
-Imports OBVATRA.DB30
+Imports KLTAN13.DB30
 Imports System.Web
 Imports System.Web.UI
 Imports System.Web.UI.WebControls.Expressions
 Imports System.Data.SqlClient
 Imports System.Data.Odbc
-Imports OBVATRA.CmnDB
+Imports KLTAN13.CmnDB
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
 #Region "04表"

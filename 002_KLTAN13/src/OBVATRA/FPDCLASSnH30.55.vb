@@ -1,22 +1,18 @@
-Imports OBVATRA.authNset
+Imports KLTAN13.authNset
 Imports Microsoft.Reporting.WebForms
 
 Imports iTextSharp.text
 Imports iTextSharp.text.pdf
-Imports OBVATRA.FPDCLASSnH30
+Imports KLTAN13.FPDCLASSnH30
 Imports System.Text.RegularExpressions
 Imports System.Net.Mail
 Imports System.Web.UI.WebControls
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
 
 
 #Region "提供データ"
-    ''' <summary>
-    ''' 健康保険組合用　特定健康診査・特定保健指導実施状況
-    ''' </summary>
-    Public 別表U年 As String(,)
 
 #End Region
 

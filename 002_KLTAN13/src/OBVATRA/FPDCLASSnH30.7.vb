@@ -1,8 +1,8 @@
 Imports System.Data.SqlClient
 Imports System.Data.Odbc
-Imports OBVATRA.Common
+Imports KLTAN13.Common
 
-Namespace OBVATRA
+Namespace KLTAN13
 Partial Public Class FPDCLASSnH30
 
     ''' <summary>

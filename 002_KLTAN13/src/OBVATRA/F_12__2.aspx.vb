@@ -1,12 +1,12 @@
 Imports System.Math
-Imports OBVATRA.CLASS_KOKUHO
+Imports KLTAN13.CLASS_KOKUHO
 Imports KoyoIf
 Imports System.Net.Mail
 Imports iTextSharp.text
 Imports iTextSharp.text.pdf
 Imports System.Web.UI
 Imports System.Web.UI.HtmlControls
-Namespace OBVATRA
+Namespace KLTAN13
 ''' <summary>
 ''' This page builds one PDF from FC_01 rows for the session's prefecture, insurer, month and
 ''' category, and writes it straight to the response.

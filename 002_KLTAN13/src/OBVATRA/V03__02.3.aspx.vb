@@ -4,11 +4,11 @@ Imports Microsoft.ReportingServices.RdlExpressions.ExpressionHostObjectModel
 Imports Microsoft.SqlServer
 Imports Microsoft.Reporting.WebForms
 Imports System.Data.SqlClient
-Imports OBVATRA.SprCls
-Imports OBVATRA.ViewCls
-Imports OBVATRA.ComClass
+Imports KLTAN13.SprCls
+Imports KLTAN13.ViewCls
+Imports KLTAN13.ComClass
 
-Namespace OBVATRA
+Namespace KLTAN13
 
     Partial Public Class V03画面02
         Inherits System.Web.UI.Page
