@@ -10,7 +10,7 @@ Imports System.Web.UI.HtmlControls
 
 ''' <summary>
 ''' ページ（メニュー・入力画面）のコードをホスト無しで動かすための下ごしらえ。
-''' NewSession：利用者 1 人分の要求・応答・セッションを HttpContext.Current に置きます。
+''' NewSession：利用者 1 人分の要求（url の ? の後ろは QueryString）・応答・セッションを HttpContext.Current に置きます。
 ''' NewPage：マークアップが作るはずのコントロール（WithEvents の欄）を宣言の型で作り、ID を付けてページに置きます
 ''' （Handles の結び付けも働きます。値は pg.FindControl("ID") で読み書き）。
 ''' Invoke：ページの Private メソッド（Page_Load、ボタンの _Click など）を名前で呼びます。IsPostBack は False です。
@@ -23,7 +23,9 @@ Public NotInheritable Class PageHarness
             AppDomain.CurrentDomain.SetData(".appPath", AppDomain.CurrentDomain.BaseDirectory)
             AppDomain.CurrentDomain.SetData(".appVPath", "/")
         End If
-        Dim ctx As New HttpContext(New HttpRequest("", url, ""), New HttpResponse(New StringWriter()))
+        ' url の ? から後ろは Request.QueryString に（TTENKI.aspx?P=T2,2 のように開くページのため）
+        Dim u() As String = url.Split("?"c)
+        Dim ctx As New HttpContext(New HttpRequest("", u(0), If(u.Length > 1, u(1), "")), New HttpResponse(New StringWriter()))
         SessionStateUtility.AddHttpSessionStateToContext(ctx, New HttpSessionStateContainer(
             Guid.NewGuid().ToString("N"), New SessionStateItemCollection(), New HttpStaticObjectsCollection(),
             20, True, HttpCookieMode.UseCookies, SessionStateMode.InProc, False))
