@@ -32,10 +32,10 @@
       <asp:TextBox ID="HNM" runat="server" />
       <asp:Label ID="ﾁｪｯｸ日時" runat="server" />
       <asp:Label ID="印刷日時" runat="server" />
-      <asp:RadioButton ID="処理1" runat="server" GroupName="処理" AutoPostBack="true" />
-      <asp:RadioButton ID="処理2" runat="server" GroupName="処理" AutoPostBack="true" />
-      <asp:RadioButton ID="処理3" runat="server" GroupName="処理" AutoPostBack="true" />
-      <asp:RadioButton ID="処理4" runat="server" GroupName="処理" AutoPostBack="true" />
+      <asp:RadioButton ID="処理1" runat="server" GroupName="処理区分" AutoPostBack="true" />
+      <asp:RadioButton ID="処理2" runat="server" GroupName="処理区分" AutoPostBack="true" />
+      <asp:RadioButton ID="処理3" runat="server" GroupName="処理区分" AutoPostBack="true" />
+      <asp:RadioButton ID="処理4" runat="server" GroupName="処理区分" AutoPostBack="true" />
       <asp:RadioButton ID="被保1" runat="server" GroupName="被保" AutoPostBack="true" />
       <asp:RadioButton ID="被保2" runat="server" GroupName="被保" AutoPostBack="true" />
       <asp:RadioButton ID="被保3" runat="server" GroupName="被保" AutoPostBack="true" />
