@@ -321,8 +321,9 @@ CREATE TABLE log情報 (
 -- Errors
 -- ---------------------------------------------------------------------------------------------
 
--- Check results listed by ERR画面 (OBVATRA/ERR_), C_02 and ERR印2 (ClsPrint.27): one row per failed
--- check; 左辺/右辺 are the two sides as formatted text ("#,0"), 正誤 ○/×/△, KBN the form number.
+-- Check results listed by ERR画面 (OBVATRA/ERR_), C_02 and ERR印2 (ClsPrint.27): TCHECK writes one row
+-- per check made (ERRCHK of ClsCheckTan), replacing the insurer's rows; 左辺/右辺 are the two sides as
+-- formatted text ("#,0"), 正誤 ○ (passed) or × (failed), KBN the form number.
 CREATE TABLE ERR (
   NENDO date,
   TUKI date,
