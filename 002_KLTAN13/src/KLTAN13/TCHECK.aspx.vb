@@ -140,7 +140,7 @@ Partial Public Class TCHECK
     Private Function Err_Read() As DataTable
         Using db As New OdbcDbIf
             db.Connect("kokuho", "kokuho", "kokuho", -1)
-            Return db.ExecuteSql("SELECT 様式, ERRCD, 左辺, 右辺, 正誤 FROM ERR WHERE TCD = ? AND HCD = ? AND 正誤 = '×' ORDER BY KBN, ERRCD",
+            Return db.ExecuteSql("SELECT 様式, ERRCD AS ""ERRCD"", 左辺, 右辺, 正誤 FROM ERR WHERE TCD = ? AND HCD = ? AND 正誤 = '×' ORDER BY KBN, ERRCD",
                                  New Object() {gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ, gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ})
         End Using
     End Function
