@@ -58,7 +58,7 @@ Public Class TTENKITests
         pm.gﾈﾝﾄﾞ = nendo
         pm.gikbn1 = ikbn1
         pm.gmenu = gmenu
-        Dim ctx As HttpContext = PageHarness.NewSession("http://localhost/KLTAN13/TTENKI.aspx?P=" & p)
+        Dim ctx As HttpContext = PageHarness.NewSession("http://localhost/KLTAN13/TTENKI.aspx", "P=" & p)
         ctx.Session("Param") = pm
         Dim pg As TTENKI = PageHarness.NewPage(Of TTENKI)()
         PageHarness.Invoke(pg, "Page_Load", pg, EventArgs.Empty)
