@@ -23,7 +23,9 @@ Public NotInheritable Class PageHarness
             AppDomain.CurrentDomain.SetData(".appPath", AppDomain.CurrentDomain.BaseDirectory)
             AppDomain.CurrentDomain.SetData(".appVPath", "/")
         End If
-        Dim ctx As New HttpContext(New HttpRequest("", url, ""), New HttpResponse(New StringWriter()))
+        ' url の ? から後ろは Request.QueryString に
+        Dim q As Integer = If(url.IndexOf("?"c) < 0, url.Length, url.IndexOf("?"c))
+        Dim ctx As New HttpContext(New HttpRequest("", url.Substring(0, q), url.Substring(Math.Min(q + 1, url.Length))), New HttpResponse(New StringWriter()))
         SessionStateUtility.AddHttpSessionStateToContext(ctx, New HttpSessionStateContainer(
             Guid.NewGuid().ToString("N"), New SessionStateItemCollection(), New HttpStaticObjectsCollection(),
             20, True, HttpCookieMode.UseCookies, SessionStateMode.InProc, False))
