@@ -10,22 +10,20 @@ Imports System.Web.UI.HtmlControls
 
 ''' <summary>
 ''' ページ（メニュー・入力画面）のコードをホスト無しで動かすための下ごしらえ。
-''' NewSession：利用者 1 人分の要求・応答・セッションを HttpContext.Current に置きます。
+''' NewSession：利用者 1 人分の要求（query は ?の後ろ、P=T2,0 など）・応答・セッションを HttpContext.Current に置きます。
 ''' NewPage：マークアップが作るはずのコントロール（WithEvents の欄）を宣言の型で作り、ID を付けてページに置きます
 ''' （Handles の結び付けも働きます。値は pg.FindControl("ID") で読み書き）。
 ''' Invoke：ページの Private メソッド（Page_Load、ボタンの _Click など）を名前で呼びます。IsPostBack は False です。
 ''' </summary>
 Public NotInheritable Class PageHarness
 
-    Public Shared Function NewSession(Optional ByVal url As String = "http://localhost/KLTAN13/page.aspx") As HttpContext
+    Public Shared Function NewSession(Optional ByVal url As String = "http://localhost/KLTAN13/page.aspx", Optional ByVal query As String = "") As HttpContext
         ' HttpContext が在ると ConfigurationManager は Web の構成を読むので、そのアプリケーションの置き場所
         If AppDomain.CurrentDomain.GetData(".appVPath") Is Nothing Then
             AppDomain.CurrentDomain.SetData(".appPath", AppDomain.CurrentDomain.BaseDirectory)
             AppDomain.CurrentDomain.SetData(".appVPath", "/")
         End If
-        ' url の ? から後ろは Request.QueryString に
-        Dim q As Integer = If(url.IndexOf("?"c) < 0, url.Length, url.IndexOf("?"c))
-        Dim ctx As New HttpContext(New HttpRequest("", url.Substring(0, q), url.Substring(Math.Min(q + 1, url.Length))), New HttpResponse(New StringWriter()))
+        Dim ctx As New HttpContext(New HttpRequest("", url, query), New HttpResponse(New StringWriter()))
         SessionStateUtility.AddHttpSessionStateToContext(ctx, New HttpSessionStateContainer(
             Guid.NewGuid().ToString("N"), New SessionStateItemCollection(), New HttpStaticObjectsCollection(),
             20, True, HttpCookieMode.UseCookies, SessionStateMode.InProc, False))

@@ -20,7 +20,7 @@ Public Class TPRINTTests
         pm.gikbn1 = 0
         Dim ps As New ClsCommon.PriSel_Struct
         ps.Sel = sel
-        Dim ctx As Web.HttpContext = PageHarness.NewSession("http://localhost/KLTAN13/TPRINT.aspx?P=" & p)
+        Dim ctx As Web.HttpContext = PageHarness.NewSession("http://localhost/KLTAN13/TPRINT.aspx", "P=" & p)
         Configuration.ConfigurationManager.AppSettings.Set("PdfPath", "pdf")
         Configuration.ConfigurationManager.AppSettings.Set("PdfUrl", "/pdf")
         Directory.CreateDirectory("pdf")
