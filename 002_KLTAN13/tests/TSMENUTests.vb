@@ -1,0 +1,55 @@
+Imports System.Web
+Imports System.Web.UI.WebControls
+Imports KLTAN13
+
+''' <summary>
+''' 集計メニュー TSMENU：集V前（別表集Ｖの行を作る）と集V集計50（別表Ｖの月の行を期間で足して入れる）をページのボタンで。
+''' 行は TCD 99・HCD 961（見本データに無い保険者）に作り、終わりに消します。
+''' </summary>
+Public Class TSMENUTests
+    Private Const TCD As Integer = 99
+    Private Const HCD As Integer = 961
+
+    <Fact>
+    Public Sub 集V前と集V集計50で別表Vの期間の和が別表集Vに入る()
+        Using db As New OdbcDbIf
+            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            Try
+                ' 3・4・5 月の行：V_3 は期間（4～5 月）の和、V_1 は一月前へずらした期間（3～4 月）の和になる
+                For Each r As Object() In {New Object() {#3/1/2019#, 1D, 10D}, New Object() {#4/1/2019#, 2D, 20D}, New Object() {#5/1/2019#, 4D, 30D}}
+                    db.ExecuteSql5("INSERT INTO 別表V (NENDO, TUKI, TCD, HCD, DIV, 区分, V_1, V_3) VALUES (?, ?, ?, ?, 0, 0, ?, ?)",
+                                   New Object() {#1/1/2019#, r(0), TCD, HCD, r(1), r(2)})
+                Next
+
+                Dim pm As New ClsCommon.Param_Struct
+                pm.guserid = "test-smenu"
+                pm.gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = TCD
+                pm.gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = HCD
+                pm.gﾈﾝｹﾞﾂ = #5/1/2019#
+                pm.gﾈﾝﾄﾞ = #1/1/2019#
+                PageHarness.NewSession().Session("Param") = pm
+                Dim pg As TSMENU = PageHarness.NewPage(Of TSMENU)()
+                PageHarness.Invoke(pg, "Page_Load", pg, EventArgs.Empty)
+                Assert.Equal("2019/05", CType(pg.FindControl("年月1"), TextBox).Text)
+
+                CType(pg.FindControl("年月1"), TextBox).Text = "2019/04"
+                For Each b As String In {"集V前", "集V集計50"}
+                    PageHarness.Invoke(pg, "集計_Click", pg.FindControl(b), EventArgs.Empty)
+                Next
+
+                Dim t As DataTable = db.ExecuteSql("SELECT V_1, V_3, V_91A FROM 別表集V WHERE TCD = ? AND HCD = ? AND 区分 = 0", New Object() {TCD, HCD})
+                Assert.Equal(1, t.Rows.Count)
+                Assert.Equal(50D, t.Rows(0)("V_3"))
+                Assert.Equal(3D, t.Rows(0)("V_1"))
+                Assert.Equal(3D, t.Rows(0)("V_91A"))
+                Assert.Equal("集V集計50が終了しました。", CType(pg.FindControl("MSG1"), Label).Text)
+                Assert.Equal(#4/1/2019#, CType(HttpContext.Current.Session("Param"), ClsCommon.Param_Struct).g年月1)
+            Finally
+                HttpContext.Current = Nothing
+                db.ExecuteSql5("DELETE FROM 別表集V WHERE TCD = ? AND HCD = ?", New Object() {TCD, HCD})
+                db.ExecuteSql5("DELETE FROM 別表V WHERE TCD = ? AND HCD = ?", New Object() {TCD, HCD})
+                db.ExecuteSql5("DELETE FROM log情報 WHERE USERID = 'test-smenu'", New Object() {})
+            End Try
+        End Using
+    End Sub
+End Class
