@@ -283,7 +283,7 @@ Partial Public Class FDNTMENU4
         TCD_SV.Value = gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ
         HCD_SV.Value = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ
 
-        年度.Text = cm.GetWareki(gﾈﾝﾄﾞ.ToString("yyyy")) & "年度"
+        年度.Text = cm.GetWareki(gﾈﾝﾄﾞ.ToString("yyyyMMdd")) & "年度"
 
         開始年度.Text = gﾈﾝﾄﾞ.ToString("yyyy")
         終了年度.Text = gﾈﾝﾄﾞ.ToString("yyyy")
