@@ -19,9 +19,9 @@
   <asp:Label ID="Label2" runat="server" />
   <asp:Label ID="Label6" runat="server" />
   <asp:Label ID="Label11" runat="server" />
-  <asp:RadioButton ID="処理1" runat="server" GroupName="処理" />
-  <asp:RadioButton ID="処理2" runat="server" GroupName="処理" />
-  <asp:RadioButton ID="処理3" runat="server" GroupName="処理" />
+  <asp:RadioButton ID="処理1" runat="server" GroupName="処理" AutoPostBack="true" />
+  <asp:RadioButton ID="処理2" runat="server" GroupName="処理" AutoPostBack="true" />
+  <asp:RadioButton ID="処理3" runat="server" GroupName="処理" AutoPostBack="true" />
   <asp:CheckBox ID="CHK101" runat="server" AutoPostBack="true" />
   <asp:CheckBox ID="CHK102" runat="server" AutoPostBack="true" />
   <asp:CheckBox ID="CHK103" runat="server" AutoPostBack="true" />
