@@ -180,6 +180,14 @@ Partial Public Class FDGTMENU3
     ''' controls are not reset to the defaults.
     ''' </summary>
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        ' Mono finds a control's field in this class by a case-insensitive lookup that lower-cases
+        ' the ID (Ａ→ａ) but compares only ASCII letters without case, so IDs with full-width
+        ' letters never match: Mono's page gets fields of its own for them and these stay Nothing.
+        月報Ａ表 = CType(FindControl("月報Ａ表"), CheckBox) : 月報Ｂ表 = CType(FindControl("月報Ｂ表"), CheckBox)
+        月報Ｃ表 = CType(FindControl("月報Ｃ表"), CheckBox) : 月報Ｄ表 = CType(FindControl("月報Ｄ表"), CheckBox)
+        月報Ｅ表 = CType(FindControl("月報Ｅ表"), CheckBox) : 月報Ｆ表 = CType(FindControl("月報Ｆ表"), CheckBox)
+        月報Ｖ表 = CType(FindControl("月報Ｖ表"), CheckBox) : 月報Ｎ表 = CType(FindControl("月報Ｎ表"), CheckBox)
+        月報Ｕ表 = CType(FindControl("月報Ｕ表"), CheckBox) : 月報Ｗ表 = CType(FindControl("月報Ｗ表"), CheckBox)
         If Not Page.IsPostBack = True Then
 
             '起動時処理

@@ -66,6 +66,9 @@
       <asp:Button ID="条件ボタン" runat="server" Text="条件ボタン" />
       <asp:Button ID="終了" runat="server" Text="終了" />
     </ContentTemplate>
+    <Triggers>
+      <asp:PostBackTrigger ControlID="事業月報保険者" />
+    </Triggers>
   </asp:UpdatePanel>
   <asp:UpdatePanel ID="UpdatePanel3" runat="server">
     <ContentTemplate>
@@ -82,8 +85,8 @@
         <asp:Panel ID="Panel7" runat="server">
           <asp:Label ID="確認MES1" runat="server" />
           <asp:Label ID="確認MES2" runat="server" />
-          <asp:Button ID="確認YES" runat="server" Text="確認YES" />
-          <asp:Button ID="確認NO" runat="server" Text="確認NO" />
+          <asp:Button ID="確認YES" runat="server" Text="確認YES" OnClientClick="document.getElementById('Button2').click(); return false;" />
+          <asp:Button ID="確認NO" runat="server" Text="確認NO" OnClientClick="document.getElementById('Button4').click(); return false;" />
         </asp:Panel>
       </asp:Panel>
       <asp:Panel ID="実行中Dialog" runat="server">
@@ -133,6 +136,17 @@
       <asp:PostBackTrigger ControlID="Button3" />
     </Triggers>
   </asp:UpdatePanel>
+  <script type="text/javascript">
+    // What the code behind leaves for the page to do: a step in 処理 is carried out by Button3 (which
+    // sends the file when the step is ダウンロード), a message in MSG_STR is shown. 確認YES / 確認NO
+    // answer with Button2 / Button4; the start button posts the whole form, so a chosen file goes with it.
+    function nextStep() {
+      var msg = document.getElementById('MSG_STR'), step = document.getElementById('処理');
+      if (msg.value != '') { alert(msg.value); msg.value = ''; }
+      if (step.value != '') { document.getElementById('Button3').click(); step.value = ''; }
+    }
+    Sys.Application.add_load(nextStep);
+  </script>
 </form>
 </body>
 </html>

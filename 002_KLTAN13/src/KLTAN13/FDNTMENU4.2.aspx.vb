@@ -178,6 +178,14 @@ Partial Public Class FDNTMENU4
     End Function
 
     Protected Sub Page_Load(sender As Object, e As EventArgs) Handles Me.Load
+        ' Mono finds a control's field in this class by a case-insensitive lookup that lower-cases
+        ' the ID (Ａ→ａ) but compares only ASCII letters without case, so IDs with full-width
+        ' letters never match: Mono's page gets fields of its own for them and these stay Nothing.
+        年報Ａ表 = CType(FindControl("年報Ａ表"), CheckBox) : 年報Ｂ１表 = CType(FindControl("年報Ｂ１表"), CheckBox) : 年報Ｂ２表 = CType(FindControl("年報Ｂ２表"), CheckBox)
+        年報Ｂ３表 = CType(FindControl("年報Ｂ３表"), CheckBox) : 年報Ｂ４表 = CType(FindControl("年報Ｂ４表"), CheckBox) : 年報Ｃ表 = CType(FindControl("年報Ｃ表"), CheckBox)
+        年報Ｅ１表 = CType(FindControl("年報Ｅ１表"), CheckBox) : 年報Ｅ２表 = CType(FindControl("年報Ｅ２表"), CheckBox) : 年報Ｅ３表 = CType(FindControl("年報Ｅ３表"), CheckBox)
+        年報Ｆ表 = CType(FindControl("年報Ｆ表"), CheckBox) : 年報Ｖ表 = CType(FindControl("年報Ｖ表"), CheckBox) : 年報Ｎ表 = CType(FindControl("年報Ｎ表"), CheckBox)
+        年報Ｕ表 = CType(FindControl("年報Ｕ表"), CheckBox) : 年報Ｗ表 = CType(FindControl("年報Ｗ表"), CheckBox) : 年報Ｍ表 = CType(FindControl("年報Ｍ表"), CheckBox)
         ' Defaults and restore happen only on the first request. Postbacks keep the values the
         ' user edited.
         If IsPostBack = False Then

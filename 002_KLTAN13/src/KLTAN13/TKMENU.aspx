@@ -176,6 +176,16 @@
       <asp:PostBackTrigger ControlID="Button3" />
     </Triggers>
   </asp:UpdatePanel>
+  <script type="text/javascript">
+    // What the code behind leaves for the page to do: a step in 処理 is carried out by Button3 (which
+    // sends the file when the step is ダウンロード), a message in MSG_STR is shown.
+    function nextStep() {
+      var msg = document.getElementById('MSG_STR'), step = document.getElementById('処理');
+      if (msg.value != '') { alert(msg.value); msg.value = ''; }
+      if (step.value != '') { document.getElementById('Button3').click(); step.value = ''; }
+    }
+    Sys.Application.add_load(nextStep);
+  </script>
 </form>
 </body>
 </html>
