@@ -452,7 +452,7 @@ Partial Public Class 別V画面年11
                     ' The type name must match exactly, so a control derived from TextBox is
                     ' skipped. Hidden and read-only boxes are also passed over, so V_91A to V_96A
                     ' never receive the initial focus.
-                    If CTL2.GetType().ToString() = "System.Web.UI.WebControls.TextBox" AndAlso CTL2.Visible = True And CTL2.ReadOnly = False Then
+                    If CTL2.GetType().ToString() = "System.Web.UI.WebControls.TextBox" AndAlso (CTL2.Visible = True And CTL2.ReadOnly = False) Then
                         CTL2.Focus()
                         Exit For
                     End If

@@ -336,7 +336,7 @@ Partial Public Class V01画面02
             For Each Ctl As Object In Page.Controls
                 For Each cCtl As Object In Ctl.Controls
                     If cCtl.GetType.ToString() = "System.Web.UI.WebControls.TextBox" AndAlso
-                        cCtl.Visible = True And cCtl.ReadOnly = False Then
+                        (cCtl.Visible = True And cCtl.ReadOnly = False) Then
                         cCtl.Focus()
                         Exit For
                     End If

@@ -269,7 +269,7 @@ Partial Public Class V04画面02
             For Each ctl As Object In Me.Page.Controls
                 For Each inner As Object In ctl.Controls
                     If inner.GetType().ToString() = "System.Web.UI.WebControls.TextBox" AndAlso
-                        inner.Visible = True And inner.ReadOnly = False Then
+                        (inner.Visible = True And inner.ReadOnly = False) Then
                         inner.Focus()
                         Exit For
                     End If

@@ -184,7 +184,7 @@ Public Class 別N画面年12
                 ' ReadOnlySet having run first. Visible, ReadOnly and Focus are late-bound on
                 ' Object, which works only because this file does not turn Option Strict on.
                 For Each d As Object In c.Controls
-                    If d.GetType().ToString = "System.Web.UI.WebControls.TextBox" AndAlso d.Visible = True And d.ReadOnly = False Then
+                    If d.GetType().ToString = "System.Web.UI.WebControls.TextBox" AndAlso (d.Visible = True And d.ReadOnly = False) Then
                         d.Focus()
                         Exit For
                     End If
