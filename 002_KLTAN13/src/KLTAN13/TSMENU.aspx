@@ -7,6 +7,7 @@
 </head>
 <body>
 <form id="form1" runat="server">
+  <asp:ScriptManager ID="ScriptManager1" runat="server" />
   <asp:Label ID="NENDO" runat="server" />
   <asp:Label ID="TUKI" runat="server" />
   <asp:Label ID="TCD" runat="server" />
