@@ -27,8 +27,8 @@
       <asp:Label ID="HCD" runat="server" />
       <asp:TextBox ID="HNAME" runat="server" />
       <asp:Label ID="Label12" runat="server" />
-      <asp:CheckBox ID="圧縮ファイル" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="ﾈｯﾄﾜｰｸ報告" runat="server" AutoPostBack="true" />
+      <asp:CheckBox ID="圧縮ファイル" runat="server" Text="圧縮ファイル" AutoPostBack="true" />
+      <asp:CheckBox ID="ﾈｯﾄﾜｰｸ報告" runat="server" Text="ﾈｯﾄﾜｰｸ報告" AutoPostBack="true" />
       <asp:Label ID="Label4" runat="server" />
       <asp:Label ID="Label7" runat="server" />
       <asp:Label ID="処理1" runat="server" />
@@ -37,27 +37,27 @@
       <asp:Label ID="Label25" runat="server" />
       <asp:TextBox ID="終了年月" runat="server" />
       <asp:Label ID="Label26" runat="server" />
-      <asp:RadioButton ID="入出1" runat="server" GroupName="入出" AutoPostBack="true" />
-      <asp:RadioButton ID="入出2" runat="server" GroupName="入出" AutoPostBack="true" />
+      <asp:RadioButton ID="入出1" runat="server" Text="データ出力" GroupName="入出" AutoPostBack="true" />
+      <asp:RadioButton ID="入出2" runat="server" Text="データ入力" GroupName="入出" AutoPostBack="true" />
       <asp:Label ID="Label37" runat="server" />
-      <asp:RadioButton ID="出力先1" runat="server" GroupName="出力先" />
-      <asp:RadioButton ID="出力先2" runat="server" GroupName="出力先" />
+      <asp:RadioButton ID="出力先1" runat="server" Text="都道府県への報告" GroupName="出力先" />
+      <asp:RadioButton ID="出力先2" runat="server" Text="ダウンロード" GroupName="出力先" />
       <asp:Label ID="Label31" runat="server" />
-      <asp:RadioButton ID="保険者1" runat="server" GroupName="保険者" AutoPostBack="true" />
-      <asp:RadioButton ID="保険者2" runat="server" GroupName="保険者" AutoPostBack="true" />
+      <asp:RadioButton ID="保険者1" runat="server" Text="保険者ごと" GroupName="保険者" AutoPostBack="true" />
+      <asp:RadioButton ID="保険者2" runat="server" Text="全保険者" GroupName="保険者" AutoPostBack="true" />
       <asp:Label ID="Label36" runat="server" />
-      <asp:RadioButton ID="様式1" runat="server" GroupName="様式" AutoPostBack="true" />
-      <asp:RadioButton ID="様式2" runat="server" GroupName="様式" AutoPostBack="true" />
-      <asp:CheckBox ID="月報Ａ表" runat="server" />
-      <asp:CheckBox ID="月報Ｂ表" runat="server" />
-      <asp:CheckBox ID="月報Ｃ表" runat="server" />
-      <asp:CheckBox ID="月報Ｄ表" runat="server" />
-      <asp:CheckBox ID="月報Ｅ表" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="月報Ｆ表" runat="server" />
-      <asp:CheckBox ID="月報Ｖ表" runat="server" />
-      <asp:CheckBox ID="月報Ｎ表" runat="server" />
-      <asp:CheckBox ID="月報Ｕ表" runat="server" />
-      <asp:CheckBox ID="月報Ｗ表" runat="server" />
+      <asp:RadioButton ID="様式1" runat="server" Text="報告書形式" GroupName="様式" AutoPostBack="true" />
+      <asp:RadioButton ID="様式2" runat="server" Text="個々にON" GroupName="様式" AutoPostBack="true" />
+      <asp:CheckBox ID="月報Ａ表" runat="server" Text="月報Ａ表" />
+      <asp:CheckBox ID="月報Ｂ表" runat="server" Text="月報Ｂ表" />
+      <asp:CheckBox ID="月報Ｃ表" runat="server" Text="月報Ｃ表" />
+      <asp:CheckBox ID="月報Ｄ表" runat="server" Text="月報Ｄ表" />
+      <asp:CheckBox ID="月報Ｅ表" runat="server" Text="月報Ｅ表" AutoPostBack="true" />
+      <asp:CheckBox ID="月報Ｆ表" runat="server" Text="月報Ｆ表" />
+      <asp:CheckBox ID="月報Ｖ表" runat="server" Text="月報Ｖ表" />
+      <asp:CheckBox ID="月報Ｎ表" runat="server" Text="月報Ｎ表" />
+      <asp:CheckBox ID="月報Ｕ表" runat="server" Text="月報Ｕ表" />
+      <asp:CheckBox ID="月報Ｗ表" runat="server" Text="月報Ｗ表" />
       <asp:Label ID="Label40" runat="server" />
       <asp:RadioButton ID="状況1" runat="server" GroupName="状況" />
       <asp:RadioButton ID="状況2" runat="server" GroupName="状況" />
