@@ -7,6 +7,7 @@
 </head>
 <body>
 <form id="form1" runat="server">
+  <asp:ScriptManager ID="ScriptManager1" runat="server" />
   <asp:Button ID="ButtonDefault" runat="server" Text="ButtonDefault" />
   <asp:Label ID="見出し" runat="server" />
   <asp:Label ID="Label4" runat="server" />

@@ -3,7 +3,8 @@ Imports System.Collections.Generic
 Namespace KLTAN13
 ''' <summary>
 ''' 印刷画面（メニューが別窓で開く）。TPRINT.aspx?P=T1（基礎：TKMENU）/ T2（月報：TGMENU）/ T3（年報：TNMENU）。
-''' Session("PriSel") の Sel(n) = 1 の様式を ClsPrint の &lt;帳票&gt;_Print で PDF にし、Pdf_Add で一つにまとめて
+''' Session("PriSel") の Sel(n) = 1 の様式を ClsPrint の &lt;帳票&gt;_Print で PDF にし（P=ERR2 はチェック結果 ERR様 の
+''' エラー印刷：ERR印2_Print が pm の gikbn1・gikbn2・gskbn3 で ERR の行を）、Pdf_Add で一つにまとめて
 ''' その URL（gPdfFileUrl）へ移ります。状況F の印刷済みはメニューが TKS印/TTS印/TNS印 で付けます。
 ''' </summary>
 Partial Public Class TPRINT
@@ -73,6 +74,8 @@ Partial Public Class TPRINT
                         月報_Print(pr, pdf)
                     Case "T3"
                         年報_Print(pr, pdf)
+                    Case "ERR2"
+                        If pr.ERR印2_Print() Then pdf.Add(pr.gPdfFile)
                 End Select
                 If pdf.Count > 0 Then
                     pr.Pdf_Add(pdf.ToArray())
