@@ -1,9 +1,8 @@
 Imports System.Web
-Imports System.Web.UI.WebControls
 Imports KLTAN13
 
 ''' <summary>
-''' TCHECK（メニューのチェック処理）のページのコード：P の選ぶ ClsCheckTan のチェックが ERR に入り、× が一覧に出ること。
+''' TCHECK（メニューのチェック処理）のページのコード：P の選ぶ ClsCheckTan のチェックが ERR に入り、チェック結果（ERR様）へ移ること。
 ''' 行は TCD 99・HCD 941（見本データに無い保険者）に作り、終わりに消します。
 ''' </summary>
 Public Class TCHECKTests
@@ -25,9 +24,13 @@ Public Class TCHECKTests
         Return pg
     End Function
 
-    Private Shared Function 一覧(ByVal pg As TCHECK) As GridView
-        Return CType(pg.FindControl("一覧"), GridView)
-    End Function
+    ' ERR様 へ移り、ERR様 の読む pm（gskbn1：月報 G、gmenu3：終了で続ける CHKOK）が置かれていること
+    Private Shared Sub 結果へ(ByVal gskbn1 As String)
+        Assert.Equal("ERR様.aspx", IO.Path.GetFileName(HttpUtility.UrlDecode(HttpContext.Current.Response.RedirectLocation)))
+        Dim pm As ClsCommon.Param_Struct = CType(HttpContext.Current.Session("Param"), ClsCommon.Param_Struct)
+        Assert.Equal(gskbn1, pm.gskbn1)
+        Assert.Equal("CHKOK.aspx", pm.gmenu3)
+    End Sub
 
     Private Shared Function 件数(ByVal db As OdbcDbIf, ByVal where As String) As Long
         Return CLng(db.ExecuteSql("SELECT COUNT(*) FROM ERR WHERE TCD = ? AND HCD = ?" & where, New Object() {TCD, HCD}).Rows(0)(0))
@@ -40,7 +43,7 @@ Public Class TCHECKTests
     End Sub
 
     <Fact>
-    Public Sub 月報のチェックは入所老人の誤りを一覧に出し直した行では出さない()
+    Public Sub 月報のチェックは入所老人の誤りをERRに入れ直した行では出さない()
         Using db As New OdbcDbIf
             db.Connect("kokuho", "kokuho", "kokuho", -1)
             片付け(db)
@@ -49,16 +52,16 @@ Public Class TCHECKTests
                 db.ExecuteSql5("INSERT INTO 入所老人 (NENDO, TUKI, TCD, HCD, W5, W51) VALUES (?, ?, ?, ?, 10, 10)", New Object() {#1/1/2024#, #6/1/2024#, TCD, HCD})
                 db.ExecuteSql5("INSERT INTO 入所老人 (NENDO, TUKI, TCD, HCD, W5, W51) VALUES (?, ?, ?, ?, 10, 10)", New Object() {#1/1/2024#, #7/1/2024#, TCD, HCD})
                 Dim pg As TCHECK = 開く("T2", #1/1/2024#, #7/1/2024#, "TGMENU.aspx")
-                Assert.Equal(0, 一覧(pg).Rows.Count)
-                Assert.Equal("エラーはありません。", CType(pg.FindControl("件数"), Label).Text)
+                結果へ("G")
+                Assert.Equal(0L, 件数(db, " AND 正誤 = '×'"))
                 Assert.Equal(10L, 件数(db, " AND 正誤 = '○' AND KBN = 20 AND TUKI = '2024/07/01'"))
 
-                ' 当月の W51 を 7 に：EW00002（W5 = W51 + W4）だけが × で一覧に出て、ERR は入れ直し（重ならない）
+                ' 当月の W51 を 7 に：EW00002（W5 = W51 + W4）だけが ×、ERR は入れ直し（重ならない）
                 db.ExecuteSql5("UPDATE 入所老人 SET W51 = 7 WHERE TCD = ? AND HCD = ? AND TUKI = ?", New Object() {TCD, HCD, #7/1/2024#})
                 pg = 開く("T2", #1/1/2024#, #7/1/2024#, "TGMENU.aspx")
-                Assert.Equal(1, 一覧(pg).Rows.Count)
-                Dim r As GridViewRow = 一覧(pg).Rows(0)
-                Assert.Equal({"入所老人Ｗ表", "EW00002", "10", "7", "×"}, r.Cells.Cast(Of TableCell).Select(Function(c) HttpUtility.HtmlDecode(c.Text)).ToArray())
+                Dim r As DataRow = db.ExecuteSql("SELECT 様式, ERRCD, 左辺, 右辺 FROM ERR WHERE TCD = ? AND HCD = ? AND 正誤 = '×'", New Object() {TCD, HCD}).Rows(0)
+                Assert.Equal({"入所老人Ｗ表", "EW00002", "10", "7"}, r.ItemArray.Select(Function(c) CStr(c)).ToArray())
+                Assert.Equal(1L, 件数(db, " AND 正誤 = '×'"))
                 Assert.Equal(10L, 件数(db, ""))
 
                 ' チェック完了は CHKOK へ
@@ -80,20 +83,15 @@ Public Class TCHECKTests
                 db.ExecuteSql5("INSERT INTO 入所老人年 (NENDO, TCD, HCD, W5, W51, W4) VALUES (?, ?, ?, 10, 7, 0)", New Object() {#1/1/2023#, TCD, HCD})
                 db.ExecuteSql5("INSERT INTO 入所老人 (NENDO, TUKI, TCD, HCD, W5) VALUES (?, ?, ?, ?, 10)", New Object() {#1/1/2023#, #7/1/2023#, TCD, HCD})
 
-                ' 年報（TN）：入老CHK年4 の EW00001（W5 = W51 + W4）が × 
-                Dim pg As TCHECK = 開く("T3", #1/1/2023#, #7/1/2023#, "TNMENU.aspx")
-                Assert.Equal(1, 一覧(pg).Rows.Count)
-                Assert.Equal("EW00001", 一覧(pg).Rows(0).Cells(1).Text)
-                Assert.Equal(1L, 件数(db, " AND 正誤 = '×' AND KBN = 12 AND TUKI IS NULL"))
-                ' エラー印刷：ERR印2 は gikbn1 = 2 で年報（東単状況F の DIV 3）の × の行を刷る
-                PageHarness.Invoke(pg, "エラー印刷_Click", pg, EventArgs.Empty)
-                Dim pm As ClsCommon.Param_Struct = CType(HttpContext.Current.Session("Param"), ClsCommon.Param_Struct)
-                Assert.Equal(2, pm.gikbn1)
-                Assert.Equal("×", pm.gskbn3)
+                ' 年報（TN）：入老CHK年4 の EW00001（W5 = W51 + W4）が ×、ERR様 は年報（gskbn1 が G でない）
+                開く("T3", #1/1/2023#, #7/1/2023#, "TNMENU.aspx")
+                結果へ("N")
+                Assert.Equal(1L, 件数(db, " AND 正誤 = '×'"))
+                Assert.Equal(1L, 件数(db, " AND 正誤 = '×' AND KBN = 12 AND TUKI IS NULL AND ERRCD = 'EW00001'"))
 
-                ' 月報チェック（経理別表と事業月報）は入所老人を見ないので、ERR は空に入れ直され一覧も空
-                pg = 開く("T4", #1/1/2023#, #7/1/2023#, "TGMENU.aspx")
-                Assert.Equal(0, 一覧(pg).Rows.Count)
+                ' 月報チェック（経理別表と事業月報）は入所老人を見ないので、ERR は空に入れ直される
+                開く("T4", #1/1/2023#, #7/1/2023#, "TGMENU.aspx")
+                結果へ("G")
                 Assert.Equal(0L, 件数(db, ""))
             Finally
                 HttpContext.Current = Nothing

@@ -9,8 +9,6 @@
 <form id="form1" runat="server">
   <asp:Label ID="見出し" runat="server" />
   <asp:Label ID="件数" runat="server" />
-  <asp:GridView ID="一覧" runat="server" />
-  <asp:Button ID="エラー印刷" runat="server" Text="エラー印刷" />
   <asp:Button ID="チェック完了" runat="server" Text="チェック完了" />
   <asp:Button ID="終了" runat="server" Text="終了" />
 </form>

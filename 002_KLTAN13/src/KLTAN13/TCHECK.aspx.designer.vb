@@ -33,24 +33,6 @@ Partial Public Class TCHECK
     Protected WithEvents 件数 As Global.System.Web.UI.WebControls.Label
 
     '''<summary>
-    '''一覧 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents 一覧 As Global.System.Web.UI.WebControls.GridView
-
-    '''<summary>
-    '''エラー印刷 コントロール。
-    '''</summary>
-    '''<remarks>
-    '''自動生成されたフィールド。
-    '''変更するには、フィールドの宣言をデザイナー ファイルから code-behind ファイルに移動します。
-    '''</remarks>
-    Protected WithEvents エラー印刷 As Global.System.Web.UI.WebControls.Button
-
-    '''<summary>
     '''チェック完了 コントロール。
     '''</summary>
     '''<remarks>

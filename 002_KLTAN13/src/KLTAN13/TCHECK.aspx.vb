@@ -3,8 +3,9 @@ Imports System.Reflection
 Namespace KLTAN13
 ''' <summary>
 ''' チェック処理：メニューの P（T2：月報 TGMENU、T4：月報チェック TGMENU、T3：年報 TN、T1：基礎 TKMENU）で
-''' ClsCheckTan のチェックを走らせ、結果（ERRCHK の列）をこの保険者の ERR に入れ直し、× の行を出します。
-''' ここからチェック完了（CHKOK）、エラー印刷（ERR印2）、メニュー（pm.gmenu）へ。
+''' ClsCheckTan のチェックを走らせ、結果（ERRCHK の列）をこの保険者の ERR に入れ直し、チェック結果（ERR様）へ移ります
+''' （pm.gskbn1 は月報 G・年報 N、ERR様 の終了は印刷F が 1 でなければ pm.gmenu3 のチェック完了（CHKOK）へ）。
+''' P にチェックが無ければここに残り、チェック完了（CHKOK）、メニュー（pm.gmenu）へ。
 ''' </summary>
 Partial Public Class TCHECK
     Inherits System.Web.UI.Page
@@ -45,13 +46,14 @@ Partial Public Class TCHECK
             Try
                 If Check_Exec() Then
                     Dim dt As DataTable = Err_Read()
-                    一覧.DataSource = dt
-                    一覧.DataBind()
                     件数.Text = If(dt.Rows.Count = 0, "エラーはありません。", "エラー " & dt.Rows.Count & " 件")
                     cm.Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, wHNM, If(gP = "T3", "地単年報", "地単月報"), "チェック結果", 件数.Text)
+                    pm.gskbn1 = If(gP = "T3", "N", "G")
+                    pm.gmenu3 = "CHKOK.aspx"
+                    Session("Param") = pm
+                    Response.Redirect("ERR様.aspx", False)
                 Else
                     件数.Text = "この処理のチェックはありません。"
-                    エラー印刷.Enabled = False
                 End If
             Catch ex As Exception
                 Dim sIP As String = System.Web.HttpContext.Current.Request.UserHostAddress
@@ -149,24 +151,8 @@ Partial Public Class TCHECK
         Response.Redirect("CHKOK.aspx")
     End Sub
 
-    ''' <summary>ERR印2（ERR の × の行）を別の窓に：ERR様 の全エラー印刷と同じ pm（月報 1・年報 2、様式は全部）</summary>
-    Protected Sub エラー印刷_Click(sender As Object, e As EventArgs) Handles エラー印刷.Click
-        pm.gikbn1 = If(gP = "T3", 2, 1)
-        pm.gikbn2 = 0
-        pm.gikbn3 = 0
-        pm.gskbn3 = "×"
-        Session("Param") = pm
-        Window_Open("ERR印2.aspx", "エラー印刷")
-    End Sub
-
     Protected Sub 終了_Click(sender As Object, e As EventArgs) Handles 終了.Click
         Response.Redirect(gmenu)
-    End Sub
-
-    Private Sub Window_Open(ByVal pName As String, Optional ByVal pTitle As String = "印刷画面")
-        ClientScript.RegisterStartupScript(Me.GetType(), "Key1", "<script type='text/javascript'>" &
-                                           "window.open('" & pName & "','" & pTitle & "','scrollbars=yes,left=0,top=0,resizable=yes,width=900,height=750')" &
-                                           "</script>")
     End Sub
 
     Private Sub JMsgBox(ByVal pMsg1 As String, ByVal pMsg2 As String)
