@@ -3,7 +3,8 @@ Imports System.Web.UI.WebControls
 Imports KLTAN13
 
 ''' <summary>
-''' 集計メニュー TSMENU：集V前（別表集Ｖの行を作る）と集V集計50（別表Ｖの月の行を期間で足して入れる）をページのボタンで。
+''' 集計メニュー TSMENU：集V前（別表集Ｖの行を作る）と集V集計50（別表Ｖの月の行を期間で足して入れる）、
+''' 集U前と集U集計01・02（別表Ｕを区分ごとに期間で足して別表集Ｕのその区分の行へ）をページのボタンで。
 ''' 行は TCD 99・HCD 961（見本データに無い保険者）に作り、終わりに消します。
 ''' </summary>
 Public Class TSMENUTests
@@ -48,6 +49,47 @@ Public Class TSMENUTests
                 HttpContext.Current = Nothing
                 db.ExecuteSql5("DELETE FROM 別表集V WHERE TCD = ? AND HCD = ?", New Object() {TCD, HCD})
                 db.ExecuteSql5("DELETE FROM 別表V WHERE TCD = ? AND HCD = ?", New Object() {TCD, HCD})
+                db.ExecuteSql5("DELETE FROM log情報 WHERE USERID = 'test-smenu'", New Object() {})
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub 集U集計01と02は区分ごとの和をその区分の別表集Uの行に入れる()
+        Using db As New OdbcDbIf
+            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            Try
+                ' 区分 0 と 1 の別表Ｕ（5・6 月）。別表集Ｕの行は集U前が区分 0 を、ここで区分 1 を作る
+                For Each r As Object() In {New Object() {#5/1/2024#, 0, 1D}, New Object() {#6/1/2024#, 0, 2D}, New Object() {#5/1/2024#, 1, 10D}, New Object() {#6/1/2024#, 1, 20D}}
+                    db.ExecuteSql5("INSERT INTO 別表U (NENDO, TUKI, TCD, HCD, DIV, 区分, U_1) VALUES (?, ?, ?, ?, 0, ?, ?)",
+                                   New Object() {#1/1/2024#, r(0), TCD, HCD, r(1), r(2)})
+                Next
+                db.ExecuteSql5("INSERT INTO 別表集U (TCD, HCD, DIV, 区分) VALUES (?, ?, 0, 1)", New Object() {TCD, HCD})
+
+                Dim pm As New ClsCommon.Param_Struct
+                pm.guserid = "test-smenu"
+                pm.gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = TCD
+                pm.gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = HCD
+                pm.gﾈﾝｹﾞﾂ = #6/1/2024#
+                pm.gﾈﾝﾄﾞ = #1/1/2024#
+                PageHarness.NewSession().Session("Param") = pm
+                Dim pg As TSMENU = PageHarness.NewPage(Of TSMENU)()
+                PageHarness.Invoke(pg, "Page_Load", pg, EventArgs.Empty)
+                CType(pg.FindControl("年月1"), TextBox).Text = "2024/05"
+                PageHarness.Invoke(pg, "集計_Click", pg.FindControl("集U前"), EventArgs.Empty)
+
+                For Each b As String In {"集U集計01", "集U集計02"}
+                    PageHarness.Invoke(pg, "集計_Click", pg.FindControl(b), EventArgs.Empty)
+                    Assert.Equal(b & "が終了しました。", CType(pg.FindControl("MSG1"), Label).Text)
+                    Dim t As DataTable = db.ExecuteSql("SELECT 区分, U_1 FROM 別表集U WHERE TCD = ? AND HCD = ? ORDER BY 区分", New Object() {TCD, HCD})
+                    Assert.Equal(2, t.Rows.Count)
+                    Assert.Equal(3D, t.Rows(0)("U_1"))
+                    Assert.Equal(30D, t.Rows(1)("U_1"))
+                Next
+            Finally
+                HttpContext.Current = Nothing
+                db.ExecuteSql5("DELETE FROM 別表集U WHERE TCD = ? AND HCD = ?", New Object() {TCD, HCD})
+                db.ExecuteSql5("DELETE FROM 別表U WHERE TCD = ? AND HCD = ?", New Object() {TCD, HCD})
                 db.ExecuteSql5("DELETE FROM log情報 WHERE USERID = 'test-smenu'", New Object() {})
             End Try
         End Using

@@ -6,7 +6,7 @@ Namespace KLTAN13
 Partial Public Class ClsSumm
     ''' <summary>
     ''' Sums the 別表U values for every month from g開始月 to g終了月, both inclusive, per TCD, HCD and 区分,
-    ''' and writes each group's sums into the 別表集U row with the same TCD and HCD. It returns True
+    ''' and writes each group's sums into the 別表集U row with the same TCD, HCD and 区分. It returns True
     ''' when the loop completes and throws on any error, so False is only the starting value.
     ''' </summary>
     Function 集U集計01(g開始月 As String, g終了月 As String) As Boolean
@@ -139,9 +139,9 @@ Partial Public Class ClsSumm
                     SumSQLstr += ",U_94 =  " & dr("tb1_U_94")
                     SumSQLstr += ",U_95 =  " & dr("tb1_U_95")
                     ' The codes are appended without quotes, so they appear as bare literals. A
-                    ' TCD and HCD pair with no row in 別表集U is not inserted; the UPDATE simply
+                    ' TCD, HCD and 区分 with no row in 別表集U is not inserted; the UPDATE simply
                     ' changes nothing.
-                    SumSQLstr += " where TCD = " & dr("tb1_TCD") & " and HCD = " & dr("tb1_HCD") & ";"
+                    SumSQLstr += " where TCD = " & dr("tb1_TCD") & " and HCD = " & dr("tb1_HCD") & " and 区分 = " & dr("tb1_区分") & ";"
 
                     db.ExecuteSql(SumSQLstr, -1)
 

@@ -164,9 +164,9 @@ Partial Public Class ClsSumm
                     updatesql += ",U_93 =  " & rdr("tb1_U_93")
                     updatesql += ",U_94 =  " & rdr("tb1_U_94")
                     updatesql += ",U_95 =  " & rdr("tb1_U_95")
-                    ' The summed values and both codes are appended to the statement as unquoted
+                    ' The summed values and the three codes are appended to the statement as unquoted
                     ' text.
-                    updatesql += " where TCD = " & rdr("tb1_TCD") & " and HCD = " & rdr("tb1_HCD") & ";"
+                    updatesql += " where TCD = " & rdr("tb1_TCD") & " and HCD = " & rdr("tb1_HCD") & " and 区分 = " & rdr("tb1_区分") & ";"
                     db.ExecuteSql(updatesql, -1)
 
                 End While
