@@ -5,6 +5,7 @@ Imports KLTAN13
 ''' <summary>
 ''' 集計メニュー TSMENU：集V前（別表集Ｖの行を作る）と集V集計50（別表Ｖの月の行を期間で足して入れる）、
 ''' 集U前と集U集計01・02（別表Ｕを区分ごとに期間で足して別表集Ｕのその区分の行へ）をページのボタンで。
+''' 集計のあと TSMENU が別窓に開く集V印刷22 の PDF も。
 ''' 行は TCD 99・HCD 961（見本データに無い保険者）に作り、終わりに消します。
 ''' </summary>
 Public Class TSMENUTests
@@ -91,6 +92,50 @@ Public Class TSMENUTests
                 db.ExecuteSql5("DELETE FROM 別表集U WHERE TCD = ? AND HCD = ?", New Object() {TCD, HCD})
                 db.ExecuteSql5("DELETE FROM 別表U WHERE TCD = ? AND HCD = ?", New Object() {TCD, HCD})
                 db.ExecuteSql5("DELETE FROM log情報 WHERE USERID = 'test-smenu'", New Object() {})
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub 集V印刷22は種別の無いセッションで区分の行をPDFにする()
+        Using db As New OdbcDbIf
+            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            Try
+                db.ExecuteSql5("INSERT INTO 別表集V (TCD, HCD, DIV, 区分, V_1) VALUES (?, ?, 0, 1, 4321)", New Object() {TCD, HCD})
+
+                ' 集計のあと TSMENU が残す Param（期間と区分。g種別 はどこも入れない）
+                Dim pm As New ClsCommon.Param_Struct
+                pm.guserid = "test-smenu"
+                pm.gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = TCD
+                pm.gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = HCD
+                pm.gﾈﾝｹﾞﾂ = #6/1/2024#
+                pm.gﾈﾝﾄﾞ = #1/1/2024#
+                pm.g年月1 = #5/1/2024#
+                pm.g年月2 = #6/1/2024#
+                pm.gikbn1 = 1
+                Dim ctx As HttpContext = PageHarness.NewSession("http://localhost/KLTAN13/集V印刷22.aspx")
+                ctx.Session("Param") = pm
+                Dim pdf As New IO.MemoryStream
+                ctx.Response.Filter = pdf
+                Dim pg As 集V印刷22 = PageHarness.NewPage(Of 集V印刷22)()
+                PageHarness.Invoke(pg, "Page_Load", pg, EventArgs.Empty)
+                ctx.Response.Flush()
+
+                Assert.Equal("Application/pdf", ctx.Response.ContentType)
+                IO.File.WriteAllBytes("集V印刷22.pdf", pdf.ToArray())
+                Dim psi As New Diagnostics.ProcessStartInfo("pdftotext", "集V印刷22.pdf -")
+                psi.UseShellExecute = False
+                psi.RedirectStandardOutput = True
+                psi.StandardOutputEncoding = Text.Encoding.UTF8
+                Using pr As Diagnostics.Process = Diagnostics.Process.Start(psi)
+                    Dim s As String = pr.StandardOutput.ReadToEnd()
+                    Assert.Contains("tb1_v_1=4321", s)
+                    Assert.Contains("種別= 年月1=", s)
+                End Using
+            Finally
+                HttpContext.Current = Nothing
+                IO.File.Delete("集V印刷22.pdf")
+                db.ExecuteSql5("DELETE FROM 別表集V WHERE TCD = ? AND HCD = ?", New Object() {TCD, HCD})
             End Try
         End Using
     End Sub

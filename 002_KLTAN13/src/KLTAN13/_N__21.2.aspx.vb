@@ -208,7 +208,7 @@ Public Class 集N印刷21
         ' Spaces are stripped so the era text prints as one word.
         sql += ",'" & cm.GetWareki(gﾈﾝﾄﾞ).Replace(" ", "") & "' as Wareki"
         ' Single quotes are doubled so the value stays one SQL string literal.
-        sql += ",'" & g種別.Replace("'", "''") & "' as 種別"
+        sql += ",'" & Replace(g種別, "'", "''") & "' as 種別"
         ' This gives the era year, then the month without a leading zero, so month 3 gives "3月".
         sql += ",'" & cm.GetWarekiR(g年月1).Replace(" ", "") & "年" & g年月1.ToString("M月") & "' as 年月1"
         sql += ",'" & cm.GetWarekiR(g年月2).Replace(" ", "") & "年" & g年月2.ToString("M月") & "' as 年月2"

@@ -197,7 +197,7 @@ Public Class 集N印刷22
         ' Spaces are removed from the era text.
         sql += ",'" & cm.GetWareki(gﾈﾝﾄﾞ).Replace(" ", "") & "' as Wareki"
         ' Doubling single quotes keeps 種別 inside one SQL string literal.
-        sql += ",'" & g種別.Replace("'", "''") & "' as 種別"
+        sql += ",'" & Replace(g種別, "'", "''") & "' as 種別"
         ' Era year plus month without padding, for example month 11 gives "11月".
         sql += ",'" & cm.GetWarekiR(g年月1).Replace(" ", "") & "年" & g年月1.ToString("M月") & "' as 年月1"
         sql += ",'" & cm.GetWarekiR(g年月2).Replace(" ", "") & "年" & g年月2.ToString("M月") & "' as 年月2"

@@ -195,7 +195,7 @@ Public Class 集V印刷22
         strsql = strsql & ",'" & cm.GetWareki(gﾈﾝﾄﾞ).Replace(" ", "") & "' as Wareki"    ' 和暦年度
         ' Doubling single quotes keeps the session value inside its SQL literal. The same is done
         ' for the category name below.
-        strsql = strsql & ",'" & g種別.Replace("'", "''") & "' as 種別"                      ' 種別
+        strsql = strsql & ",'" & Replace(g種別, "'", "''") & "' as 種別"                      ' 種別
         strsql = strsql & ",'" & cm.GetWarekiR(g年月1).Replace(" ", "") & "年" & g年月1.ToString("M月") & "' as 年月1"      ' 和暦年月1
         strsql = strsql & ",'" & cm.GetWarekiR(g年月2).Replace(" ", "") & "年" & g年月2.ToString("M月") & "' as 年月2"      ' 和暦年月2
         ' The month before each selected month. For example, 2020-01 gives 2019-12, so the era
