@@ -55,6 +55,9 @@
   <asp:Button ID="事V414更新" runat="server" Text="事V414更新" />
   <asp:Button ID="事V416更新" runat="server" Text="事V416更新" />
   <asp:Button ID="事V417更新" runat="server" Text="事V417更新" />
+  <asp:Button ID="事V印刷4" runat="server" Text="事V印刷4" />
+  <asp:Button ID="事N印刷01" runat="server" Text="事N印刷01" />
+  <asp:Button ID="事N印刷減免" runat="server" Text="事N印刷減免" />
   <asp:Button ID="V一覧削除" runat="server" Text="V一覧削除" OnClientClick="return confirm('V一覧表の行をすべて削除します。よろしいですか？')" />
   <asp:Button ID="N一覧削除" runat="server" Text="N一覧削除" OnClientClick="return confirm('N一覧表の行をすべて削除します。よろしいですか？')" />
   <asp:Button ID="X1一覧削除" runat="server" Text="X1一覧削除" OnClientClick="return confirm('X1一覧表の行をすべて削除します。よろしいですか？')" />

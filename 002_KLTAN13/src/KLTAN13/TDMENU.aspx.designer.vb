@@ -246,6 +246,21 @@ Partial Public Class TDMENU
     Protected WithEvents 事V417更新 As Global.System.Web.UI.WebControls.Button
 
     '''<summary>
+    '''事V印刷4 コントロール。
+    '''</summary>
+    Protected WithEvents 事V印刷4 As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''事N印刷01 コントロール。
+    '''</summary>
+    Protected WithEvents 事N印刷01 As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''事N印刷減免 コントロール。
+    '''</summary>
+    Protected WithEvents 事N印刷減免 As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
     '''V一覧削除 コントロール。
     '''</summary>
     Protected WithEvents V一覧削除 As Global.System.Web.UI.WebControls.Button

@@ -156,8 +156,19 @@ Public Class TDMENU
 
     End Sub
 
+    ''' <summary>
+    ''' 押されたボタンの名の印刷（事V印刷4.aspx など）を別窓に開きます。印刷は更新がセッションの Param に残した中区分と区分で行を選びます。
+    ''' </summary>
+    Protected Sub 印刷_Click(sender As Object, e As EventArgs) Handles 事V印刷4.Click, 事N印刷01.Click, 事N印刷減免.Click
+        Window_Open(CType(sender, Button).ID & ".aspx", CType(sender, Button).ID)
+    End Sub
+
     Protected Sub 戻る_Click(sender As Object, e As EventArgs) Handles 戻る.Click
         Response.Redirect("TMENU.aspx", False)
+    End Sub
+
+    Private Sub Window_Open(ByVal pName As String, Optional ByVal pTitle As String = "印刷画面")
+        ScriptManager.RegisterStartupScript(Me, Me.GetType(), "", String.Format("window.open('{0}','{1}','{2}');", pName, pTitle, "scrollbars=yes,left=0,top=0,resizable=yes,width=900,height=750"), True)
     End Sub
 
     Private Sub JMsgBox(ByVal pMsg1 As String, ByVal pMsg2 As String)

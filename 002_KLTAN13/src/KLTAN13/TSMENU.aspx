@@ -36,6 +36,21 @@
   <asp:Button ID="集U集計" runat="server" Text="集U集計" />
   <asp:Button ID="集U集計01" runat="server" Text="集U集計01" />
   <asp:Button ID="集U集計02" runat="server" Text="集U集計02" />
+  <asp:Button ID="集V印刷11" runat="server" Text="集V印刷11" />
+  <asp:Button ID="集V印刷12" runat="server" Text="集V印刷12" />
+  <asp:Button ID="集V印刷21" runat="server" Text="集V印刷21" />
+  <asp:Button ID="集V印刷22" runat="server" Text="集V印刷22" />
+  <asp:Button ID="集V印刷31" runat="server" Text="集V印刷31" />
+  <asp:Button ID="集V印刷32" runat="server" Text="集V印刷32" />
+  <asp:Button ID="集N印刷11" runat="server" Text="集N印刷11" />
+  <asp:Button ID="集N印刷12" runat="server" Text="集N印刷12" />
+  <asp:Button ID="集N印刷21" runat="server" Text="集N印刷21" />
+  <asp:Button ID="集N印刷22" runat="server" Text="集N印刷22" />
+  <asp:Button ID="集N印刷31" runat="server" Text="集N印刷31" />
+  <asp:Button ID="集N印刷32" runat="server" Text="集N印刷32" />
+  <asp:Button ID="集U印刷" runat="server" Text="集U印刷" />
+  <asp:Button ID="集U印刷01" runat="server" Text="集U印刷01" />
+  <asp:Button ID="集U印刷02" runat="server" Text="集U印刷02" />
   <asp:Button ID="集V削除" runat="server" Text="集V削除" OnClientClick="return confirm('別表集Vの行をすべて削除します。よろしいですか？')" />
   <asp:Button ID="集N削除" runat="server" Text="集N削除" OnClientClick="return confirm('別表集Nの行をすべて削除します。よろしいですか？')" />
   <asp:Button ID="集U削除" runat="server" Text="集U削除" OnClientClick="return confirm('別表集Uの行をすべて削除します。よろしいですか？')" />

@@ -151,6 +151,81 @@ Partial Public Class TSMENU
     Protected WithEvents 集U集計02 As Global.System.Web.UI.WebControls.Button
 
     '''<summary>
+    '''集V印刷11 コントロール。
+    '''</summary>
+    Protected WithEvents 集V印刷11 As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''集V印刷12 コントロール。
+    '''</summary>
+    Protected WithEvents 集V印刷12 As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''集V印刷21 コントロール。
+    '''</summary>
+    Protected WithEvents 集V印刷21 As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''集V印刷22 コントロール。
+    '''</summary>
+    Protected WithEvents 集V印刷22 As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''集V印刷31 コントロール。
+    '''</summary>
+    Protected WithEvents 集V印刷31 As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''集V印刷32 コントロール。
+    '''</summary>
+    Protected WithEvents 集V印刷32 As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''集N印刷11 コントロール。
+    '''</summary>
+    Protected WithEvents 集N印刷11 As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''集N印刷12 コントロール。
+    '''</summary>
+    Protected WithEvents 集N印刷12 As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''集N印刷21 コントロール。
+    '''</summary>
+    Protected WithEvents 集N印刷21 As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''集N印刷22 コントロール。
+    '''</summary>
+    Protected WithEvents 集N印刷22 As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''集N印刷31 コントロール。
+    '''</summary>
+    Protected WithEvents 集N印刷31 As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''集N印刷32 コントロール。
+    '''</summary>
+    Protected WithEvents 集N印刷32 As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''集U印刷 コントロール。
+    '''</summary>
+    Protected WithEvents 集U印刷 As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''集U印刷01 コントロール。
+    '''</summary>
+    Protected WithEvents 集U印刷01 As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''集U印刷02 コントロール。
+    '''</summary>
+    Protected WithEvents 集U印刷02 As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
     '''集V削除 コントロール。
     '''</summary>
     Protected WithEvents 集V削除 As Global.System.Web.UI.WebControls.Button

@@ -136,8 +136,21 @@ Public Class TSMENU
 
     End Sub
 
+    ''' <summary>
+    ''' 押されたボタンの名の印刷（集V印刷11.aspx など）を別窓に開きます。印刷は集計がセッションの Param に残した期間と区分で行を選びます。
+    ''' </summary>
+    Protected Sub 印刷_Click(sender As Object, e As EventArgs) Handles 集V印刷11.Click, 集V印刷12.Click, 集V印刷21.Click, 集V印刷22.Click,
+            集V印刷31.Click, 集V印刷32.Click, 集N印刷11.Click, 集N印刷12.Click, 集N印刷21.Click, 集N印刷22.Click, 集N印刷31.Click, 集N印刷32.Click,
+            集U印刷.Click, 集U印刷01.Click, 集U印刷02.Click
+        Window_Open(CType(sender, Button).ID & ".aspx", CType(sender, Button).ID)
+    End Sub
+
     Protected Sub 戻る_Click(sender As Object, e As EventArgs) Handles 戻る.Click
         Response.Redirect("TMENU.aspx", False)
+    End Sub
+
+    Private Sub Window_Open(ByVal pName As String, Optional ByVal pTitle As String = "印刷画面")
+        ScriptManager.RegisterStartupScript(Me, Me.GetType(), "", String.Format("window.open('{0}','{1}','{2}');", pName, pTitle, "scrollbars=yes,left=0,top=0,resizable=yes,width=900,height=750"), True)
     End Sub
 
     Private Sub JMsgBox(ByVal pMsg1 As String, ByVal pMsg2 As String)
