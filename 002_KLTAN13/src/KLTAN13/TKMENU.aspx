@@ -38,15 +38,15 @@
       <asp:Label ID="印刷日時" runat="server" />
       <asp:TextBox ID="開始月" runat="server" />
       <asp:TextBox ID="終了月" runat="server" />
-      <asp:RadioButton ID="処理1" runat="server" GroupName="処理区分" AutoPostBack="true" />
-      <asp:RadioButton ID="処理2" runat="server" GroupName="処理区分" AutoPostBack="true" />
-      <asp:RadioButton ID="処理3" runat="server" GroupName="処理区分" AutoPostBack="true" />
-      <asp:RadioButton ID="処理4" runat="server" GroupName="処理区分" AutoPostBack="true" />
-      <asp:RadioButton ID="被保1" runat="server" GroupName="被保" AutoPostBack="true" />
-      <asp:RadioButton ID="被保2" runat="server" GroupName="被保" AutoPostBack="true" />
-      <asp:RadioButton ID="被保3" runat="server" GroupName="被保" AutoPostBack="true" />
-      <asp:RadioButton ID="被保4" runat="server" GroupName="被保" AutoPostBack="true" />
-      <asp:RadioButton ID="被保5" runat="server" GroupName="被保" AutoPostBack="true" />
+      <asp:RadioButton ID="処理1" runat="server" Text="入力" GroupName="処理区分" AutoPostBack="true" />
+      <asp:RadioButton ID="処理2" runat="server" Text="更新" GroupName="処理区分" AutoPostBack="true" />
+      <asp:RadioButton ID="処理3" runat="server" Text="印刷" GroupName="処理区分" AutoPostBack="true" />
+      <asp:RadioButton ID="処理4" runat="server" Text="ＣＳＶ出力" GroupName="処理区分" AutoPostBack="true" />
+      <asp:RadioButton ID="被保1" runat="server" Text="全体" GroupName="被保" AutoPostBack="true" />
+      <asp:RadioButton ID="被保2" runat="server" Text="前期高齢者分" GroupName="被保" AutoPostBack="true" />
+      <asp:RadioButton ID="被保3" runat="server" Text="70歳以上一般分" GroupName="被保" AutoPostBack="true" />
+      <asp:RadioButton ID="被保4" runat="server" Text="70歳以上現役並み所得者分" GroupName="被保" AutoPostBack="true" />
+      <asp:RadioButton ID="被保5" runat="server" Text="未就学児分" GroupName="被保" AutoPostBack="true" />
       <asp:TextBox ID="状況1" runat="server" />
       <asp:TextBox ID="状況2" runat="server" />
       <asp:TextBox ID="状況3" runat="server" />
@@ -112,36 +112,36 @@
       <asp:Label ID="有無N88" runat="server" />
       <asp:Label ID="有無N89A" runat="server" />
       <asp:Label ID="有無N89N" runat="server" />
-      <asp:CheckBox ID="SEL_001" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_002" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_003" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_004" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_005" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_006" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_007" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_008" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_009" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_010" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_011" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_012" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_013" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_027" runat="server" />
-      <asp:CheckBox ID="SEL_028" runat="server" />
-      <asp:CheckBox ID="SEL_014" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_015" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_016" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_017" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_018" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_019" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_020" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_021" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_022" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_023" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_024" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_025" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_026" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_029" runat="server" />
-      <asp:CheckBox ID="SEL_030" runat="server" />
+      <asp:CheckBox ID="SEL_001" runat="server" Text="Ｖ表No.1" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_002" runat="server" Text="Ｖ表No.1" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_003" runat="server" Text="Ｖ表No.1" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_004" runat="server" Text="Ｖ表No.1" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_005" runat="server" Text="Ｖ表No.2" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_006" runat="server" Text="Ｖ表No.2" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_007" runat="server" Text="Ｖ表No.2" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_008" runat="server" Text="Ｖ表No.3" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_009" runat="server" Text="Ｖ表No.3" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_010" runat="server" Text="Ｖ表No.3" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_011" runat="server" Text="Ｖ表No.3" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_012" runat="server" Text="Ｖ表No.4" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_013" runat="server" Text="Ｖ表No.4" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_027" runat="server" Text="Ｖ表No.4" />
+      <asp:CheckBox ID="SEL_028" runat="server" Text="Ｖ表No.4" />
+      <asp:CheckBox ID="SEL_014" runat="server" Text="Ｎ表No.1" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_015" runat="server" Text="Ｎ表No.1" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_016" runat="server" Text="Ｎ表No.1" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_017" runat="server" Text="Ｎ表No.1" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_018" runat="server" Text="Ｎ表No.2" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_019" runat="server" Text="Ｎ表No.2" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_020" runat="server" Text="Ｎ表No.2" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_021" runat="server" Text="Ｎ表No.2" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_022" runat="server" Text="Ｎ表No.3" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_023" runat="server" Text="Ｎ表No.3" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_024" runat="server" Text="Ｎ表No.3" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_025" runat="server" Text="Ｎ表No.3" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_026" runat="server" Text="Ｎ表No.4" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_029" runat="server" Text="Ｎ表No.4" />
+      <asp:CheckBox ID="SEL_030" runat="server" Text="Ｎ表No.4" />
       <asp:Button ID="一括処理" runat="server" Text="一括処理" />
     </ContentTemplate>
   </asp:UpdatePanel>
