@@ -45,17 +45,17 @@
       <asp:Label ID="印刷日時" runat="server" />
       <asp:TextBox ID="開始月" runat="server" />
       <asp:TextBox ID="終了月" runat="server" />
-      <asp:RadioButton ID="処理1" runat="server" GroupName="処理区分" AutoPostBack="true" />
-      <asp:RadioButton ID="処理2" runat="server" GroupName="処理区分" AutoPostBack="true" />
-      <asp:RadioButton ID="処理3" runat="server" GroupName="処理区分" AutoPostBack="true" />
-      <asp:RadioButton ID="処理4" runat="server" GroupName="処理区分" AutoPostBack="true" />
-      <asp:RadioButton ID="処理5" runat="server" GroupName="処理区分" AutoPostBack="true" />
-      <asp:RadioButton ID="被保1" runat="server" GroupName="被保" AutoPostBack="true" />
-      <asp:RadioButton ID="被保2" runat="server" GroupName="被保" AutoPostBack="true" />
-      <asp:RadioButton ID="被保3" runat="server" GroupName="被保" AutoPostBack="true" />
-      <asp:RadioButton ID="被保4" runat="server" GroupName="被保" AutoPostBack="true" />
-      <asp:RadioButton ID="被保5" runat="server" GroupName="被保" AutoPostBack="true" />
-      <asp:RadioButton ID="被保6" runat="server" GroupName="被保" AutoPostBack="true" />
+      <asp:RadioButton ID="処理1" runat="server" Text="新入力" GroupName="処理区分" AutoPostBack="true" />
+      <asp:RadioButton ID="処理2" runat="server" Text="訂正" GroupName="処理区分" AutoPostBack="true" />
+      <asp:RadioButton ID="処理3" runat="server" Text="点検" GroupName="処理区分" AutoPostBack="true" />
+      <asp:RadioButton ID="処理4" runat="server" Text="印刷" GroupName="処理区分" AutoPostBack="true" />
+      <asp:RadioButton ID="処理5" runat="server" Text="ＣＳＶ出力" GroupName="処理区分" AutoPostBack="true" />
+      <asp:RadioButton ID="被保1" runat="server" Text="全体" GroupName="被保" AutoPostBack="true" />
+      <asp:RadioButton ID="被保2" runat="server" Text="一般分" GroupName="被保" AutoPostBack="true" />
+      <asp:RadioButton ID="被保3" runat="server" Text="前期高齢者分" GroupName="被保" AutoPostBack="true" />
+      <asp:RadioButton ID="被保4" runat="server" Text="70歳以上一般分" GroupName="被保" AutoPostBack="true" />
+      <asp:RadioButton ID="被保5" runat="server" Text="70歳以上現役並み所得者分" GroupName="被保" AutoPostBack="true" />
+      <asp:RadioButton ID="被保6" runat="server" Text="未就学児分" GroupName="被保" AutoPostBack="true" />
       <asp:TextBox ID="状況1" runat="server" />
       <asp:TextBox ID="状況2" runat="server" />
       <asp:TextBox ID="状況3" runat="server" />
@@ -131,40 +131,40 @@
       <asp:Label ID="有無FK6" runat="server" />
       <asp:Label ID="有無FK7" runat="server" />
       <asp:Label ID="有無FK8" runat="server" />
-      <asp:CheckBox ID="SEL_001" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_002" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_003" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_004" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_005" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_006" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_007" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_008" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_009" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_010" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_011" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_012" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_013" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_014" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_015" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_016" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_017" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_018" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_019" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_020" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_021" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_022" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_023" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_024" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_025" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_026" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_027" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_028" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_029" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_030" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_031" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_032" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_033" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_034" runat="server" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_001" runat="server" Text="別表Ｖ表（前年）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_002" runat="server" Text="別表Ｖ表" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_003" runat="server" Text="別表Ｎ表" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_004" runat="server" Text="別表Ｕ表" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_005" runat="server" Text="入所老人（前年）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_006" runat="server" Text="入所老人" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_007" runat="server" Text="経理別表一般（前年）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_008" runat="server" Text="経理別表退職（前年）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_009" runat="server" Text="経理別表一般" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_010" runat="server" Text="経理別表退職" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_011" runat="server" Text="Ｃ表（１）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_012" runat="server" Text="Ｃ表（１）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_013" runat="server" Text="Ｃ表（１）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_014" runat="server" Text="Ｃ表（１）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_015" runat="server" Text="Ｃ表（２）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_016" runat="server" Text="Ｃ表（２）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_017" runat="server" Text="Ｃ表（２）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_018" runat="server" Text="Ｃ表（２）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_019" runat="server" Text="Ｆ表本人（１）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_020" runat="server" Text="Ｆ表本人（１）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_021" runat="server" Text="Ｆ表本人（１）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_022" runat="server" Text="Ｆ表本人（１）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_023" runat="server" Text="Ｆ表本人（２）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_024" runat="server" Text="Ｆ表本人（２）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_025" runat="server" Text="Ｆ表本人（２）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_026" runat="server" Text="Ｆ表本人（２）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_027" runat="server" Text="Ｆ表家族（１）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_028" runat="server" Text="Ｆ表家族（１）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_029" runat="server" Text="Ｆ表家族（１）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_030" runat="server" Text="Ｆ表家族（１）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_031" runat="server" Text="Ｆ表家族（２）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_032" runat="server" Text="Ｆ表家族（２）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_033" runat="server" Text="Ｆ表家族（２）" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_034" runat="server" Text="Ｆ表家族（２）" AutoPostBack="true" />
       <asp:Button ID="一括処理" runat="server" Text="一括処理" />
     </ContentTemplate>
   </asp:UpdatePanel>
