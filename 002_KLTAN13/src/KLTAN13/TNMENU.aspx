@@ -32,15 +32,15 @@
       <asp:TextBox ID="HNM" runat="server" />
       <asp:Label ID="ﾁｪｯｸ日時" runat="server" />
       <asp:Label ID="印刷日時" runat="server" />
-      <asp:RadioButton ID="処理1" runat="server" GroupName="処理区分" AutoPostBack="true" />
-      <asp:RadioButton ID="処理2" runat="server" GroupName="処理区分" AutoPostBack="true" />
-      <asp:RadioButton ID="処理3" runat="server" GroupName="処理区分" AutoPostBack="true" />
-      <asp:RadioButton ID="処理4" runat="server" GroupName="処理区分" AutoPostBack="true" />
-      <asp:RadioButton ID="被保1" runat="server" GroupName="被保" AutoPostBack="true" />
-      <asp:RadioButton ID="被保2" runat="server" GroupName="被保" AutoPostBack="true" />
-      <asp:RadioButton ID="被保3" runat="server" GroupName="被保" AutoPostBack="true" />
-      <asp:RadioButton ID="被保4" runat="server" GroupName="被保" AutoPostBack="true" />
-      <asp:RadioButton ID="被保5" runat="server" GroupName="被保" AutoPostBack="true" />
+      <asp:RadioButton ID="処理1" runat="server" Text="集計" GroupName="処理区分" AutoPostBack="true" />
+      <asp:RadioButton ID="処理2" runat="server" Text="入力" GroupName="処理区分" AutoPostBack="true" />
+      <asp:RadioButton ID="処理3" runat="server" Text="チェック" GroupName="処理区分" AutoPostBack="true" />
+      <asp:RadioButton ID="処理4" runat="server" Text="印刷" GroupName="処理区分" AutoPostBack="true" />
+      <asp:RadioButton ID="被保1" runat="server" Text="全体" GroupName="被保" AutoPostBack="true" />
+      <asp:RadioButton ID="被保2" runat="server" Text="前期高齢者分" GroupName="被保" AutoPostBack="true" />
+      <asp:RadioButton ID="被保3" runat="server" Text="70歳以上一般分" GroupName="被保" AutoPostBack="true" />
+      <asp:RadioButton ID="被保4" runat="server" Text="70歳以上現役並み所得者分" GroupName="被保" AutoPostBack="true" />
+      <asp:RadioButton ID="被保5" runat="server" Text="未就学児分" GroupName="被保" AutoPostBack="true" />
       <asp:TextBox ID="状況1" runat="server" />
       <asp:TextBox ID="状況2" runat="server" />
       <asp:TextBox ID="状況3" runat="server" />
@@ -60,11 +60,11 @@
       <asp:Label ID="有無U" runat="server" />
       <asp:Label ID="有無W" runat="server" />
       <asp:Label ID="有無M" runat="server" />
-      <asp:CheckBox ID="SEL_001" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_002" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_003" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_004" runat="server" AutoPostBack="true" />
-      <asp:CheckBox ID="SEL_005" runat="server" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_001" runat="server" Text="別表Ｖ表" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_002" runat="server" Text="別表Ｎ表" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_003" runat="server" Text="別表Ｕ表" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_004" runat="server" Text="入所老人" AutoPostBack="true" />
+      <asp:CheckBox ID="SEL_005" runat="server" Text="別表Ｍ表" AutoPostBack="true" />
       <asp:Button ID="一括処理" runat="server" Text="一括処理" />
     </ContentTemplate>
   </asp:UpdatePanel>
