@@ -20,30 +20,30 @@
   <asp:Label ID="Label2" runat="server" />
   <asp:Label ID="Label6" runat="server" />
   <asp:Label ID="Label11" runat="server" />
-  <asp:RadioButton ID="処理1" runat="server" GroupName="処理" AutoPostBack="true" />
-  <asp:RadioButton ID="処理2" runat="server" GroupName="処理" AutoPostBack="true" />
-  <asp:RadioButton ID="処理3" runat="server" GroupName="処理" AutoPostBack="true" />
-  <asp:CheckBox ID="CHK101" runat="server" AutoPostBack="true" />
-  <asp:CheckBox ID="CHK102" runat="server" AutoPostBack="true" />
-  <asp:CheckBox ID="CHK103" runat="server" AutoPostBack="true" />
-  <asp:CheckBox ID="CHK104" runat="server" AutoPostBack="true" />
-  <asp:CheckBox ID="CHK105" runat="server" AutoPostBack="true" />
-  <asp:CheckBox ID="CHK106" runat="server" AutoPostBack="true" />
-  <asp:CheckBox ID="CHK107" runat="server" AutoPostBack="true" />
-  <asp:CheckBox ID="CHK108" runat="server" AutoPostBack="true" />
-  <asp:CheckBox ID="CHK201" runat="server" AutoPostBack="true" />
-  <asp:CheckBox ID="CHK202" runat="server" AutoPostBack="true" />
-  <asp:CheckBox ID="CHK203" runat="server" AutoPostBack="true" />
-  <asp:CheckBox ID="CHK204" runat="server" AutoPostBack="true" />
-  <asp:CheckBox ID="CHK205" runat="server" AutoPostBack="true" />
-  <asp:CheckBox ID="CHK206" runat="server" AutoPostBack="true" />
-  <asp:CheckBox ID="CHK207" runat="server" AutoPostBack="true" />
-  <asp:CheckBox ID="CHK208" runat="server" AutoPostBack="true" />
-  <asp:CheckBox ID="CHK301" runat="server" AutoPostBack="true" />
-  <asp:CheckBox ID="CHK302" runat="server" AutoPostBack="true" />
-  <asp:CheckBox ID="CHK303" runat="server" AutoPostBack="true" />
-  <asp:CheckBox ID="CHK304" runat="server" AutoPostBack="true" />
-  <asp:CheckBox ID="CHK305" runat="server" AutoPostBack="true" />
+  <asp:RadioButton ID="処理1" runat="server" Text="地単月報基礎" GroupName="処理" AutoPostBack="true" />
+  <asp:RadioButton ID="処理2" runat="server" Text="地単月報" GroupName="処理" AutoPostBack="true" />
+  <asp:RadioButton ID="処理3" runat="server" Text="地単年報" GroupName="処理" AutoPostBack="true" />
+  <asp:CheckBox ID="CHK101" runat="server" Text="Ｖ表No.1" AutoPostBack="true" />
+  <asp:CheckBox ID="CHK102" runat="server" Text="Ｖ表No.2" AutoPostBack="true" />
+  <asp:CheckBox ID="CHK103" runat="server" Text="Ｖ表No.3" AutoPostBack="true" />
+  <asp:CheckBox ID="CHK104" runat="server" Text="Ｖ表No.4" AutoPostBack="true" />
+  <asp:CheckBox ID="CHK105" runat="server" Text="Ｎ表No.1" AutoPostBack="true" />
+  <asp:CheckBox ID="CHK106" runat="server" Text="Ｎ表No.2" AutoPostBack="true" />
+  <asp:CheckBox ID="CHK107" runat="server" Text="Ｎ表No.3" AutoPostBack="true" />
+  <asp:CheckBox ID="CHK108" runat="server" Text="Ｎ表No.4" AutoPostBack="true" />
+  <asp:CheckBox ID="CHK201" runat="server" Text="別表Ｖ表" AutoPostBack="true" />
+  <asp:CheckBox ID="CHK202" runat="server" Text="別表Ｎ表" AutoPostBack="true" />
+  <asp:CheckBox ID="CHK203" runat="server" Text="別表Ｕ表" AutoPostBack="true" />
+  <asp:CheckBox ID="CHK204" runat="server" Text="入所老人" AutoPostBack="true" />
+  <asp:CheckBox ID="CHK205" runat="server" Text="経理別表" AutoPostBack="true" />
+  <asp:CheckBox ID="CHK206" runat="server" Text="Ｃ表" AutoPostBack="true" />
+  <asp:CheckBox ID="CHK207" runat="server" Text="Ｆ表本人" AutoPostBack="true" />
+  <asp:CheckBox ID="CHK208" runat="server" Text="Ｆ表家族" AutoPostBack="true" />
+  <asp:CheckBox ID="CHK301" runat="server" Text="別表Ｖ表" AutoPostBack="true" />
+  <asp:CheckBox ID="CHK302" runat="server" Text="別表Ｎ表" AutoPostBack="true" />
+  <asp:CheckBox ID="CHK303" runat="server" Text="別表Ｕ表" AutoPostBack="true" />
+  <asp:CheckBox ID="CHK304" runat="server" Text="入所老人" AutoPostBack="true" />
+  <asp:CheckBox ID="CHK305" runat="server" Text="別表Ｍ表" AutoPostBack="true" />
   <asp:Label ID="Label25" runat="server" />
   <asp:Label ID="Label26" runat="server" />
   <asp:TextBox ID="SYM" runat="server" />
