@@ -1,0 +1,1 @@
+<%@ Application Language="C#" Inherits="KLTAN13.Global_asax" %>
