@@ -79,12 +79,12 @@ Public Class TanClass
     '   東単状況Ｆ完了（県への報告。完了F は ＦＤF を引き継ぎます）
     '----------------------------------------------------------------------------------------
     Public Function TTS完2(ByVal gSTUKI As Date, ByVal gETUKI As Date, ByVal gTCD As Integer, ByVal gHCD As Integer) As Boolean
-        Return 状況完("TTS完2", "UPDATE 東単状況F SET 完了F = ＦＤF WHERE TUKI BETWEEN ? AND ? AND TCD = ? AND HCD = ? AND DIV = 2",
+        Return 状況更新("TTS完2", "UPDATE 東単状況F SET 完了F = ＦＤF WHERE TUKI BETWEEN ? AND ? AND TCD = ? AND HCD = ? AND DIV = 2",
                       New Object() {gSTUKI, gETUKI, gTCD, gHCD})
     End Function
 
     Public Function TNS完2(ByVal gNENDO As Date, ByVal gTCD As Integer, ByVal gHCD As Integer) As Boolean
-        Return 状況完("TNS完2", "UPDATE 東単状況F SET 完了F = ＦＤF WHERE NENDO = ? AND TCD = ? AND HCD = ? AND DIV = 3",
+        Return 状況更新("TNS完2", "UPDATE 東単状況F SET 完了F = ＦＤF WHERE NENDO = ? AND TCD = ? AND HCD = ? AND DIV = 3",
                       New Object() {gNENDO, gTCD, gHCD})
     End Function
 
@@ -150,15 +150,7 @@ Public Class TanClass
                              ", 前処理F = 1, 画面F = 1, 印刷F = 0, 集計F = 0, ＦＤF = 0, 完了F = 0" &
                              ", ﾁｪｯｸ日付 = Null, ﾁｪｯｸ時間 = Null, 印刷日付 = Null, 印刷時間 = Null" &
                              " WHERE " & If(pDIV = 3, "NENDO", "TUKI") & " = ? AND TCD = ? AND HCD = ? AND DIV = ?"
-        Try
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
-            db.ExecuteSql5(wSql, New Object() {gFLG, gFLG, pDATE, gTCD, gHCD, pDIV})
-        Catch ex As Exception
-            Throw New Exception(pName & " " & ex.Message, ex)
-        Finally
-            db.Dispose()
-        End Try
-        Return True
+        Return 状況更新(pName, wSql, New Object() {gFLG, gFLG, pDATE, gTCD, gHCD, pDIV})
     End Function
 
     Private Function 状況印(ByVal pName As String, ByVal pDIV As Integer, ByVal pDATE As Date, ByVal gTCD As Integer, ByVal gHCD As Integer,
@@ -172,18 +164,10 @@ Public Class TanClass
         Else
             wSql &= " AND (SELECT SEL FROM 保険者マスタ WHERE TCD = t1.TCD AND HCD = t1.HCD) = 1"
         End If
-        Try
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
-            db.ExecuteSql5(wSql, wPrm.ToArray())
-        Catch ex As Exception
-            Throw New Exception(pName & " " & ex.Message, ex)
-        Finally
-            db.Dispose()
-        End Try
-        Return True
+        Return 状況更新(pName, wSql, wPrm.ToArray())
     End Function
 
-    Private Function 状況完(ByVal pName As String, ByVal pSql As String, ByVal pValues() As Object) As Boolean
+    Private Function 状況更新(ByVal pName As String, ByVal pSql As String, ByVal pValues() As Object) As Boolean
         Try
             db.Connect("kokuho", "kokuho", "kokuho", -1)
             db.ExecuteSql5(pSql, pValues)
