@@ -5,7 +5,7 @@ Imports KLTAN13
 ''' <summary>
 ''' 集計メニュー TSMENU：集V前（別表集Ｖの行を作る）と集V集計50（別表Ｖの月の行を期間で足して入れる）、
 ''' 集U前と集U集計01・02（別表Ｕを区分ごとに期間で足して別表集Ｕのその区分の行へ）をページのボタンで。
-''' 集計のあと TSMENU が別窓に開く集V印刷22 の PDF も。
+''' 集計の前に TSMENU の集V印刷22 を押して別窓に開く PDF（画面の期間と区分の行）も。
 ''' 行は TCD 99・HCD 961（見本データに無い保険者）に作り、終わりに消します。
 ''' </summary>
 Public Class TSMENUTests
@@ -97,22 +97,29 @@ Public Class TSMENUTests
     End Sub
 
     <Fact>
-    Public Sub 集V印刷22は種別の無いセッションで区分の行をPDFにする()
+    Public Sub 集V印刷22は集計の前に押しても画面の区分の行をPDFにする()
         Using db As New OdbcDbIf
             db.Connect("kokuho", "kokuho", "kokuho", -1)
             Try
                 db.ExecuteSql5("INSERT INTO 別表集V (TCD, HCD, DIV, 区分, V_1) VALUES (?, ?, 0, 1, 4321)", New Object() {TCD, HCD})
 
-                ' 集計のあと TSMENU が残す Param（期間と区分。g種別 はどこも入れない）
+                ' サインインが残す Param（期間も区分もまだ無い。g種別 はどこも入れない）で TSMENU を開き、区分 1 にして集V印刷22 を押す
                 Dim pm As New ClsCommon.Param_Struct
                 pm.guserid = "test-smenu"
                 pm.gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = TCD
                 pm.gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = HCD
                 pm.gﾈﾝｹﾞﾂ = #6/1/2024#
                 pm.gﾈﾝﾄﾞ = #1/1/2024#
-                pm.g年月1 = #5/1/2024#
-                pm.g年月2 = #6/1/2024#
-                pm.gikbn1 = 1
+                PageHarness.NewSession().Session("Param") = pm
+                Dim menu As TSMENU = PageHarness.NewPage(Of TSMENU)()
+                PageHarness.Invoke(menu, "Page_Load", menu, EventArgs.Empty)
+                CType(menu.FindControl("年月1"), TextBox).Text = "2024/05"
+                CType(menu.FindControl("区分"), TextBox).Text = "1"
+                PageHarness.Invoke(menu, "印刷_Click", menu.FindControl("集V印刷22"), EventArgs.Empty)
+                pm = HttpContext.Current.Session("Param")
+                Assert.Equal(#5/1/2024#, pm.g年月1)
+
+                ' 別窓の要求（同じセッション）
                 Dim ctx As HttpContext = PageHarness.NewSession("http://localhost/KLTAN13/集V印刷22.aspx")
                 ctx.Session("Param") = pm
                 Dim pdf As New IO.MemoryStream

@@ -5,7 +5,7 @@ Namespace KLTAN13
 ''' <summary>
 ''' 更新メニュー（TMENU の更新）：ClsSumm の一覧表の作成（事N作成・事V14作成 など、開始月から 12 か月分の行）と
 ''' 更新（事N301更新～事V417更新、別表Ｎ・別表Ｖの月の値を中区分の行へ）を一つずつボタンで実行します。
-''' 大区分・中区分・開始年月・区分は画面で入れ、中区分と区分はセッションの Param にも残します
+''' 大区分・中区分・開始年月・区分は画面で入れ、作成・更新や印刷のボタンで中区分と区分をセッションの Param にも入れます
 ''' （事V印刷4・事N印刷01 などの印刷が gikbn2・gikbn1 を読みます）。
 ''' </summary>
 Public Class TDMENU
@@ -73,24 +73,11 @@ Public Class TDMENU
         Dim 処理名 As String = CType(sender, Button).ID
         MSG1.Text = ""
 
-        If IsDate(年月1.Text & "/01") = False Then
-            JMsgBox("条件エラー", "開始年月が正しくありません。")
-            Exit Sub
-        End If
-        If IsNumeric(大区分.Text) = False Or IsNumeric(中区分.Text) = False Or IsNumeric(区分.Text) = False Then
-            JMsgBox("条件エラー", "大区分・中区分・区分が正しくありません。")
-            Exit Sub
-        End If
-
-        Dim s開始月 As String = CDate(年月1.Text & "/01").ToString("yyyy/MM/dd")
+        If 条件_Set() = False Then Exit Sub
+        Dim s開始月 As String = pm.g年月1.ToString("yyyy/MM/dd")
         Dim i大区分 As Integer = CInt(大区分.Text)
-        Dim i中区分 As Integer = CInt(中区分.Text)
-        Dim i区分 As Integer = CInt(区分.Text)
-
-        pm.g年月1 = CDate(s開始月)
-        pm.gikbn1 = i区分
-        pm.gikbn2 = i中区分
-        Session("Param") = pm
+        Dim i中区分 As Integer = pm.gikbn2
+        Dim i区分 As Integer = pm.gikbn1
 
         Dim sm As New ClsSumm
         Try
@@ -157,11 +144,32 @@ Public Class TDMENU
     End Sub
 
     ''' <summary>
-    ''' 押されたボタンの名の印刷（事V印刷4.aspx など）を別窓に開きます。印刷は更新がセッションの Param に残した中区分と区分で行を選びます。
+    ''' 押されたボタンの名の印刷（事V印刷4.aspx など）を別窓に開きます。印刷は、作成・更新と同じく画面の中区分と区分をセッションの Param に入れてから、それで行を選びます。
     ''' </summary>
     Protected Sub 印刷_Click(sender As Object, e As EventArgs) Handles 事V印刷4.Click, 事N印刷01.Click, 事N印刷減免.Click
+        If 条件_Set() = False Then Exit Sub
         Window_Open(CType(sender, Button).ID & ".aspx", CType(sender, Button).ID)
     End Sub
+
+    ''' <summary>
+    ''' 画面の開始年月（1 日）と大区分・中区分・区分を確かめ、セッションの Param（g年月1・gikbn1・gikbn2）に入れます。誤りは条件エラーを出して False を返します。
+    ''' </summary>
+    Private Function 条件_Set() As Boolean
+        If IsDate(年月1.Text & "/01") = False Then
+            JMsgBox("条件エラー", "開始年月が正しくありません。")
+            Return False
+        End If
+        If IsNumeric(大区分.Text) = False Or IsNumeric(中区分.Text) = False Or IsNumeric(区分.Text) = False Then
+            JMsgBox("条件エラー", "大区分・中区分・区分が正しくありません。")
+            Return False
+        End If
+
+        pm.g年月1 = CDate(年月1.Text & "/01")
+        pm.gikbn1 = CInt(区分.Text)
+        pm.gikbn2 = CInt(中区分.Text)
+        Session("Param") = pm
+        Return True
+    End Function
 
     Protected Sub 戻る_Click(sender As Object, e As EventArgs) Handles 戻る.Click
         Response.Redirect("TMENU.aspx", False)

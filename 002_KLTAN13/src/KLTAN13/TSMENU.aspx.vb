@@ -4,7 +4,7 @@ Imports System.Web.UI.WebControls
 Namespace KLTAN13
 ''' <summary>
 ''' 集計メニュー（TMENU の集計）：ClsSumm の集計（別表Ｖ・別表Ｎ・別表Ｕの月の行を期間で足して別表集Ｖ・集Ｎ・集Ｕへ）を
-''' 一つずつボタンで実行します。期間（開始年月・終了年月）と区分は画面で入れ、セッションの Param にも残します
+''' 一つずつボタンで実行します。期間（開始年月・終了年月）と区分は画面で入れ、集計や印刷のボタンでセッションの Param にも入れます
 ''' （集Ｖ印刷などの印刷が g年月1・g年月2・gikbn1 を読みます）。
 ''' </summary>
 Public Class TSMENU
@@ -69,27 +69,10 @@ Public Class TSMENU
         Dim 処理名 As String = CType(sender, Button).ID
         MSG1.Text = ""
 
-        If IsDate(年月1.Text & "/01") = False Or IsDate(年月2.Text & "/01") = False Then
-            JMsgBox("条件エラー", "処理年月が正しくありません。")
-            Exit Sub
-        End If
-        If CDate(年月1.Text & "/01") > CDate(年月2.Text & "/01") Then
-            JMsgBox("条件エラー", "処理年月の範囲に誤りがあります。")
-            Exit Sub
-        End If
-        If IsNumeric(区分.Text) = False Then
-            JMsgBox("条件エラー", "区分が正しくありません。")
-            Exit Sub
-        End If
-
-        Dim s開始月 As String = CDate(年月1.Text & "/01").ToString("yyyy/MM/dd")
-        Dim s終了月 As String = CDate(年月2.Text & "/01").ToString("yyyy/MM/dd")
-        Dim i区分 As Integer = CInt(区分.Text)
-
-        pm.g年月1 = CDate(s開始月)
-        pm.g年月2 = CDate(s終了月)
-        pm.gikbn1 = i区分
-        Session("Param") = pm
+        If 条件_Set() = False Then Exit Sub
+        Dim s開始月 As String = pm.g年月1.ToString("yyyy/MM/dd")
+        Dim s終了月 As String = pm.g年月2.ToString("yyyy/MM/dd")
+        Dim i区分 As Integer = pm.gikbn1
 
         Dim sm As New ClsSumm
         Try
@@ -137,13 +120,38 @@ Public Class TSMENU
     End Sub
 
     ''' <summary>
-    ''' 押されたボタンの名の印刷（集V印刷11.aspx など）を別窓に開きます。印刷は集計がセッションの Param に残した期間と区分で行を選びます。
+    ''' 押されたボタンの名の印刷（集V印刷11.aspx など）を別窓に開きます。印刷は、集計と同じく画面の期間と区分をセッションの Param に入れてから、それで行を選びます。
     ''' </summary>
     Protected Sub 印刷_Click(sender As Object, e As EventArgs) Handles 集V印刷11.Click, 集V印刷12.Click, 集V印刷21.Click, 集V印刷22.Click,
             集V印刷31.Click, 集V印刷32.Click, 集N印刷11.Click, 集N印刷12.Click, 集N印刷21.Click, 集N印刷22.Click, 集N印刷31.Click, 集N印刷32.Click,
             集U印刷.Click, 集U印刷01.Click, 集U印刷02.Click
+        If 条件_Set() = False Then Exit Sub
         Window_Open(CType(sender, Button).ID & ".aspx", CType(sender, Button).ID)
     End Sub
+
+    ''' <summary>
+    ''' 画面の期間（各月の 1 日）と区分を確かめ、セッションの Param（g年月1・g年月2・gikbn1）に入れます。誤りは条件エラーを出して False を返します。
+    ''' </summary>
+    Private Function 条件_Set() As Boolean
+        If IsDate(年月1.Text & "/01") = False Or IsDate(年月2.Text & "/01") = False Then
+            JMsgBox("条件エラー", "処理年月が正しくありません。")
+            Return False
+        End If
+        If CDate(年月1.Text & "/01") > CDate(年月2.Text & "/01") Then
+            JMsgBox("条件エラー", "処理年月の範囲に誤りがあります。")
+            Return False
+        End If
+        If IsNumeric(区分.Text) = False Then
+            JMsgBox("条件エラー", "区分が正しくありません。")
+            Return False
+        End If
+
+        pm.g年月1 = CDate(年月1.Text & "/01")
+        pm.g年月2 = CDate(年月2.Text & "/01")
+        pm.gikbn1 = CInt(区分.Text)
+        Session("Param") = pm
+        Return True
+    End Function
 
     Protected Sub 戻る_Click(sender As Object, e As EventArgs) Handles 戻る.Click
         Response.Redirect("TMENU.aspx", False)
