@@ -159,7 +159,7 @@ Module Module1
     procStartInfo.FileName = pExecPg
     procStartInfo.UseShellExecute = True
     ' With shell execute, "runas" asks for elevation. If the user declines, Start throws and the
-    ' result is 0, the same value returned when not waiting.
+    ' result is -1.
     procStartInfo.Verb = "runas"
     procStartInfo.Arguments = Para
     Try
@@ -170,7 +170,7 @@ Module Module1
         Process_Start1 = proc.ExitCode
       End If
     Catch ex As Exception
-      Process_Start1 = 0
+      Process_Start1 = -1
     Finally
       If Not proc Is Nothing Then
         proc.Refresh()
