@@ -108,19 +108,19 @@ Partial Public Class FPDCLASSnH30
 
             If dr.HasRows Then
 
-                Dim t_tuki2 As Date = New Date(0)
-
-                If Not IsDBNull(dr("tb1_TUKI")) Then
-                    t_tuki2 = CDate(dr("tb1_TUKI"))
-                End If
-
-                Dim t_nendo As Date = CDate(dr("tb1_NENDO"))
-
                 While dr.Read
+
+                    Dim t_tuki2 As Date = New Date(0)
+
+                    If Not IsDBNull(dr("tb1_TUKI")) Then
+                        t_tuki2 = CDate(dr("tb1_TUKI"))
+                    End If
+
+                    Dim t_nendo As Date = CDate(dr("tb1_NENDO"))
 
                     ' The insurer's OLDHCD, if any, replaces the current number in the record and
                     ' in keys4.
-                    Dim old_HCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim old_HCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " And " & "HCD=" & dr("tb1_HCD"))
 
                     ' An old code of "0" counts as none.
                     If old_HCD = "0" Then old_HCD = ""
