@@ -92,7 +92,7 @@ Partial Public Class FPDCLASSg
                     WNEND = rR("tb1_NENDO")
 
                     '保険者コード
-                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rR("tb1_HCD"))
+                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rR("tb1_TCD") & " and " & "HCD=" & rR("tb1_HCD"))
                     ' A result of "0" from the master counts as "no old code", so the current HCD
                     ' is used instead.
                     If wHCD = "0" Then wHCD = ""
