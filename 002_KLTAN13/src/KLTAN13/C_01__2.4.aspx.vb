@@ -236,11 +236,14 @@ Partial Public Class C_01画面2
                 dr.Read()
                 Call Gamen_Set(dr)
             End If
-            db.Disconnect()
-            dr.Dispose()
             Data_Set = True
         Catch ex As Exception
             Call JMsgBox("Data_Set", ex.Message)
+        Finally
+            db.Disconnect()
+            If Not dr Is Nothing Then
+                dr.Dispose()
+            End If
         End Try
     End Function
 
