@@ -147,8 +147,6 @@ Partial Public Class C_01画面2
 
             Call Data_Update(Cn)
 
-            戻るボタン.OnClientClick = ""
-
             Dim w_obj As New ClsKousing(Cn)
             w_obj.gﾈﾝﾄﾞ = gﾈﾝﾄﾞ
             w_obj.gﾈﾝｹﾞﾂ = gﾈﾝｹﾞﾂ
@@ -176,6 +174,7 @@ Partial Public Class C_01画面2
             ' Only after every step above has succeeded. Any exception before this line leads to a
             ' rollback.
             Cn.CommitTransaction()
+            戻るボタン.OnClientClick = ""
             JMsgBox("データ登録", "入力したデータを登録しました。")
 
             Me.戻るボタン.Focus()
@@ -286,10 +285,13 @@ Partial Public Class C_01画面2
                             "HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And " &
                             "DIV = " & LOG_DIV, "") = 0 Then
                 ' The connection is opened only when a delete is needed.
-                Cn.Connect("kokuho", "kokuho", "kokuho")
-                Cn.ExecuteSql5(DelSQL)
-                Cn.Disconnect()
-                Cn.Dispose()
+                Try
+                    Cn.Connect("kokuho", "kokuho", "kokuho")
+                    Cn.ExecuteSql5(DelSQL)
+                Finally
+                    Cn.Disconnect()
+                    Cn.Dispose()
+                End Try
             End If
             ' A cancel is logged whether or not the draft was deleted.
             Call cm.Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, Me.HNM.Text, "地単月報", LOG_SYORI & "（キャンセル）", "")
