@@ -104,8 +104,6 @@ Public Class C_01帳票2
             ' below absorbs so it is not shown as an error.
             Response.End()
 
-            '切断
-            odb.Disconnect()
             'メモリを開放する
             ds.Dispose()
             rds = Nothing
@@ -115,6 +113,9 @@ Public Class C_01帳票2
         Catch ex As Exception
             ' Any other failure is shown to the user as a browser alert rather than a PDF.
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            '切断
+            odb.Disconnect()
         End Try
 
     End Sub
@@ -298,7 +299,7 @@ Public Class C_01帳票2
         retStr = "<script language=javascript>"
         ' VB leaves \n as typed, so the browser reads it as a newline inside the JavaScript
         ' string.
-        retStr = retStr & "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        retStr = retStr & "alert('" & System.Web.HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & System.Web.HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         retStr = retStr & "</" & "script>"
 
         Response.Write(retStr)
