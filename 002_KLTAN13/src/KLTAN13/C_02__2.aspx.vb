@@ -97,7 +97,6 @@ Public Class C_02帳票2
             Response.End()
 
             '2021/3/31
-            cn.Disconnect()
             ds.Dispose()
             prj_Table = Nothing
 
@@ -105,6 +104,8 @@ Public Class C_02帳票2
             'なにもしない？
         Catch ex As Exception
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            cn.Disconnect()
         End Try
 
     End Sub
@@ -280,7 +281,7 @@ Public Class C_02帳票2
         Dim hstr As String
 
         hstr = "<script language=javascript>"
-        hstr = hstr & "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        hstr = hstr & "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         hstr = hstr & "</script>"
 
         Response.Write(hstr)
@@ -377,7 +378,6 @@ Public Class ERR印2
             Response.End()
 
             '2021/3/31
-            cn.Disconnect()
             ds.Dispose()
             prj_Table = Nothing
 
@@ -385,6 +385,8 @@ Public Class ERR印2
             'なにもしない？
         Catch ex As Exception
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            cn.Disconnect()
         End Try
 
     End Sub
@@ -464,7 +466,7 @@ Public Class ERR印2
         Dim hstr As String
 
         hstr = "<script language=javascript>"
-        hstr = hstr & "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        hstr = hstr & "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         hstr = hstr & "</script>"
 
         Response.Write(hstr)
