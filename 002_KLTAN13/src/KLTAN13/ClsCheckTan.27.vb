@@ -225,7 +225,7 @@ Partial Public Class ClsCheckTan
                     End If
                     ERRCHK(18, OUTCNT) = "EV05013"                         '//エラーコード()
                     ERRCHK(82, OUTCNT) = Val(dr("tb1_V_15")).ToString("#,0")                     '//入院計 , tb1_V_15, 医科入院給付費, ② 一部負担金（入院）分　自己負担額,<=
-                    ERRCHK(146, OUTCNT) = Math.Truncate(Decimal.Parse((dr("tb1_V_14") - 値1_1) * 0.7 - dr("tb1_V_113") + 値2_1)).ToString("#,0")
+                    ERRCHK(146, OUTCNT) = Math.Truncate(Decimal.Parse((dr("tb1_V_14") - 値1_1) * 0.7 + 値2_1)).ToString("#,0")
                     ' 70% rule: the copayment must equal 70% of the part of the total not covered
                     ' by the 区分 2 and 3 rows, plus those rows' own copayment. Example:
                     ' V_14=1,000,000, summed total 200,000 and summed copayment 50,000 give
@@ -239,14 +239,14 @@ Partial Public Class ClsCheckTan
                     ERRCHK(19, OUTCNT) = "EV05014"                         '//エラーコード()
                     ERRCHK(83, OUTCNT) = Val(dr("tb1_V_26")).ToString("#,0")                     '//入院計 , tb1_V_15, 医科入院給付費, ③ 一部負担金（入院外）分　①当審査分,<=
                     ERRCHK(147, OUTCNT) = Math.Truncate(Decimal.Parse((dr("tb1_V_25") - 値3_1) * 0.7 + 値1_2)).ToString("#,0")
-                    If dr("tb1_V_26") = Math.Truncate(Decimal.Parse((dr("tb1_V_25") - 値3_1) * 0.7 - dr("tb1_V_115") + 値1_2)) Then
+                    If dr("tb1_V_26") = Math.Truncate(Decimal.Parse((dr("tb1_V_25") - 値3_1) * 0.7 + 値1_2)) Then
                         ERRCHK(211, OUTCNT) = "○"
                     Else
                         ERRCHK(211, OUTCNT) = "×"
                     End If
                     ERRCHK(20, OUTCNT) = "EV05015"                         '//エラーコード()
                     ERRCHK(84, OUTCNT) = Val(dr("tb1_V_37")).ToString("#,0")                     '//入院計 , tb1_V_15, 医科入院給付費, ④ 歯科一部負担金（入院外）分　①当審査分,<=
-                    ERRCHK(148, OUTCNT) = Math.Truncate(Decimal.Parse((dr("tb1_V_36") - 値2_2) * 0.7 - dr("tb1_V_117") + 値3_2)).ToString("#,0")
+                    ERRCHK(148, OUTCNT) = Math.Truncate(Decimal.Parse((dr("tb1_V_36") - 値2_2) * 0.7 + 値3_2)).ToString("#,0")
                     If dr("tb1_V_37") = Math.Truncate(Decimal.Parse((dr("tb1_V_36") - 値2_2) * 0.7 + 値3_2)) Then
                         ERRCHK(212, OUTCNT) = "○"
                     Else
