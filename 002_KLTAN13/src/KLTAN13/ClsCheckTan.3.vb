@@ -518,11 +518,6 @@ Partial Public Class ClsCheckTan
                     ERRCHK(184, OUTCNT) = ""
                     ERRCHK(248, OUTCNT) = ""
 
-                    ERRCHK(57, OUTCNT) = ""
-                    ERRCHK(121, OUTCNT) = ""
-                    ERRCHK(185, OUTCNT) = ""
-                    ERRCHK(249, OUTCNT) = ""
-
                     ' Checks resume here with the same layout, codes EN01053 to EN01158 in slots
                     ' 58 to 63.
                     ERRCHK(58, OUTCNT) = "EN01053"
