@@ -72,14 +72,12 @@ Public Class ClsCommon2
                 reValue = gengou + " " + wNen.ToString()
             End If
 
-            wDb.Disconnect()
-            rs.Dispose()
-
         Catch ex As Exception
             Throw New Exception("GetWareki " & ex.Message, ex)
 
         Finally
-
+            wDb.Disconnect()
+            If rs IsNot Nothing Then rs.Dispose()
         End Try
 
         Return reValue
@@ -121,14 +119,12 @@ Public Class ClsCommon2
                     wNen = gengou + " " + wNen.ToString()
                 End If
 
-                wDb.Disconnect()
-                rs.Dispose()
-
             Catch ex As Exception
                 Throw New Exception("GetWarekiR " & ex.Message, ex)
 
             Finally
-
+                wDb.Disconnect()
+                If rs IsNot Nothing Then rs.Dispose()
             End Try
 
             ' wNen starts empty, so a date with no matching era also returns the empty string.
@@ -166,14 +162,12 @@ Public Class ClsCommon2
                 reValue = wNen.ToString() + pDate.Substring(2)
             End If
 
-            wDb.Disconnect()
-            rs.Dispose()
-
         Catch ex As Exception
             Throw New Exception("GetSeireki " & ex.Message, ex)
 
         Finally
-
+            wDb.Disconnect()
+            If rs IsNot Nothing Then rs.Dispose()
         End Try
 
         Return reValue
@@ -200,14 +194,12 @@ Public Class ClsCommon2
                 reValue = CStr(rs("GENGO"))
             End If
 
-            wDb.Disconnect()
-            rs.Dispose()
-
         Catch ex As Exception
             Throw New Exception("GetGengou " & ex.Message, ex)
 
         Finally
-
+            wDb.Disconnect()
+            If rs IsNot Nothing Then rs.Dispose()
         End Try
 
         Return reValue
