@@ -226,10 +226,12 @@ Exit1:
 
             End If
 
-            myReader.Dispose()
-
         Catch ex As Exception
             Throw New Exception("Refer " & ex.Message, ex)
+        Finally
+            If myReader IsNot Nothing Then
+                myReader.Dispose()
+            End If
         End Try
 
     End Function
@@ -264,10 +266,13 @@ Exit1:
                 Refer2 = myReader(0)
 
             End If
-            myReader.Dispose()
 
         Catch ex As Exception
             Throw New Exception("Refer2 " & ex.Message, ex)
+        Finally
+            If myReader IsNot Nothing Then
+                myReader.Dispose()
+            End If
         End Try
 
     End Function
@@ -309,11 +314,13 @@ Exit1:
                 End If
             End If
 
-            myDB.Disconnect()
-            myReader.Dispose()
-
         Catch ex As Exception
             Throw New Exception("Refer3 " & ex.Message, ex)
+        Finally
+            If myReader IsNot Nothing Then
+                myReader.Dispose()
+            End If
+            myDB.Disconnect()
         End Try
 
     End Function
@@ -346,15 +353,21 @@ Exit1:
             If myReader.HasRows Then
 
                 myReader.Read()
-                Last = myReader(0)
+                If IsDBNull(myReader(0)) = False Then
+                    Last = myReader(0)
+                Else
+                    Last = 0
+                End If
 
             End If
 
-            myDB.Disconnect()
-            myReader.Dispose()
-
         Catch ex As Exception
             Throw New Exception("Refer3 " & ex.Message, ex)
+        Finally
+            If myReader IsNot Nothing Then
+                myReader.Dispose()
+            End If
+            myDB.Disconnect()
         End Try
 
     End Function
