@@ -193,10 +193,12 @@ Partial Public Class ClsKousin
                 End If
             End If
 
-            myReader.Dispose()
-
         Catch ex As Exception
             Throw New Exception("Refer " & ex.Message, ex)
+        Finally
+            If myReader IsNot Nothing Then
+                myReader.Dispose()
+            End If
         End Try
 
         Return retu
@@ -232,10 +234,12 @@ Partial Public Class ClsKousin
                 retu = myReader(0)
             End If
 
-            myReader.Dispose()
-
         Catch ex As Exception
             Throw New Exception("Refer2 " & ex.Message, ex)
+        Finally
+            If myReader IsNot Nothing Then
+                myReader.Dispose()
+            End If
         End Try
 
         Return retu
@@ -269,10 +273,12 @@ Partial Public Class ClsKousin
                 End If
             End If
 
-            myReader.Dispose()
-
         Catch ex As Exception
             Throw New Exception("Refer3 " & ex.Message, ex)
+        Finally
+            If myReader IsNot Nothing Then
+                myReader.Dispose()
+            End If
         End Try
 
         Return retu
@@ -281,7 +287,7 @@ Partial Public Class ClsKousin
 
     ''' <summary>
     ''' This uses its own connection object, which shadows the shared db field, and closes it before
-    ''' returning. MAX yields NULL when nothing matches, and that NULL cannot convert to Decimal.
+    ''' returning. MAX yields NULL when nothing matches, and that case yields 0.
     ''' </summary>
     Public Function Last(pTable As String, pItem As String, _
                              Optional pCond As String = "", _
@@ -305,14 +311,18 @@ Partial Public Class ClsKousin
 
             If myReader.HasRows = True Then
                 myReader.Read()
-                retu = myReader(0)
+                If IsDBNull(myReader(0)) = False Then
+                    retu = myReader(0)
+                End If
             End If
-
-            db.Disconnect()
-            myReader.Dispose()
 
         Catch ex As Exception
             Throw New Exception("Refer3 " & ex.Message, ex)
+        Finally
+            If myReader IsNot Nothing Then
+                myReader.Dispose()
+            End If
+            db.Disconnect()
         End Try
 
         Return retu
