@@ -306,7 +306,7 @@ Partial Public Class ClsKousing
             Throw New Exception("別N更新21 " & ex.Message, ex)
         Finally
             ' Releases the reader whether the loop completes or an update throws.
-            RdMX.Dispose()
+            If RdMX IsNot Nothing Then RdMX.Dispose()
         End Try
     End Function
 End Class
