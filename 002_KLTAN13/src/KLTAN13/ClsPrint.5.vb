@@ -159,6 +159,7 @@ Partial Public Class ClsPrint
         strSQL += ",tb4.NN1_113 as tb4_NN1_113"
         strSQL += ",tb4.NN1_114 as tb4_NN1_114"
         strSQL += ",tb4.NN1_115 as tb4_NN1_115"
+        strSQL += ",tb4.NN1_120 as tb4_NN1_120"
         strSQL += ",tb4.NN1_121 as tb4_NN1_121"
         strSQL += ",tb4.NN1_122 as tb4_NN1_122"
         strSQL += ",tb4.NN1_123 as tb4_NN1_123"
