@@ -116,21 +116,31 @@ Partial Public Class ClsPrint
                 ' Pages are appended in array order, and each input file is deleted once copied,
                 ' so the inputs are consumed.
                 Dim reader As New PdfReader(pPdf(i))
+                Try
 
-                For ii As Integer = 1 To reader.NumberOfPages
-                    Dim page As PdfImportedPage = pCopy.GetImportedPage(reader, ii)
-                    pCopy.AddPage(page)
-                Next
+                    For ii As Integer = 1 To reader.NumberOfPages
+                        Dim page As PdfImportedPage = pCopy.GetImportedPage(reader, ii)
+                        pCopy.AddPage(page)
+                    Next
 
-                If Not IsNothing(reader.AcroForm) Then
-                    pCopy.CopyAcroForm(reader)
+                    If Not IsNothing(reader.AcroForm) Then
+                        pCopy.CopyAcroForm(reader)
+                    End If
+
+                Finally
                     reader.Close()
                     reader = Nothing
-                End If
+                End Try
 
                 'ﾌｧｲﾙｷｬｯｼｭ 削除
                 IO.File.Delete(pPdf(i))
             Next
+
+            If IsNothing(pCopy) Then
+                gPdfFile = ""
+                gPdfFileUrl = ""
+                Return Pdf_Add
+            End If
 
             gPdfFile = PdfPath & "/" & PdfFile
             gPdfFileUrl = PdfUrl & "/" & PdfFile
@@ -181,10 +191,11 @@ Partial Public Class ClsPrint
 
             Dim newbytes As Byte() = localReport.Render("PDF")
             Dim PdfFile As String = "Pdf" & Me.gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("d3") & Date.Now.ToString("yyyyMMddhhmmssfff") & ".pdf"
-            Dim newStream As New FileStream(PdfPath & "/" & PdfFile, FileMode.Create)
-            newStream.Write(newbytes, 0, newbytes.Length)
-            newStream.Close()
-            newStream.Dispose()
+            Using newStream As New FileStream(PdfPath & "/" & PdfFile, FileMode.Create)
+                newStream.Write(newbytes, 0, newbytes.Length)
+                newStream.Close()
+                newStream.Dispose()
+            End Using
 
             gPdfFile = PdfPath & "/" & PdfFile
             gPdfFileUrl = PdfUrl & "/" & PdfFile
