@@ -31,6 +31,7 @@ Partial Public Class ClsSumm
         Dim sumV89 As Decimal '課税売上割合　I
         Dim sumV97A As Decimal '課税売上割合　J
         Dim sumV98A As Decimal '課税売上割合　K
+        Dim prevKey As String = Nothing
 
 
         ' Each column is aliased with a tb1_ or tb2_ prefix because both tables have columns with
@@ -154,7 +155,8 @@ Partial Public Class ClsSumm
                " tb2.TUKI between '" & DateAdd("m", -1, g開始月) & "' and '" & DateAdd("m", -1, g終了月) & "' and " & _
                " (to_char(tb2.TUKI,'MM') = '04' or to_char(tb2.TUKI,'MM') = '05') " & _
                " and  to_char(tb2.NENDO,'YYYY') <> to_char(tb2.TUKI,'YYYY') " & _
-               " and  tb1.区分 =  " & g区分
+               " and  tb1.区分 =  " & g区分 & _
+               " order by tb1.TCD, tb1.HCD, tb2.TUKI"
 
         Try
             '前期集V集計処理
@@ -162,6 +164,13 @@ Partial Public Class ClsSumm
             ' If no rows match, nothing is updated and the function still returns True.
             If r.HasRows = True Then
                 Do While r.Read
+                    Dim curKey As String = r("tb1_TCD").ToString & "," & r("tb1_HCD").ToString
+                    If curKey <> prevKey Then
+                        sumV1 = 0 : sumV12 = 0 : sumV23 = 0 : sumV34 = 0 : sumV45 = 0
+                        sumV61A = 0 : sumV300 = 0 : sumV56 = 0 : sumV67 = 0 : sumV51A = 0
+                        sumV56A = 0 : sumV89 = 0 : sumV97A = 0 : sumV98A = 0
+                        prevKey = curKey
+                    End If
                     ' The month is read from characters 5-6 of the TUKI text. This assumes a
                     ' rendering that starts with yyyy/MM. Any other layout skips every 05 row.
                     Select Case r("tb2_TUKI").ToString.Substring(5, 2)
