@@ -113,8 +113,8 @@ Partial Public Class ClsSumm
         Dim V_98A As Decimal
         Dim V_100A As Decimal
 
-        ' These are running totals of the detail columns. They are declared without initial
-        ' values, so they start at zero and are added to on every row the reader returns.
+        ' These are running totals of the detail columns. They start at zero, go back to zero
+        ' whenever the TCD and HCD pair changes, and are added to on every row the reader returns.
         Dim s_V_3 As Decimal
         Dim s_V_4 As Decimal
         Dim s_V_5 As Decimal
@@ -178,6 +178,7 @@ Partial Public Class ClsSumm
         Dim s_V_93 As Decimal
         Dim s_V_127 As Decimal
         Dim s_V_94 As Decimal
+        Dim 前キー As String = Nothing
 
         集V集計61 = False
         Dim strSQL As String
@@ -356,6 +357,7 @@ Partial Public Class ClsSumm
             " and " & " (to_char(tb2.TUKI,'MM') = '04' or to_char(tb2.TUKI,'MM') = '05') " &
             " and " & " to_char(tb2.NENDO,'YYYY') = to_char(tb2.TUKI,'YYYY') " &
             " and " & " tb1.区分 =  " & g区分
+        strSQL &= " order by tb1.TCD, tb1.HCD"
 
 
         Try
@@ -369,6 +371,18 @@ Partial Public Class ClsSumm
                     ' A NULL in any column read here or below makes the late-bound arithmetic
                     ' throw, which ends the run through the Catch. Both tables are therefore
                     ' expected to hold numbers in every selected column.
+                    Dim キー As String = dr1("tb1_TCD").ToString() & vbTab & dr1("tb1_HCD").ToString()
+                    If キー <> 前キー Then
+                        s_V_3 = 0 : s_V_4 = 0 : s_V_5 = 0 : s_V_111 = 0 : s_V_6 = 0 : s_V_14 = 0 : s_V_15 = 0 : s_V_16 = 0
+                        s_V_113 = 0 : s_V_17 = 0 : s_V_25 = 0 : s_V_26 = 0 : s_V_27 = 0 : s_V_115 = 0 : s_V_28 = 0 : s_V_36 = 0
+                        s_V_37 = 0 : s_V_38 = 0 : s_V_117 = 0 : s_V_39 = 0 : s_V_47 = 0 : s_V_48 = 0 : s_V_49 = 0 : s_V_119 = 0
+                        s_V_50 = 0 : s_V_62A = 0 : s_V_63A = 0 : s_V_64A = 0 : s_V_118A = 0 : s_V_65A = 0 : s_V_301 = 0 : s_V_302 = 0
+                        s_V_303 = 0 : s_V_304 = 0 : s_V_305 = 0 : s_V_58 = 0 : s_V_59 = 0 : s_V_60 = 0 : s_V_121 = 0 : s_V_61 = 0
+                        s_V_69 = 0 : s_V_70 = 0 : s_V_71 = 0 : s_V_123 = 0 : s_V_72 = 0 : s_V_52A = 0 : s_V_53A = 0 : s_V_54A = 0
+                        s_V_55A = 0 : s_V_57A = 0 : s_V_58A = 0 : s_V_59A = 0 : s_V_60A = 0 : s_V_91 = 0 : s_V_92 = 0 : s_V_93 = 0
+                        s_V_127 = 0 : s_V_94 = 0
+                        前キー = キー
+                    End If
                     s_V_3 += dr1("tb2_V_3")
                     s_V_4 += dr1("tb2_V_4")
                     s_V_5 += dr1("tb2_V_5")
