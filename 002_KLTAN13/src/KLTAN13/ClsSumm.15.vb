@@ -28,6 +28,7 @@ Partial Public Class ClsSumm
         Dim w仮受消費税額_１ As Decimal = 0
         Dim w課税売上高 As Decimal = 0
         Dim w地方消費税 As Decimal
+        Dim wKey As String = Nothing
 
         '開始月,終了月を1ヶ月前にする
         w開始月 = DateAdd("m", -1, g開始月)
@@ -153,7 +154,8 @@ Partial Public Class ClsSumm
                     " and " _
                     & " to_char(tb2.NENDO,'YYYY') <> to_char(tb2.TUKI,'YYYY') " &
                     " and " _
-                    & " tb1.区分 =  " & g区分
+                    & " tb1.区分 =  " & g区分 &
+                    " order by tb1.TCD, tb1.HCD"
 
         Try
             dr = db.ExecuteSql2(sql, -1)
@@ -161,6 +163,24 @@ Partial Public Class ClsSumm
             '内容を取り出し
             If dr.HasRows Then
                 While dr.Read
+                    Dim wCurKey As String = dr("tb1_TCD").ToString & vbTab & dr("tb1_HCD").ToString
+                    If wKey Is Nothing OrElse wCurKey <> wKey Then
+                        w仮払消費税等_１ = 0
+                        w仮払消費税等_３ = 0
+                        w仮払消費税等_４ = 0
+                        w仮払消費税等_５ = 0
+                        w仮払消費税等_７ = 0
+                        w仮払消費税等_９ = 0
+                        w仮払消費税等_１１ = 0
+                        w仮払消費税等_１２ = 0
+                        w仮払消費税等_１３ = 0
+                        w仮払消費税等_１４ = 0
+                        w仮払消費税等_１５ = 0
+                        w仮受消費税額_１ = 0
+                        w地方消費税 = 0
+                        w課税売上高 = 0
+                        wKey = wCurKey
+                    End If
                     ' This assumes TUKI's text form holds the month at characters 5-6, as in
                     ' "YYYY/MM/DD". A shorter string throws ArgumentOutOfRangeException.
                     If dr("tb2_TUKI").ToString.Substring(5, 2) = "05" Then
