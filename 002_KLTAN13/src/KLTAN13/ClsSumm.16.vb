@@ -487,7 +487,7 @@ Partial Public Class ClsSumm
             Throw New Exception("集V集計70 " & oExcept.Message, oExcept)
         Finally
             ' Runs on both success and failure, so the reader is released either way.
-            dr.Dispose()
+            If dr IsNot Nothing Then dr.Dispose()
         End Try
         Return Ret
 
