@@ -156,6 +156,7 @@ Partial Public Class ClsSumm
         mSQL = mSQL & " and  (to_char(tb2.TUKI,'MM') = '04' or to_char(tb2.TUKI,'MM') = '05') "
         mSQL = mSQL & " and  to_char(tb2.NENDO,'YYYY') <> to_char(tb2.TUKI,'YYYY') " ' 前年度のみ
         mSQL = mSQL & " and  tb1.区分 =  " & g区分
+        mSQL = mSQL & " order by tb1.TCD, tb1.HCD"
         Try
 
             l復期末H = db.ExecuteSql2(mSQL, -1)
@@ -170,6 +171,8 @@ Partial Public Class ClsSumm
                 Dim WK2_51A, WK2_52A, WK2_53A, WK2_54A, WK2_55A, WK2_56A, WK2_57A, WK2_58A, WK2_59A, WK2_60A, WK2_121A, WK2_122A, WK2_123A As Decimal
                 Dim WK2_124A, WK2_125A, WK2_126A, WK2_127A, WK2_128A, WK2_129A, WK2_130A, WK2_89, WK2_91, WK2_92, WK2_93, WK2_127, WK2_94, WK2_116A As Decimal
                 Dim WK2_97A, WK2_98A As Decimal
+                Dim 前キー As String = Nothing
+                Dim 今キー As String
 
 
                 Dim mUPDATE As String
@@ -179,9 +182,15 @@ Partial Public Class ClsSumm
                     ' relies on a "yyyy/MM/dd" style string, which yields "MM". With any other
                     ' layout no row is treated as May.
                     T月 = l復期末H.Item("tb2_TUKI").ToString.Substring(5, 2)
-                    ' The WK1 totals are declared outside the loop and keep growing across every
-                    ' row read. Most items add only May rows, while V_97A and V_98A add both April
-                    ' and May rows.
+                    ' The WK1 totals are declared outside the loop, start again at each new
+                    ' TCD/HCD pair and grow across the rows of that pair. Most items add only May
+                    ' rows, while V_97A and V_98A add both April and May rows.
+                    今キー = l復期末H.Item("tb1_TCD").ToString & "," & l復期末H.Item("tb1_HCD").ToString
+                    If 今キー <> 前キー Then
+                        WK1_1 = 0 : WK1_12 = 0 : WK1_23 = 0 : WK1_34 = 0 : WK1_45 = 0 : WK1_61A = 0 : WK1_300 = 0 : WK1_56 = 0
+                        WK1_67 = 0 : WK1_51A = 0 : WK1_56A = 0 : WK1_121A = 0 : WK1_126A = 0 : WK1_89 = 0 : WK1_97A = 0 : WK1_98A = 0
+                        前キー = 今キー
+                    End If
                     WK1_1 = If(T月 = "05", WK1_1 + l復期末H.Item("tb2_V_1"), WK1_1)
                     WK1_12 = If(T月 = "05", WK1_12 + l復期末H.Item("tb2_V_12"), WK1_12)
                     WK1_23 = If(T月 = "05", WK1_23 + l復期末H.Item("tb2_V_23"), WK1_23)
