@@ -94,11 +94,11 @@ Partial Public Class ClsSumm
 
             End If
 
-            hOdbcDataReader.Dispose()
-
         Catch ex As Exception
             Throw New Exception("Refer " & ex.Message, ex)
 
+        Finally
+            If hOdbcDataReader IsNot Nothing Then hOdbcDataReader.Dispose()
         End Try
 
     End Function
@@ -184,12 +184,13 @@ Partial Public Class ClsSumm
                 End If
 
             End If
-            myDb.Disconnect()
-            hOdbcDataReader.Dispose()
 
         Catch ex As Exception
             Throw New Exception("Refer3 " & ex.Message, ex)
 
+        Finally
+            If hOdbcDataReader IsNot Nothing Then hOdbcDataReader.Dispose()
+            myDb.Disconnect()
         End Try
 
     End Function
@@ -225,12 +226,13 @@ Partial Public Class ClsSumm
                     Last = hOdbcDataReader(0)
                 End If
             End If
-            myDb.Disconnect()
-            hOdbcDataReader.Dispose()
 
         Catch ex As Exception
             Throw New Exception("Refer3 " & ex.Message, ex)
 
+        Finally
+            If hOdbcDataReader IsNot Nothing Then hOdbcDataReader.Dispose()
+            myDb.Disconnect()
         End Try
 
     End Function
