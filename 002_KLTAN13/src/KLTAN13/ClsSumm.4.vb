@@ -234,7 +234,7 @@ Partial Public Class ClsSumm
         Catch ex As Exception
             Throw New Exception("事V401更新 " & ex.Message, ex)
         Finally
-            dr.Dispose()
+            If dr IsNot Nothing Then dr.Dispose()
         End Try
 
     End Function
@@ -327,7 +327,7 @@ Partial Public Class ClsSumm
         Catch ex As Exception
             Throw New Exception("事V402更新 " & ex.Message, ex)
         Finally
-            dr.Dispose()
+            If dr IsNot Nothing Then dr.Dispose()
         End Try
 
     End Function
@@ -420,7 +420,7 @@ Partial Public Class ClsSumm
         Catch ex As Exception
             Throw New Exception("事V403更新 " & ex.Message, ex)
         Finally
-            dr.Dispose()
+            If dr IsNot Nothing Then dr.Dispose()
         End Try
 
     End Function
