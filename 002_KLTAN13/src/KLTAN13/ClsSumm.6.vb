@@ -63,7 +63,7 @@ Partial Public Class ClsSumm
             Throw New Exception("事V412更新 " & ex.Message, ex)
         Finally
             ' Dispose runs only after every row's update has been issued.
-            w当R.Dispose()
+            If w当R IsNot Nothing Then w当R.Dispose()
         End Try
 
         Return (is成功)
@@ -118,7 +118,7 @@ Partial Public Class ClsSumm
         Catch ex As Exception
             Throw New Exception("事V413更新 " & ex.Message, ex)
         Finally
-            w当R.Dispose()
+            If w当R IsNot Nothing Then w当R.Dispose()
         End Try
 
         Return (is成功)
@@ -212,7 +212,7 @@ Partial Public Class ClsSumm
         Catch ex As Exception
             Throw New Exception("事V414更新 " & ex.Message, ex)
         Finally
-            w当R.Dispose()
+            If w当R IsNot Nothing Then w当R.Dispose()
         End Try
 
         Return (is成功)
@@ -297,7 +297,7 @@ Partial Public Class ClsSumm
         Catch ex As Exception
             Throw New Exception("事V416更新 " & ex.Message, ex)
         Finally
-            w当R.Dispose()
+            If w当R IsNot Nothing Then w当R.Dispose()
         End Try
 
         Return (is成功)
@@ -382,7 +382,7 @@ Partial Public Class ClsSumm
         Catch ex As Exception
             Throw New Exception("事V417更新 " & ex.Message, ex)
         Finally
-            w当R.Dispose()
+            If w当R IsNot Nothing Then w当R.Dispose()
         End Try
 
         Return (is成功)
