@@ -180,7 +180,7 @@ Partial Public Class ClsSumm
             ' inner exception.
             Throw New Exception("集N集計4 " & ex.Message, ex)
         Finally
-            rd.Dispose()
+            If rd IsNot Nothing Then rd.Dispose()
         End Try
     End Function
 #End Region
