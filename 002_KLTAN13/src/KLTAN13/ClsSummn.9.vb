@@ -83,6 +83,8 @@ Partial Public Class ClsSummn
             ' The method name is prefixed to the message and the original exception is kept as the
             ' inner exception.
             Throw New Exception("Refer " + ex.Message, ex)
+        Finally
+            If dbADR IsNot Nothing Then dbADR.Dispose()
         End Try
 
         Return aRes
@@ -112,7 +114,7 @@ Partial Public Class ClsSummn
             dbADR = db.ExecuteSql2(strSql)
             If dbADR.HasRows Then
                 dbADR.Read()
-                aRes = dbADR(0)
+                If IsDBNull(dbADR(0)) = False Then aRes = dbADR(0)
             End If
             dbADR.Dispose()
         Catch ex As Exception
@@ -155,10 +157,11 @@ Partial Public Class ClsSummn
                 End If
 
             End If
-            db2.Disconnect()
             dbADR.Dispose()
         Catch ex As Exception
             Throw New Exception("Refer3 " + ex.Message, ex)
+        Finally
+            db2.Disconnect()
         End Try
         Return aRes
     End Function
@@ -191,10 +194,11 @@ Partial Public Class ClsSummn
                     aRes = dbADR(0)
                 End If
             End If
-            db2.Disconnect()
             dbADR.Dispose()
         Catch ex As Exception
             Throw New Exception("Refer3 " + ex.Message, ex)
+        Finally
+            db2.Disconnect()
         End Try
         Return aRes
     End Function
