@@ -184,7 +184,8 @@ Partial Public Class FDGTMENU3
                     TS.TTS完2(FROM_p, TO_p, CInt(TTCD), CInt(HHCD))
                 Catch ex As Threading.ThreadAbortException
                 Catch ex As Exception
-
+                    MSG_STR.Value = "ダウンロードに失敗しました。" & ex.Message
+                    MSG_KBN.Value = "1"
                 End Try
             End If
         End If
