@@ -480,11 +480,11 @@ Partial Public Class FDGTMENU3
                     ' town code + 3-digit insurer code + start yyyyMM + ".lzh". For example, town
                     ' 07, insurer 012 and April 2023 give "dg07012202304.lzh", which is 17
                     ' characters.
-                    strTEMPFILENAME2 = "dg" & Integer.Parse(msTCD).ToString("00") & Integer.Parse(msY_CD).ToString("000") & Date.Parse(msF_DATE).ToString("yyyyMM") & ".lzh"
+                    strTEMPFILENAME2 = "dg" & Integer.Parse(msTCD).ToString("00") & Val(msY_CD).ToString("000") & Date.Parse(msF_DATE).ToString("yyyyMM") & ".lzh"
                 Else
                     ' For a range the end month is appended, which adds 6 characters and makes the
                     ' name 23 characters long. The upload check accepts exactly 17 or 23.
-                    strTEMPFILENAME2 = "dg" & Integer.Parse(msTCD).ToString("00") & Integer.Parse(msY_CD).ToString("000") & Date.Parse(msF_DATE).ToString("yyyyMM") & Date.Parse(msT_DATE).ToString("yyyyMM") & ".lzh"
+                    strTEMPFILENAME2 = "dg" & Integer.Parse(msTCD).ToString("00") & Val(msY_CD).ToString("000") & Date.Parse(msF_DATE).ToString("yyyyMM") & Date.Parse(msT_DATE).ToString("yyyyMM") & ".lzh"
                 End If
 
                 strDLFILENAME = strTEMPFILENAME2
@@ -517,6 +517,7 @@ Partial Public Class FDGTMENU3
                 objWaitGZ = System.Diagnostics.Process.Start(PGPATH & "/bin/LHA32.EXE", shlcmds & " " & shlcmds2 & " " & shlcmds3 & " " & shlcmds4)
                 objWaitGZ.WaitForExit()
                 shell1 = objWaitGZ.ExitCode
+                objWaitGZ.Dispose()
 
                 System.IO.File.Delete(strWORKPATH & "\" & strOUTPUTFILENAME.ToString & strTEMPFILENAME1)
                 System.IO.File.Delete(strWORKPATH & "\" & strOUTPUTFILENAME.ToString & "/DATA")
@@ -529,8 +530,10 @@ Partial Public Class FDGTMENU3
                 ' then points at this copy while DWNAME keeps the dg… name for the download.
                 strTEMPFILENAME1 = "/DATA_" & msTCD & msY_CD & "_" & System.DateTime.Now.ToString("yyyyMMdd") & "_" & System.DateTime.Now.ToString("HHmmss") & System.DateTime.Now.Millisecond.ToString("000")
 
-                System.IO.File.Copy(strWORKPATH & "\" & strOUTPUTFILENAME.ToString() & "/" & strTEMPFILENAME2, _
-                            strWORKPATH & "\" & strOUTPUTFILENAME.ToString() & "\" & strTEMPFILENAME1, True)
+                If shell1 = 0 Then
+                    System.IO.File.Copy(strWORKPATH & "\" & strOUTPUTFILENAME.ToString() & "/" & strTEMPFILENAME2, _
+                                strWORKPATH & "\" & strOUTPUTFILENAME.ToString() & "\" & strTEMPFILENAME1, True)
+                End If
 
                 System.IO.File.Delete(strWORKPATH & "\" & strOUTPUTFILENAME.ToString() & "\" & strTEMPFILENAME2)
 
