@@ -96,7 +96,7 @@ Partial Public Class FDGTMENU3
                     Dim comm03 = """" & zipfilepath & zipfilename & """"
                     Dim comm04 = """" & zipfilepath & """"
                     '
-                    Dim myPro As Process = Process.Start(System.Web.HttpContext.Current.Server.MapPath("./") + "/bin/LHA32.EXE", comm01 & " " & comm02 & " " & comm03 & " " & comm04)
+                    Using myPro As Process = Process.Start(System.Web.HttpContext.Current.Server.MapPath("./") + "/bin/LHA32.EXE", comm01 & " " & comm02 & " " & comm03 & " " & comm04)
                     '
                     myPro.WaitForExit()
                     ' A non-zero LHA exit code stops the run before any database work, so nothing
@@ -108,6 +108,7 @@ Partial Public Class FDGTMENU3
                         入力市町村 = False
                         Exit Function
                     End If
+                    End Using
                 End If
                 If fext.ToLower.Equals(".zip") Then
                     Dim ofn As String = zipfilepath & zipfilename
