@@ -17,7 +17,8 @@ Partial Public Class FDGTMENU3
         Dim pb As String = ""
         Dim pWK As String = ""
 
-        Dim sw As StreamWriter
+        Dim sw As StreamWriter = Nothing
+        Dim dbread As OdbcDataReader = Nothing
         Dim 介護 As Integer = 0
 
         Dim OpenTran As Boolean = False
@@ -68,8 +69,6 @@ Partial Public Class FDGTMENU3
 
             FD_DB.db.BeginTransaction() : OpenTran = True
 
-            Dim dbread As OdbcDataReader = Nothing
-
             dbsql = ""
 
             ' Rows are ordered by HCD and then TUKI, so archives are unpacked and appended in
@@ -80,6 +79,8 @@ Partial Public Class FDGTMENU3
             dbread = DirectCast(FD_DB.db.ExecuteSql2(dbsql), OdbcDataReader)
 
             If dbread.HasRows Then
+                Dim pEXTPATH As String = pWORKPATH & pWK & "_X"
+                Directory.CreateDirectory(pEXTPATH)
                 While dbread.Read
 
                     ' Files(0) is an empty placeholder until the first successful extraction, so
@@ -98,10 +99,10 @@ Partial Public Class FDGTMENU3
                     Dim t_Arg1 As String = """e"""
                     Dim t_Arg2 As String = """-a1 -r2 -jp0 -c1 -m1 -n1"""
                     Dim t_Arg3 As String = """" & pXMLPATH & "\" & dbread("圧縮ファイル") & """"
-                    Dim t_Arg4 As String = """" & pWORKPATH & """"
+                    Dim t_Arg4 As String = """" & pEXTPATH & """"
 
                     'LHAの実行
-                    Dim proc As Process = Process.Start(Web.HttpContext.Current.Server.MapPath("./") & "/bin/LHA32.EXE", t_Arg1 & " " & t_Arg2 & " " & t_Arg3 & " " & t_Arg4)
+                    Using proc As Process = Process.Start(Web.HttpContext.Current.Server.MapPath("./") & "/bin/LHA32.EXE", t_Arg1 & " " & t_Arg2 & " " & t_Arg3 & " " & t_Arg4)
                     'プロセス終了まで待機する
                     proc.WaitForExit()
 
@@ -116,22 +117,25 @@ Partial Public Class FDGTMENU3
                         ReDim Preserve Files(iX)
                         Files(iX) = dbread("圧縮ファイル")
 
-                        ' The unpacked content is read from a file named DATA in the work folder
+                        ' The unpacked content is read from a file named DATA in this run's extraction folder
                         ' and deleted right after copying, so the next archive's DATA is never
                         ' appended twice.
-                        If File.Exists(pWORKPATH & "/DATA") = True Then
-                            Dim sr As New StreamReader(pWORKPATH & "/DATA", enc)
+                        If File.Exists(pEXTPATH & "/DATA") = True Then
+                            Dim sr As New StreamReader(pEXTPATH & "/DATA", enc)
                             Dim tx As String = sr.ReadToEnd()
                             sr.Close()
-                            File.Delete(pWORKPATH & "/DATA")
+                            File.Delete(pEXTPATH & "/DATA")
                             'Write to the file.
                             sw.Write(tx)
                         End If
 
                     End If
+                    End Using
                 End While
 
+                dbread.Close()
                 sw.Close()
+                Directory.Delete(pEXTPATH, True)
 
             Else
                 ' No matching rows returns False before any load. The Finally block still closes
@@ -265,6 +269,8 @@ Partial Public Class FDGTMENU3
 
 
         Finally
+            If dbread IsNot Nothing Then dbread.Dispose()
+            If sw IsNot Nothing Then sw.Dispose()
             If DBOpen = True Then
                 FD_DB.Close()
             End If
@@ -842,6 +848,8 @@ Partial Public Class FDGTMENU3
 
         Catch ex As Exception
             Throw New Exception("Refer2 " & ex.Message, ex)
+        Finally
+            If dbRead IsNot Nothing Then dbRead.Dispose()
         End Try
 
     End Function
