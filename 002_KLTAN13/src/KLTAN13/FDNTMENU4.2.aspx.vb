@@ -434,6 +434,11 @@ Partial Public Class FDNTMENU4
         pm.p年報Ｅ２表 = 年報Ｅ２表.Checked
         pm.p年報Ｅ３表 = 年報Ｅ３表.Checked
         pm.p年報Ｆ表 = 年報Ｆ表.Checked
+        pm.p年報Ｖ表 = 年報Ｖ表.Checked
+        pm.p年報Ｎ表 = 年報Ｎ表.Checked
+        pm.p年報Ｕ表 = 年報Ｕ表.Checked
+        pm.p年報Ｗ表 = 年報Ｗ表.Checked
+        pm.p年報Ｍ表 = 年報Ｍ表.Checked
         pm.pNETREPORT = NETREPORT.Value
         pm.pNETWORK = NETWORK.Value
         pm.p出力先1 = 出力先1.Checked

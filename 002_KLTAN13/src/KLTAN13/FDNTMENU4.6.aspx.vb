@@ -54,6 +54,11 @@ Partial Public Class FDNTMENU4
         Dim p年報Ｅ３表 As Boolean
         Dim p年報Ｆ表 As Boolean
         Dim p年報Ｇ表 As Boolean
+        Dim p年報Ｖ表 As Boolean
+        Dim p年報Ｎ表 As Boolean
+        Dim p年報Ｕ表 As Boolean
+        Dim p年報Ｗ表 As Boolean
+        Dim p年報Ｍ表 As Boolean
 
         Dim p状況1 As Boolean
         Dim p状況2 As Boolean
