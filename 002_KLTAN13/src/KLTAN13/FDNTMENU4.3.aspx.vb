@@ -577,10 +577,10 @@ Partial Public Class FDNTMENU4
             If 圧縮ファイル.Checked = True Or ﾈｯﾄﾜｰｸ報告.Checked = True Then
                 ''''６：事業年報の圧縮（LHAで圧縮する）
                 If 開始年度.Text = 終了年度.Text Then
-                    DWNENDO2 = "dn" & Integer.Parse(WTCD).ToString("00") & Integer.Parse(WHCD).ToString("000") & DateTime.Parse(NENDO1).ToString("yyyy") & ".lzh"
+                    DWNENDO2 = "dn" & Integer.Parse(WTCD).ToString("00") & Integer.Parse(TKEY).ToString("000") & DateTime.Parse(NENDO1).ToString("yyyy") & ".lzh"
                     DWNAME2 = DWNENDO2
                 Else
-                    DWNENDO2 = "dn" & Integer.Parse(WTCD).ToString("00") & Integer.Parse(WHCD).ToString("000") & DateTime.Parse(NENDO1).ToString("yyyy") & DateTime.Parse(NENDO2).ToString("yyyy") & ".lzh"
+                    DWNENDO2 = "dn" & Integer.Parse(WTCD).ToString("00") & Integer.Parse(TKEY).ToString("000") & DateTime.Parse(NENDO1).ToString("yyyy") & DateTime.Parse(NENDO2).ToString("yyyy") & ".lzh"
                     DWNAME3 = DWNENDO2
                 End If
                 File.Copy(StrWorkPath & "\" & StrPath & StrDirName, StrWorkPath & "\" & StrPath & "/DATA", True)
