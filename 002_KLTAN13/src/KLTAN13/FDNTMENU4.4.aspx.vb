@@ -303,7 +303,7 @@ Partial Public Class FDNTMENU4
 
             ' The network row is flagged or created before the file is read, inside the same
             ' transaction.
-            NETF_CR(FPDC, TCD, HCD, NENDO1)
+            NETF_CR(FPDC, TCD, Val(Me.HCD.Text).ToString("000"), NENDO1)
 
             FPDC.DIWKTXT(WORKPATH & FILENAME, 2)
 
@@ -440,6 +440,8 @@ Partial Public Class FDNTMENU4
         Dim NANC As New NanClass
         Dim FPDC As New FPDCLASSnH30
         Dim LHA_ERROR_CNT As Integer = 0
+        Dim 波書込ファイル As StreamWriter = Nothing
+        Dim 波書込パス As String = ""
 
         Dim CONNECT_SW As Boolean = False
         Dim TRANSACTION_SW1 As Boolean = False
@@ -472,7 +474,8 @@ Partial Public Class FDNTMENU4
 
             ' The combined file is opened for appending; the millisecond part of FNAME keeps runs
             ' apart.
-            Dim 波書込ファイル As New StreamWriter(WORKPATH & FNAME, True, Enc)
+            波書込パス = WORKPATH & FNAME
+            波書込ファイル = New StreamWriter(波書込パス, True, Enc)
 
             FPDC.db.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
 
@@ -678,6 +681,12 @@ SKIP:
         Finally
             If (CONNECT_SW = True) Then
                 FPDC.db.Disconnect()
+            End If
+            If 波書込ファイル IsNot Nothing Then
+                波書込ファイル.Dispose()
+            End If
+            If 波書込パス <> "" AndAlso File.Exists(波書込パス) Then
+                File.Delete(波書込パス)
             End If
             実行中.Hide()
         End Try
