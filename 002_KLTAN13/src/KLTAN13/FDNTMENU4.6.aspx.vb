@@ -94,9 +94,12 @@ Partial Public Class FDNTMENU4
                 dr.Read()
                 Refer2 = CDec(dr(0))
             End If
-            dr.Dispose()
         Catch ex As Exception
             Throw New Exception("Refer2 " & ex.Message, ex)
+        Finally
+            If dr IsNot Nothing Then
+                dr.Dispose()
+            End If
         End Try
         Exit Function
     End Function
