@@ -86,7 +86,7 @@ Partial Public Class FPDCLASSg
                     YMD = CDate(dr("tb1_TUKI"))
                     OYMD2 = CDate(dr("tb1_NENDO"))
 
-                    OYMD = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    OYMD = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If OYMD = "0" Then
                         OYMD = ""
                     End If
