@@ -88,7 +88,7 @@ Partial Public Class FPDCLASSg
 
                     Dim 旧HCD As String = 0
                     Dim W_HCD As String = ""
-                    旧HCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & com1("tb1_HCD"))
+                    旧HCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & com1("tb1_TCD") & " and " & "HCD=" & com1("tb1_HCD"))
                     '旧保険者なければ10桁の保険者番号
                     If 旧HCD = "0" Then
                         旧HCD = ""
