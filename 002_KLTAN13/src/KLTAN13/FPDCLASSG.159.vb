@@ -32,6 +32,9 @@ Partial Public Class FPDCLASSg
               & " and " & "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD)   " _
             & " and " & "  tb1.HCD=" & ToHcdLiteral(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & " and " & " (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' and tb1.HCD<>'905' and tb1.HCD<>'906' and tb1.HCD<>'907' and tb1.HCD<>'908' and tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and tb1.HCD<>'913' and tb1.HCD<>'914') "
         End If
+        If gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ <> "" Then
+            sSQL &= " and tb1.TCD=" & ToHcdLiteral(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
+        End If
 
 
         ' False only stands until the Try ends; every error leaves through the rethrow below.
@@ -156,6 +159,9 @@ Partial Public Class FPDCLASSg
             sSQL &= " where " & " tb1.TUKI between '" & Replace(g開始年月, "'", "''") & "' and " & "'" & Replace(g終了年月, "'", "''") & "'" _
               & " and " & "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD)   " _
             & " and " & "  tb1.HCD=" & ToHcdLiteral(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & " and " & " (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' and tb1.HCD<>'905' and tb1.HCD<>'906' and tb1.HCD<>'907' and tb1.HCD<>'908' and tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and tb1.HCD<>'913' and tb1.HCD<>'914') "
+        End If
+        If gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ <> "" Then
+            sSQL &= " and tb1.TCD=" & ToHcdLiteral(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
         End If
 
 
