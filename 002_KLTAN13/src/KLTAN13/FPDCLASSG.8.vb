@@ -75,7 +75,7 @@ Partial Public Class FPDCLASSg
                     Dim datesinryo As Date = rs("tb1_TUKI")
                     Dim datenendo As Date = rs("tb1_NENDO")
 
-                    age = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+                    age = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                     ' An OLDHCD of "0" means there is no old code, so the record's own HCD is used
                     ' instead.
                     If age = "0" Then
