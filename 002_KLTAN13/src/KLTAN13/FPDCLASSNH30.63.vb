@@ -29,9 +29,9 @@ Partial Public Class FPDCLASSnH30
         Try
             ' The upper bound is inclusive, so SRTWK needs at least inBufCnt1 + 1 rows.
             For sx = 0 To inBufCnt1                         '
-                ' Column 29 and both bounds are compared as plain text, both ends inclusive, so
-                ' the order is that of the characters, not of the dates.
-                If PGID = SRTWK(sx, 4) AndAlso SOC = SRTWK(sx, 5) AndAlso (DSPFLG(SRTWK, sx)) AndAlso (SRTWK(sx, 29) >= g開始年度 And SRTWK(sx, 29) <= g終了年度) Then
+                ' Column 29 and both bounds are parsed and compared as dates, both ends
+                ' inclusive.
+                If PGID = SRTWK(sx, 4) AndAlso SOC = SRTWK(sx, 5) AndAlso (DSPFLG(SRTWK, sx)) AndAlso (DateTime.Parse(SRTWK(sx, 29)) >= DateTime.Parse(g開始年度) And DateTime.Parse(SRTWK(sx, 29)) <= DateTime.Parse(g終了年度)) Then
                     ' dtime gives only the year for the key in column 5: year, six zeros, raw
                     ' columns 2 and 3, then "00". Example: year 2019, column 2 "3" and column 3
                     ' "12" give "201900000031200", while columns 2 and 3 of the row hold the
