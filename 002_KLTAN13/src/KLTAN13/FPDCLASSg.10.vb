@@ -77,7 +77,7 @@ Partial Public Class FPDCLASSg
                     Dim FMK_TUKI As Date = objDr("tb1_TUKI")
                     Dim FMK_NENDO As Date = objDr("tb1_NENDO")
 
-                    Dim HCDS As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & objDr("tb1_HCD"))
+                    Dim HCDS As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & objDr("tb1_TCD") & " and " & "HCD=" & objDr("tb1_HCD"))
 
                     ' An OLDHCD value of "0" means there is no old code, so HCDL falls back to the
                     ' current HCD. HCDL must be numeric for the Int32.Parse below.
