@@ -94,7 +94,7 @@ Partial Public Class FPDCLASSg
 
                     ' An old code from the insurer master replaces the row's insurer code in the
                     ' record and in keys4. A result of "0" counts as no old code.
-                    Dim hcd As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr.Item("tb1_HCD"))
+                    Dim hcd As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr.Item("tb1_TCD") & " and " & "HCD=" & dr.Item("tb1_HCD"))
                     If hcd = "0" Then hcd = ""
 
                     Dim ShaHC As String = IIf(hcd <> "", hcd, dr.Item("tb1_HCD"))
