@@ -89,7 +89,7 @@ Partial Public Class FPDCLASSg
                     Dim ocd As String
                     ' An OLDHCD of "0" means there is no old code, so the current HCD is used for
                     ' both the record and keys4.
-                    ocd = Refer("保険者マスタ", "OLDHCD", "HCD=" & myReader("tb1_HCD"))
+                    ocd = Refer("保険者マスタ", "OLDHCD", "TCD=" & myReader("tb1_TCD") & " and " & "HCD=" & myReader("tb1_HCD"))
                     If ocd = "0" Then
                         ocd = ""
                     End If
@@ -198,7 +198,9 @@ Partial Public Class FPDCLASSg
             ' propagate, so a normal return is always True.
             Throw New Exception("DGEOS10_A " & ex.Message, ex)
         Finally
-            myReader.Dispose()
+            If myReader IsNot Nothing Then
+                myReader.Dispose()
+            End If
         End Try
 
 dbend:
