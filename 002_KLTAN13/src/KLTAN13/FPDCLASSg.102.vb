@@ -71,7 +71,7 @@ Partial Public Class FPDCLASSg
                     tuki = CDate(dr("tb1_TUKI"))
                     Nendo = CDate(dr("tb1_NENDO"))
 
-                    OLDHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    OLDHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If OLDHCD = "0" Then
                         OLDHCD = ""
                     End If
@@ -174,7 +174,7 @@ Partial Public Class FPDCLASSg
         Catch ex As Exception
             Throw New Exception("DGEOS11_A " + ex.Message, ex)
         Finally
-            dr.Dispose()
+            If dr IsNot Nothing Then dr.Dispose()
 
         End Try
 over:
