@@ -56,7 +56,7 @@ Partial Public Class FPDCLASSg
 
                     '6.  市町村番号の採番
                     Dim OLDHCD As String = ""
-                    OLDHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD")) '暫定対応(2016/6/30)
+                    OLDHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD")) '暫定対応(2016/6/30)
                     If OLDHCD = "0" Then OLDHCD = ""
                     Dim strHCD As String = IIf(OLDHCD <> "", OLDHCD, dr("tb1_HCD"))
                     DCNT += 1
