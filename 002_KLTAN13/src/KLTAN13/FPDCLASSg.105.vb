@@ -87,7 +87,7 @@ Partial Public Class FPDCLASSg
                     ' An OLDHCD of "0" counts as none. In that case the record and keys use the
                     ' current HCD, otherwise the older code. For example, OLDHCD "0" with HCD
                     ' "012" gives ss = "012".
-                    Dim saisyutouzzHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dataReader("tb1_HCD"))
+                    Dim saisyutouzzHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dataReader("tb1_TCD") & " and " & "HCD" & "=" & dataReader("tb1_HCD"))
                     If saisyutouzzHCD = "0" Then saisyutouzzHCD = ""
                     Dim ss As String = IIf(saisyutouzzHCD <> "", saisyutouzzHCD, dataReader("tb1_HCD"))
 
@@ -287,7 +287,7 @@ Partial Public Class FPDCLASSg
                     Dim tukidate As Date = dataReader("tb1_TUKI")
                     Dim nendodate As Date = dataReader("tb1_NENDO")
 
-                    Dim saisyutouzzHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dataReader("tb1_HCD"))
+                    Dim saisyutouzzHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dataReader("tb1_TCD") & " and " & "HCD" & "=" & dataReader("tb1_HCD"))
                     If saisyutouzzHCD = "0" Then saisyutouzzHCD = ""
                     Dim ss As String = IIf(saisyutouzzHCD <> "", saisyutouzzHCD, dataReader("tb1_HCD"))
 
