@@ -59,7 +59,7 @@ Partial Public Class FPDCLASSg
 
                     ' An OLDHCD of "0" is treated as no old code. Otherwise the old code replaces
                     ' HCD in the record and in keys4.
-                    mhcd = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+                    mhcd = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                     If mhcd = "0" Then mhcd = ""
                     Dim wk_hcd As String = IIf(mhcd <> "", mhcd, rs("tb1_HCD"))
 
@@ -203,7 +203,7 @@ Partial Public Class FPDCLASSg
                     Dim tb1_TUKI As Date = CDate(rs("tb1_TUKI"))
                     Dim tb1_NENDO As Date = CDate(rs("tb1_NENDO"))
 
-                    mhcd = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+                    mhcd = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                     If mhcd = "0" Then mhcd = ""
                     Dim wk_hcd As String = IIf(mhcd <> "", mhcd, rs("tb1_HCD"))
 
