@@ -64,7 +64,7 @@ Partial Public Class FPDCLASSg
                 Do Until stb1.Read = False
                     wDATE99 = stb1("tb1_TUKI")
                     wDATE98 = stb1("tb1_NENDO")
-                    wHCD99 = Refer("保険者マスタ", "OLDHCD", "HCD=" & stb1("tb1_HCD"))
+                    wHCD99 = Refer("保険者マスタ", "OLDHCD", "TCD=" & stb1("tb1_TCD") & " and " & "HCD=" & stb1("tb1_HCD"))
                     ' An OLDHCD of "0" counts as no old number, so the current HCD is used.
                     If wHCD99 = "0" Then
                         wHCD99 = ""
