@@ -88,7 +88,7 @@ Partial Public Class FPDCLASSg
 
                     ' A looked-up old insurer number of "0" counts as none, and the current HCD is
                     ' used instead.
-                    W保険者 = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr!tb1_HCD)
+                    W保険者 = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr!tb1_TCD & " and " & "HCD=" & dr!tb1_HCD)
                     If W保険者 = "0" Then
                         W保険者 = ""
                     End If
