@@ -114,7 +114,7 @@ Partial Public Class FPDCLASSg
 
                     '保険者番号
                     '設定定数の確認	hokenchoHCD OLDHCD
-                    Dim hk As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & tr("tb1_HCD"))
+                    Dim hk As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & tr("tb1_TCD") & " and " & "HCD=" & tr("tb1_HCD"))
                     ' An OLDHCD of "0" counts as no old number, and the current HCD is used
                     ' instead.
                     If hk = "0" Then hk = ""
