@@ -74,7 +74,7 @@ Partial Public Class FPDCLASSg
                 年度 = CDate(rs("tb1_NENDO"))
                 '旧保険者番号は「保険者マスタ」テーブルから取得
                 Dim 旧保険者番号 As String
-                旧保険者番号 = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+                旧保険者番号 = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                 ' An old number of "0" counts as none, so the current HCD is used.
                 If 旧保険者番号 = "0" Then 旧保険者番号 = ""
                 一時保管番号 = IIf(旧保険者番号 <> "", 旧保険者番号, rs("tb1_HCD"))
