@@ -68,7 +68,7 @@ Partial Public Class FPDCLASSg
                     Dim dteNENDO As DateTime = rs("tb1_NENDO")
                     ' OLDHCD replaces the insurer number in the record and in keys4. A value of
                     ' "0" or empty means there is no old number, so the current HCD is used.
-                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                     If wHCD = "0" Then
                         wHCD = ""
                     End If
