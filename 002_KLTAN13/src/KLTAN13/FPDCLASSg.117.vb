@@ -66,7 +66,7 @@ Partial Public Class FPDCLASSg
                     Dim g2OS As Date = wk("tb1_TUKI")
                     Dim gNENDO As Date = wk("tb1_NENDO")
                     'マスタは旧保険者番号
-                    Dim rec As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & wk("tb1_HCD"))
+                    Dim rec As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & wk("tb1_TCD") & " and " & "HCD=" & wk("tb1_HCD"))
                     ' A lookup result of "0" counts as having no old insurer number, so the
                     ' current HCD is used instead.
                     If rec = "0" Then
@@ -150,7 +150,9 @@ Partial Public Class FPDCLASSg
             ' the inner exception.
             Throw New Exception("DGFOS07 " + ex.Message, ex)
         Finally
-            wk.Dispose()
+            If wk IsNot Nothing Then
+                wk.Dispose()
+            End If
         End Try
         ' True is reached only without an exception. A query with no rows still returns True and
         ' leaves the arrays unchanged.
