@@ -122,7 +122,7 @@ Partial Public Class FPDCLASSg
             ' inner exception.
             Throw New Exception("DGFOS08 " & ex.Message, ex)
         Finally
-            RSv.Dispose()
+            If RSv IsNot Nothing Then RSv.Dispose()
         End Try
 
         ' True is also returned when no rows match, and nothing is appended in that case.
