@@ -95,7 +95,7 @@ Partial Public Class FPDCLASSg
                     ' Catch.
                     Dim wDate As Date = RS("tb1_TUKI")
                     Dim wDate2 As Date = RS("tb1_NENDO")
-                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & RS("tb1_HCD"))
+                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & RS("tb1_TCD") & " and " & "HCD=" & RS("tb1_HCD"))
                     ' An OLDHCD of "0" means no former code, so the current HCD is kept.
                     If OLDHCD = "0" Then OLDHCD = ""
                     Dim HCD As String
