@@ -76,7 +76,7 @@ Partial Public Class FPDCLASSg
                     Dim nendo = CDate(dbReader("tb1_NENDO"))
                     ' A nonzero OLDHCD replaces HCD in the record and in the sort key. "0" means
                     ' no old code.
-                    Dim ns As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dbReader("tb1_HCD"))
+                    Dim ns As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dbReader("tb1_TCD") & " and " & "HCD=" & dbReader("tb1_HCD"))
                     If ns = "0" Then
                         ns = ""
                     End If
