@@ -64,7 +64,7 @@ Partial Public Class FPDCLASSg
 
                     Dim 年度 As Date = rdDGFOS14("tb1_NENDO")
 
-                    保険者番号 = Refer("保険者マスタ", "OLDHCD", "HCD=" & rdDGFOS14("tb1_HCD"))
+                    保険者番号 = Refer("保険者マスタ", "OLDHCD", "TCD=" & rdDGFOS14("tb1_TCD") & " and " & "HCD=" & rdDGFOS14("tb1_HCD"))
 
                     ' An old number of "0" counts as absent, so the current HCD is used instead.
                     If 保険者番号 = "0" Then
