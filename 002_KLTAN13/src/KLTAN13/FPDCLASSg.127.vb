@@ -68,7 +68,7 @@ Partial Public Class FPDCLASSg
                     Dim wTUKI As Date = rs("tb1_TUKI")
                     Dim wNENDO As Date = rs("tb1_NENDO")
 
-                    Dim wOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+                    Dim wOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                     ' An OLDHCD of "0" means no old code. When an old code exists, it replaces HCD
                     ' in the record and in keys4.
                     If wOLDHCD = "0" Then wOLDHCD = ""
