@@ -74,7 +74,7 @@ Partial Public Class FPDCLASSg
                 Do While cr.Read
                     Dim TUKI As Date = cr("tb1_TUKI")
                     Dim NENDO As Date = cr("tb1_NENDO")
-                    Dim HKN As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & cr("tb1_HCD"))
+                    Dim HKN As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & cr("tb1_TCD") & " and " & "HCD=" & cr("tb1_HCD"))
                     If HKN = "0" Then
                         HKN = ""
                     End If
