@@ -83,7 +83,7 @@ Partial Public Class FPDCLASSg
                         Dim SDATEd As Date = .Item("tb1_NENDO")
 
 
-                        Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & .Item("tb1_HCD"))
+                        Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & .Item("tb1_TCD") & " and " & "HCD=" & .Item("tb1_HCD"))
                         ' An OLDHCD of "0" means there is no old code, so the current HCD is used
                         ' instead.
                         If OLDHCD = "0" Then OLDHCD = ""
@@ -172,7 +172,7 @@ Partial Public Class FPDCLASSg
             ' Prefixes the method name and keeps the original exception as the inner exception.
             Throw New Exception("DGFOS19 " & ex.Message, ex)
         Finally
-            odr1.Dispose()
+            If odr1 IsNot Nothing Then odr1.Dispose()
         End Try
         DGFOS19 = True
 
