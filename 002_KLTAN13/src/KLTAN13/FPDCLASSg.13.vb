@@ -69,9 +69,9 @@ Partial Public Class FPDCLASSg
                 While rsn.Read
                     Dim 年月 As Date = rsn.Item("tb1_TUKI") '2015/10/14 
                     Dim 年度 As Date = rsn.Item("tb1_NENDO") '2015/10/14 
-                    ' The lookup is by HCD alone. An OLDHCD of "0" or empty means no old code; any
+                    ' The lookup is by TCD and HCD. An OLDHCD of "0" or empty means no old code; any
                     ' other value replaces HCD in the record and in keys4.
-                    Dim zzＯLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rsn.Item("tb1_HCD"))
+                    Dim zzＯLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rsn.Item("tb1_TCD") & " and " & "HCD=" & rsn.Item("tb1_HCD"))
                     If zzＯLDHCD = "0" Then zzＯLDHCD = ""
                     Dim zzhcd As String = IIf(zzＯLDHCD <> "", zzＯLDHCD, rsn.Item("tb1_HCD"))
 
@@ -258,8 +258,8 @@ Partial Public Class FPDCLASSg
                 While rsn.Read
                     Dim 年月 As Date = rsn.Item("tb1_TUKI") '2015/10/14 
                     Dim 年度 As Date = rsn.Item("tb1_NENDO") '2015/10/14 
-                    ' Same old-code substitution as DGAOS13, also by HCD alone.
-                    Dim zzＯLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rsn.Item("tb1_HCD"))
+                    ' Same old-code substitution as DGAOS13, also by TCD and HCD.
+                    Dim zzＯLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rsn.Item("tb1_TCD") & " and " & "HCD=" & rsn.Item("tb1_HCD"))
                     If zzＯLDHCD = "0" Then zzＯLDHCD = ""
                     Dim zzhcd As String = IIf(zzＯLDHCD <> "", zzＯLDHCD, rsn.Item("tb1_HCD"))
 
