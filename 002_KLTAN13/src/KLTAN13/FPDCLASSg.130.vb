@@ -84,7 +84,7 @@ Partial Public Class FPDCLASSg
                     Dim sHCDNew As String
                     ' An OLDHCD of "0" counts as no replacement, so the row's own HCD is used. The
                     ' chosen code is later parsed as an integer and must be numeric.
-                    sHCDNew = Refer("保険者マスタ", "OLDHCD", "HCD=" & dbReader20.Item("tb1_HCD"))
+                    sHCDNew = Refer("保険者マスタ", "OLDHCD", "TCD=" & dbReader20.Item("tb1_TCD") & " and " & "HCD=" & dbReader20.Item("tb1_HCD"))
                     If sHCDNew = "0" Then
                         sHCDNew = ""
                     End If
