@@ -73,7 +73,7 @@ Partial Public Class FPDCLASSg
                     Dim d年度 As Date = dr("tb1_NENDO")
                     Dim gｵﾙﾄHCD As String
 
-                    gｵﾙﾄHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    gｵﾙﾄHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' An OLDHCD of "0" means no old number, so the current HCD is used instead.
                     If gｵﾙﾄHCD = "0" Then
                         gｵﾙﾄHCD = ""
