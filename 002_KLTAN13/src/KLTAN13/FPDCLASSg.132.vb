@@ -82,7 +82,7 @@ Partial Public Class FPDCLASSg
                     Dim wkNendo As Date = sdr_l("tb1_NENDO")
                     ' An old insurer number replaces the current one in the record and in keys4. A
                     ' stored "0" counts as no old number.
-                    Dim OLD_HCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & sdr_l("tb1_HCD"))
+                    Dim OLD_HCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & sdr_l("tb1_TCD") & " and " & "HCD=" & sdr_l("tb1_HCD"))
                     If OLD_HCD = "0" Then
                         OLD_HCD = ""
                     End If
