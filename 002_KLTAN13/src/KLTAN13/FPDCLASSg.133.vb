@@ -81,7 +81,7 @@ Partial Public Class FPDCLASSg
 
                     ' A result of "0" is treated as no old number. The current HCD is then used,
                     ' so an OLDHCD of "0" with an HCD of "12" gives "012".
-                    Dim w_id保険者 = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+                    Dim w_id保険者 = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                     If w_id保険者 = "0" Then w_id保険者 = ""
                     Dim w_id保険者2 As String = IIf(w_id保険者 <> "", w_id保険者, rs("tb1_HCD"))
 
