@@ -85,7 +85,7 @@ Partial Public Class FPDCLASSg
                     Dim dateND As Date = dr!tb1_NENDO
                     ' The record and keys4 carry the insurer's OLDHCD when one exists. An OLDHCD
                     ' of "0" counts as none, so the current HCD is used.
-                    Dim hosCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr!tb1_HCD)
+                    Dim hosCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr!tb1_TCD & " and " & "HCD=" & dr!tb1_HCD)
                     If hosCD = "0" Then hosCD = ""
                     Dim hosHCD As String = IIf(hosCD <> "", hosCD, dr!tb1_HCD)
                     ' DCNT is raised before the arrays grow, so entries start at index 1 and slot
