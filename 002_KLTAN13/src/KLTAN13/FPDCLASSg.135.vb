@@ -70,7 +70,7 @@ Partial Public Class FPDCLASSg
                     Dim G_受付年月 As Date = dr("tb1_TUKI")
                     Dim G_年度 As Date = dr("tb1_NENDO")
 
-                    Dim G_HCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim G_HCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' An OLDHCD of "0" means there is no old code. Otherwise the old code replaces
                     ' HCD in the header and in keys4.
                     If G_HCD = "0" Then G_HCD = ""
