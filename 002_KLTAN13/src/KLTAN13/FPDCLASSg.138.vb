@@ -78,7 +78,7 @@ Partial Public Class FPDCLASSg
 
                     ' A value of "0" from the master means there is no old code, so it is cleared
                     ' below.
-                    oldhcd = Refer("保険者マスタ", "OLDHCD", "HCD=" & OdbcReader("tb1_HCD"))
+                    oldhcd = Refer("保険者マスタ", "OLDHCD", "TCD=" & OdbcReader("tb1_TCD") & " and " & "HCD=" & OdbcReader("tb1_HCD"))
                     If oldhcd = "0" Then
                         oldhcd = ""            'G15 2012/12/6
                     End If
@@ -165,7 +165,7 @@ Partial Public Class FPDCLASSg
             Throw New Exception("DGFOS30 " + ex.Message, ex) 'G15自作FPD対応
 
         Finally
-            OdbcReader.Dispose()
+            If OdbcReader IsNot Nothing Then OdbcReader.Dispose()
         End Try
         DGFOS30 = True
     End Function   'G15自作FPD対応
