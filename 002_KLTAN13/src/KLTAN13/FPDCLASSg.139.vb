@@ -79,7 +79,7 @@ Partial Public Class FPDCLASSg
                     Tuki = MyReader("tb1_NENDO")
 
                     '保険者集約異動のため　20180402
-                    NHOKEN = Refer("保険者マスタ", "OLDHCD", "HCD=" & MyReader("tb1_HCD"))
+                    NHOKEN = Refer("保険者マスタ", "OLDHCD", "TCD=" & MyReader("tb1_TCD") & " and " & "HCD=" & MyReader("tb1_HCD"))
                     ' An OLDHCD of "0" counts as no mapping, and the row's own HCD is used
                     ' instead.
                     If NHOKEN = "0" Then
