@@ -75,7 +75,7 @@ Partial Public Class FPDCLASSg
                 Do Until reader.Read = False
                     wTuki = reader("tb1_TUKI")
                     wNENDO = reader("tb1_NENDO")
-                    ret_HCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & reader("tb1_HCD"))
+                    ret_HCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & reader("tb1_TCD") & " and " & "HCD=" & reader("tb1_HCD"))
                     If ret_HCD = "0" Then
                         ret_HCD = ""
                     End If
