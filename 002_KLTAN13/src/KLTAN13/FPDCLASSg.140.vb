@@ -87,7 +87,7 @@ Partial Public Class FPDCLASSg
                     ' An OLDHCD of "0" is treated like an empty one, so the record keeps tb1_HCD.
                     ' Otherwise the old number replaces HCD in field 6 and keys4, but keys2 still
                     ' classifies by the current HCD.
-                    Dim SHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr.Item("tb1_HCD"))
+                    Dim SHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr.Item("tb1_TCD") & " and " & "HCD=" & dr.Item("tb1_HCD"))
                     If SHCD = "0" Then
                         SHCD = ""
                     End If
