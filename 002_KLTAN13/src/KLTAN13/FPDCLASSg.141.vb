@@ -77,7 +77,7 @@ Partial Public Class FPDCLASSg
                 Do While dr.Read
                     Dim wbbDATE As Date = dr("tb1_TUKI")                                'WBB用月DATE
                     Dim wbbYDATE As Date = dr("tb1_NENDO")                              'WBB用年度DATE
-                    Dim wDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD")) '2017データ移行時 保険者番号
+                    Dim wDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD")) '2017データ移行時 保険者番号
                     ' An OLDHCD of "0" counts as no old number, so the current HCD is used.
                     If wDHCD = "0" Then
                         wDHCD = ""
@@ -211,7 +211,7 @@ Partial Public Class FPDCLASSg
             ' inner exception.
             Throw New Exception("DGFOS33 " & ex.Message, ex)
         Finally
-            dr.Dispose()
+            If dr IsNot Nothing Then dr.Dispose()
         End Try
         Return True
     End Function
