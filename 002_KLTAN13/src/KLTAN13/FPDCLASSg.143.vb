@@ -92,7 +92,7 @@ Partial Public Class FPDCLASSg
 
                     '変換前の実開始時の保険者番号を退避しておく。
                     '20211011 23:37追加　追加行まで
-                    HCD2 = Refer("保険者マスタ", "OLDHCD", "HCD=" & READER("tb1_HCD"))
+                    HCD2 = Refer("保険者マスタ", "OLDHCD", "TCD=" & READER("tb1_TCD") & " and " & "HCD=" & READER("tb1_HCD"))
                     ' "0" means there is no older number, so the current HCD is used instead. The
                     ' record and keys4 both use fHCD.
                     If HCD2 = "0" Then HCD2 = ""
