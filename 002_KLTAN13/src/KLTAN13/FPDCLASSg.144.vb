@@ -113,7 +113,7 @@ Partial Public Class FPDCLASSg
                     dw_NENDO = R_dr.Item("tb1_NENDO")
                     ' An OLDHCD of "0" counts as no old code. Any other value replaces HCD in the
                     ' record and in keys4. keys2 and the DIV lookup still use the current HCD.
-                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & R_dr.Item("tb1_HCD"))
+                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & R_dr.Item("tb1_TCD") & " and " & "HCD" & "=" & R_dr.Item("tb1_HCD"))
                     If OLDHCD = "0" Then
                         OLDHCD = ""
                     End If
