@@ -74,7 +74,7 @@ Partial Public Class FPDCLASSg
 
                     ' OLDHCD replaces the stored insurer code when it is set. A value of "0" is
                     ' treated the same as not set.
-                    Dim naibuHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & odrT("tb1_HCD"))
+                    Dim naibuHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & odrT("tb1_TCD") & " and HCD=" & odrT("tb1_HCD"))
                     If naibuHCD = "0" Then
                         naibuHCD = ""
                     End If
@@ -183,7 +183,7 @@ Partial Public Class FPDCLASSg
             ' inner exception.
             Throw New Exception("DGFOS37 " & ex.Message, ex)
         Finally
-            odrT.Dispose()
+            If odrT IsNot Nothing Then odrT.Dispose()
         End Try
 
 
