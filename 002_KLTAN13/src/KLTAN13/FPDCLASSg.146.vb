@@ -60,7 +60,7 @@ Partial Public Class FPDCLASSg
                     Dim NENDO As Date = dr("tb1_NENDO")
                     '------Field128
                     'GETUMから直接とる（旧→新に変換が必要）
-                    str新会記号 = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    str新会記号 = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' An OLDHCD of "0" counts as no mapping, so the row's own HCD is used instead.
                     ' Example: OLDHCD 0 with HCD 12 gives insurer number "012".
                     If str新会記号 = "0" Then
@@ -201,7 +201,7 @@ FINISH1:
                     Dim NENDO As Date = dr("tb1_NENDO")
                     '------Field128
                     'GETUMから直接とる（旧→新に変換が必要）
-                    str新会記号 = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    str新会記号 = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If str新会記号 = "0" Then
                         str新会記号 = ""
                     End If
