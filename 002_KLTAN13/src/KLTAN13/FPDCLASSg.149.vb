@@ -148,7 +148,7 @@ Partial Public Class FPDCLASSg
             Throw New Exception("FDGNOS012 " & ex.Message, ex)
 
         Finally
-            DR.Dispose()
+            If DR IsNot Nothing Then DR.Dispose()
 
         End Try
 
