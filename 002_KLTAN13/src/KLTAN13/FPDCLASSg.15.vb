@@ -789,7 +789,7 @@ Partial Public Class FPDCLASSg
                         GETUBS(rIDX, 42) = Long.Parse(SRTWK(I, D10 + 12)).ToString("000000000000").ToString()
                         GETUBS(rIDX, 43) = Long.Parse(SRTWK(I, D11 + 12)).ToString("000000000000").ToString()
                         GETUBS(rIDX, 44) = Long.Parse(SRTWK(I, D12 + 12)).ToString("000000000000").ToString()
-                        GETUBS(rIDX, 45) = Long.Parse(SRTWK(I, D13 + 12)).ToString("0000000000000").ToString()
+                        GETUBS(rIDX, 45) = Long.Parse(SRTWK(I, D13 + 12)).ToString("000000000000").ToString()
                         GETUBS(rIDX, 46) = Long.Parse(SRTWK(I, D14 + 12)).ToString("000000000000").ToString()
                         GETUBS(rIDX, 47) = Long.Parse(SRTWK(I, D15 + 12)).ToString("000000000000").ToString()
                         GETUBS(rIDX, 48) = Long.Parse(SRTWK(I, D16 + 12)).ToString("000000000000").ToString()
