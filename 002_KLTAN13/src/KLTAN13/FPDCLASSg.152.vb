@@ -139,7 +139,7 @@ Partial Public Class FPDCLASSg
             ' rather than return False.
             Throw New Exception("FDGNOS044 " & ex.Message, ex)
         Finally
-            odr.Dispose()
+            If odr IsNot Nothing Then odr.Dispose()
         End Try
 
         ' A query with no rows still returns True.
