@@ -149,7 +149,7 @@ Partial Public Class FPDCLASSg
             ' True or throws; False is never returned.
             Throw New Exception("FDGNOS102 " & ex.Message, ex)
         Finally
-            myReader.Dispose()
+            If myReader IsNot Nothing Then myReader.Dispose()
         End Try
 
         FDGNOS102 = True
