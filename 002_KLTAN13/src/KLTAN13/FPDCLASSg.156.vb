@@ -83,7 +83,7 @@ Partial Public Class FPDCLASSg
         Try
             strSQL = ""
             '件数(別表U)
-            For CNT1 = 0 To 別表US.GetLength(0)
+            For CNT1 = 0 To 別表US.GetLength(0) - 1
 
                 ' 件数(MAX)
                 If 別表US(CNT1, 0) = "" Then Exit For
@@ -350,7 +350,7 @@ Partial Public Class FPDCLASSg
         Try
             strSQL = ""
             '件数(別表U)
-            For CNT1 = 0 To 別表US.GetLength(0)
+            For CNT1 = 0 To 別表US.GetLength(0) - 1
 
                 ' 件数(MAX)
                 If 別表US(CNT1, 0) = "" Then Exit For
