@@ -48,7 +48,7 @@ Partial Public Class FPDCLASSg
             sql &= " where " & " tb1.TUKI between '" & Replace(g開始年月, "'", "''") & "' and '" & Replace(g終了年月, "'", "''") & "' and " &
             "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD) " &
             "  " & " and  " &
-            "  tb1.HCD=" & New String(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.Where(Function(c) Char.IsDigit(c)).ToArray()) & "" & " and " &
+            "  tb1.HCD=" & If(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.Any(Function(c) Char.IsDigit(c)), New String(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.Where(Function(c) Char.IsDigit(c)).ToArray()), "NULL") & "" & " and " &
             " (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' and tb1.HCD<>'905' and tb1.HCD<>'906' and tb1.HCD<>'907' and tb1.HCD<>'908' and tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and tb1.HCD<>'913' and tb1.HCD<>'914') "
         End If
 
