@@ -170,7 +170,7 @@ Partial Public Class FPDCLASSg
             ' arrays.
             Throw New Exception("FDGUOS04 " + ex.Message, ex)
         Finally
-            myReader.Dispose()
+            If myReader IsNot Nothing Then myReader.Dispose()
         End Try
 
         ' Reaching here always yields True. Failures surface only as exceptions.
@@ -315,7 +315,7 @@ Partial Public Class FPDCLASSg
         Catch ex As Exception
             Throw New Exception("FDGUOS05 " + ex.Message, ex)
         Finally
-            myReader.Dispose()
+            If myReader IsNot Nothing Then myReader.Dispose()
         End Try
 
         Return True
