@@ -183,7 +183,7 @@ Partial Public Class FPDCLASSg
             ' exception.
             Throw New Exception("FDGUOS071 " & ex.Message, ex)
         Finally
-            PrdR.Dispose()
+            If PrdR IsNot Nothing Then PrdR.Dispose()
         End Try
         FDGUOS071 = True
     End Function
@@ -327,7 +327,7 @@ Partial Public Class FPDCLASSg
         Catch ex As Exception
             Throw New Exception("FDGUOS08 " & ex.Message, ex)
         Finally
-            PrdR.Dispose()
+            If PrdR IsNot Nothing Then PrdR.Dispose()
         End Try
         FDGUOS08 = True
     End Function
