@@ -179,7 +179,7 @@ Partial Public Class FPDCLASSg
             ' the inner exception.
             Throw New Exception(" FDGWOS09 " & ex.Message, ex)
         Finally
-            dr.Dispose()
+            If dr IsNot Nothing Then dr.Dispose()
         End Try
 
         FDGWOS09 = True
@@ -333,7 +333,7 @@ Partial Public Class FPDCLASSg
         Catch ex As Exception
             Throw New Exception(" FDGWOS10 " & ex.Message, ex)
         Finally
-            dr.Dispose()
+            If dr IsNot Nothing Then dr.Dispose()
         End Try
 
         FDGWOS10 = True
