@@ -302,7 +302,9 @@ Partial Public Class FPDCLASSg
                 TANCNT += OUTCNT
 
             End If
-            dc.Dispose()
+            If dc IsNot Nothing Then
+                dc.Dispose()
+            End If
 
         End Try
 
