@@ -660,7 +660,9 @@ Partial Public Class FPDCLASSg
             Else
                 TANCNT = TANCNT + OUTCNT
             End If
-            wExeDataReader.Dispose()
+            If wExeDataReader IsNot Nothing Then
+                wExeDataReader.Dispose()
+            End If
         End Try
 
         ' Reached only when no exception was raised.
