@@ -288,7 +288,9 @@ Partial Public Class FPDCLASSg
             Else
                 TANCNT = TANCNT + OUTCNT
             End If
-            dr1.Dispose()
+            If dr1 IsNot Nothing Then
+                dr1.Dispose()
+            End If
         End Try
 
         CSV_別表N_DT01 = True
