@@ -69,7 +69,7 @@ Partial Public Class FPDCLASSg
                     Dim w月 As Date = ResultReader("tb1_TUKI")
                     Dim w年度 As Date = ResultReader("tb1_NENDO")
                     ' An OLDHCD of "0" counts as none, and the row's own HCD is used instead.
-                    Dim w保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & ResultReader("tb1_HCD"))
+                    Dim w保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & ResultReader("tb1_TCD") & " and " & "HCD=" & ResultReader("tb1_HCD"))
                     If (w保険者番号 = "0") Then
                         w保険者番号 = ""
                     End If
