@@ -241,6 +241,9 @@ Partial Public Class FPDCLASSg
                     strR += "," & myAdapter("tb1_V_118A")
                     strR += "," & myAdapter("tb1_V_65A")
 
+                    ' Fills the seventh figure for 大気汚染自己負担あり.
+                    strR += "," & 0
+
                     strR += ",""Ｃ型肝炎"""
 
                     strR += "," & myAdapter("tb1_V_300")
