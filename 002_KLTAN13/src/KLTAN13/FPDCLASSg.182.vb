@@ -277,7 +277,7 @@ Partial Public Class FPDCLASSg
             Else
                 TANCNT += OUTCNT
             End If
-            rs.Dispose()
+            If rs IsNot Nothing Then rs.Dispose()
         End Try
         iRtn = True
         Return iRtn
@@ -409,7 +409,7 @@ Partial Public Class FPDCLASSg
             Else
                 TANCNT += OUTCNT
             End If
-            rs.Dispose()
+            If rs IsNot Nothing Then rs.Dispose()
         End Try
         iRtn = True
         Return iRtn
