@@ -263,7 +263,9 @@ Partial Public Class FPDCLASSg
                 ' Zero is added when no rows were written to an existing file.
                 TANCNT += OUTCNT
             End If
-            cD.Dispose()
+            If cD IsNot Nothing Then
+                cD.Dispose()
+            End If
 #If DEBUG Then
 #Else
         End Try
