@@ -237,7 +237,9 @@ Partial Public Class FPDCLASSg
                 ' Adds this call's count, which may be zero, to the total kept across calls.
                 TANCNT += OUTCNT
             End If
-            rR1.Dispose()
+            If rR1 IsNot Nothing Then
+                rR1.Dispose()
+            End If
         End Try
         Return True
     End Function
