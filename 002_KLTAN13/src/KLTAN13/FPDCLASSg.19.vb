@@ -71,7 +71,7 @@ Partial Public Class FPDCLASSg
 
                     ' An old insurer number of "0" counts as none, and the current HCD is used
                     ' instead. gHCD feeds both the record and keys4.
-                    wstr = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD")) '旧保険者番号
+                    wstr = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD")) '旧保険者番号
                     If wstr = "0" Then
                         wstr = ""
                     End If
