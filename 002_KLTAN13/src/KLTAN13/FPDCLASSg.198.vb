@@ -384,7 +384,7 @@ Partial Public Class FPDCLASSg
                 TANCNT += OUTCNT
             End If
 
-            drSEL.Dispose() 'オブジェクト破棄
+            If drSEL IsNot Nothing Then drSEL.Dispose() 'オブジェクト破棄
 
         End Try
         ' Reached only after Finally has closed the writer and settled the file.
