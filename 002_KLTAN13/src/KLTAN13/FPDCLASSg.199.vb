@@ -405,7 +405,9 @@ Partial Public Class FPDCLASSg
                 TANCNT = TANCNT + OUTCNT
             End If
             'リーダークローズ
-            dr.Dispose()
+            If dr IsNot Nothing Then
+                dr.Dispose()
+            End If
         End Try
 
         ' This line is reached only when the Try completes, so a returned value is always True.
