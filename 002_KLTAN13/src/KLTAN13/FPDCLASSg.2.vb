@@ -158,6 +158,8 @@ Partial Public Class FPDCLASSg
         Catch ex As Exception
             Throw New Exception("Refer", ex)
 
+        Finally
+            If MyRdr IsNot Nothing Then MyRdr.Dispose()
         End Try
 
         Return html
@@ -184,12 +186,14 @@ Partial Public Class FPDCLASSg
             MyRdr = db.ExecuteSql2(MySql)
             If MyRdr.HasRows Then
                 MyRdr.Read()
-                html = MyRdr(0)
+                If Not MyRdr.IsDBNull(0) Then html = MyRdr(0)
             End If
             MyRdr.Dispose()
         Catch ex As Exception
             Throw New Exception("Refer2 " & ex.Message, ex)
 
+        Finally
+            If MyRdr IsNot Nothing Then MyRdr.Dispose()
         End Try
 
         Return html
@@ -234,6 +238,8 @@ Partial Public Class FPDCLASSg
             MyRdr.Dispose()
         Catch ex As Exception
             Throw New Exception("NetRefer", ex)
+        Finally
+            If MyRdr IsNot Nothing Then MyRdr.Dispose()
         End Try
 
         Return html
