@@ -68,7 +68,7 @@ Partial Public Class FPDCLASSg
                     Dim y1 As Date = dbrd("tb1_NENDO")
 
 
-                    hcd = Refer("保険者マスタ", "OLDHCD", "HCD=" & dbrd("tb1_HCD"))
+                    hcd = Refer("保険者マスタ", "OLDHCD", "TCD=" & dbrd("tb1_TCD") & " and " & "HCD" & "=" & dbrd("tb1_HCD"))
 
                     If hcd = "0" Then
                         hcd = ""
@@ -161,7 +161,7 @@ Partial Public Class FPDCLASSg
             ' InnerException.
             Throw New Exception("DGBOS04 " & ex.Message, ex)
         Finally
-            dbrd.Dispose()
+            If dbrd IsNot Nothing Then dbrd.Dispose()
         End Try
 
         ' The method returns True even when no rows match. Failures reach the caller only as
