@@ -354,7 +354,7 @@ Partial Public Class FPDCLASSg
                 ' because those rows stay in the file.
                 TANCNT += OUTCNT
             End If
-            adoR.Dispose()
+            If adoR IsNot Nothing Then adoR.Dispose()
         End Try
 
         ' This is reached only when no exception escaped.
