@@ -364,7 +364,9 @@ Partial Public Class FPDCLASSg
                 ' Only this call's rows are added to the running total.
                 TANCNT += OUTCNT
             End If
-            R.Dispose()
+            If R IsNot Nothing Then
+                R.Dispose()
+            End If
         End Try
 
         ' This line is reached only when no exception escaped. A failure shows up as an exception,
