@@ -137,7 +137,7 @@ Partial Public Class FPDCLASSg
                 TANCNT = TANCNT + OUTCNT
             End If
 
-            adoDr.Dispose()
+            If adoDr IsNot Nothing Then adoDr.Dispose()
         End Try
 
         ' False is never returned, because every failure is rethrown.
@@ -254,7 +254,7 @@ Partial Public Class FPDCLASSg
                 TANCNT = TANCNT + OUTCNT
             End If
 
-            adoDr.Dispose()
+            If adoDr IsNot Nothing Then adoDr.Dispose()
         End Try
 
         V下4CSV04 = True
