@@ -99,7 +99,7 @@ Partial Public Class FPDCLASSg
 
                     'OLDHCD項目変換用
                     wOLDHCD = Refer("保険者マスタ", "OLDHCD",
-                                    "HCD=" & dr("tb1_HCD"))
+                                    "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
 
                     ' An OLDHCD of "0" counts as no old code. HCD_mae then falls back to the
                     ' current HCD, which is used in both the record and keys4.
