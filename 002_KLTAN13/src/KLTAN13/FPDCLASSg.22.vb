@@ -185,7 +185,9 @@ Partial Public Class FPDCLASSg
             ' inner one.
             Throw New Exception("DGBOS06 " & ex.Message, ex)
         Finally
-            dr.Dispose()
+            If dr IsNot Nothing Then
+                dr.Dispose()
+            End If
         End Try
 
         DGBOS06 = True
