@@ -72,7 +72,7 @@ Partial Public Class FPDCLASSg
                     Dim wNENDO As Date = CType(rs("tb1_NENDO"), Date)
                     ' When the insurer master holds an old number, it replaces the current one in
                     ' the record and in keys4. A result of "0" means there is none.
-                    Dim HCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+                    Dim HCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                     If HCD = "0" Then HCD = ""
                     Dim wHCD As String = IIf(HCD <> "", HCD, rs("tb1_HCD"))
                     'データをセットする。
