@@ -95,7 +95,7 @@ Partial Public Class FPDCLASSg
                     Dim wkHCD As String
                     ' A result of "0" counts as no old code, so the row's own HCD is used for the
                     ' record and for keys4.
-                    wkHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr1("tb1_HCD"))
+                    wkHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr1("tb1_TCD") & " and " & "HCD=" & dr1("tb1_HCD"))
                     If wkHCD = "0" Then
                         wkHCD = ""
                     End If
