@@ -75,7 +75,7 @@ Partial Public Class FPDCLASSg
                     Dim ohidukeYM As Date = dc("tb1_TUKI")    ''診療年月
                     Dim ohidukeNEN As Date = dc("tb1_NENDO")    ''年度
 
-                    Dim moto_Hcode As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dc("tb1_HCD"))
+                    Dim moto_Hcode As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dc("tb1_TCD") & " and " & "HCD=" & dc("tb1_HCD"))
                     If moto_Hcode = "0" Then
                         moto_Hcode = ""
                     End If
