@@ -83,7 +83,7 @@ Namespace KLTAN13
                         Dim DT2 As Date = rs("tb1_NENDO")
                         ' An OLDHCD of "0" means there is no replacement code. Otherwise NewHCD
                         ' uses the old code, both in the record and in keys4.
-                        Dim CmbStr As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+                        Dim CmbStr As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                         If CmbStr = "0" Then
                             CmbStr = ""
                         End If
