@@ -86,7 +86,7 @@ Partial Public Class FPDCLASSg
                     Dim w作成年 As Date = rr("tb1_NENDO")
                     ' A nonzero OLDHCD from the insurer master replaces the row's code in the
                     ' record and in keys4; "0" counts as none, so tb1_HCD is used instead.
-                    Dim whHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rr("tb1_HCD"))
+                    Dim whHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rr("tb1_TCD") & " and " & "HCD=" & rr("tb1_HCD"))
                     If whHCD = "0" Then
                         whHCD = ""
                     End If
