@@ -70,7 +70,7 @@ Partial Public Class FPDCLASSg
                 While rd.Read()
                     月 = rd("tb1_TUKI")
                     年度 = rd("tb1_NENDO")
-                    hcdName = Refer("保険者マスタ", "OLDHCD", "HCD=" & rd("tb1_HCD"))
+                    hcdName = Refer("保険者マスタ", "OLDHCD", "TCD=" & rd("tb1_TCD") & " and " & "HCD=" & rd("tb1_HCD"))
                     If hcdName = "0" Then hcdName = ""
                     ' The old insurer number replaces HCD when the master holds a non-zero value.
                     ' Integer.Parse further down throws if it is not numeric.
