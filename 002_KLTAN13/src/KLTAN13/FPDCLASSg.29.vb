@@ -79,7 +79,7 @@ Partial Public Class FPDCLASSg
                     Dim wbUkeireNendo As Date = dr("tb1_NENDO")
 
                     ' An OLDHCD of "0" means no old code, so the current HCD is kept.
-                    Dim w旧保険者コード As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim w旧保険者コード As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If w旧保険者コード = "0" Then
                         w旧保険者コード = ""
                     End If
