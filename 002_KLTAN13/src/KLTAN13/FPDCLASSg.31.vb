@@ -101,7 +101,7 @@ Partial Public Class FPDCLASSg
 
                     ' A nonzero OLDHCD in 保険者マスタ replaces the insurer number printed in the record
                     ' and in keys4. "0" or empty falls back to tb1_HCD.
-                    Dim hcdw As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim hcdw As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If hcdw = "0" Then
                         hcdw = ""
                     End If
