@@ -88,7 +88,7 @@ Partial Public Class FPDCLASSg
                     Dim w旧保険者番号 As String
                     ' An old insurer number other than "0" replaces the current one both in the
                     ' record and in keys4.
-                    w旧保険者番号 = Refer("保険者マスタ", "OLDHCD", "HCD=" & reader("tb1_HCD"))
+                    w旧保険者番号 = Refer("保険者マスタ", "OLDHCD", "TCD=" & reader("tb1_TCD") & " and " & "HCD=" & reader("tb1_HCD"))
 
                     If w旧保険者番号 = "0" Then
                         w旧保険者番号 = ""
@@ -264,7 +264,7 @@ Partial Public Class FPDCLASSg
                     Dim w年度 As Date = reader("tb1_NENDO")
 
                     Dim w旧保険者番号 As String
-                    w旧保険者番号 = Refer("保険者マスタ", "OLDHCD", "HCD=" & reader("tb1_HCD"))
+                    w旧保険者番号 = Refer("保険者マスタ", "OLDHCD", "TCD=" & reader("tb1_TCD") & " and " & "HCD=" & reader("tb1_HCD"))
 
                     If w旧保険者番号 = "0" Then
                         w旧保険者番号 = ""
