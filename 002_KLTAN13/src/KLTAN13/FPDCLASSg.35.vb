@@ -65,7 +65,7 @@ Partial Public Class FPDCLASSg
                     dm1 = DR("tb1_NENDO")
                     ' If OLDHCD is set, it replaces the current HCD in the record and in keys4. A
                     ' value of "0" means no old number.
-                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & DR("tb1_HCD"))
+                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & DR("tb1_TCD") & " and " & "HCD=" & DR("tb1_HCD"))
                     If wHCD = "0" Then wHCD = ""
                     Dim syHCD As String = IIf(wHCD <> "", wHCD, DR("tb1_HCD"))
 
@@ -219,7 +219,7 @@ Partial Public Class FPDCLASSg
                     '制度開始年月
                     '基本情報（生活保護）
                     dm1 = DR("tb1_NENDO")
-                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & DR("tb1_HCD"))
+                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & DR("tb1_TCD") & " and " & "HCD=" & DR("tb1_HCD"))
                     If wHCD = "0" Then wHCD = ""
                     Dim syHCD As String = IIf(wHCD <> "", wHCD, DR("tb1_HCD"))
 
