@@ -86,7 +86,7 @@ Partial Public Class FPDCLASSg
                     ' values convertible to dates.
                     bd = dbread("tb1_TUKI")
                     tb1_年度 = dbread("tb1_NENDO")
-                    ﾚｾ作成 = Refer("保険者マスタ", "OLDHCD", "HCD=" & dbread("tb1_HCD"))
+                    ﾚｾ作成 = Refer("保険者マスタ", "OLDHCD", "TCD=" & dbread("tb1_TCD") & " and " & "HCD=" & dbread("tb1_HCD"))
                     If ﾚｾ作成 = "0" Then
                         ﾚｾ作成 = ""
                     End If
@@ -257,7 +257,7 @@ Partial Public Class FPDCLASSg
                     Dim tb1_年度 As DateTime
                     bd = dbread("tb1_TUKI")
                     tb1_年度 = dbread("tb1_NENDO")
-                    ﾚｾ作成 = Refer("保険者マスタ", "OLDHCD", "HCD=" & dbread("tb1_HCD"))
+                    ﾚｾ作成 = Refer("保険者マスタ", "OLDHCD", "TCD=" & dbread("tb1_TCD") & " and " & "HCD=" & dbread("tb1_HCD"))
                     If ﾚｾ作成 = "0" Then
                         ﾚｾ作成 = ""
                     End If
