@@ -75,7 +75,7 @@ Partial Public Class FPDCLASSg
                     w審査年月 = readAdpt1("tb1_NENDO")
                     ' An OLDHCD of "0" counts as no old number, so the current HCD is used
                     ' instead. Either value must parse as an integer or the whole call fails.
-                    w保険者番号 = Refer("保険者マスタ", "OLDHCD", "HCD=" & readAdpt1("tb1_HCD"))
+                    w保険者番号 = Refer("保険者マスタ", "OLDHCD", "TCD=" & readAdpt1("tb1_TCD") & " and " & "HCD=" & readAdpt1("tb1_HCD"))
                     If w保険者番号 = "0" Then
                         w保険者番号 = ""
                     End If
@@ -229,7 +229,7 @@ Partial Public Class FPDCLASSg
                     ' DGBOS31.
                     w請求年月 = readAdpt1("tb1_TUKI")
                     w審査年月 = readAdpt1("tb1_NENDO")
-                    w保険者番号 = Refer("保険者マスタ", "OLDHCD", "HCD=" & readAdpt1("tb1_HCD"))
+                    w保険者番号 = Refer("保険者マスタ", "OLDHCD", "TCD=" & readAdpt1("tb1_TCD") & " and " & "HCD=" & readAdpt1("tb1_HCD"))
                     If w保険者番号 = "0" Then
                         w保険者番号 = ""
                     End If
