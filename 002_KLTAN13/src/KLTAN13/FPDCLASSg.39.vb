@@ -84,9 +84,8 @@ Partial Public Class FPDCLASSg
                 Do While drrs.Read
                     Dim w_tuki As Date = CDate(drrs("tb1_TUKI"))
                     Dim w_nendo As Date = CDate(drrs("tb1_NENDO"))
-                    ' This lookup matches on HCD alone, while the DIV lookup below also matches
-                    ' TCD.
-                    Dim w_OLDHCD As String = Me.Refer("保険者マスタ", "OLDHCD", "HCD=" & drrs("tb1_HCD"))
+                    ' This lookup matches on TCD and HCD, as the DIV lookup below does.
+                    Dim w_OLDHCD As String = Me.Refer("保険者マスタ", "OLDHCD", "TCD=" & drrs("tb1_TCD") & " and " & "HCD=" & drrs("tb1_HCD"))
                     Dim w_HCD As String
                     If w_OLDHCD = "0" Then
                         w_OLDHCD = ""
@@ -266,7 +265,7 @@ Partial Public Class FPDCLASSg
                     Dim w_tuki As Date = CDate(drrs("tb1_TUKI"))
                     Dim w_nendo As Date = CDate(drrs("tb1_NENDO"))
 
-                    Dim w_OLDHCD As String = Me.Refer("保険者マスタ", "OLDHCD", "HCD=" & drrs("tb1_HCD"))
+                    Dim w_OLDHCD As String = Me.Refer("保険者マスタ", "OLDHCD", "TCD=" & drrs("tb1_TCD") & " and " & "HCD=" & drrs("tb1_HCD"))
                     Dim w_HCD As String
                     If w_OLDHCD = "0" Then
                         w_OLDHCD = ""
