@@ -59,7 +59,7 @@ Partial Public Class FPDCLASSg
                     TUKI = dr("tb1_TUKI")
                     NENDO = dr("tb1_NENDO")
                     '----- 振替データ -----
-                    Dim Newhokensya As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim Newhokensya As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' A result of "0" means no replacement number, so the insurer number read from
                     ' the row is kept.
                     If Newhokensya = "0" Then
