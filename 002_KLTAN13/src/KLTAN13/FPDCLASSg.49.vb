@@ -92,7 +92,7 @@ Partial Public Class FPDCLASSg
                     Dim startnen As Date = DR1.Item("tb1_NENDO")
 
                     '旧保険者番号
-                    Dim cOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & DR1.Item("tb1_HCD"))
+                    Dim cOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & DR1.Item("tb1_TCD") & " and " & "HCD=" & DR1.Item("tb1_HCD"))
                     ' An old number of "0" means none, and the current number is then used.
                     If cOLDHCD = "0" Then
                         cOLDHCD = ""
