@@ -63,7 +63,7 @@ Partial Public Class FPDCLASSg
                     該当年度 = rdr("tb1_NENDO")
                     ' A stored OLDHCD of "0" counts as cleared, and the row's own HCD is used
                     ' instead.
-                    w_hcd = Refer("保険者マスタ", "OLDHCD", "HCD=" & rdr("tb1_HCD"))
+                    w_hcd = Refer("保険者マスタ", "OLDHCD", "TCD=" & rdr("tb1_TCD") & " and " & "HCD" & "=" & rdr("tb1_HCD"))
                     '2019/3/14ｸﾘｱの場合0採用
                     If w_hcd = "0" Then
                         w_hcd = ""
