@@ -96,7 +96,7 @@ Partial Public Class FPDCLASSg
 
                     ' An OLDHCD of "0" counts as none, and then the current HCD is used. The
                     ' chosen number goes into both the record and keys4.
-                    Dim WORKHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+                    Dim WORKHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                     If WORKHCD = "0" Then
                         WORKHCD = ""
                     End If
