@@ -52,7 +52,7 @@ Partial Public Class FPDCLASSg
                     Dim vTUKI As Date = cmd("tb1_TUKI")
                     Dim vNENDO As Date = cmd("tb1_NENDO")
                     ' An OLDHCD of "0" counts as no old code, and the row's HCD is used instead.
-                    Dim vCODE As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & cmd("tb1_HCD"))
+                    Dim vCODE As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & cmd("tb1_TCD") & " and " & "HCD=" & cmd("tb1_HCD"))
                     If vCODE = "0" Then
                         vCODE = ""
                     End If
