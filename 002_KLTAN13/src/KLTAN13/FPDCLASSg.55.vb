@@ -75,7 +75,7 @@ Partial Public Class FPDCLASSg
 
                     WW_GES = dr("tb1_TUKI")
                     WW_NENDO = dr("tb1_NENDO")
-                    WW_WK = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    WW_WK = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
 
                     ' An old code of "0" counts as no old code, so WW_H falls back to the current
                     ' HCD.
