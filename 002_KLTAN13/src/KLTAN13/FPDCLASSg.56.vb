@@ -84,7 +84,7 @@ Partial Public Class FPDCLASSg
 
                     ' An OLDHCD of "0" means none. When one is set, the old code replaces HCD in
                     ' the record and in keys4.
-                    Dim myOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & myData.Item("tb1_HCD"))
+                    Dim myOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & myData.Item("tb1_TCD") & " and " & "HCD=" & myData.Item("tb1_HCD"))
                     If myOLDHCD = "0" Then
                         myOLDHCD = ""
                     End If
