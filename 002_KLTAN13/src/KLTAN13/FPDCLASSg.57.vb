@@ -77,7 +77,7 @@ Partial Public Class FPDCLASSg
 
                     ' An OLDHCD of "0" counts as none, and the current HCD is used. For example,
                     ' HCD 123 with OLDHCD 45 writes "045" both in the line and in keys4.
-                    Dim oldHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+                    Dim oldHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                     If oldHCD = "0" Then oldHCD = ""
                     Dim oldbng As String = IIf(oldHCD <> "", oldHCD, rs("tb1_HCD"))
 
