@@ -77,7 +77,7 @@ Partial Public Class FPDCLASSg
                     Dim wCYMD1 As Date = DR("tb1_TUKI")
                     Dim wCYMD2 As Date = DR("tb1_NENDO")
                     ' An OLDHCD of "0" means no old number, so the current HCD is used instead.
-                    Dim wsyo As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & DR("tb1_HCD"))
+                    Dim wsyo As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & DR("tb1_TCD") & " and " & "HCD=" & DR("tb1_HCD"))
                     If wsyo = "0" Then
                         wsyo = ""
                     End If
