@@ -62,7 +62,7 @@ Partial Public Class FPDCLASSg
 
                     ' An OLDHCD of "0" means no old number. In that case wHCD falls back to the
                     ' current HCD, and it feeds both the record and keys4.
-                    Dim wKCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & objADOChild1("tb1_HCD"))
+                    Dim wKCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & objADOChild1("tb1_TCD") & " and " & "HCD=" & objADOChild1("tb1_HCD"))
                     If wKCD = "0" Then
                         wKCD = ""
                     End If
