@@ -94,7 +94,7 @@ Partial Public Class FPDCLASSg
                     Dim gNENDO As DateTime = cmd("tb1_NENDO")
 
                     '旧保険者番号
-                    Dim g旧保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & cmd("tb1_HCD"))
+                    Dim g旧保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & cmd("tb1_TCD") & " and " & "HCD=" & cmd("tb1_HCD"))
 
                     ' An OLDHCD of "0" means no old number. The record and keys4 then use the
                     ' current HCD.
