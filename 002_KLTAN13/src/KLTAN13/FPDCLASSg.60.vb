@@ -83,7 +83,7 @@ Partial Public Class FPDCLASSg
                     ' surfaces as the wrapped exception.
                     Dim 出力日付 As Date = myReader("tb1_TUKI")
                     Dim 作成年月日 As Date = myReader("tb1_NENDO")
-                    Dim HCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & myReader("tb1_HCD"))
+                    Dim HCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & myReader("tb1_TCD") & " and " & "HCD=" & myReader("tb1_HCD"))
                     ' A "0" from Refer counts as no old code. NEWHCD then falls back to the code
                     ' read from the row.
                     If HCD = "0" Then
