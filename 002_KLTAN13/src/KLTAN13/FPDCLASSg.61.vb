@@ -72,7 +72,7 @@ Partial Public Class FPDCLASSg
                     Dim OLD_HCD As String
                     ' If the insurer master holds a nonzero OLDHCD, that value replaces the code
                     ' in the record and in keys4. "0" means no old code.
-                    OLD_HCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & DR.Item("tb1_HCD"))
+                    OLD_HCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & DR.Item("tb1_TCD") & " and " & "HCD=" & DR.Item("tb1_HCD"))
                     If OLD_HCD = "0" Then
                         OLD_HCD = ""
                     End If
