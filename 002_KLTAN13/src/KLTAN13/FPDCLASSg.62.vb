@@ -84,7 +84,7 @@ Partial Public Class FPDCLASSg
                     r_G_DATE = CDate(dr("tb1_TUKI")) '請求年月の抽出用
                     r_G_TUKI = CDate(dr("tb1_NENDO"))
 
-                    Dim oldhcd As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim oldhcd As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD" & "=" & dr("tb1_HCD"))
                     ' OLDHCD "0" means there is no replacement number.
                     If oldhcd = "0" Then
                         oldhcd = ""
