@@ -96,7 +96,7 @@ Partial Public Class FPDCLASSg
 
                     ' A non-empty old insurer code replaces HCD in the record and in keys4. A
                     ' stored "0" counts as no old code.
-                    Dim volText01 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim volText01 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and HCD=" & dr("tb1_HCD"))
                     If volText01 = "0" Then
                         volText01 = ""
                     End If
