@@ -64,7 +64,7 @@ Partial Public Class FPDCLASSg
 
                     ' An old insurer number replaces the current HCD when present, with "0"
                     ' meaning none. The chosen number feeds both the record header and keys4.
-                    Dim wk旧保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & RS1("tb1_HCD"))
+                    Dim wk旧保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & RS1("tb1_TCD") & " and " & "HCD=" & RS1("tb1_HCD"))
                     If wk旧保険者番号 = "0" Then
                         wk旧保険者番号 = ""
                     End If
