@@ -78,7 +78,7 @@ Partial Public Class FPDCLASSg
                     w西暦年 = r("tb1_NENDO")
 
                     Dim old_hcd As String
-                    old_hcd = Refer("保険者マスタ", "OLDHCD", "HCD=" & r("tb1_HCD"))
+                    old_hcd = Refer("保険者マスタ", "OLDHCD", "TCD=" & r("tb1_TCD") & " and " & "HCD=" & r("tb1_HCD"))
                     If old_hcd = "0" Then
                         old_hcd = ""                        '20170303追加
                     End If
@@ -149,7 +149,7 @@ Partial Public Class FPDCLASSg
         Catch oExcept As Exception
             Throw New Exception("DGCOS22 " & oExcept.Message, oExcept)
         Finally
-            r.Dispose()
+            If r IsNot Nothing Then r.Dispose()
         End Try
 
         DGCOS22 = True
