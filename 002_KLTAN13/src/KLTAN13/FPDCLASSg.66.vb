@@ -197,7 +197,9 @@ Partial Public Class FPDCLASSg
             ' Prefixes the method name and keeps the original as the inner exception.
             Throw New Exception("DGCOS23 " & ex.Message, ex)
         Finally
-            dr1.Dispose()
+            If dr1 IsNot Nothing Then
+                dr1.Dispose()
+            End If
         End Try
 
         ' Reached whenever the loop ends, including when no rows match. Failures leave by the
