@@ -208,7 +208,7 @@ Partial Public Class FPDCLASSg
             Throw New Exception("DGCOS25 " & ex.Message, ex)
             '終了処理
         Finally
-            wdataR.Dispose()
+            If wdataR IsNot Nothing Then wdataR.Dispose()
         End Try
 
 
