@@ -115,7 +115,7 @@ Partial Public Class F_02画面2
         FC2_106.Text = IIf(Not IsDBNull(Rd("tb1_FC2_106")), String.Format("{0:#,###,###,##0.0}", Rd("tb1_FC2_106")), "0")
 
         ﾈﾝﾄﾞ.Text = cm.GetWareki(gﾈﾝﾄﾞ.ToString("yyyyMMdd")) & "年度"                   '年度
-        ﾈﾝｹﾞﾂ.Text = cm.GetWareki(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd")) & "年MM月"                '年月
+        ﾈﾝｹﾞﾂ.Text = cm.GetWareki(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd")) & "年" & Val(gﾈﾝｹﾞﾂ.ToString("MM")) & "月"                '年月
         計算.Text = cm.GetWareki(DateAdd("m", -2, gﾈﾝｹﾞﾂ).ToString("yyyyMMdd"))
         年月.Text = "  " & cm.GetWareki(gﾈﾝﾄﾞ.ToString("yyyyMMdd")) & "年度 : " & cm.GetWareki(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd")) & "年" & Val(gﾈﾝｹﾞﾂ.ToString("MM")) & "月 (" & 診療月.Text & ")"
 
