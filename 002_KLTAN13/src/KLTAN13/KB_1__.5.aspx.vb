@@ -270,7 +270,7 @@ Partial Public Class KB_1画面
 
 
         ﾈﾝﾄﾞ.Text = cm.GetWareki(gﾈﾝﾄﾞ.ToString("yyyyMMdd")) & "年度"
-        ﾈﾝｹﾞﾂ.Text = cm.GetWareki(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd")) & "年MM月"
+        ﾈﾝｹﾞﾂ.Text = cm.GetWareki(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd")) & "年" & Val(gﾈﾝｹﾞﾂ.ToString("MM")) & "月"
 
         ' The 診療分 month is three months before gﾈﾝｹﾞﾂ. AddMonths crosses the year boundary, so a
         ' February year-month gives 11月診療分. "M月" drops the leading zero, so March shows as 3月 and
