@@ -453,7 +453,7 @@ Public Class N03画面02
         NN3_195.Text = IIf(Not IsDBNull(Rd.Item("tb1_NN3_195")), String.Format("{0:###,###,###,##0}", Rd.Item("tb1_NN3_195")), "0")
 
         ﾈﾝﾄﾞ.Text = cm.GetWareki(gﾈﾝﾄﾞ.ToString("yyyyMMdd")) & "年度"
-        ﾈﾝｹﾞﾂ.Text = cm.GetWareki(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd")) & "年MM月"
+        ﾈﾝｹﾞﾂ.Text = cm.GetWareki(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd")) & "年" & Val(gﾈﾝｹﾞﾂ.ToString("MM")) & "月"
         年月.Text = "  " + cm.GetWareki(gﾈﾝﾄﾞ.ToString("yyyyMMdd")) & "年度 : " + cm.GetWareki(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd")) & "年" & Val(gﾈﾝｹﾞﾂ.ToString("MM")) & "月"
 
         ' Slot 0 is cleared because no save is pending after a fresh read. Slot 1 holds the row's
