@@ -154,7 +154,7 @@ Partial Public Class V01画面02
         VN2_508.Text = IIf(Not IsDBNull(Rd.Item("tb2_VN1_508")), String.Format("{0:###,###,###,##0}", Rd.Item("tb2_VN1_508")), "0")
 
         ﾈﾝﾄﾞ.Text = cm.GetWareki(gﾈﾝﾄﾞ.ToString("yyyyMMdd")) + "年度"
-        ﾈﾝｹﾞﾂ.Text = cm.GetWareki(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd")) + "年MM月"
+        ﾈﾝｹﾞﾂ.Text = cm.GetWareki(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd")) + "年" & Val(gﾈﾝｹﾞﾂ.ToString("MM")) & "月"
         年月.Text = "  " + cm.GetWareki(gﾈﾝﾄﾞ.ToString("yyyyMMdd")) + "年度" + " : " + cm.GetWareki(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd")) + "年" & Val(gﾈﾝｹﾞﾂ.ToString("MM")) & "月"
 
         '更新チェック用データセット(保存用）
