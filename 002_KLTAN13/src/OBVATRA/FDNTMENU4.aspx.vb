@@ -57,6 +57,11 @@ Partial Public Class FDNTMENU4
         年報Ｅ２表.Checked = LOAD_DATA.p年報Ｅ２表
         年報Ｅ３表.Checked = LOAD_DATA.p年報Ｅ３表
         年報Ｆ表.Checked = LOAD_DATA.p年報Ｆ表
+        年報Ｖ表.Checked = LOAD_DATA.p年報Ｖ表
+        年報Ｎ表.Checked = LOAD_DATA.p年報Ｎ表
+        年報Ｕ表.Checked = LOAD_DATA.p年報Ｕ表
+        年報Ｗ表.Checked = LOAD_DATA.p年報Ｗ表
+        年報Ｍ表.Checked = LOAD_DATA.p年報Ｍ表
         '' NETREPORTの取得
         NETREPORT.Value = LOAD_DATA.pNETREPORT
         '' NETWORKの取得
