@@ -798,6 +798,8 @@ Partial Public Class FDNTMENU4
                     Call cls07.TNS完2(KEY_DATE, STR_TCD, STR_HCD)
                 Catch ex As Threading.ThreadAbortException
                 Catch ex As Exception
+                    MSG_STR.Value = "ダウンロードに失敗しました。" + ex.Message
+                    MSG_KBN.Value = "1"
                 End Try
             End If
         End If
