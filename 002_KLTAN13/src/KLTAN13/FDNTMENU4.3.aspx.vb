@@ -600,6 +600,7 @@ Partial Public Class FDNTMENU4
 
                 Dim rtCode As Long
                 rtCode = myProcess.ExitCode
+                myProcess.Dispose()
                 If Not rtCode = 0 Then
                     MSG_STR.Value = "ファイルの圧縮に失敗しました。ERR:" & ErrorMessage_Unlha32(rtCode)
                     MSG_KBN.Value = "1"
