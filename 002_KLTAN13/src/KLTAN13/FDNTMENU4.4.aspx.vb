@@ -499,6 +499,8 @@ Partial Public Class FDNTMENU4
             dr = FPDC.db.ExecuteSql2(EXEC1, -1)
 
             If (dr.HasRows) Then
+                Dim 解凍先 As String = WORKPATH & FNAME & "_X"
+                Directory.CreateDirectory(解凍先)
                 While dr.Read()
 
                     '   重複するファイル名がある場合skip
@@ -513,7 +515,7 @@ Partial Public Class FDNTMENU4
                     param_A = """e"""
                     Dim param_B As String = """-a1 -r2 -jp0 -c1 -m1 -n1"""
                     Dim param_C As String = """" & UPFILE_PATH & "\" & dr("圧縮ファイル") & """"
-                    Dim param_D As String = """" & WORKPATH & """"
+                    Dim param_D As String = """" & 解凍先 & """"
 
 
                     Dim largs As String = param_A & " " & param_B & " " & param_C & " " & param_D
@@ -521,10 +523,12 @@ Partial Public Class FDNTMENU4
                     Dim p As System.Diagnostics.Process = System.Diagnostics.Process.Start(HttpContext.Current.Server.MapPath("./") & "/bin/LHA32.EXE", largs)
 
                     p.WaitForExit()
+                    Dim p終了 As Integer = p.ExitCode
+                    p.Dispose()
 
                     ' A failed archive is logged and skipped, and loading continues with the rest.
                     ' LHA_ERROR_CNT decides the final message.
-                    If (CInt(p.ExitCode) <> 0) Then
+                    If (p終了 <> 0) Then
                         LHA_ERROR_CNT += 1
                         cm.Log_Put(userid.Value, WK_NENDO1, WK_NENDO2, TNAME.Text, "事業年報", "データ入力：LHA解凍エラー:" & dr("圧縮ファイル"), "")
                         GoTo SKIP
@@ -535,16 +539,16 @@ Partial Public Class FDNTMENU4
                     ReDim Preserve LHA_FILES(LHA_CNT)
                     LHA_FILES(LHA_CNT) = dr("圧縮ファイル")
 
-                    ' Every archive extracts to the same WORKPATH/DATA. It is read and deleted
+                    ' Every archive extracts to this run's folder as DATA. It is read and deleted
                     ' before the next extraction so contents from two archives never mix. Write
                     ' adds no separator between files.
-                    If (File.Exists(WORKPATH & "/DATA")) Then
+                    If (File.Exists(解凍先 & "/DATA")) Then
 
-                        Dim sr As New StreamReader(WORKPATH & "/DATA", Enc)
+                        Dim sr As New StreamReader(解凍先 & "/DATA", Enc)
                         Dim line As String = sr.ReadToEnd()
                         sr.Close()
 
-                        File.Delete(WORKPATH & "/DATA")
+                        File.Delete(解凍先 & "/DATA")
 
 
                         波書込ファイル.Write(line)
@@ -552,7 +556,9 @@ Partial Public Class FDNTMENU4
                     End If
 SKIP:
                 End While
+                dr.Close()
                 波書込ファイル.Close()
+                Directory.Delete(解凍先, True)
 
             Else
                 MSG_STR.Value = "保険者を選択して下さい。"
