@@ -413,14 +413,16 @@ Partial Public Class FDGTMENU3
         prm.p様式1 = 様式1.Checked
         prm.p様式2 = 様式2.Checked
 
-        ' Only tables Ａ to Ｆ are stored here. Ｖ, Ｎ, Ｕ and Ｗ are not saved, so on the next load
-        ' they come from the defaults in MIENAI_SET_FIRST.
         prm.p月報Ａ表 = 月報Ａ表.Checked
         prm.p月報Ｂ表 = 月報Ｂ表.Checked
         prm.p月報Ｃ表 = 月報Ｃ表.Checked
         prm.p月報Ｄ表 = 月報Ｄ表.Checked
         prm.p月報Ｅ表 = 月報Ｅ表.Checked
         prm.p月報Ｆ表 = 月報Ｆ表.Checked
+        prm.p月報Ｖ表 = 月報Ｖ表.Checked
+        prm.p月報Ｎ表 = 月報Ｎ表.Checked
+        prm.p月報Ｕ表 = 月報Ｕ表.Checked
+        prm.p月報Ｗ表 = 月報Ｗ表.Checked
 
         prm.p状況1 = 状況1.Checked
         prm.p状況2 = 状況2.Checked

@@ -44,6 +44,10 @@ Partial Public Class FDGTMENU3
         月報Ｄ表.Checked = jyoken.p月報Ｄ表
         月報Ｅ表.Checked = jyoken.p月報Ｅ表
         月報Ｆ表.Checked = jyoken.p月報Ｆ表
+        月報Ｖ表.Checked = jyoken.p月報Ｖ表
+        月報Ｎ表.Checked = jyoken.p月報Ｎ表
+        月報Ｕ表.Checked = jyoken.p月報Ｕ表
+        月報Ｗ表.Checked = jyoken.p月報Ｗ表
         状況1.Checked = jyoken.p状況1
         状況2.Checked = jyoken.p状況2
 

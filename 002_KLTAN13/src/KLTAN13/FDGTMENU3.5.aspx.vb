@@ -906,6 +906,10 @@ Partial Public Class FDGTMENU3
         Dim p月報Ｄ表 As Boolean             'チェックボックス Ｄ表
         Dim p月報Ｅ表 As Boolean             'チェックボックス Ｅ表
         Dim p月報Ｆ表 As Boolean             'チェックボックス Ｆ表
+        Dim p月報Ｖ表 As Boolean             'チェックボックス Ｖ表
+        Dim p月報Ｎ表 As Boolean             'チェックボックス Ｎ表
+        Dim p月報Ｕ表 As Boolean             'チェックボックス Ｕ表
+        Dim p月報Ｗ表 As Boolean             'チェックボックス Ｗ表
         Dim p状況1 As Boolean             'チェックボックス 状況１
         Dim p状況2 As Boolean             'チェックボックス 状況２30年4月
 
