@@ -47,7 +47,7 @@ Partial Public Class FPDCLASSg
                 Do Until RSv.Read = False
                     wym = CDate(RSv("tb1_TUKI"))   '報告月
                     wymd = CDate(RSv("tb1_NENDO"))   '報告月
-                    buf = Refer("保険者マスタ", "OLDHCD", "HCD=" & RSv("tb1_HCD"))
+                    buf = Refer("保険者マスタ", "OLDHCD", "TCD=" & RSv("tb1_TCD") & " and " & "HCD=" & RSv("tb1_HCD"))
                     ' An OLDHCD of "0" means there is no old number, so the current HCD is used
                     ' instead.
                     If buf = "0" Then buf = ""
