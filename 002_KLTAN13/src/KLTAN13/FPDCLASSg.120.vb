@@ -82,7 +82,7 @@ Partial Public Class FPDCLASSg
                     Dim ip_nendo As DateTime = dr.Item("tb1_NENDO")
 
                     ' An OLDHCD of "0" counts as no mapping, so the row's own HCD is kept.
-                    Dim h保険者マスタから取得した今の保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr.Item("tb1_HCD"))
+                    Dim h保険者マスタから取得した今の保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr.Item("tb1_TCD") & " and " & "HCD=" & dr.Item("tb1_HCD"))
                     If h保険者マスタから取得した今の保険者番号 = "0" Then
                         h保険者マスタから取得した今の保険者番号 = ""
                     End If
