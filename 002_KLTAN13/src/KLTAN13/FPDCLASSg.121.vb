@@ -71,7 +71,7 @@ Partial Public Class FPDCLASSg
 
                     ' If the insurer master holds an old code other than "0", the record and keys4
                     ' use it in place of the current HCD.
-                    G_HCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    G_HCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If G_HCD = "0" Then G_HCD = ""
                     sHoken = IIf(G_HCD <> "", G_HCD, dr("tb1_HCD"))
 
