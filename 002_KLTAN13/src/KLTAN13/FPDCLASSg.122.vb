@@ -87,7 +87,7 @@ Partial Public Class FPDCLASSg
 
                     ' An OLDHCD of "0" means no old code. Otherwise the old code replaces HCD in
                     ' both the record and keys4.
-                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If (wHCD = "0") Then wHCD = ""
 
                     Dim strHCD As String = IIf(wHCD <> "", wHCD, dr("tb1_HCD"))
