@@ -38,7 +38,7 @@ Partial Public Class FPDCLASSg
                     Dim w年度 As Date = dr("tb1_NENDO")
                     ' An OLDHCD of "0" counts as none. In that case w新保険者番号 falls back to the
                     ' row's HCD.
-                    Dim w旧保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim w旧保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If w旧保険者番号 = "0" Then
                         w旧保険者番号 = ""
                     End If
