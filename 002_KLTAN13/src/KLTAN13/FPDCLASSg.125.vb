@@ -84,7 +84,7 @@ Partial Public Class FPDCLASSg
 
                     Dim ﾚｾ As Date = CDate(dtr1("tb1_TUKI"))
                     Dim ﾚｾ年度 As Date = CDate(dtr1("tb1_NENDO"))
-                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dtr1("tb1_HCD"))
+                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dtr1("tb1_TCD") & " and " & "HCD=" & dtr1("tb1_HCD"))
                     ' An old code of "0" counts as none, so the current code is reported.
                     If OLDHCD = "0" Then OLDHCD = ""
                     ' The old code, when present, becomes the insurer code in the record and in
