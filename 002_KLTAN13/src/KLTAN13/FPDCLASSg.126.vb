@@ -87,7 +87,7 @@ Partial Public Class FPDCLASSg
 
                     Dim tb15_OLDHCD As String
                     'ADD START 2019/05/15
-                    tb15_OLDHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & myReader("tb1_HCD"))
+                    tb15_OLDHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & myReader("tb1_TCD") & " and " & "HCD=" & myReader("tb1_HCD"))
                     'ADD END   2019/05/15
                     If tb15_OLDHCD = "0" Then tb15_OLDHCD = ""
 
