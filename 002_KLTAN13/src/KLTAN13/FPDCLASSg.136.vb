@@ -61,7 +61,7 @@ Partial Public Class FPDCLASSg
                 Do Until rd.Read() = False
                     Dim y As Date = rd("tb1_TUKI")
                     Dim g年度 As Date = rd("tb1_NENDO")
-                    Dim m14区分保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rd("tb1_HCD"))
+                    Dim m14区分保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rd("tb1_TCD") & " and " & "HCD=" & rd("tb1_HCD"))
                     If m14区分保険者番号 = "0" Then
                         m14区分保険者番号 = ""
                     End If
