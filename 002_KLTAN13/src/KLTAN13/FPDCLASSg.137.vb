@@ -63,7 +63,7 @@ Partial Public Class FPDCLASSg
                     Dim w_TUKI As Date = OLDROW("tb1_TUKI")
                     Dim w_NENDO As Date = OLDROW("tb1_NENDO")
                     '
-                    Dim w_HCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & OLDROW("tb1_HCD"))
+                    Dim w_HCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & OLDROW("tb1_TCD") & " and " & "HCD=" & OLDROW("tb1_HCD"))
                     ' The lookup may return "0" when no old number is set. That case falls back to
                     ' the insurer number from the row.
                     If w_HCD = "0" Then
