@@ -106,7 +106,7 @@ Partial Public Class FPDCLASSg
                     Dim NNDD01 As Date                      '年度の更新日時
                     NNDD01 = reader("tb1_NENDO")
                     '2016/4/8 
-                    wCHK = Refer("保険者マスタ", "OLDHCD", "HCD=" & reader("tb1_HCD"))
+                    wCHK = Refer("保険者マスタ", "OLDHCD", "TCD=" & reader("tb1_TCD") & " and " & "HCD=" & reader("tb1_HCD"))
                     ' An OLDHCD of "0" means no old number. When one is set, it replaces HCD in
                     ' the record and in keys4. The DIV lookup and keys2 still use the current HCD.
                     If wCHK = "0" Then
