@@ -90,7 +90,7 @@ Partial Public Class FPDCLASSg
 
                     ' An OLDHCD of "0" means there is no old code, so the row's own HCD is used
                     ' instead.
-                    DGAOS01_Hcd = Refer("保険者マスタ", "OLDHCD", "HCD=" & DGAOS01_rs("tb1_HCD"))
+                    DGAOS01_Hcd = Refer("保険者マスタ", "OLDHCD", "TCD=" & DGAOS01_rs("tb1_TCD") & " and " & "HCD=" & DGAOS01_rs("tb1_HCD"))
                     If DGAOS01_Hcd = "0" Then
                         DGAOS01_Hcd = ""
                     End If
