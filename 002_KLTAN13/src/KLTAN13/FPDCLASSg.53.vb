@@ -76,7 +76,7 @@ Partial Public Class FPDCLASSg
                     Dim bhcd As String
                     ' When the insurer master holds an OLDHCD, that number replaces HCD in the
                     ' record and in keys4. A value of "0" means there is none.
-                    bhamm = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    bhamm = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If bhamm = "0" Then bhamm = ""
                     bhcd = IIf(bhamm <> "", bhamm, dr("tb1_HCD"))
                     DCNT = DCNT + 1
