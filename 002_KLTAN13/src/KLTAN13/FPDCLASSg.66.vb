@@ -74,7 +74,7 @@ Partial Public Class FPDCLASSg
                     Dim wnendo1 As Date = dr1.Item("tb1_TUKI")
                     Dim wtuki1 As Date = dr1.Item("tb1_NENDO")
 
-                    Dim NewHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr1.Item("tb1_HCD"))
+                    Dim NewHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr1.Item("tb1_TCD") & " and " & "HCD=" & dr1.Item("tb1_HCD"))
                     ' A lookup result of "0" counts as no mapping, so the record keeps the
                     ' original HCD.
                     If NewHCD = "0" Then
