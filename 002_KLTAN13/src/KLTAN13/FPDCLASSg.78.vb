@@ -80,7 +80,7 @@ Partial Public Class FPDCLASSg
                     W_tuki = RecBase("tb1_TUKI")
                     W_nendo = RecBase("tb1_NENDO")
                     '新保険者
-                    Dim strhknbngo As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & RecBase("tb1_HCD"))
+                    Dim strhknbngo As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & RecBase("tb1_TCD") & " and " & "HCD=" & RecBase("tb1_HCD"))
                     ' An old number of "0" counts as none, so the row's own HCD is used instead.
                     If strhknbngo = "0" Then strhknbngo = ""
                     HOKENF_BANGO = IIf(strhknbngo <> "", strhknbngo, RecBase("tb1_HCD"))
