@@ -58,7 +58,7 @@ Partial Public Class FPDCLASSg
                 While reader.Read()
                     Dim w年月 As Date = CDate(reader.Item("tb1_TUKI"))
                     Dim w年度 As Date = CDate(reader.Item("tb1_NENDO"))
-                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & reader.Item("tb1_HCD"))
+                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & reader.Item("tb1_TCD") & " and " & "HCD=" & reader.Item("tb1_HCD"))
                     ' An OLDHCD of "0" counts as none, so the current HCD is reported instead.
                     If wHCD = "0" Then
                         wHCD = ""
