@@ -83,7 +83,7 @@ Partial Public Class FPDCLASSg
 
                     ' A nonzero OLDHCD replaces HCD in the record and in sort key 4. "0" means
                     ' there is no replacement.
-                    Dim NEWHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & s("tb1_HCD"))
+                    Dim NEWHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & s("tb1_TCD") & " and " & "HCD=" & s("tb1_HCD"))
                     If NEWHCD = "0" Then
                         NEWHCD = ""
                     End If
