@@ -68,10 +68,9 @@ Partial Public Class FPDCLASSg
                 While com.Read
                     Dim 月 As Date = com("tb1_TUKI")
                     Dim 年度 As Date = com("tb1_NENDO")
-                    ' The old insurer number is looked up by HCD alone, while the division lookup
-                    ' below also filters on TCD. A stored "0" means no old number, so the current
-                    ' HCD is used.
-                    Dim 旧保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & com("tb1_HCD"))
+                    ' The old insurer number is looked up by TCD and HCD, as the division lookup
+                    ' below is. A stored "0" means no old number, so the current HCD is used.
+                    Dim 旧保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & com("tb1_TCD") & " and " & "HCD=" & com("tb1_HCD"))
                     If 旧保険者番号 = "0" Then
                         旧保険者番号 = ""
                     End If
