@@ -68,7 +68,7 @@ Partial Public Class FPDCLASSg
                     tuki = u1("tb1_TUKI")
                     nen = u1("tb1_NENDO")
                     '*  *** 保険者マスタ REFER（保険者）（2015.05.11~）
-                    wd = Refer("保険者マスタ", "OLDHCD", "HCD=" & u1("tb1_HCD"))
+                    wd = Refer("保険者マスタ", "OLDHCD", "TCD=" & u1("tb1_TCD") & " and " & "HCD=" & u1("tb1_HCD"))
                     ' An OLDHCD of "0" counts as no old number, so hcd falls back to the current
                     ' HCD.
                     If wd = "0" Then
