@@ -88,7 +88,7 @@ Partial Public Class FPDCLASSg
 
                     ' An OLDHCD of "0" counts as no old code. The row then keeps its own HCD,
                     ' which goes into both the record and keys4.
-                    Dim rHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & readOdbc("tb1_HCD"))
+                    Dim rHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & readOdbc("tb1_TCD") & " and " & "HCD=" & readOdbc("tb1_HCD"))
                     If rHCD = "0" Then
                         rHCD = ""
                     End If
