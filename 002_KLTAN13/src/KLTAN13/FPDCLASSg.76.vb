@@ -76,7 +76,7 @@ Partial Public Class FPDCLASSg
 
                     ' A merged-source number of "0" means there is none, so the current HCD is
                     ' used.
-                    Dim 保険者番号ZERO As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+                    Dim 保険者番号ZERO As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                     If 保険者番号ZERO = "0" Then 保険者番号ZERO = ""
                     Dim 保険者番号 As String = IIf(保険者番号ZERO <> "", 保険者番号ZERO, rs("tb1_HCD"))
 
@@ -156,7 +156,7 @@ Partial Public Class FPDCLASSg
             ' Adds the method name to the message and keeps the original as the inner exception.
             Throw New Exception("DGCOS33 " & ex.Message, ex)
         Finally
-            rs.Dispose()
+            If rs IsNot Nothing Then rs.Dispose()
         End Try
 
         DGCOS33 = True
