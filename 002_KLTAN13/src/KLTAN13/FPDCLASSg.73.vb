@@ -175,7 +175,7 @@ Partial Public Class FPDCLASSg
             Throw New Exception("DGCOS30 " & ex.Message, ex)
 
         Finally
-            dr.Dispose()
+            If dr IsNot Nothing Then dr.Dispose()
         End Try
 
         ' This is reached on an empty result too. Errors leave through the rethrow, so the caller
