@@ -140,7 +140,7 @@ Partial Public Class FPDCLASSg
             ' the inner exception.
             Throw New Exception("DGCOS43 " & ex.Message, ex)
         Finally
-            RD.Dispose()
+            If RD IsNot Nothing Then RD.Dispose()
         End Try
         DGCOS43 = True
     End Function
@@ -245,7 +245,7 @@ Partial Public Class FPDCLASSg
         Catch ex As Exception
             Throw New Exception("DGCOS44 " & ex.Message, ex)
         Finally
-            RD.Dispose()
+            If RD IsNot Nothing Then RD.Dispose()
         End Try
         DGCOS44 = True
     End Function
