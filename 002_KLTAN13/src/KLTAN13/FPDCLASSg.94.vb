@@ -186,7 +186,7 @@ Partial Public Class FPDCLASSg
             ' the inner exception.
             Throw New Exception("DGEOS04_A " + ex.Message, ex)
         Finally
-            shiharaidr.Dispose()
+            If shiharaidr IsNot Nothing Then shiharaidr.Dispose()
         End Try
 
         ' This line is reached only without an exception. A query that returns no rows also
