@@ -202,7 +202,7 @@ Partial Public Class FPDCLASSg
             ' The method name is prefixed and the original exception kept as the inner one.
             Throw New Exception("DGEOS09 " & ex.Message, ex)
         Finally
-            dr.Dispose()
+            If dr IsNot Nothing Then dr.Dispose()
         End Try
         ' Returns True whenever no exception is raised, including when no rows match.
         Return True
