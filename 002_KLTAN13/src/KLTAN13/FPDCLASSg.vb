@@ -222,7 +222,7 @@ Partial Public Class FPDCLASSg
         Catch ex As Exception
             Throw New Exception("GetWareki " & ex.Message, ex)
         Finally
-            rec.Dispose()
+            If rec IsNot Nothing Then rec.Dispose()
         End Try
 
     End Function
@@ -259,7 +259,7 @@ Partial Public Class FPDCLASSg
         Catch ex As Exception
             Throw New Exception("GetWarekiYM " & ex.Message, ex)
         Finally
-            rec.Dispose()
+            If rec IsNot Nothing Then rec.Dispose()
         End Try
 
     End Function
