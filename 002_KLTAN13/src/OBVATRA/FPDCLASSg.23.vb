@@ -242,6 +242,7 @@ Partial Public Class FPDCLASSg
                     stLine &= "," & RS("tb1_V_64A")       'V2210 内世帯数   [V_64A]
                     stLine &= "," & RS("tb1_V_118A")       'V2220 患者１人当財政負担額   [V_118A]
                     stLine &= "," & RS("tb1_V_65A")       'V2230 金額   [V_65A]
+                    stLine &= "," & 0
                     stLine &= ",""Ｃ型肝炎"""
                     stLine &= "," & RS("tb1_V_300")       'V2410 保険給付額   [V_300]
                     stLine &= "," & RS("tb1_V_301")       'V2420 食事発生件数   [V_301]
