@@ -12,7 +12,7 @@ Partial Public Class FPDCLASSg
         DGESIE0 = False
         Try
             Dim WW_SQL As String = ""
-            For i As Integer = 0 To GETUES.GetLength(0)
+            For i As Integer = 0 To GETUES.GetLength(0) - 1
                 Dim WW_G0E003 As Integer = GETUES(i, 3)
                 Dim WW_G0E052 As Long = GETUES(i, 53)
                 Dim WW_G0E137 As Long = GETUES(i, 95)
@@ -310,11 +310,11 @@ Partial Public Class FPDCLASSg
                 End If
 
                 '--RITU01
-                WW_SQL = WW_SQL & ",RITU01 = " & IIf(WW_G0E003 = 0 Or WW_G0E003 = 888 Or WW_G0E003 = 999, 0, IIf(WW_G0E052 - WW_G0E137 = 0, 0, IIf(Math.Abs(WW_G0E054 / (WW_G0E052 - WW_G0E137) * 100).ToString("000000000000.00").ToString > 999.99, 999.99, (WW_G0E054 / (WW_G0E052 - WW_G0E137) * 100).ToString("000000000000.00"))))
+                WW_SQL = WW_SQL & ",RITU01 = " & IIf(WW_G0E003 = 0 Or WW_G0E003 = 888 Or WW_G0E003 = 999, 0, IIf(WW_G0E052 - WW_G0E137 = 0, 0, IIf(Math.Abs(WW_G0E054 / (WW_G0E052 - WW_G0E137) * 100).ToString("000000000000.00").ToString > 999.99, IIf(WW_G0E054 / (WW_G0E052 - WW_G0E137) < 0, -999.99, 999.99), (WW_G0E054 / (WW_G0E052 - WW_G0E137) * 100).ToString("000000000000.00"))))
                 '--RITU02
-                WW_SQL = WW_SQL & ",RITU02 = " & IIf(WW_G0E003 = 0 Or WW_G0E003 = 888 Or WW_G0E003 = 999, 0, IIf(WW_G0E058 - WW_G0E138 = 0, 0, IIf(Math.Abs(WW_G0E059 / (WW_G0E058 - WW_G0E138) * 100).ToString("000000000000.00").ToString > 999.99, 999.99, (WW_G0E059 / (WW_G0E058 - WW_G0E138) * 100).ToString("000000000000.00"))))
+                WW_SQL = WW_SQL & ",RITU02 = " & IIf(WW_G0E003 = 0 Or WW_G0E003 = 888 Or WW_G0E003 = 999, 0, IIf(WW_G0E058 - WW_G0E138 = 0, 0, IIf(Math.Abs(WW_G0E059 / (WW_G0E058 - WW_G0E138) * 100).ToString("000000000000.00").ToString > 999.99, IIf(WW_G0E059 / (WW_G0E058 - WW_G0E138) < 0, -999.99, 999.99), (WW_G0E059 / (WW_G0E058 - WW_G0E138) * 100).ToString("000000000000.00"))))
                 '--RITU03
-                WW_SQL = WW_SQL & ",RITU03 = " & IIf(WW_G0E003 = 0 Or WW_G0E003 = 888 Or WW_G0E003 = 999, 0, IIf(WW_G0E063 - WW_G0E139 = 0, 0, IIf(Math.Abs(WW_G0E064 / (WW_G0E063 - WW_G0E139) * 100).ToString("000000000000.00").ToString > 999.99, 999.99, (WW_G0E064 / (WW_G0E063 - WW_G0E139) * 100).ToString("000000000000.00"))))
+                WW_SQL = WW_SQL & ",RITU03 = " & IIf(WW_G0E003 = 0 Or WW_G0E003 = 888 Or WW_G0E003 = 999, 0, IIf(WW_G0E063 - WW_G0E139 = 0, 0, IIf(Math.Abs(WW_G0E064 / (WW_G0E063 - WW_G0E139) * 100).ToString("000000000000.00").ToString > 999.99, IIf(WW_G0E064 / (WW_G0E063 - WW_G0E139) < 0, -999.99, 999.99), (WW_G0E064 / (WW_G0E063 - WW_G0E139) * 100).ToString("000000000000.00"))))
 
                 WW_SQL += " WHERE "
                 WW_SQL += "CHKKEY = '" & GETUES(i, 5) & "'"
@@ -741,11 +741,11 @@ Partial Public Class FPDCLASSg
                         WW_SQL += "," & GETUES(i, 139)
                     End If
                     '--RITU01
-                    WW_SQL = WW_SQL & "," & IIf(WW_G0E003 = 0 Or WW_G0E003 = 888 Or WW_G0E003 = 999, 0, IIf(WW_G0E052 - WW_G0E137 = 0, 0, IIf(Math.Abs(WW_G0E054 / (WW_G0E052 - WW_G0E137) * 100).ToString("000000000000.00").ToString > 999.99, 999.99, (WW_G0E054 / (WW_G0E052 - WW_G0E137) * 100).ToString("000000000000.00"))))
+                    WW_SQL = WW_SQL & "," & IIf(WW_G0E003 = 0 Or WW_G0E003 = 888 Or WW_G0E003 = 999, 0, IIf(WW_G0E052 - WW_G0E137 = 0, 0, IIf(Math.Abs(WW_G0E054 / (WW_G0E052 - WW_G0E137) * 100).ToString("000000000000.00").ToString > 999.99, IIf(WW_G0E054 / (WW_G0E052 - WW_G0E137) < 0, -999.99, 999.99), (WW_G0E054 / (WW_G0E052 - WW_G0E137) * 100).ToString("000000000000.00"))))
                     '--RITU02
-                    WW_SQL = WW_SQL & "," & IIf(WW_G0E003 = 0 Or WW_G0E003 = 888 Or WW_G0E003 = 999, 0, IIf(WW_G0E058 - WW_G0E138 = 0, 0, IIf(Math.Abs(WW_G0E059 / (WW_G0E058 - WW_G0E138) * 100).ToString("000000000000.00").ToString > 999.99, 999.99, (WW_G0E059 / (WW_G0E058 - WW_G0E138) * 100).ToString("000000000000.00"))))
+                    WW_SQL = WW_SQL & "," & IIf(WW_G0E003 = 0 Or WW_G0E003 = 888 Or WW_G0E003 = 999, 0, IIf(WW_G0E058 - WW_G0E138 = 0, 0, IIf(Math.Abs(WW_G0E059 / (WW_G0E058 - WW_G0E138) * 100).ToString("000000000000.00").ToString > 999.99, IIf(WW_G0E059 / (WW_G0E058 - WW_G0E138) < 0, -999.99, 999.99), (WW_G0E059 / (WW_G0E058 - WW_G0E138) * 100).ToString("000000000000.00"))))
                     '--RITU03
-                    WW_SQL = WW_SQL & "," & IIf(WW_G0E003 = 0 Or WW_G0E003 = 888 Or WW_G0E003 = 999, 0, IIf(WW_G0E063 - WW_G0E139 = 0, 0, IIf(Math.Abs(WW_G0E064 / (WW_G0E063 - WW_G0E139) * 100).ToString("000000000000.00").ToString > 999.99, 999.99, (WW_G0E064 / (WW_G0E063 - WW_G0E139) * 100).ToString("000000000000.00"))))
+                    WW_SQL = WW_SQL & "," & IIf(WW_G0E003 = 0 Or WW_G0E003 = 888 Or WW_G0E003 = 999, 0, IIf(WW_G0E063 - WW_G0E139 = 0, 0, IIf(Math.Abs(WW_G0E064 / (WW_G0E063 - WW_G0E139) * 100).ToString("000000000000.00").ToString > 999.99, IIf(WW_G0E064 / (WW_G0E063 - WW_G0E139) < 0, -999.99, 999.99), (WW_G0E064 / (WW_G0E063 - WW_G0E139) * 100).ToString("000000000000.00"))))
 
                     WW_SQL += ")"
 
