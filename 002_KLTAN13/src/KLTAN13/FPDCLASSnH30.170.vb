@@ -13,7 +13,7 @@ Partial Public Class FPDCLASSnH30
         Dim rn As Boolean = False
         Dim sSql As String = ""
         Try
-            For i As Integer = 0 To 別表MS.GetLength(0)
+            For i As Integer = 0 To 別表MS.GetLength(0) - 1
                 ' A Nothing or empty column 0 ends the save, and rows after it are never written.
                 If 別表MS(i, 0) = "" Then Exit For
 
