@@ -7,7 +7,7 @@ Partial Public Class FPDCLASSnH30
         FDNWIS008 = False
         Try
             Dim strSQL As String = ""
-            For i = 0 To 入所老人S.GetLength(0) _
+            For i = 0 To 入所老人S.GetLength(0) - 1 _
                      Step 1
                 If 入所老人S(i, 0) = "" Then
                     Exit For
