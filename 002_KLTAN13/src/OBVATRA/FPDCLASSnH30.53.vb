@@ -171,10 +171,9 @@ Partial Public Class FPDCLASSnH30
 
         Try
             wrk_str = ""
-            For gh As Integer = 0 To 別表NS.GetLength(0)
-                ' The table must end with a row whose column 0 is empty, and no row after the
-                ' first such row is saved. An element that was never assigned is Nothing, which
-                ' also equals "" in VB and stops the loop.
+            For gh As Integer = 0 To 別表NS.GetLength(0) - 1
+                ' No row after the first one whose column 0 is empty is saved. An element that
+                ' was never assigned is Nothing, which also equals "" in VB and stops the loop.
                 If 別表NS(gh, 0) = "" Then Exit For
                 ' Under Option Strict Off the text is converted to a Date using the current
                 ' culture. Text that is not a date throws here and ends the save at this row.
