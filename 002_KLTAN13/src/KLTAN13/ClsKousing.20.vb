@@ -370,16 +370,16 @@ Partial Public Class ClsKousing
                     sql = sql & ",V_96A =  " & (V_6 + V_17 + V_28 + V_39 + V_50 + V_65A + V_305 + V_61 + V_72 + V_55A + V_60A + V_125A + V_130A + V_94)
                     sql = sql & ",V_117A =  " & 0
                     ' Copies V_901 from the previous month's row (gﾈﾝｹﾞﾂ minus one month) for the
-                    ' same TCD and HCD. This lookup has no NENDO or 区分 condition. In June an empty
+                    ' same TCD, HCD and 区分. This lookup has no NENDO condition. In June an empty
                     ' string is written instead, so the carried value starts over from that month.
                     ' Example: for 2024/07/01 the value is read from the 2024/06/01 row; for
                     ' 2024/06/01 it is empty. Here the month comes from the fixed yyyyMMdd form at
                     ' positions 4-5, so this check does not depend on the default date string that
                     ' the flags use. The value is stored as a quoted string.
-                    sql = sql & ",V_901 =  '" & If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表V", "V_901", "TCD = " & tb1_TCD & " And HCD = " & tb1_HCD & " And TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", "")) & "'"
+                    sql = sql & ",V_901 =  '" & SqlLiteral(If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表V", "V_901", "TCD = " & tb1_TCD & " And HCD = " & tb1_HCD & " And 区分 = " & gikbn1 & " And TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", ""))) & "'"
                     ' Same previous-month carry-over and June reset as V_901.
-                    sql = sql & ",V_902 =  '" & If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表V", "V_902", "TCD = " & tb1_TCD & " And HCD = " & tb1_HCD & " And TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", "")) & "'"
-                    sql = sql & ",V_903 =  '" & If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表V", "V_903", "TCD = " & tb1_TCD & " And HCD = " & tb1_HCD & " And TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", "")) & "'"
+                    sql = sql & ",V_902 =  '" & SqlLiteral(If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表V", "V_902", "TCD = " & tb1_TCD & " And HCD = " & tb1_HCD & " And 区分 = " & gikbn1 & " And TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", ""))) & "'"
+                    sql = sql & ",V_903 =  '" & SqlLiteral(If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表V", "V_903", "TCD = " & tb1_TCD & " And HCD = " & tb1_HCD & " And 区分 = " & gikbn1 & " And TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", ""))) & "'"
 
                     ' Each selected row is updated by its own PKSEQ, with one UPDATE per row.
                     sql += " where PKSEQ = " & dr("tb1_PKSEQ") & ";"
