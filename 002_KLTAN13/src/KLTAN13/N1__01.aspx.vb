@@ -266,6 +266,7 @@ Partial Public Class N1帳票01
         str = str & ",tb4.NN1_113 as tb4_NN1_113"
         str = str & ",tb4.NN1_114 as tb4_NN1_114"
         str = str & ",tb4.NN1_115 as tb4_NN1_115"
+        str = str & ",tb4.NN1_120 as tb4_NN1_120"
         str = str & ",tb4.NN1_121 as tb4_NN1_121"
         str = str & ",tb4.NN1_122 as tb4_NN1_122"
         str = str & ",tb4.NN1_123 as tb4_NN1_123"
