@@ -293,7 +293,7 @@ Public Class F_11帳票2
     Private Sub JMsgBox(ByVal pMsg1 As String, ByVal pMsg2 As String)
         Dim msg1 As String
         msg1 = "<script language=javascript>"
-        msg1 = msg1 & "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        msg1 = msg1 & "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         msg1 = msg1 & "<" & "/script>"
 
         Response.Write(msg1)

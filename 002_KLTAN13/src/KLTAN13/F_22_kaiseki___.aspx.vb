@@ -257,7 +257,7 @@ Public Class F_22帳票2
         sMsg = "<script language=javascript>"
         ' The \n is a JavaScript newline that puts the method name and the message on separate
         ' lines of the alert.
-        sMsg = sMsg + "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        sMsg = sMsg + "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         sMsg = sMsg & "</script>"
         Response.Write(sMsg)
     End Sub

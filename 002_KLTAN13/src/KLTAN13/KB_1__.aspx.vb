@@ -558,7 +558,7 @@ Public Class KB_1印刷
         buf = "<script language=javascript>"
         ' The "\n" is a JavaScript escape that puts the heading and the message on separate lines
         ' of the alert.
-        buf += "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        buf += "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         buf += "</script>"
         Response.Write(buf)
     End Sub

@@ -383,7 +383,7 @@ Partial Public Class N1帳票01
         SCRIPT = "<script language=javascript>"
         ' The \n inside the JavaScript string puts the function name and the message on separate
         ' lines.
-        SCRIPT = SCRIPT & "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        SCRIPT = SCRIPT & "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         SCRIPT = SCRIPT & "</script>"
 
         Response.Write(SCRIPT)

@@ -261,7 +261,7 @@ Public Class N2帳票01
 
         msg = "<script language=javascript>"
         ' The two arguments show on separate lines of one alert through the \n escape.
-        msg = msg & "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        msg = msg & "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         msg = msg & "<" & "/script>"
         Response.Write(msg)
 

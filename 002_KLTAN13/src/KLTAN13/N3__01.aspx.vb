@@ -246,13 +246,13 @@ Public Class N3帳票01
     End Function
 
     ''' <summary>
-    ''' Writes the two texts unescaped into a JavaScript alert, separated by a line break.
+    ''' Writes the two texts, escaped, into a JavaScript alert, separated by a line break.
     ''' </summary>
     Private Sub JMsgBox(ByVal pMsg1 As String, ByVal pMsg2 As String)
         Dim msg As String
         'メッセージを画面に表示
         msg = "<script language=javascript>"
-        msg = msg & "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        msg = msg & "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         msg = msg & "</script>"
         Response.Write(msg)
 

@@ -285,14 +285,14 @@ Public Class N3帳票02
     End Function
 
     ''' <summary>
-    ''' Writes an alert script into the current response; a quote in either message ends the script
-    ''' string early.
+    ''' Writes an alert script into the current response; both messages are escaped for the script
+    ''' string.
     ''' </summary>
     Private Sub JMsgBox(ByVal pMsg1 As String, ByVal pMsg2 As String)
 
         Dim msg As String
         msg = "<script language=javascript>"
-        msg += "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        msg += "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         msg += "<" & "/script>"
         Response.Write(msg)
 

@@ -298,7 +298,7 @@ Public Class V3帳票02
         ' lines.
         Dim msg As String
         msg = "<script language=javascript>"
-        msg = msg & "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        msg = msg & "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         msg = msg & "</script>"
 
         Response.Write(msg)

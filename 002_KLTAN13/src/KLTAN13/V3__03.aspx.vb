@@ -301,7 +301,7 @@ Public Class V3帳票03
         Dim strScript As String = "<script language=javascript>"
         ' VB strings have no escapes, so "\n" reaches the browser as backslash-n. JavaScript reads
         ' it as a line break between the method name and the message.
-        strScript += "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        strScript += "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         strScript += "<" & "/script>"
         Response.Write(strScript)
     End Sub

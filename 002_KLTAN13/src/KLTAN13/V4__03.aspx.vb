@@ -323,7 +323,7 @@ Public Class V4帳票03
     Private Sub JMsgBox(ByVal pMsg1 As String, ByVal pMsg2 As String)
         Dim sb As String = ""
         sb = "<script language=javascript>"
-        sb = sb & "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        sb = sb & "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         sb = sb & "<" & "/script>"
         Response.Write(sb)
     End Sub

@@ -289,7 +289,7 @@ Public Class 別N印刷11
         Dim Msg As String
 
         Msg = "<script language=javascript>"
-        Msg = Msg & "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        Msg = Msg & "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         Msg = Msg & "<" & "/script>"
 
         Response.Write(Msg)

@@ -218,7 +218,7 @@ Public Class 集N印刷12
 
     Private Sub JMsgBox(ByVal pMsg1 As String, ByVal pMsg2 As String)
         Dim sb As String = "<script language=javascript>"
-        sb &= "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        sb &= "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         sb &= "</script>"
         Response.Write(sb)
     End Sub

@@ -272,7 +272,7 @@ Public Class 別N印刷21
     ''' </summary>
     Private Sub JMsgBox(ByVal pMsg1 As String, ByVal pMsg2 As String)
         Dim wScript As String = "<script language=javascript>"
-        wScript &= "alert('" & pMsg1 + "\n" + pMsg2 & "');"
+        wScript &= "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) + "\n" + HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         wScript &= "</script>"
         Response.Write(wScript)
     End Sub

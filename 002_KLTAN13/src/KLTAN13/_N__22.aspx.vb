@@ -248,7 +248,7 @@ Public Class 別N印刷22
         Dim buf As String
 
         buf = "<script language=javascript>"
-        buf += "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        buf += "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         buf += "<" & "/script>"
 
         Response.Write(buf)

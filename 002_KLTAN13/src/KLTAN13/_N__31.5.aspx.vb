@@ -258,7 +258,7 @@ Public Class 集N印刷31
     ''' </summary>
     Private Sub JMsgBox(ByVal pMsg1 As String, ByVal pMsg2 As String)
         Dim vl_sbuf As String = "<script language=javascript>"
-        vl_sbuf = vl_sbuf & "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        vl_sbuf = vl_sbuf & "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         vl_sbuf = vl_sbuf & "</script>"
         Response.Write(vl_sbuf)
     End Sub

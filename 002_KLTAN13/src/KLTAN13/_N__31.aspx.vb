@@ -252,7 +252,7 @@ Public Class 別N印刷31
 
         Dim sMsg As String
         sMsg = "<script language=javascript>"
-        sMsg = sMsg & "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        sMsg = sMsg & "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         sMsg = sMsg & "<" & "/script>"
 
         Response.Write(sMsg)

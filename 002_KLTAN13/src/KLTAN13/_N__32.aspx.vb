@@ -239,7 +239,7 @@ Public Class 別N印刷32
 
         Dim sMsg As String
         sMsg = "<script language=javascript>"
-        sMsg = sMsg & "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        sMsg = sMsg & "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         sMsg = sMsg & "<" & "/script>"
 
         Response.Write(sMsg)

@@ -252,7 +252,7 @@ Public Class 別N印刷年11
 
         Dim sWkMsg As String
         sWkMsg = "<script language=javascript>"
-        sWkMsg += "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        sWkMsg += "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         sWkMsg += "</script>"
         Response.Write(sWkMsg)
 

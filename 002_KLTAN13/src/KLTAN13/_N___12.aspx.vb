@@ -250,7 +250,7 @@ Partial Public Class 別N印刷年12
     Private Sub JMsgBox(ByVal pMsg1 As String, ByVal pMsg2 As String)
         Dim jscript As String
         jscript = "<script language=javascript>"
-        jscript += "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        jscript += "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         jscript += "<" & "/script>"
         Response.Write(jscript)
     End Sub

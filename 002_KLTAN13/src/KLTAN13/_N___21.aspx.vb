@@ -251,7 +251,7 @@ Partial Public Class 別N印刷年21
     ''' </summary>
     Private Sub JMsgBox(ByVal pMsg1 As String, ByVal pMsg2 As String)
         Dim C2 As String = "<script language=javascript>"
-        C2 = C2 & "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        C2 = C2 & "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         C2 = C2 & "<" & "/script>"
 
         Response.Write(C2)

@@ -232,7 +232,7 @@ Partial Public Class 集U印刷
         myScript = "<script language=javascript>"
         ' "\n" stays as two characters in VB, and JavaScript reads it as a line break between the
         ' messages.
-        myScript = myScript & "alert('" + pMsg1 + "\n" + pMsg2 + "');"
+        myScript = myScript & "alert('" + HttpUtility.JavaScriptStringEncode(pMsg1) + "\n" + HttpUtility.JavaScriptStringEncode(pMsg2) + "');"
         myScript = myScript & "</script>"
 
         Response.Write(myScript)

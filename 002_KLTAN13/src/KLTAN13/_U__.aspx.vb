@@ -220,7 +220,7 @@ Public Class 別U印刷
         Dim strScript As String = "<script language=javascript>"
         ' \n is written as text in the script, so the alert shows the two messages on separate
         ' lines.
-        strScript += "alert('" + pMsg1 + "\n" + pMsg2 + "');"
+        strScript += "alert('" + HttpUtility.JavaScriptStringEncode(pMsg1) + "\n" + HttpUtility.JavaScriptStringEncode(pMsg2) + "');"
         strScript += "</script>"
         Response.Write(strScript)
     End Sub

@@ -239,7 +239,7 @@ Partial Public Class 集U印刷01
 
         myScript = "<script language=javascript>"
         ' The VB "\n" reaches JavaScript as two characters and becomes a line break.
-        myScript = myScript & "alert('" + pMsg1 + "\n" + pMsg2 + "');"
+        myScript = myScript & "alert('" + HttpUtility.JavaScriptStringEncode(pMsg1) + "\n" + HttpUtility.JavaScriptStringEncode(pMsg2) + "');"
         myScript = myScript & "</script>"
 
         Response.Write(myScript)

@@ -234,7 +234,7 @@ Public Class 集U印刷02
     Private Sub JMsgBox(ByVal pMsg1 As String, ByVal pMsg2 As String)
         Dim sScript As String
         sScript = "<script language=javascript>"
-        sScript += "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        sScript += "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         sScript += "<" & "/script>"
 
         Response.Write(sScript)

@@ -272,7 +272,7 @@ Public Class 別U印刷年
 
         Dim strSc As String = "<script language=javascript>"
         ' The \n reaches JavaScript as an escape and splits the alert into two lines.
-        strSc = strSc & "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        strSc = strSc & "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         strSc = strSc & "</" & "script>"
         Response.Write(strSc)
 

@@ -220,7 +220,7 @@ Public Class 別U印刷年01
     ''' </summary>
     Private Sub JMsgBox(pMsg1 As String, pMsg2 As String)
         Dim msg As String = "<script language=javascript>"
-        msg += "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        msg += "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         msg += "<" & "/script>"
         Response.Write(msg)
     End Sub

@@ -271,7 +271,7 @@ Public Class 別V印刷11
         ' inside the script string.
         Dim s As String
         s = "<script language=javascript>"
-        s = s + "alert('" + pMsg1 + "\n" + pMsg2 + "');"
+        s = s + "alert('" + HttpUtility.JavaScriptStringEncode(pMsg1) + "\n" + HttpUtility.JavaScriptStringEncode(pMsg2) + "');"
         s = s + "<" & "/script>"
         Response.Write(s)
     End Sub

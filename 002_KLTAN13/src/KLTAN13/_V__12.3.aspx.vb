@@ -259,7 +259,7 @@ Public Class 集V印刷12
         Dim wMessage As String
 
         wMessage = "<script language=javascript>"
-        wMessage = wMessage & "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        wMessage = wMessage & "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         wMessage = wMessage & "</script>"
 
         Response.Write(wMessage)

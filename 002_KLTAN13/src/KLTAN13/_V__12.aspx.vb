@@ -274,7 +274,7 @@ Partial Public Class 別V印刷12
     Private Sub JMsgBox(ByVal pMsg1 As String, ByVal pMsg2 As String)
         Dim tmpstr As String
         tmpstr = "<script language=javascript>"
-        tmpstr = tmpstr & "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        tmpstr = tmpstr & "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         tmpstr = tmpstr & "</script>"
         Response.Write(tmpstr)
     End Sub

@@ -274,7 +274,7 @@ Public Class 集V印刷21
         ' The \n is written as a JavaScript escape, so the alert shows the two messages on
         ' separate lines.
         Dim strWrk As String = "<script language=javascript>"
-        strWrk += "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        strWrk += "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         strWrk += "<" & "/script>"
         Response.Write(strWrk)
     End Sub

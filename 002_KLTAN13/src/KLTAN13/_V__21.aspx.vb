@@ -286,7 +286,7 @@ Public Class 別V印刷21
         Msg = "<script language=javascript>"
         ' The "\n" sits inside the JavaScript string, so the alert shows the method name and the
         ' message on two lines.
-        Msg += "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        Msg += "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         Msg += "</script>"
 
         Response.Write(Msg)

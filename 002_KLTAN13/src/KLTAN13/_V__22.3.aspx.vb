@@ -257,7 +257,7 @@ Public Class 集V印刷22
     Private Sub JMsgBox(ByVal pMsg1 As String, ByVal pMsg2 As String)
         Dim strScr As String
         strScr = "<script language=javascript>"
-        strScr = strScr & "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        strScr = strScr & "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         strScr = strScr & "</script>"
 
         Call Response.Write(strScr)

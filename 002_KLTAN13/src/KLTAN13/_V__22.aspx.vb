@@ -256,7 +256,7 @@ Public Class 別V印刷22
         sbMsg = "<script language=javascript>"
         ' The \n goes into the script as written, and the browser turns it into a line break
         ' between the two parts.
-        sbMsg = sbMsg + "alert('" + pMsg1 + "\n" & pMsg2 & "');"
+        sbMsg = sbMsg + "alert('" + HttpUtility.JavaScriptStringEncode(pMsg1) + "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         sbMsg = sbMsg & "</script>"
         Response.Write(sbMsg)
     End Sub

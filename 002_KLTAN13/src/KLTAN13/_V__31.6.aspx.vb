@@ -286,7 +286,7 @@ Public Class 集V印刷31
 
     Private Sub JMsgBox(ByVal pMsg1 As String, ByVal pMsg2 As String)
         Dim script As String = "<script language=javascript>"
-        script += "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        script += "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         script += "<" & "/script>"
         Response.Write(script)
     End Sub

@@ -275,7 +275,7 @@ Partial Public Class 別V印刷31
         Dim rScript As String
 
         rScript = "<script language=javascript>"
-        rScript = rScript + "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        rScript = rScript + "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         rScript = rScript + "</script>"
 
         Response.Write(rScript)

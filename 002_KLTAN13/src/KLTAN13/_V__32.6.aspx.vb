@@ -267,7 +267,7 @@ Public Class 集V印刷32
         Dim pMsg As String
 
         pMsg = "<script language=javascript>"
-        pMsg = pMsg & "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        pMsg = pMsg & "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         pMsg = pMsg & "</script>"
         Response.Write(pMsg)
     End Sub

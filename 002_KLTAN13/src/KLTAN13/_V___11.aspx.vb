@@ -273,7 +273,7 @@ Public Class 別V印刷年11
 
         msg = "<script language=javascript>"
         ' \n is the JavaScript newline escape, putting the two texts on separate lines.
-        msg = msg & "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        msg = msg & "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         msg = msg & "<" & "/script>"
 
         Response.Write(msg)

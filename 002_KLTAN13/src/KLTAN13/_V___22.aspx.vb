@@ -256,7 +256,7 @@ Public Class 別V印刷年22
 
     Private Sub JMsgBox(ByVal pMsg1 As String, ByVal pMsg2 As String)
         Dim msg As String = "<script language=javascript>"
-        msg &= "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        msg &= "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         msg &= "<" & "/script>"
 
         Response.Write(msg)

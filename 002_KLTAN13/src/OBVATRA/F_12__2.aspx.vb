@@ -253,7 +253,7 @@ Public Class F_12帳票2
     Private Sub JMsgBox(ByVal pMsg1 As String, ByVal pMsg2 As String)
         Dim msg As String
         msg = "<script language=javascript>"
-        msg = msg & "alert('" & pMsg1 & "\n" & pMsg2 & "');"
+        msg = msg & "alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');"
         msg = msg & "<" & "/script>"
         Response.Write(msg)
     End Sub

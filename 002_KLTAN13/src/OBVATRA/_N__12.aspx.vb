@@ -296,7 +296,7 @@ Public Class 別N印刷12
         Dim sMsg As String = "<script language=javascript>"
         ' VB strings have no escapes, so "\n" reaches the browser as two characters, and
         ' JavaScript reads them as a line break inside the single-quoted alert text.
-        sMsg = sMsg & ("alert('" & pMsg1 & "\n" & pMsg2 & "');")
+        sMsg = sMsg & ("alert('" & HttpUtility.JavaScriptStringEncode(pMsg1) & "\n" & HttpUtility.JavaScriptStringEncode(pMsg2) & "');")
         sMsg = sMsg & "</script>"
         Response.Write(sMsg)
     End Sub

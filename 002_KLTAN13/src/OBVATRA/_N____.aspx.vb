@@ -161,7 +161,7 @@ Public Class 事N印刷減免
         Dim msg As String
 
         msg = "<script language=javascript>"
-        msg += "alert('" + pMsg1 + "\n" + pMsg2 + "');"
+        msg += "alert('" + HttpUtility.JavaScriptStringEncode(pMsg1) + "\n" + HttpUtility.JavaScriptStringEncode(pMsg2) + "');"
         msg += "<" & "/script>"
         Response.Write(msg)
 
