@@ -123,7 +123,7 @@ Partial Public Class FPDCLASSg
 
     '保険者マスタの旧番号(OLDHCD)があればその番号、無ければ HCD
     Private Function 旧保険者番号(ByVal dr As DataRow) As String
-        Dim w旧 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("HCD"))
+        Dim w旧 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("TCD") & " and HCD=" & dr("HCD"))
         Return If(w旧 <> "" And w旧 <> "0", w旧, dr("HCD").ToString)
     End Function
 
