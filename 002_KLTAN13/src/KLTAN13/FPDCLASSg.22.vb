@@ -91,7 +91,7 @@ Partial Public Class FPDCLASSg
                 Do While dr.Read
                     Dim DM_TUKI As Date = dr("tb1_TUKI")
                     Dim DM_NENDO As Date = dr("tb1_NENDO")
-                    Dim G0B006 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim G0B006 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' An old insurer code of "0" counts as none, so the current HCD is used
                     ' instead.
                     If G0B006 = "0" Then  '半角の0が入っている場合は空欄にする
