@@ -67,7 +67,7 @@ Partial Public Class FPDCLASSg
                     Dim intTUKI As Date = dr("tb1_TUKI")
                     Dim intNEN As Date = dr("tb1_NENDO")
 
-                    Dim vkey1 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim vkey1 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' An OLDHCD of "0" counts as no old code, so vkey2 falls back to the row's own
                     ' HCD.
                     If vkey1 = "0" Then
