@@ -66,7 +66,7 @@ Partial Public Class FPDCLASSg
 
                     ' A replacement code of "0" counts as none, so the row's own HCD is used. The
                     ' chosen code goes into both the record and keys4.
-                    HCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & readbuf("tb1_HCD"))
+                    HCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & readbuf("tb1_TCD") & " and " & "HCD=" & readbuf("tb1_HCD"))
                     If (HCD = "0") Then
                         HCD = ""
                     End If
