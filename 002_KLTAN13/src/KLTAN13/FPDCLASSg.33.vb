@@ -78,7 +78,7 @@ Partial Public Class FPDCLASSg
                     Dim vTUKI As Date, vNENDO As Date
                     vTUKI = dreader("tb1_TUKI")
                     vNENDO = dreader("tb1_NENDO")
-                    Dim vOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dreader("tb1_HCD"))
+                    Dim vOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dreader("tb1_TCD") & " and " & "HCD=" & dreader("tb1_HCD"))
                     ' A stored "0" means there is no old number. When an old number exists, it
                     ' replaces HCD in the record and in keys4.
                     If vOLDHCD = "0" Then vOLDHCD = ""
