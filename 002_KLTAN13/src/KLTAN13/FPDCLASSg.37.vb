@@ -67,7 +67,7 @@ Partial Public Class FPDCLASSg
 
                     ' When 保険者マスタ holds an OLDHCD other than "0", that code replaces HCD in the
                     ' record and in keys4.
-                    Dim strHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & VLT_R("tb1_HCD"))
+                    Dim strHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & VLT_R("tb1_TCD") & " and " & "HCD=" & VLT_R("tb1_HCD"))
                     If strHCD = "0" Then strHCD = ""
                     Dim wHCD As String = IIf(strHCD <> "", strHCD, VLT_R("tb1_HCD"))
 
@@ -202,7 +202,7 @@ METHOD_EXIT_TRUE:
                     Dim w_nendo_ym As Date = VLT_R("tb1_NENDO")
 
 
-                    Dim strHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & VLT_R("tb1_HCD"))
+                    Dim strHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & VLT_R("tb1_TCD") & " and " & "HCD=" & VLT_R("tb1_HCD"))
                     If strHCD = "0" Then strHCD = ""
                     Dim wHCD As String = IIf(strHCD <> "", strHCD, VLT_R("tb1_HCD"))
 
