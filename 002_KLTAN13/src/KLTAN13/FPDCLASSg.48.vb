@@ -80,7 +80,7 @@ Partial Public Class FPDCLASSg
                     Dim TUKI As DateTime = CDate(cnp("tb1_TUKI"))
                     Dim NENDO As DateTime = CDate(cnp("tb1_NENDO"))
 
-                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & cnp("tb1_HCD"))
+                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & cnp("tb1_TCD") & " and " & "HCD=" & cnp("tb1_HCD"))
                     ' "0" in OLDHCD means there is no old code, so the current HCD is used for the
                     ' record and for keys4.
                     If OLDHCD = "0" Then
