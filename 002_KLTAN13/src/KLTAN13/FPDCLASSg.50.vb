@@ -86,7 +86,7 @@ Partial Public Class FPDCLASSg
                     Dim NN As Date = R("tb1_NENDO")
                     ' OLDHCD is used as the output insurer code when it is set; a stored "0"
                     ' counts as unset, and the current HCD is used instead.
-                    Dim Z As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & R("tb1_HCD"))
+                    Dim Z As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & R("tb1_TCD") & " and " & "HCD=" & R("tb1_HCD"))
                     If Z = "0" Then Z = ""
                     Dim W As String = IIf(Z <> "", Z, R("tb1_HCD"))
                     DCNT += 1
