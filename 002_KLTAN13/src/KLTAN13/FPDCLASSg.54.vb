@@ -72,7 +72,7 @@ Partial Public Class FPDCLASSg
                     Dim wwNENDO As Date = CDate(sw1("tb1_NENDO"))
 
                     '保険者がマスタに未登録の場合は、過去の保険者データを確認
-                    Dim ws_OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & sw1("tb1_HCD"))
+                    Dim ws_OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & sw1("tb1_TCD") & " and " & "HCD=" & sw1("tb1_HCD"))
                     ' A stored "0" means no former code.
                     If ws_OLDHCD = "0" Then ws_OLDHCD = ""
                     ' The replacement code goes into the record and keys4, but keys2 and the
