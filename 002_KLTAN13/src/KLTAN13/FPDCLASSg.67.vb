@@ -68,7 +68,7 @@ Partial Public Class FPDCLASSg
                     KariNENDO = rs("tb1_NENDO")
 
                     Dim wOLDHCD As String
-                    wOLDHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+                    wOLDHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
 
                     ' An OLDHCD of "0" means no old number. The current insurer number is used
                     ' instead.
