@@ -97,7 +97,7 @@ Partial Public Class FPDCLASSg
                     Dim tmp2 As Date = wdataR("tb1_NENDO")
 
                     'hcdの旧から新に変換する機能を追加
-                    tHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & wdataR("tb1_HCD")) '新NO(OLDHCDがない場合は新NO)
+                    tHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & wdataR("tb1_TCD") & " and " & "HCD=" & wdataR("tb1_HCD")) '新NO(OLDHCDがない場合は新NO)
                     ' A stored OLDHCD of "0" counts as no old code, so the row's own HCD is used
                     ' instead.
                     If tHCD = "0" Then tHCD = "" 'OLDHCDがPH21になってるかもしれないので
