@@ -64,7 +64,7 @@ Partial Public Class FPDCLASSg
                     Dim OLDHCD As String
                     ' An OLDHCD of "0" means no old code. When an old code exists it replaces HCD
                     ' in both the line and keys4.
-                    OLDHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    OLDHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If OLDHCD = "0" Then
                         OLDHCD = ""
                     End If
