@@ -70,7 +70,7 @@ Partial Public Class FPDCLASSg
                     Dim n_Date As DateTime = odr("tb1_NENDO")
                     ' An OLDHCD of "0" means no old code; otherwise the old code replaces HCD in
                     ' the insurer number field and keys4.
-                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & odr("tb1_HCD"))
+                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & odr("tb1_TCD") & " and " & "HCD=" & odr("tb1_HCD"))
                     If wHCD = "0" Then
                         wHCD = ""
                     End If
