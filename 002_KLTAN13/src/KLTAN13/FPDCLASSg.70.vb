@@ -69,7 +69,7 @@ Partial Public Class FPDCLASSg
                     Dim 年月 As Date = Rs1("tb1_TUKI")
                     Dim 年度 As Date = Rs1("tb1_NENDO")
                     '変換
-                    Dim HCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & Rs1("tb1_HCD"))
+                    Dim HCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & Rs1("tb1_TCD") & " and " & "HCD=" & Rs1("tb1_HCD"))
                     ' An OLDHCD of "0" counts as none, so the row's own HCD is used in the record
                     ' and in keys4.
                     If HCD = "0" Then HCD = ""
