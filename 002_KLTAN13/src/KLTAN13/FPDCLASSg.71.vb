@@ -104,7 +104,7 @@ Partial Public Class FPDCLASSg
                     Dim wNENDO As DateTime = pr_drOwner.Item("tb1_NENDO")
 
                     Dim wOLDHCD As String = ""
-                    wOLDHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & pr_drOwner.Item("tb1_HCD"))
+                    wOLDHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & pr_drOwner.Item("tb1_TCD") & " and " & "HCD=" & pr_drOwner.Item("tb1_HCD"))
 
                     ' A stored "0" means there is no old code, so the row's HCD is used instead.
                     If wOLDHCD = "0" Then
