@@ -112,7 +112,7 @@ Partial Public Class FPDCLASSg
                     '年月日取得
                     w1 = rs.Item("tb1_TUKI")
                     w2 = rs.Item("tb1_NENDO")
-                    wHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs.Item("tb1_HCD"))
+                    wHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs.Item("tb1_TCD") & " and " & "HCD=" & rs.Item("tb1_HCD"))
                     ' A result of "0" is treated as no old number, so the current HCD is used in
                     ' both the record and keys4.
                     If wHCD = "0" Then
