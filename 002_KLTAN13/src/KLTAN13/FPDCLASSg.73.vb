@@ -68,7 +68,7 @@ Partial Public Class FPDCLASSg
                     ' When the insurer master gives an old insurer number, it replaces the current
                     ' one in the record and in keys4. A result of "0" counts as none, and the
                     ' current HCD is used.
-                    wﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    wﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If wﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "0" Then
                         wﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = ""
                     End If
