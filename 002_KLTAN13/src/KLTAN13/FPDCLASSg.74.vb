@@ -83,7 +83,7 @@ Partial Public Class FPDCLASSg
                 Do While dr.Read
                     Dim g年月西暦1日 As Date = CDate(dr("tb1_TUKI"))
                     Dim g年度西暦1日 As Date = CDate(dr("tb1_NENDO"))
-                    Dim vOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim vOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If vOLDHCD = "0" Then vOLDHCD = ""
                     ' A nonzero OLDHCD replaces the insurer code only in the record text and
                     ' keys4. The filters, the DIV lookup and keys2 still use the current code.
