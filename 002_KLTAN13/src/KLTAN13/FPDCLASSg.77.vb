@@ -65,7 +65,7 @@ Partial Public Class FPDCLASSg
                     Dim wTuki As Date = dr.Item("tb1_" & "TUKI")
                     Dim wNENDO As Date = dr.Item("tb1_" & "NENDO")
                     Dim w保険者番号 As String = ""
-                    w保険者番号 = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr.Item("tb1_" & "HCD"))
+                    w保険者番号 = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr.Item("tb1_" & "TCD") & " and " & "HCD=" & dr.Item("tb1_" & "HCD"))
                     ' An OLDHCD of "0" counts as no old number, so the record falls back to HCD.
                     If w保険者番号 = "0" Then
                         w保険者番号 = ""
