@@ -94,7 +94,7 @@ Partial Public Class FPDCLASSg
                     Dim wHCD As String
                     ' An OLDHCD of "0" is first turned into "" so that the next line also falls
                     ' back to the current HCD.
-                    wHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs40("tb1_HCD"))
+                    wHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs40("tb1_TCD") & " and " & "HCD=" & rs40("tb1_HCD"))
                     If wHCD = "0" Then wHCD = ""
                     If wHCD = "" Then wHCD = rs40("tb1_HCD")
 
