@@ -65,7 +65,7 @@ Partial Public Class FPDCLASSg
                     Dim 送信年月 As Date = CDate(dr("tb1_TUKI")) '送信年月
                     Dim 処理年月 As Date = CDate(dr("tb1_NENDO")) '処理年月
                     'コード変換
-                    Dim neworg As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim neworg As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' An OLDHCD of "0" means no old code is mapped, so the record keeps the code
                     ' from GETUC05.
                     If neworg = "0" Then
