@@ -81,7 +81,7 @@ Partial Public Class FPDCLASSg
 
                     ' An old insurer number from the master replaces the current one in the header
                     ' and in keys4. A value of "0" counts as none.
-                    Dim hno = Refer("保険者マスタ", "OLDHCD", "HCD=" & reader("tb1_HCD"))
+                    Dim hno = Refer("保険者マスタ", "OLDHCD", "TCD=" & reader("tb1_TCD") & " and " & "HCD=" & reader("tb1_HCD"))
                     If hno = "0" Then
                         hno = ""
                     End If
