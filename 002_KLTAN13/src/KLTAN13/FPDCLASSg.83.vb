@@ -52,7 +52,7 @@ Partial Public Class FPDCLASSg
                     ' If OLDHCD in 保険者マスタ is "0", there is no number succession and the row's own
                     ' HCD is used. For example, OLDHCD 45 for HCD 123 puts 045 in the record and
                     ' in keys4.
-                    Dim HCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & RD("tb1_HCD"))
+                    Dim HCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & RD("tb1_TCD") & " and " & "HCD=" & RD("tb1_HCD"))
                     If HCD = "0" Then  '保険者番号引き継ぎがある場合のみ
                         HCD = ""
                     End If
@@ -181,7 +181,7 @@ Partial Public Class FPDCLASSg
                 While RD.Read
                     Dim p_TUKI As Date = RD("tb1_TUKI")
                     Dim p_NEN As Date = RD("tb1_NENDO")
-                    Dim HCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & RD("tb1_HCD"))
+                    Dim HCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & RD("tb1_TCD") & " and " & "HCD=" & RD("tb1_HCD"))
                     If HCD = "0" Then  '保険者番号引き継ぎがある場合のみ
                         HCD = ""
                     End If
