@@ -96,7 +96,7 @@ Partial Public Class FPDCLASSg
                     '
                     Dim wNENDO As Date = rd.Item("tb1_TUKI")
                     Dim wNENDO2 As Date = rd.Item("tb1_NENDO")
-                    Dim wﾎｹﾝｼｬﾊﾞﾝｺﾞｳ_OLD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rd.Item("tb1_HCD"))
+                    Dim wﾎｹﾝｼｬﾊﾞﾝｺﾞｳ_OLD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rd.Item("tb1_TCD") & " and " & "HCD=" & rd.Item("tb1_HCD"))
                     ' An OLDHCD of "0" means no old number, so the current HCD is used.
                     If wﾎｹﾝｼｬﾊﾞﾝｺﾞｳ_OLD = "0" Then
                         wﾎｹﾝｼｬﾊﾞﾝｺﾞｳ_OLD = ""
