@@ -77,7 +77,7 @@ Partial Public Class FPDCLASSg
 
                     ' An OLDHCD of "0" means no old code. In that case the current HCD is written
                     ' as the insurer code.
-                    Dim OldHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+                    Dim OldHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                     If OldHCD = "0" Then
                         OldHCD = ""
                     End If
