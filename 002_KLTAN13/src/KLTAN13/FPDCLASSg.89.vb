@@ -68,7 +68,7 @@ Partial Public Class FPDCLASSg
                 ' This holds the fiscal year (NENDO). It drives the 2018-01-01 cutoff, where both
                 ' category 6 amounts are written as 13 zeros.
                 Dim tmpNENDO2 As Date = dbReader("tb1_NENDO")
-                Dim GOLDHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & dbReader("tb1_HCD"))
+                Dim GOLDHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & dbReader("tb1_TCD") & " and " & "HCD=" & dbReader("tb1_HCD"))
                 ' "0" in OLDHCD means there is no old number.
                 If GOLDHCD = "0" Then
                     GOLDHCD = ""
