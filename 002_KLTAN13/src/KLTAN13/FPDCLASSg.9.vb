@@ -63,7 +63,7 @@ Partial Public Class FPDCLASSg
                     Dim w_date2 As Date
                     w_date = dbread.Item("tb1_TUKI")
                     w_date2 = dbread.Item("tb1_NENDO")
-                    w_bt3 = Refer("保険者マスタ", "OLDHCD", "HCD=" & dbread.Item("tb1_HCD"))
+                    w_bt3 = Refer("保険者マスタ", "OLDHCD", "TCD=" & dbread.Item("tb1_TCD") & " and " & "HCD=" & dbread.Item("tb1_HCD"))
                     ' An OLDHCD of "0" counts as none, so the current HCD is used instead.
                     If w_bt3 = "0" Then
                         w_bt3 = ""
