@@ -97,7 +97,7 @@ Partial Public Class FPDCLASSg
                     ' An OLDHCD of "0" means there is no old code, and the current HCD is used
                     ' instead. Either value must parse as an integer, or the row fails with an
                     ' exception.
-                    Dim ﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & Reader("tb1_HCD"))
+                    Dim ﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & Reader("tb1_TCD") & " and " & "HCD=" & Reader("tb1_HCD"))
                     If ﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "0" Then ﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = ""
                     Dim strﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As String = IIf(ﾎｹﾝｼｬﾊﾞﾝｺﾞｳ <> "", ﾎｹﾝｼｬﾊﾞﾝｺﾞｳ, Reader("tb1_HCD"))
                     ' DCNT is a field and is not reset here, so repeated calls keep appending.
