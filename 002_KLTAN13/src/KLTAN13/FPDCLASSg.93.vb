@@ -64,7 +64,7 @@ Partial Public Class FPDCLASSg
                 While dr.Read = True
                     Dim g審査年月 As Date = dr("tb1_TUKI")
                     Dim g適用年月 As Date = dr("tb1_NENDO")
-                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' An OLDHCD of "0" means there is no old code, so the row's own HCD is used.
                     ' The record and keys4 share wHCD1 so they stay in step.
                     If wHCD = "0" Then
