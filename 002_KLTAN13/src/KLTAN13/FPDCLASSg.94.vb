@@ -73,7 +73,7 @@ Partial Public Class FPDCLASSg
                 Do Until shiharaidr.Read = False
                     NAME2 = shiharaidr("tb1_TUKI")
                     NAME1 = shiharaidr("tb1_NENDO")
-                    HCD1 = Refer("保険者マスタ", "OLDHCD", "HCD=" & shiharaidr("tb1_HCD"))
+                    HCD1 = Refer("保険者マスタ", "OLDHCD", "TCD=" & shiharaidr("tb1_TCD") & " and " & "HCD=" & shiharaidr("tb1_HCD"))
                     ' An OLDHCD of "0" counts as no old code, so the row's own HCD is used
                     ' instead.
                     If HCD1 = "0" Then
