@@ -91,7 +91,7 @@ Partial Public Class FPDCLASSg
                     Dim s As String
                     ' An OLDHCD of "0" in the insurer master means none. Otherwise the old number
                     ' replaces HCD in E-4 and keys4.
-                    Dim oldHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & reader("tb1_HCD"))
+                    Dim oldHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & reader("tb1_TCD") & " and " & "HCD=" & reader("tb1_HCD"))
                     If oldHCD = "0" Then
                         oldHCD = ""
                     End If
