@@ -74,7 +74,7 @@ Partial Public Class FPDCLASSg
                     Dim 年度 = CDate(drs.Item("tb1_NENDO"))
                     ' When the insurer has an old code, that code replaces HCD in the record and
                     ' in keys4. An OLDHCD of "0" means there is none, and the current HCD is kept.
-                    Dim hcd = Refer("保険者マスタ", "OLDHCD", "HCD=" & drs.Item("tb1_HCD"))
+                    Dim hcd = Refer("保険者マスタ", "OLDHCD", "TCD=" & drs.Item("tb1_TCD") & " and " & "HCD=" & drs.Item("tb1_HCD"))
                     If hcd = "0" Then
                         hcd = ""
                     End If
@@ -213,7 +213,7 @@ Partial Public Class FPDCLASSg
                 While drs.Read
                     Dim 調剤年月 = CDate(drs.Item("tb1_TUKI"))
                     Dim 年度 = CDate(drs.Item("tb1_NENDO"))
-                    Dim hcd = Refer("保険者マスタ", "OLDHCD", "HCD=" & drs.Item("tb1_HCD"))
+                    Dim hcd = Refer("保険者マスタ", "OLDHCD", "TCD=" & drs.Item("tb1_TCD") & " and " & "HCD=" & drs.Item("tb1_HCD"))
                     If hcd = "0" Then
                         hcd = ""
                     End If
