@@ -67,7 +67,7 @@ Partial Public Class FPDCLASSg
                     s_nendo = dr.Item("tb1_NENDO")
 
                     Dim kHCD As String
-                    kHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr.Item("tb1_HCD"))
+                    kHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr.Item("tb1_TCD") & " and " & "HCD=" & dr.Item("tb1_HCD"))
                     ' A stored "0" means no old code, so the current HCD is used for the record
                     ' and keys4.
                     If kHCD = "0" Then
