@@ -79,7 +79,7 @@ Namespace KLTAN13
 
                         '旧保険者に切り替え____________
 
-                        Dim shcd As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rd("tb1_HCD"))
+                        Dim shcd As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rd("tb1_TCD") & " and " & "HCD=" & rd("tb1_HCD"))
 
                         If shcd = "0" Then shcd = ""
                         Dim nhcd As String = IIf(shcd <> "", shcd, rd("tb1_HCD"))
