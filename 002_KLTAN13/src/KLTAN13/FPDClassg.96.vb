@@ -80,7 +80,7 @@ Partial Public Class FPDCLASSg
                     Dim wTUKI2 As DateTime = rs("tb1_NENDO")
 
                     '旧保険者コードを取得
-                    Dim wOLD_HCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+                    Dim wOLD_HCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                     ' An OLDHCD of "0" means no old code. An old code replaces the current one in
                     ' the record and in keys4, but the DIV lookup and keys2 still use the current
                     ' HCD.
