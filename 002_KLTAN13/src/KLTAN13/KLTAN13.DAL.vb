@@ -54,7 +54,7 @@ Partial Public Class FPDCLASSg
 
                     ' When the master holds a previous insurer code, the record is written under
                     ' that code. A stored "0" counts as no previous code.
-                    Dim _oldhcd As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & cmd("tb1_HCD"))
+                    Dim _oldhcd As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & cmd("tb1_TCD") & " and " & "HCD=" & cmd("tb1_HCD"))
 
                     If _oldhcd = "0" Then
                         _oldhcd = ""
