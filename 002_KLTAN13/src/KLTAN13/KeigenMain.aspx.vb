@@ -87,7 +87,7 @@ Partial Public Class FPDCLASSg
                     Dim 対象年度 As DateTime = dr("tb1_NENDO")
                     ' The record and keys4 use the old insurer code when one exists, and "0"
                     ' counts as none. keys2 and the date rules still test the current code.
-                    Dim oldhcd As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim oldhcd As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If oldhcd = "0" Then oldhcd = ""
                     Dim hcd As String = IIf(oldhcd <> "", oldhcd, dr("tb1_HCD"))
 
