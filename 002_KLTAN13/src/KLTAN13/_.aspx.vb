@@ -102,7 +102,7 @@ Partial Public Class FPDCLASSg
                     Dim date0 As Date = CType(dr.Item("tb1_TUKI"), Date)
                     Dim date22 As Date = CType(dr.Item("tb1_NENDO"), Date)
 
-                    急保備考テキスト項目１ = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr.Item("tb1_HCD"))
+                    急保備考テキスト項目１ = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr.Item("tb1_TCD") & " and " & "HCD=" & dr.Item("tb1_HCD"))
 
                     ' "0" in OLDHCD means there is no former number, so the current HCD is used.
                     If 急保備考テキスト項目１ = "0" Then
