@@ -74,7 +74,7 @@ Partial Public Class FPDCLASSg    'CLASS
                     Dim a提供年月 As DateTime = dt("tb1_TUKI")
                     Dim a年度 As DateTime = dt("tb1_NENDO")
 
-                    Dim a保険者OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dt("tb1_HCD"))
+                    Dim a保険者OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dt("tb1_TCD") & " and " & "HCD=" & dt("tb1_HCD"))
                     ' An OLDHCD of "0" means there is no old number, so the current HCD is used.
                     If a保険者OLDHCD = "0" Then a保険者OLDHCD = ""
 
