@@ -73,7 +73,7 @@ Partial Public Class FPDCLASSg
                     Dim WＨＣＤ As String
                     ' A nonzero OLDHCD replaces the current insurer number in the record and in
                     ' keys4. The query and the other keys still use tb1_HCD.
-                    WＨＣＤ = Refer("保険者マスタ", "OLDHCD", "HCD=" & R1("tb1_HCD"))
+                    WＨＣＤ = Refer("保険者マスタ", "OLDHCD", "TCD=" & R1("tb1_TCD") & " and " & "HCD=" & R1("tb1_HCD"))
                     If WＨＣＤ = "0" Then
                         WＨＣＤ = ""
                     End If
