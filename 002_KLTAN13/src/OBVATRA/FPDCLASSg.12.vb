@@ -79,7 +79,7 @@ Partial Public Class FPDCLASSg
 
                     ' A stored old insurer number takes precedence over the current HCD. "0" in
                     ' OLDHCD means none, so the current code is used.
-                    WHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & s("tb1_HCD"))
+                    WHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & s("tb1_TCD") & " and " & "HCD=" & s("tb1_HCD"))
                     If WHCD = "0" Then
                         WHCD = ""
                     End If
