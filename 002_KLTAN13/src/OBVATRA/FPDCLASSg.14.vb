@@ -88,7 +88,7 @@ Partial Public Class FPDCLASSg
 
                         ' An OLDHCD of "0" counts as no old code. The record and keys4 then use
                         ' the current HCD.
-                        wHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & .Item("tb1_HCD"))
+                        wHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & .Item("tb1_TCD") & " and " & "HCD=" & .Item("tb1_HCD"))
                         If wHCD = "0" Then
                             wHCD = ""
                         End If
