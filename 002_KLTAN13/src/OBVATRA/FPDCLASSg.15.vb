@@ -84,7 +84,7 @@ Partial Public Class FPDCLASSg
                     Dim out出産年度 As Date = MyDr("tb1_NENDO")
 
                     '保険者コード	5	「DH3」（提供データ管理DB）.保険者コード
-                    Dim strNEWhokensya As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & MyDr("tb1_HCD"))
+                    Dim strNEWhokensya As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & MyDr("tb1_TCD") & " and " & "HCD=" & MyDr("tb1_HCD"))
 
                     ' An OLDHCD of "0" counts as no old code, so the current HCD is written
                     ' instead.
