@@ -75,7 +75,7 @@ Partial Public Class FPDCLASSg
                     ' An OLDHCD of "0" means no old number. When an old number is present, it
                     ' replaces the insurer number in field 4 and in keys4, while keys2 and the DIV
                     ' lookup still use tb1_HCD.
-                    Dim wOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & pReader("tb1_HCD"))
+                    Dim wOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & pReader("tb1_TCD") & " and " & "HCD=" & pReader("tb1_HCD"))
                     If wOLDHCD = "0" Then wOLDHCD = ""
                     Dim wHCD As String = IIf(wOLDHCD <> "", wOLDHCD, pReader("tb1_HCD"))
                     DCNT += 1
