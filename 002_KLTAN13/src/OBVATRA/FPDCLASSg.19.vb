@@ -86,7 +86,7 @@ Partial Public Class FPDCLASSg
 
                     Dim oldHCD As String
 
-                    oldHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & RecsetWK("tb1_HCD"))
+                    oldHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & RecsetWK("tb1_TCD") & " and " & "HCD=" & RecsetWK("tb1_HCD"))
                     If oldHCD = "0" Then
                         oldHCD = ""
                     End If
