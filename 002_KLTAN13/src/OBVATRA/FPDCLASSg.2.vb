@@ -74,7 +74,7 @@ Partial Public Class FPDCLASSg
                     wsTUKI = dr("tb1_TUKI")
                     wsNENDO = dr("tb1_NENDO")
 
-                    HCDMAえ = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    HCDMAえ = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' An OLDHCD of "0" means there is no old code, so the row's own HCD is used in
                     ' the record and in keys4.
                     If HCDMAえ = "0" Then
