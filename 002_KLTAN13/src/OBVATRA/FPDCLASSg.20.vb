@@ -74,7 +74,7 @@ Partial Public Class FPDCLASSg
                     Dim CODE_HIHbangou1 As String
                     dSTUKI = dr("tb1_TUKI")
                     dSNENDO = dr("tb1_NENDO")
-                    TBI_HCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    TBI_HCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' An OLDHCD of "0" counts as no old code, so the current HCD is used.
                     If TBI_HCD = "0" Then
                         TBI_HCD = ""
