@@ -67,7 +67,7 @@ Partial Public Class FPDCLASSg
 
                     Dim 旧保険者番号 As String
                     '旧保険者番号をセット
-                    旧保険者番号 = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    旧保険者番号 = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' An old number of "0" means there is none.
                     If 旧保険者番号 = "0" Then
                         旧保険者番号 = ""
