@@ -54,7 +54,7 @@ Partial Public Class FPDCLASSg
                 Do Until reader.Read = False
                     Dim wTUKI As DateTime = reader("tb1_TUKI")
                     Dim wNENDO As DateTime = reader("tb1_NENDO")
-                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & reader("tb1_HCD"))
+                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & reader("tb1_TCD") & " and " & "HCD=" & reader("tb1_HCD"))
                     ' A master value of "0" means there is no old code.
                     If wHCD = "0" Then wHCD = ""
                     ' The record and keys4 use the master's OLDHCD when it is set, otherwise the
