@@ -38,7 +38,7 @@ Partial Public Class FPDCLASSg
                 While myReader.Read
                     Dim w診療年月 As Date = myReader("tb1_TUKI")
                     Dim w年度 As Date = myReader("tb1_NENDO")
-                    Dim oldhcd As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & myReader("tb1_HCD"))
+                    Dim oldhcd As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & myReader("tb1_TCD") & " and " & "HCD=" & myReader("tb1_HCD"))
                     If oldhcd = "0" Then
                         oldhcd = ""
                     End If
