@@ -84,7 +84,7 @@ Partial Public Class FPDCLASSg
                     Dim gﾐﾂｷ As Date = dr("tb1_TUKI")
                     Dim gﾈﾝﾄﾞ As Date = dr("tb1_NENDO")
 
-                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' An OLDHCD of "0" means no old number. Any other value replaces HCD in the
                     ' record and in keys4.
                     If OLDHCD = "0" Then OLDHCD = ""
