@@ -96,7 +96,7 @@ Partial Public Class FPDCLASSg
                     Dim wNENDO0 As Date = dbReader("tb1_NENDO")
 
                     '旧保険者番号の取得
-                    Dim HCDOLD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dbReader("tb1_HCD"))
+                    Dim HCDOLD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dbReader("tb1_TCD") & " and " & "HCD=" & dbReader("tb1_HCD"))
                     ' An OLDHCD of "0" means there is no old number, so the current HCD is used
                     ' instead.
                     If HCDOLD = "0" Then
