@@ -50,6 +50,9 @@ Partial Public Class FPDCLASSg
             Dim hcdValue As String = Integer.Parse(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ, System.Globalization.CultureInfo.InvariantCulture).ToString(System.Globalization.CultureInfo.InvariantCulture)
             sqlA = sqlA & " where  tb1.TUKI between '" & If(g開始年月, "").Replace("'", "''") & "' and '" & If(g終了年月, "").Replace("'", "''") & "' and " & "  " & " EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD)  " & "  and " & "  tb1.HCD=" & hcdValue & " and " & " (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' and tb1.HCD<>'905' and tb1.HCD<>'906' and tb1.HCD<>'907' and tb1.HCD<>'908' and tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and tb1.HCD<>'913' and tb1.HCD<>'914') "
         End If
+        If gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ <> "" Then
+            sqlA += " and tb1.TCD=" & Val(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
+        End If
         ' Every failure is rethrown in the Catch below, so a normal return is always True.
         FDGVOS084 = False
         Try
