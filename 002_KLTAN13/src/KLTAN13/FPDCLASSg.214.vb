@@ -62,6 +62,10 @@ Partial Public Class FPDCLASSg
                 値.Add(CInt(Val(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ)))
             End If
             SQL &= " and tb1.HCD not between 901 and 914 and tb1.DIV = 1 and tb1.NENDO >= '2008/01/01'"
+            If gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ <> "" Then
+                SQL &= " and tb1.TCD = ?"
+                値.Add(CInt(Val(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)))
+            End If
             For Each dr As DataRow In db.ExecuteSql(SQL, 値.ToArray()).Rows
                 Dim W12サービス年月 As Date = dr("TUKI")
                 Dim W12年月 As Date = dr("NENDO")
