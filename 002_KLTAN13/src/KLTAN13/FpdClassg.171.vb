@@ -53,6 +53,9 @@ Partial Public Class FPDCLASSg
             sql &= " " & " and  " & " " & " " & "  tb1.DIV=1"
             sql &= "   and tb1.NENDO >= '2008/01/01'"
         End If
+        If gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ <> "" Then
+            sql &= " and tb1.TCD=" & Val(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
+        End If
 
         FDGWOS043 = False
         Try
@@ -254,6 +257,9 @@ Partial Public Class FPDCLASSg
             sql &= " and " & " " & " " & " (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' and tb1.HCD<>'905' and tb1.HCD<>'906' and tb1.HCD<>'907' and tb1.HCD<>'908' and tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and tb1.HCD<>'913' and tb1.HCD<>'914')"
             sql &= " " & " and  " & " " & " " & "  tb1.DIV=1"
             sql &= "   and tb1.NENDO >= '2008/01/01'"
+        End If
+        If gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ <> "" Then
+            sql &= " and tb1.TCD=" & Val(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
         End If
 
         FDGWOS053 = False
