@@ -92,6 +92,9 @@ Partial Public Class FPDCLASSg
                 & " " & " and tb1.NENDO >= '" & "2003" & "/" & "01" & "/" & "01" & "'"
             'テスト用表示日付制限
         End If
+        If gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ <> "" Then
+            S += " and tb1.TCD=" & Val(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
+        End If
         FDGWOS062 = False
         Try
             dr = db.ExecuteSql2(S)
@@ -321,6 +324,9 @@ Partial Public Class FPDCLASSg
                 & " " & " and tb1.NENDO >= '" & "2008" & "/" & "01" & "/" & "01" & "'"
             'テスト用表示日付制限
         End If
+        If gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ <> "" Then
+            S += " and tb1.TCD=" & Val(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
+        End If
         FDGWOS073 = False
         Try
             dr = db.ExecuteSql2(S)
@@ -520,6 +526,9 @@ Partial Public Class FPDCLASSg
                 & " " & " tb1.DIV=1 " _
                 & " " & " and tb1.NENDO >= '" & "2003" & "/" & "01" & "/" & "01" & "'"
             'テスト用表示日付制限
+        End If
+        If gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ <> "" Then
+            S += " and tb1.TCD=" & Val(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
         End If
         FDGWOS082 = False
         Try
