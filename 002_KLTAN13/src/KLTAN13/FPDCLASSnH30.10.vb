@@ -48,19 +48,19 @@ Partial Public Class FPDCLASSnH30
         Try
             r = db.ExecuteSql2(strSELECT, -1)
             If (r.HasRows = True) Then
-                Dim sTUKI As DateTime = New DateTime()
-                If (IsDBNull(r("tb1_TUKI")) = False) Then
-                    sTUKI = CType(r("tb1_TUKI"), DateTime)
-                End If
-                ' The era year and the date check on the amounts both read this value. From
-                ' 2008-01-01 each amount is written as a sign character plus 12 digits, so -1234
-                ' gives "-000000001234" and 1234 gives "0000000001234". Before that date each
-                ' amount is thirteen zeros.
-                Dim sNENDO As DateTime = CType(r("tb1_NENDO"), DateTime)
                 While (r.Read = True)
+                    Dim sTUKI As DateTime = New DateTime()
+                    If (IsDBNull(r("tb1_TUKI")) = False) Then
+                        sTUKI = CType(r("tb1_TUKI"), DateTime)
+                    End If
+                    ' The era year and the date check on the amounts both read this value. From
+                    ' 2008-01-01 each amount is written as a sign character plus 12 digits, so -1234
+                    ' gives "-000000001234" and 1234 gives "0000000001234". Before that date each
+                    ' amount is thirteen zeros.
+                    Dim sNENDO As DateTime = CType(r("tb1_NENDO"), DateTime)
                     ' A nonzero OLDHCD in the insurer master replaces the current code in the
                     ' record and in keys4. "0" means there is none.
-                    Dim hcd As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & r.Item("tb1_HCD"))
+                    Dim hcd As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & r.Item("tb1_TCD") & " and " & "HCD=" & r.Item("tb1_HCD"))
                     If hcd = "0" Then
                         hcd = ""
                     End If
