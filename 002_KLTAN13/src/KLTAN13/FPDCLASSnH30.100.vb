@@ -62,15 +62,15 @@ Partial Public Class FPDCLASSnH30
             r = db.ExecuteSql2(sql, -1)
 
             If r.HasRows = True Then
-                Dim oDate1 As DateTime = New DateTime()
-                If IsDBNull(r("tb1_TUKI")) = False Then
-                    oDate1 = r("tb1_TUKI")
-                End If
-
-                Dim odt1 As DateTime = r("tb1_NENDO")
-
-
                 Do Until r.Read() = False
+
+
+                    Dim oDate1 As DateTime = New DateTime()
+                    If IsDBNull(r("tb1_TUKI")) = False Then
+                        oDate1 = r("tb1_TUKI")
+                    End If
+
+                    Dim odt1 As DateTime = r("tb1_NENDO")
 
 
 
@@ -78,7 +78,7 @@ Partial Public Class FPDCLASSnH30
                     ' An OLDHCD of "0" counts as no old number. A real old number replaces HCD in
                     ' the record and in keys4, while the class digit and keys2 still use the
                     ' current tb1_HCD.
-                    Dim OLDHCD As String = Me.Refer("保険者マスタ", "OLDHCD", "HCD=" & r("tb1_HCD"))
+                    Dim OLDHCD As String = Me.Refer("保険者マスタ", "OLDHCD", "TCD=" & r("tb1_TCD") & " and " & "HCD=" & r("tb1_HCD"))
                     If OLDHCD = "0" Then
                         OLDHCD = ""
                     End If
@@ -227,20 +227,20 @@ Partial Public Class FPDCLASSnH30
             r = db.ExecuteSql2(sql, -1)
 
             If r.HasRows = True Then
-                Dim oDate1 As DateTime = New DateTime()
-                If IsDBNull(r("tb1_TUKI")) = False Then
-                    oDate1 = r("tb1_TUKI")
-                End If
-
-                Dim odt1 As DateTime = r("tb1_NENDO")
-
-
                 Do Until r.Read() = False
 
 
+                    Dim oDate1 As DateTime = New DateTime()
+                    If IsDBNull(r("tb1_TUKI")) = False Then
+                        oDate1 = r("tb1_TUKI")
+                    End If
+
+                    Dim odt1 As DateTime = r("tb1_NENDO")
 
 
-                    Dim OLDHCD As String = Me.Refer("保険者マスタ", "OLDHCD", "HCD=" & r("tb1_HCD"))
+
+
+                    Dim OLDHCD As String = Me.Refer("保険者マスタ", "OLDHCD", "TCD=" & r("tb1_TCD") & " and " & "HCD=" & r("tb1_HCD"))
                     If OLDHCD = "0" Then
                         OLDHCD = ""
                     End If
