@@ -69,17 +69,17 @@ Partial Public Class FPDCLASSnH30
             dr = db.ExecuteSql2(strSQL, -1)
 
             If dr.HasRows Then
-                Dim ki0 As Date = New Date
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    ki0 = CDate(dr("tb1_TUKI"))
-                End If
-                Dim ki1 As Date = CDate(dr("tb1_NENDO"))
-
                 While dr.Read
+
+                    Dim ki0 As Date = New Date
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        ki0 = CDate(dr("tb1_TUKI"))
+                    End If
+                    Dim ki1 As Date = CDate(dr("tb1_NENDO"))
 
                     ' An OLDHCD of "0" counts as no old code, so the current HCD is used for the
                     ' record and for keys4.
-                    Dim sNWk As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim sNWk As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If sNWk = "0" Then
                         sNWk = ""
                     End If
