@@ -78,19 +78,19 @@ Partial Public Class FPDCLASSnH30
         Try
             rssq = db.ExecuteSql2(sql, -1)
             If rssq.HasRows Then
-                Dim g月度 As DateTime = New DateTime()
-                If Not IsDBNull(rssq("tb1_TUKI")) Then
-                    g月度 = rssq("tb1_TUKI")
-                End If
-                ' g月度 and g年度 are read once, before the loop. Every record from this call
-                ' therefore gets the same keys1 year.
-                Dim g年度 As DateTime = rssq("tb1_NENDO")
                 '-----2019/09/06
                 Do While rssq.Read()
+                    Dim g月度 As DateTime = New DateTime()
+                    If Not IsDBNull(rssq("tb1_TUKI")) Then
+                        g月度 = rssq("tb1_TUKI")
+                    End If
+                    ' g月度 and g年度 are read from each row, so every record from this call gets
+                    ' the keys1 year of its own row.
+                    Dim g年度 As DateTime = rssq("tb1_NENDO")
                     Dim readHCD As String '旧保険者番号暫定対策 2019/09/06
-                    ' OLDHCD is looked up by HCD alone, without TCD. A result of "0" counts as no
+                    ' OLDHCD is looked up by TCD and HCD. A result of "0" counts as no
                     ' old number.
-                    readHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & rssq("tb1_HCD"))
+                    readHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & rssq("tb1_TCD") & " and " & "HCD=" & rssq("tb1_HCD"))
                     If readHCD = "0" Then
                         readHCD = ""
                     End If
@@ -246,15 +246,15 @@ Partial Public Class FPDCLASSnH30
         Try
             rssq = db.ExecuteSql2(sql, -1)
             If rssq.HasRows Then
-                Dim g月度 As DateTime = New DateTime()
-                If Not IsDBNull(rssq("tb1_TUKI")) Then
-                    g月度 = rssq("tb1_TUKI")
-                End If
-                Dim g年度 As DateTime = rssq("tb1_NENDO")
                 '-----2019/09/06
                 Do While rssq.Read()
+                    Dim g月度 As DateTime = New DateTime()
+                    If Not IsDBNull(rssq("tb1_TUKI")) Then
+                        g月度 = rssq("tb1_TUKI")
+                    End If
+                    Dim g年度 As DateTime = rssq("tb1_NENDO")
                     Dim readHCD As String '旧保険者番号暫定対策 2019/09/06
-                    readHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & rssq("tb1_HCD"))
+                    readHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & rssq("tb1_TCD") & " and " & "HCD=" & rssq("tb1_HCD"))
                     If readHCD = "0" Then
                         readHCD = ""
                     End If
@@ -400,15 +400,15 @@ Partial Public Class FPDCLASSnH30
         Try
             rssq = db.ExecuteSql2(sql, -1)
             If rssq.HasRows Then
-                Dim g月度 As DateTime = New DateTime()
-                If Not IsDBNull(rssq("tb1_TUKI")) Then
-                    g月度 = rssq("tb1_TUKI")
-                End If
-                Dim g年度 As DateTime = rssq("tb1_NENDO")
                 '-----2019/09/06
                 Do While rssq.Read()
+                    Dim g月度 As DateTime = New DateTime()
+                    If Not IsDBNull(rssq("tb1_TUKI")) Then
+                        g月度 = rssq("tb1_TUKI")
+                    End If
+                    Dim g年度 As DateTime = rssq("tb1_NENDO")
                     Dim readHCD As String '旧保険者番号暫定対策 2019/09/06
-                    readHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & rssq("tb1_HCD"))
+                    readHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & rssq("tb1_TCD") & " and " & "HCD=" & rssq("tb1_HCD"))
                     If readHCD = "0" Then
                         readHCD = ""
                     End If
