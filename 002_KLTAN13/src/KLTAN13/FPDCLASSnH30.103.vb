@@ -47,13 +47,13 @@ Partial Public Class FPDCLASSnH30
         Try
             r = db.ExecuteSql2(SSQL, -1)
             If (r.HasRows) Then
-                Dim wk_年度 As Date = New DateTime(0)
-                If (Not IsDBNull(r("tb1_TUKI"))) Then
-                    wk_年度 = CType(r("tb1_TUKI"), Date)
-                End If
-                Dim wk_年度M As Date = CType(r("tb1_NENDO"), Date)
                 Do While (r.Read())
-                    Dim wk_OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & r("tb1_HCD"))
+                    Dim wk_年度 As Date = New DateTime(0)
+                    If (Not IsDBNull(r("tb1_TUKI"))) Then
+                        wk_年度 = CType(r("tb1_TUKI"), Date)
+                    End If
+                    Dim wk_年度M As Date = CType(r("tb1_NENDO"), Date)
+                    Dim wk_OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & r("tb1_TCD") & " and " & "HCD=" & r("tb1_HCD"))
                     ' An OLDHCD of "0" counts as having no old code. wk_HCD then feeds both the
                     ' header and keys4, so the two always agree.
                     If wk_OLDHCD = "0" Then wk_OLDHCD = ""
@@ -110,7 +110,7 @@ Partial Public Class FPDCLASSnH30
                     pt += "0000000000000"                                                ' 　　補助機関・団体への補助金
                     pt += "0000000000000"                                                ' 　　その他
 
-                    ' wk_年度 is read once, before the loop, so every row of one call gets the same
+                    ' wk_年度 is read from each row, so every row of one call gets its own
                     ' 年度 key. A zero value means TUKI was null, and the key then falls back to the
                     ' year of NENDO.
                     If wk_年度 = #12:00:00 AM# Then
@@ -182,13 +182,13 @@ Partial Public Class FPDCLASSnH30
         Try
             r = db.ExecuteSql2(SSQL, -1)
             If (r.HasRows) Then
-                Dim wk_年度 As Date = New DateTime(0)
-                If (Not IsDBNull(r("tb1_TUKI"))) Then
-                    wk_年度 = CType(r("tb1_TUKI"), Date)
-                End If
-                Dim wk_年度M As Date = CType(r("tb1_NENDO"), Date)
                 Do While (r.Read())
-                    Dim wk_OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & r("tb1_HCD"))
+                    Dim wk_年度 As Date = New DateTime(0)
+                    If (Not IsDBNull(r("tb1_TUKI"))) Then
+                        wk_年度 = CType(r("tb1_TUKI"), Date)
+                    End If
+                    Dim wk_年度M As Date = CType(r("tb1_NENDO"), Date)
+                    Dim wk_OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & r("tb1_TCD") & " and " & "HCD=" & r("tb1_HCD"))
                     If wk_OLDHCD = "0" Then wk_OLDHCD = ""
                     Dim wk_HCD As String = IIf(wk_OLDHCD <> "", wk_OLDHCD, r("tb1_HCD"))
 
