@@ -95,16 +95,16 @@ Partial Public Class FPDCLASSnH30
             If reader.HasRows = True Then
                 '集計データ出力
 
-                Dim SUM_F7 As DateTime = New DateTime()
-                If Not IsDBNull(reader("tb1_TUKI")) Then
-                    SUM_F7 = CDate(reader("tb1_TUKI"))
-                End If
-
-                Dim SUM_F6 As DateTime = CDate(reader("tb1_NENDO"))
                 While reader.Read = True
+                    Dim SUM_F7 As DateTime = New DateTime()
+                    If Not IsDBNull(reader("tb1_TUKI")) Then
+                        SUM_F7 = CDate(reader("tb1_TUKI"))
+                    End If
+
+                    Dim SUM_F6 As DateTime = CDate(reader("tb1_NENDO"))
 
                     '保険者番号
-                    Dim HCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & reader("tb1_HCD"))
+                    Dim HCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & reader("tb1_TCD") & " and " & "HCD=" & reader("tb1_HCD"))
                     ' A "0" from the master means no old number, so the current HCD is used
                     ' instead.
                     If HCD = "0" Then
@@ -206,8 +206,8 @@ Partial Public Class FPDCLASSnH30
                     '保険財政共同安定化事業拠出金                                              "F27"
                     Line &= IIf(reader("tb1_N0E120") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0E120"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0E120"))).ToString("000000000000"))
 
-                    ' Both dates are read once before the loop, so every record from this call
-                    ' gets the same year key. TUKI is used when present, otherwise NENDO.
+                    ' Both dates are read from each row, so every record from this call
+                    ' gets its own row's year key. TUKI is used when present, otherwise NENDO.
                     If SUM_F7 = Nothing Then
                         keys1(DCNT) = SUM_F6.ToString("yyyy")
                     Else
