@@ -70,7 +70,7 @@ Partial Public Class FPDCLASSnH30
                     End If
                     Dim wk_NENDO As Date = myReader("tb1_NENDO")
 
-                    Dim wk_OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & myReader("tb1_HCD"))
+                    Dim wk_OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & myReader("tb1_TCD") & " and " & "HCD=" & myReader("tb1_HCD"))
                     ' An OLDHCD of "0" means no old code. The record and key then fall back to the
                     ' current HCD.
                     If wk_OLDHCD = "0" Then
