@@ -47,16 +47,16 @@ Partial Public Class FPDCLASSnH30
         Try
             RS = db.ExecuteSql2(strSQL, -1)
             If RS.HasRows = True Then
-                Dim tuki As Date = New Date
-                If Not (IsDBNull(RS("tb1_TUKI"))) Then
-                    tuki = RS("tb1_TUKI")
-                End If
-                Dim nendo As Date = RS("tb1_NENDO")
-
                 While RS.Read = True
+                    Dim tuki As Date = New Date
+                    If Not (IsDBNull(RS("tb1_TUKI"))) Then
+                        tuki = RS("tb1_TUKI")
+                    End If
+                    Dim nendo As Date = RS("tb1_NENDO")
+
                     Dim OLDHCD As String = Refer("保険者マスタ" _
                                 , "OLDHCD" _
-                                , "HCD=" & RS("tb1_HCD"))
+                                , "TCD=" & RS("tb1_TCD") & " and " & "HCD=" & RS("tb1_HCD"))
                     If OLDHCD = "0" Then OLDHCD = ""
                     ' A nonzero old insurer number from the master replaces the current one in
                     ' both the record and sort key 4. "0" counts as no old number.
@@ -184,16 +184,16 @@ Partial Public Class FPDCLASSnH30
         Try
             RS = db.ExecuteSql2(strSQL, -1)
             If RS.HasRows = True Then
-                Dim tuki As Date = New Date
-                If Not (IsDBNull(RS("tb1_TUKI"))) Then
-                    tuki = RS("tb1_TUKI")
-                End If
-                Dim nendo As Date = RS("tb1_NENDO")
-
                 While RS.Read = True
+                    Dim tuki As Date = New Date
+                    If Not (IsDBNull(RS("tb1_TUKI"))) Then
+                        tuki = RS("tb1_TUKI")
+                    End If
+                    Dim nendo As Date = RS("tb1_NENDO")
+
                     Dim OLDHCD As String = Refer("保険者マスタ" _
                                 , "OLDHCD" _
-                                , "HCD=" & RS("tb1_HCD"))
+                                , "TCD=" & RS("tb1_TCD") & " and " & "HCD=" & RS("tb1_HCD"))
                     ' As in DNE2OS10, a zero old number means the current insurer number is kept.
                     If OLDHCD = "0" Then OLDHCD = ""
                     Dim HCD As String = IIf(OLDHCD <> "", OLDHCD, RS("tb1_HCD"))
