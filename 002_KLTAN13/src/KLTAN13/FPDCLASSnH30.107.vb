@@ -64,19 +64,19 @@ Partial Public Class FPDCLASSnH30
 
             If rs.HasRows = True Then
 
-                Dim wTUKI As Date = New Date
-                If IsDBNull(rs("tb1_TUKI")) = False Then wTUKI = rs("tb1_TUKI")
-
-                Dim wNENDO As Date = rs("tb1_NENDO")
-
-
                 Do Until rs.Read <> True
+
+
+                    Dim wTUKI As Date = New Date
+                    If IsDBNull(rs("tb1_TUKI")) = False Then wTUKI = rs("tb1_TUKI")
+
+                    Dim wNENDO As Date = rs("tb1_NENDO")
 
                     ' このレコード出力
                     Dim wOuthcd As String
                     ' An OLDHCD of "0" means none. Otherwise the record and keys carry OLDHCD
                     ' instead of HCD.
-                    wOuthcd = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+                    wOuthcd = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                     If wOuthcd = "0" Then wOuthcd = ""
 
                     Dim wHCDS As String
@@ -232,17 +232,17 @@ Partial Public Class FPDCLASSnH30
 
             If rs.HasRows = True Then
 
-                Dim wTUKI As Date = New Date
-                If IsDBNull(rs("tb1_TUKI")) = False Then wTUKI = rs("tb1_TUKI")
-
-                Dim wNENDO As Date = rs("tb1_NENDO")
-
-
                 Do Until rs.Read <> True
+
+
+                    Dim wTUKI As Date = New Date
+                    If IsDBNull(rs("tb1_TUKI")) = False Then wTUKI = rs("tb1_TUKI")
+
+                    Dim wNENDO As Date = rs("tb1_NENDO")
 
                     ' このレコード出力
                     Dim wOuthcd As String
-                    wOuthcd = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+                    wOuthcd = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                     If wOuthcd = "0" Then wOuthcd = ""
 
                     Dim wHCDS As String
