@@ -38,16 +38,16 @@ Partial Public Class FPDCLASSnH30
             DR = DB.ExecuteSql2(strSQL, -1)
 
             If DR.HasRows Then
-                Dim mindate As DateTime = New DateTime(0)
-                '一部の月数分のみを集計する
-                If Not IsDBNull(DR("tb1_TUKI")) Then
-                    mindate = CDate(DR("tb1_TUKI"))
-                End If
-                Dim S年度 As DateTime
-                S年度 = DR("tb1_NENDO")
-
                 Do Until DR.Read() = False
-                    Dim 保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & DR("tb1_HCD"))
+                    Dim mindate As DateTime = New DateTime(0)
+                    '一部の月数分のみを集計する
+                    If Not IsDBNull(DR("tb1_TUKI")) Then
+                        mindate = CDate(DR("tb1_TUKI"))
+                    End If
+                    Dim S年度 As DateTime
+                    S年度 = DR("tb1_NENDO")
+
+                    Dim 保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & DR("tb1_TCD") & " and " & "HCD=" & DR("tb1_HCD"))
                     If 保険者番号 = "0" Then
                         保険者番号 = ""
                     End If
@@ -152,15 +152,15 @@ Partial Public Class FPDCLASSnH30
             DR = DB.ExecuteSql2(strSQL, -1)
 
             If DR.HasRows Then
-                Dim mindate As DateTime = New DateTime(0)
-                '一部の月数分のみを集計する
-                If Not IsDBNull(DR("tb1_TUKI")) Then
-                    mindate = CDate(DR("tb1_TUKI"))
-                End If
-                Dim S年度 As DateTime
-                S年度 = DR("tb1_NENDO")
                 Do Until DR.Read() = False
-                    Dim 保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & DR("tb1_HCD"))
+                    Dim mindate As DateTime = New DateTime(0)
+                    '一部の月数分のみを集計する
+                    If Not IsDBNull(DR("tb1_TUKI")) Then
+                        mindate = CDate(DR("tb1_TUKI"))
+                    End If
+                    Dim S年度 As DateTime
+                    S年度 = DR("tb1_NENDO")
+                    Dim 保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & DR("tb1_TCD") & " and " & "HCD=" & DR("tb1_HCD"))
                     If 保険者番号 = "0" Then
                         保険者番号 = ""
                     End If
@@ -265,15 +265,15 @@ Partial Public Class FPDCLASSnH30
             DR = DB.ExecuteSql2(strSQL, -1)
 
             If DR.HasRows Then
-                Dim mindate As DateTime = New DateTime(0)
-                '一部の月数分のみを集計する
-                If Not IsDBNull(DR("tb1_TUKI")) Then
-                    mindate = CDate(DR("tb1_TUKI"))
-                End If
-                Dim S年度 As DateTime
-                S年度 = DR("tb1_NENDO")
                 Do Until DR.Read() = False
-                    Dim 保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & DR("tb1_HCD"))
+                    Dim mindate As DateTime = New DateTime(0)
+                    '一部の月数分のみを集計する
+                    If Not IsDBNull(DR("tb1_TUKI")) Then
+                        mindate = CDate(DR("tb1_TUKI"))
+                    End If
+                    Dim S年度 As DateTime
+                    S年度 = DR("tb1_NENDO")
+                    Dim 保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & DR("tb1_TCD") & " and " & "HCD=" & DR("tb1_HCD"))
                     If 保険者番号 = "0" Then
                         保険者番号 = ""
                     End If
