@@ -60,14 +60,14 @@ Partial Public Class FPDCLASSnH30
         Try
             rd = db.ExecuteSql2(strSQL, -1)
             If rd.HasRows = True Then
-                Dim nengppkbn As DateTime = New DateTime(0)
-                If IsDBNull(rd("tb1_TUKI")) = False Then
-                    nengppkbn = rd("tb1_TUKI")
-                End If
-                Dim wNENDO As DateTime = CDate(rd("tb1_NENDO"))
                 While rd.Read()
+                    Dim nengppkbn As DateTime = New DateTime(0)
+                    If IsDBNull(rd("tb1_TUKI")) = False Then
+                        nengppkbn = rd("tb1_TUKI")
+                    End If
+                    Dim wNENDO As DateTime = CDate(rd("tb1_NENDO"))
                     '保険者区分
-                    Dim hknja As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rd("tb1_HCD"))
+                    Dim hknja As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rd("tb1_TCD") & " and " & "HCD=" & rd("tb1_HCD"))
                     ' An OLDHCD of "0" means no older number, so the record falls back to the
                     ' current HCD.
                     If hknja = "0" Then hknja = ""
@@ -203,14 +203,14 @@ Partial Public Class FPDCLASSnH30
         Try
             rd = db.ExecuteSql2(strSQL, -1)
             If rd.HasRows = True Then
-                Dim nengppkbn As DateTime = New DateTime(0)
-                If IsDBNull(rd("tb1_TUKI")) = False Then
-                    nengppkbn = rd("tb1_TUKI")
-                End If
-                Dim wNENDO As DateTime = CDate(rd("tb1_NENDO"))
                 While rd.Read()
+                    Dim nengppkbn As DateTime = New DateTime(0)
+                    If IsDBNull(rd("tb1_TUKI")) = False Then
+                        nengppkbn = rd("tb1_TUKI")
+                    End If
+                    Dim wNENDO As DateTime = CDate(rd("tb1_NENDO"))
                     '保険者区分
-                    Dim hknja As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rd("tb1_HCD"))
+                    Dim hknja As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rd("tb1_TCD") & " and " & "HCD=" & rd("tb1_HCD"))
                     If hknja = "0" Then hknja = ""
                     Dim hknjadiv As String = IIf(hknja <> "", hknja, rd("tb1_HCD"))
                     DCNT = DCNT + 1
