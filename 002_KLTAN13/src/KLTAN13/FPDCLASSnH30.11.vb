@@ -50,7 +50,7 @@ Partial Public Class FPDCLASSnH30
                     Dim jNNDO As Date = rs("tb1_NENDO")
                     ' A non-empty OLDHCD other than "0" replaces the insurer code in the record
                     ' and in keys4.
-                    Dim hHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+                    Dim hHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                     If hHCD = "0" Then hHCD = "" '国.県本庁含む=本市分分
                     Dim iHCD As String = IIf(hHCD <> "", hHCD, rs("tb1_HCD"))
 
@@ -174,7 +174,7 @@ Partial Public Class FPDCLASSnH30
                 While rs.Read
                     Dim jDT_TUKI As Date = Date.MinValue : If Not IsDBNull(rs("tb1_TUKI")) Then jDT_TUKI = rs("tb1_TUKI")
                     Dim jNNDO As Date = rs("tb1_NENDO")
-                    Dim hHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+                    Dim hHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                     If hHCD = "0" Then hHCD = "" '国.県本庁含む=本市分分
                     Dim iHCD As String = IIf(hHCD <> "", hHCD, rs("tb1_HCD"))
 
