@@ -40,14 +40,14 @@ ByVal gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As String
         Try
             myReader = db.ExecuteSql2(sqlと, -1)
             If (myReader.HasRows = True) Then
-                Dim k如開始 As Date = New Date
-                If Not (IsDBNull(myReader("tb1_TUKI"))) Then
-                    k如開始 = CDate(myReader("tb1_TUKI"))
-                End If
-                Dim k措置 As Date = CDate(myReader("tb1_NENDO"))
-
                 While (myReader.Read = True)
-                    Dim s旧保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & myReader("tb1_HCD"))
+                    Dim k如開始 As Date = New Date
+                    If Not (IsDBNull(myReader("tb1_TUKI"))) Then
+                        k如開始 = CDate(myReader("tb1_TUKI"))
+                    End If
+                    Dim k措置 As Date = CDate(myReader("tb1_NENDO"))
+
+                    Dim s旧保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & myReader("tb1_TCD") & " and " & "HCD=" & myReader("tb1_HCD"))
                     ' An old number of "0" means none, so the current HCD is used instead.
                     If (s旧保険者番号 = "0") Then
                         s旧保険者番号 = ""
