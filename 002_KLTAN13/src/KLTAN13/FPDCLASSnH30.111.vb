@@ -51,20 +51,20 @@ Partial Public Class FPDCLASSnH30
         Try
             dr = db.ExecuteSql2(SQL, -1)
             If dr.HasRows Then
-                ' wYMD keeps the default Date unless TUKI is non-null; the keys1 branch below
-                ' tests for that default.
-                Dim wYMD As Date = New Date
-                If IsDBNull(dr.Item("tb1_TUKI")) = False Then
-                    wYMD = dr.Item("tb1_TUKI")
-                End If
-                Dim tb1_NENDOstart As Date = dr.Item("tb1_NENDO")
-
-
                 Do Until dr.Read = False
+
+
+                    ' wYMD keeps the default Date unless TUKI is non-null; the keys1 branch below
+                    ' tests for that default.
+                    Dim wYMD As Date = New Date
+                    If IsDBNull(dr.Item("tb1_TUKI")) = False Then
+                        wYMD = dr.Item("tb1_TUKI")
+                    End If
+                    Dim tb1_NENDOstart As Date = dr.Item("tb1_NENDO")
 
                     ' An OLDHCD of "0" counts as no old code. When an old code exists it replaces
                     ' HCD in the record and in keys4.
-                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr.Item("tb1_HCD"))
+                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr.Item("tb1_TCD") & " and " & "HCD=" & dr.Item("tb1_HCD"))
                     If wHCD = "0" Then
                         wHCD = ""
                     End If
@@ -146,8 +146,8 @@ Partial Public Class FPDCLASSnH30
                     recs &= "0000000000000"
                     '★バッチファイル名
                     If wYMD = Nothing Then
-                        ' wYMD and tb1_NENDOstart are set once before the loop, so every record
-                        ' from one call gets the same keys1 year.
+                        ' wYMD and tb1_NENDOstart are set from each row, so every record
+                        ' gets the keys1 year of its own row.
                         keys1(DCNT) = tb1_NENDOstart.ToString("yyyy")
                     Else
                         keys1(DCNT) = wYMD.ToString("yyyy")
@@ -217,20 +217,20 @@ Partial Public Class FPDCLASSnH30
         Try
             dr = db.ExecuteSql2(SQL, -1)
             If dr.HasRows Then
-                ' wYMD keeps the default Date unless TUKI is non-null; the keys1 branch below
-                ' tests for that default.
-                Dim wYMD As Date = New Date
-                If IsDBNull(dr.Item("tb1_TUKI")) = False Then
-                    wYMD = dr.Item("tb1_TUKI")
-                End If
-                Dim tb1_NENDOstart As Date = dr.Item("tb1_NENDO")
-
-
                 Do Until dr.Read = False
+
+
+                    ' wYMD keeps the default Date unless TUKI is non-null; the keys1 branch below
+                    ' tests for that default.
+                    Dim wYMD As Date = New Date
+                    If IsDBNull(dr.Item("tb1_TUKI")) = False Then
+                        wYMD = dr.Item("tb1_TUKI")
+                    End If
+                    Dim tb1_NENDOstart As Date = dr.Item("tb1_NENDO")
 
                     ' An OLDHCD of "0" counts as no old code; an old code replaces HCD in the
                     ' record and in keys4.
-                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr.Item("tb1_HCD"))
+                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr.Item("tb1_TCD") & " and " & "HCD=" & dr.Item("tb1_HCD"))
                     If wHCD = "0" Then
                         wHCD = ""
                     End If
@@ -309,7 +309,7 @@ Partial Public Class FPDCLASSnH30
                     recs &= "0000000000000"
                     '★バッチファイル名
                     If wYMD = Nothing Then
-                        ' Set once before the loop, so all records from one call share this year.
+                        ' Set from each row, so each record gets its own row's year.
                         keys1(DCNT) = tb1_NENDOstart.ToString("yyyy")
                     Else
                         keys1(DCNT) = wYMD.ToString("yyyy")
@@ -375,20 +375,20 @@ Partial Public Class FPDCLASSnH30
         Try
             dr = db.ExecuteSql2(SQL, -1)
             If dr.HasRows Then
-                ' wYMD keeps the default Date unless TUKI is non-null; the keys1 branch below
-                ' tests for that default.
-                Dim wYMD As Date = New Date
-                If IsDBNull(dr.Item("tb1_TUKI")) = False Then
-                    wYMD = dr.Item("tb1_TUKI")
-                End If
-                Dim tb1_NENDOstart As Date = dr.Item("tb1_NENDO")
-
-
                 Do Until dr.Read = False
+
+
+                    ' wYMD keeps the default Date unless TUKI is non-null; the keys1 branch below
+                    ' tests for that default.
+                    Dim wYMD As Date = New Date
+                    If IsDBNull(dr.Item("tb1_TUKI")) = False Then
+                        wYMD = dr.Item("tb1_TUKI")
+                    End If
+                    Dim tb1_NENDOstart As Date = dr.Item("tb1_NENDO")
 
                     ' An OLDHCD of "0" counts as no old code; an old code replaces HCD in the
                     ' record and in keys4.
-                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr.Item("tb1_HCD"))
+                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr.Item("tb1_TCD") & " and " & "HCD=" & dr.Item("tb1_HCD"))
                     If wHCD = "0" Then
                         wHCD = ""
                     End If
@@ -467,7 +467,7 @@ Partial Public Class FPDCLASSnH30
                     recs &= "0000000000000"
                     '★バッチファイル名
                     If wYMD = Nothing Then
-                        ' Set once before the loop, so all records from one call share this year.
+                        ' Set from each row, so each record gets its own row's year.
                         keys1(DCNT) = tb1_NENDOstart.ToString("yyyy")
                     Else
                         keys1(DCNT) = wYMD.ToString("yyyy")
