@@ -52,18 +52,18 @@ Partial Public Class FPDCLASSnH30
             dr = db.ExecuteSql2(sql, -1)
 
             If dr.HasRows Then
-                Dim Tuki As DateTime = New DateTime()
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    Tuki = dr("tb1_TUKI")
-                End If
-                Dim Neta As DateTime
-                Neta = dr("tb1_NENDO")
-
                 While dr.Read()
+
+                    Dim Tuki As DateTime = New DateTime()
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        Tuki = dr("tb1_TUKI")
+                    End If
+                    Dim Neta As DateTime
+                    Neta = dr("tb1_NENDO")
 
                     ' A stored old insurer code replaces HCD in both the record and keys4. An
                     ' empty result or "0" means there is none.
-                    tmp = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    tmp = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If tmp = "0" Then tmp = ""
 
                     Dim HCD As String = IIf(tmp <> "", tmp, dr("tb1_HCD"))
