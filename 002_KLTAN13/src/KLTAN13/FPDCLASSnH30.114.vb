@@ -68,22 +68,22 @@ Partial Public Class FPDCLASSnH30
             da = db.ExecuteSql2(wsql, -1)
 
             If da.HasRows Then
-                Dim ＴＵＫＩ As Date
-
-                ＴＵＫＩ = New Date 'データがないときは作成しない
-                If Not IsDBNull(da("tb1_TUKI")) Then
-                    ＴＵＫＩ = da("tb1_TUKI") '旧コードの場合使用している月が取得できる
-                End If
-
-                Dim zz年度 As Date = da("tb1_NENDO") '以降の項目で使用する
-
                 Do Until Not da.Read
+
+                    Dim ＴＵＫＩ As Date
+
+                    ＴＵＫＩ = New Date 'データがないときは作成しない
+                    If Not IsDBNull(da("tb1_TUKI")) Then
+                        ＴＵＫＩ = da("tb1_TUKI") '旧コードの場合使用している月が取得できる
+                    End If
+
+                    Dim zz年度 As Date = da("tb1_NENDO") '以降の項目で使用する
 
                     Dim ws全角 As String = ""
                     Dim ws保険者 As String
 
                     '保険者旧コードの場合その番号を使用
-                    ws全角 = Refer("保険者マスタ", "OLDHCD", "HCD=" & da("tb1_HCD"))
+                    ws全角 = Refer("保険者マスタ", "OLDHCD", "TCD=" & da("tb1_TCD") & " and " & "HCD=" & da("tb1_HCD"))
                     ' An OLDHCD of "0" means there is no old code, so the current HCD is used.
                     If ws全角 = "0" Then
                         ws全角 = ""
