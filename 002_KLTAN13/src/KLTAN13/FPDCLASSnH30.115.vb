@@ -90,16 +90,16 @@ Partial Public Class FPDCLASSnH30
             dr = db.ExecuteSql2(sql, -1)
 
             If dr.HasRows Then
-                Dim t As DateTime = New DateTime(0)
-                If Not IsDBNull(dr("tb1_TUKI")) Then
-                    t = CDate(dr("tb1_TUKI"))
-                End If
-                Dim dd As DateTime = CType(dr("tb1_NENDO"), DateTime)
-
                 Do While dr.Read
 
+                    Dim t As DateTime = New DateTime(0)
+                    If Not IsDBNull(dr("tb1_TUKI")) Then
+                        t = CDate(dr("tb1_TUKI"))
+                    End If
+                    Dim dd As DateTime = CType(dr("tb1_NENDO"), DateTime)
+
                     '旧保険者番号
-                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' An OLDHCD of "0" means there is no old code, and the current HCD is used
                     ' instead.
                     If wHCD = "0" Then
