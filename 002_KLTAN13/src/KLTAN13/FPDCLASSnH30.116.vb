@@ -62,16 +62,16 @@ Partial Public Class FPDCLASSnH30
             With rs
                 If .HasRows = False Then
                 Else
-                    ' TUKI and NENDO are taken once for the whole result set, so every row shares
-                    ' the same year key source and the same amount cutoff.
-                    Dim iTUKI As Date = New Date(0)
-                    If IsDBNull(rs("tb1_TUKI")) = False Then iTUKI = rs("tb1_TUKI")
-                    Dim iNENDO As Date = rs("tb1_NENDO")
-
                     Do Until rs.Read = False
+                        ' TUKI and NENDO are taken from each row, so every row has its own year key
+                        ' source and its own amount cutoff.
+                        Dim iTUKI As Date = New Date(0)
+                        If IsDBNull(rs("tb1_TUKI")) = False Then iTUKI = rs("tb1_TUKI")
+                        Dim iNENDO As Date = rs("tb1_NENDO")
+
                         ' An OLDHCD of "0" or empty means there is no old code. Otherwise the old
                         ' code replaces HCD in the record and in keys4.
-                        Dim HH As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+                        Dim HH As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                         If HH = "0" Then HH = ""
                         Dim HCD As String = IIf(HH <> "", HH, rs("tb1_HCD"))
                         DCNT = DCNT + 1
