@@ -101,7 +101,7 @@ Partial Public Class FPDCLASSnH30
                         W_TUKI = oraReader("tb1_TUKI")
                     End If
                     Dim W_NENDO = CDate(oraReader("tb1_NENDO"))
-                    Dim k As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & oraReader("tb1_HCD"))
+                    Dim k As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & oraReader("tb1_TCD") & " and " & "HCD=" & oraReader("tb1_HCD"))
                     ' An OLDHCD of "0" means no former code, so the current HCD is used. Otherwise
                     ' the former code replaces HCD in the record and in keys4.
                     If k = "0" Then k = ""
