@@ -113,26 +113,26 @@ Partial Public Class FPDCLASSnH30
 
             If tb0.HasRows = True Then
 
-                Dim beforYM As Date = New Date(0)
-
-                If IsDBNull(tb0("tb1_TUKI")) = False Then
-
-                    beforYM = tb0("tb1_TUKI")
-                End If
-
-
-                '=====================年度でブレイク  tb0("tb1_NENDO")
-                '=====================都道府県コードでブレイク  tb0("tb1_TCD")
-                '=====================保険者でブレイク   tb0("tb1_HCD")
-                '=====================CSV出力
-                Dim nendopre As Date = tb0("tb1_NENDO")
-
                 While tb0.Read()
+
+                    Dim beforYM As Date = New Date(0)
+
+                    If IsDBNull(tb0("tb1_TUKI")) = False Then
+
+                        beforYM = tb0("tb1_TUKI")
+                    End If
+
+
+                    '=====================年度でブレイク  tb0("tb1_NENDO")
+                    '=====================都道府県コードでブレイク  tb0("tb1_TCD")
+                    '=====================保険者でブレイク   tb0("tb1_HCD")
+                    '=====================CSV出力
+                    Dim nendopre As Date = tb0("tb1_NENDO")
 
                     '2012/03/05
                     '廃止になった保険者の場合2013/03/05
                     '廃止になった保険者番号置き換え処理
-                    Dim HCDBefData As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & tb0("tb1_HCD"))
+                    Dim HCDBefData As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & tb0("tb1_TCD") & " and " & "HCD=" & tb0("tb1_HCD"))
                     ' An OLDHCD of "0" means no replacement. Otherwise it replaces HCD in both the
                     ' record text and keys4.
                     If HCDBefData = "0" Then
