@@ -63,18 +63,18 @@ Partial Public Class FPDCLASSnH30
             dr = db.ExecuteSql2(sql, -1)
 
             If dr.HasRows Then
-                Dim fpd年度 As Date = New Date
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    fpd年度 = dr("tb1_TUKI") '検診月が入っていればfpd年度
-                End If
-
-                Dim ka年月 = CDate(dr("tb1_NENDO")) '支払月
-
                 Do While dr.Read
+
+                    Dim fpd年度 As Date = New Date
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        fpd年度 = dr("tb1_TUKI") '検診月が入っていればfpd年度
+                    End If
+
+                    Dim ka年月 = CDate(dr("tb1_NENDO")) '支払月
 
                     ' An OLDHCD of "0" counts as none. When an old code exists, it replaces HCD in
                     ' the record and in keys4. The DIV lookup and keys2 still use the current HCD.
-                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & Integer.Parse(dr("tb1_HCD")).ToString)
+                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & Integer.Parse(dr("tb1_HCD")).ToString)
                     If OLDHCD = "0" Then
                         OLDHCD = ""
                     End If
