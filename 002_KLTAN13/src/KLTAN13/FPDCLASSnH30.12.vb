@@ -61,7 +61,7 @@ Partial Public Class FPDCLASSnH30
 
                     ' An OLDHCD of "0" counts as none. When set, the older number replaces HCD in
                     ' the record and in keys4.
-                    OLDHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & RR("tb1_HCD"))
+                    OLDHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & RR("tb1_TCD") & " and " & "HCD=" & RR("tb1_HCD"))
                     If OLDHCD = "0" Then OLDHCD = ""
                     NEWHCD = IIf(OLDHCD <> "", OLDHCD, RR("tb1_HCD"))
 
