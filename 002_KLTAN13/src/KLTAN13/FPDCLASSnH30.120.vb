@@ -76,15 +76,15 @@ Partial Public Class FPDCLASSnH30
             rd = db.ExecuteSql2(strSQL, -1)
 
             If rd.HasRows Then
-                Dim w_TUKI As Date = New Date(0)
-                If IsDBNull(rd("tb1_TUKI")) = False Then
-                    w_TUKI = rd("tb1_TUKI")
-                End If
-                Dim w_NENDO As Date = rd("tb1_NENDO")
-
                 'OLDHCDが入力されている場合、OLDHCDをHCDとする。
                 While rd.Read
-                    Dim w_OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rd("tb1_HCD"))
+                    Dim w_TUKI As Date = New Date(0)
+                    If IsDBNull(rd("tb1_TUKI")) = False Then
+                        w_TUKI = rd("tb1_TUKI")
+                    End If
+                    Dim w_NENDO As Date = rd("tb1_NENDO")
+
+                    Dim w_OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rd("tb1_TCD") & " and " & "HCD=" & rd("tb1_HCD"))
                     If w_OLDHCD = "0" Then
                         w_OLDHCD = ""
                     End If
