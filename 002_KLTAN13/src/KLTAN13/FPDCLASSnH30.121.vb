@@ -79,16 +79,16 @@ Namespace KLTAN13
             Try
                 objReader = db.ExecuteSql2(SQLtxt, -1)
                 If (objReader.HasRows) Then
-                    vbst = New DateTime
-                    If Not IsDBNull(objReader("tb1_TUKI")) Then
-                        vbst = CDate(objReader("tb1_TUKI"))
-                    End If
-                    vbtuki = objReader("tb1_NENDO")
-
                     While objReader.Read()
+                        vbst = New DateTime
+                        If Not IsDBNull(objReader("tb1_TUKI")) Then
+                            vbst = CDate(objReader("tb1_TUKI"))
+                        End If
+                        vbtuki = objReader("tb1_NENDO")
+
                         ' An OLDHCD of "0" means no old number, so the row's own HCD is used. When
                         ' OLDHCD is set, the record and keys4 carry the old number instead.
-                        Dim strNEW_HCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & objReader("tb1_HCD"))
+                        Dim strNEW_HCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & objReader("tb1_TCD") & " and " & "HCD=" & objReader("tb1_HCD"))
                         If strNEW_HCD = "0" Then
                             strNEW_HCD = ""
                         End If
@@ -143,8 +143,8 @@ Namespace KLTAN13
                         ' gives "-000000001234" and 500 gives "0000000000500". A value with more
                         ' than 12 digits widens the field and shifts every later column. The date
                         ' test compares fixed-width yyyyMMdd strings, so text order matches date
-                        ' order. A date after 20010101 writes all zeros. vbtuki is set once before
-                        ' the loop, so every row gets the same branch.
+                        ' order. A date after 20010101 writes all zeros. vbtuki is set from each
+                        ' row, so each row takes its own branch.
                         strwork += IIf(vbtuki.ToString("yyyyMMdd") <= "20010101", _
                           IIf(objReader("tb1_N0E106") >= 0, _
                           "0" & Math.Abs(Decimal.Parse(objReader("tb1_N0E106"))).ToString("000000000000"), _
@@ -225,8 +225,8 @@ Namespace KLTAN13
                        "0000000000000")
 
                         ' vbst still holds the default DateTime when TUKI was null, so the year
-                        ' falls back to NENDO. Both values are read once, so every row from this
-                        ' call gets the same year key.
+                        ' falls back to NENDO. Both values are read from each row, so every row
+                        ' gets its own year key.
                         If vbst = Nothing Then
                             keys1(DCNT) = vbtuki.ToString("yyyy")
                         Else
