@@ -73,16 +73,16 @@ Partial Public Class FPDCLASSnH30
         Try
             dr = db.ExecuteSql2(strSQL, -1)
             If dr.HasRows Then
-                Dim n月 As Date = New Date
-                If Not IsDBNull(dr.Item("tb1_TUKI")) Then
-                    n月 = dr.Item("tb1_TUKI")
-
-                End If
-                Dim n年度 As Date = dr.Item("tb1_NENDO")
                 While dr.Read
+                    Dim n月 As Date = New Date
+                    If Not IsDBNull(dr.Item("tb1_TUKI")) Then
+                        n月 = dr.Item("tb1_TUKI")
+
+                    End If
+                    Dim n年度 As Date = dr.Item("tb1_NENDO")
                     ' A nonzero OLDHCD in the insurer master replaces the current code in both the
                     ' record and keys4. A value of "0" means there is none.
-                    Dim tmpHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr.Item("tb1_HCD"))
+                    Dim tmpHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr.Item("tb1_TCD") & " and " & "HCD=" & dr.Item("tb1_HCD"))
                     If tmpHCD = "0" Then tmpHCD = ""
                     Dim tmpHCD1 As String = IIf(tmpHCD <> "", tmpHCD, dr.Item("tb1_HCD"))
                     DCNT += 1
