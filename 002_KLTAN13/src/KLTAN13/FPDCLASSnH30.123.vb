@@ -66,7 +66,7 @@ Partial Public Class FPDCLASSnH30
 
                     ' An old insurer code of "0" counts as having no old code, so the current HCD
                     ' is used in the record and in keys4.
-                    Dim APK As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & Ｒ("tb1_HCD"))
+                    Dim APK As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & Ｒ("tb1_TCD") & " and " & "HCD=" & Ｒ("tb1_HCD"))
                     If APK = "0" Then
                         APK = ""
                     End If
