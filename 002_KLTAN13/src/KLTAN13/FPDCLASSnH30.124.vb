@@ -56,13 +56,13 @@ Partial Public Class FPDCLASSnH30
         Try
             drSyu = db.ExecuteSql2(strSQL, -1)
             If drSyu.HasRows Then
-                Dim ZYOUTUKI As New DateTime
-                If Not IsDBNull(drSyu.Item("tb1_TUKI")) Then
-                    ZYOUTUKI = drSyu.Item("tb1_TUKI")
-                End If
-                Dim Z_NENDO As DateTime = drSyu.Item("tb1_NENDO")
                 Do Until drSyu.Read = False
-                    Dim Z_NEWHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & drSyu.Item("tb1_HCD"))
+                    Dim ZYOUTUKI As New DateTime
+                    If Not IsDBNull(drSyu.Item("tb1_TUKI")) Then
+                        ZYOUTUKI = drSyu.Item("tb1_TUKI")
+                    End If
+                    Dim Z_NENDO As DateTime = drSyu.Item("tb1_NENDO")
+                    Dim Z_NEWHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & drSyu.Item("tb1_TCD") & " and " & "HCD=" & drSyu.Item("tb1_HCD"))
                     '2019/05/09
                     If Z_NEWHCD = "0" Then
                         Z_NEWHCD = ""
@@ -122,8 +122,8 @@ Partial Public Class FPDCLASSnH30
                     strdata += "0000000000000"
                     strdata += "0000000000000"
                     ' The amount is a sign character plus 12 digits, 13 characters in all: 1234
-                    ' gives "0000000001234" and -56 gives "-000000000056". Z_NENDO is taken once,
-                    ' so one branch holds for every row, and the yyyyMMdd strings compare
+                    ' gives "0000000001234" and -56 gives "-000000000056". Z_NENDO is taken from
+                    ' each row, so each row takes its own branch, and the yyyyMMdd strings compare
                     ' correctly as text.
                     strdata += IIf(Z_NENDO.ToString("yyyyMMdd") >= "20020101",
                             IIf(drSyu.Item("tb1_N0E156") >= 0, "0" & Math.Abs(Decimal.Parse(drSyu.Item("tb1_N0E156"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(drSyu.Item("tb1_N0E156"))).ToString("000000000000")),
