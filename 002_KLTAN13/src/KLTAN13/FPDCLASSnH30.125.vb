@@ -57,14 +57,14 @@ Partial Public Class FPDCLASSnH30
         Try
             rs = db.ExecuteSql2(SqlStr, -1)
             If rs.HasRows Then
-                TUKI = New DateTime
-                If IsDBNull(rs("tb1_TUKI")) = False Then TUKI = CDate(rs("tb1_TUKI"))
-                NENDO = CDate(rs("tb1_NENDO"))
-
                 While rs.Read
 
+                    TUKI = New DateTime
+                    If IsDBNull(rs("tb1_TUKI")) = False Then TUKI = CDate(rs("tb1_TUKI"))
+                    NENDO = CDate(rs("tb1_NENDO"))
 
-                    Dim wOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+
+                    Dim wOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                     ' An OLDHCD of "0" means there is no old number, so the current HCD is used.
                     If wOLDHCD = "0" Then wOLDHCD = ""
                     Dim wHCD As String = IIf(wOLDHCD <> "", wOLDHCD, rs("tb1_HCD"))
