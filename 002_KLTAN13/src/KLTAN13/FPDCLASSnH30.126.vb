@@ -69,19 +69,19 @@ Partial Public Class FPDCLASSnH30
             dr = db.ExecuteSql2(SQL, -1)
 
             If dr.HasRows Then
-                Dim nno_tuki As Date = New DateTime()
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    nno_tuki = dr("tb1_TUKI")
-                End If
-                Dim nno_nendo As Date = dr("tb1_NENDO")
-
                 '保険者切り替え情報の取得
                 '*****************************************************************
 
                 While dr.Read()
+                    Dim nno_tuki As Date = New DateTime()
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        nno_tuki = dr("tb1_TUKI")
+                    End If
+                    Dim nno_nendo As Date = dr("tb1_NENDO")
+
                     ' An OLDHCD of "0" means there is no previous number. Otherwise the old
                     ' insurer number replaces HCD in the record and in keys4.
-                    Dim bkjhcd As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim bkjhcd As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If bkjhcd = "0" Then
                         bkjhcd = ""
                     End If
@@ -228,17 +228,17 @@ Partial Public Class FPDCLASSnH30
             dr = db.ExecuteSql2(SQL, -1)
 
             If dr.HasRows Then
-                Dim nno_tuki As Date = New DateTime()
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    nno_tuki = dr("tb1_TUKI")
-                End If
-                Dim nno_nendo As Date = dr("tb1_NENDO")
-
                 '保険者切り替え情報の取得
                 '*****************************************************************
 
                 While dr.Read()
-                    Dim bkjhcd As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim nno_tuki As Date = New DateTime()
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        nno_tuki = dr("tb1_TUKI")
+                    End If
+                    Dim nno_nendo As Date = dr("tb1_NENDO")
+
+                    Dim bkjhcd As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If bkjhcd = "0" Then
                         bkjhcd = ""
                     End If
