@@ -34,14 +34,14 @@ Partial Public Class FPDCLASSnH30
 
             reader = db.ExecuteSql2(strSQL, -1)
             If (reader.HasRows = True) Then
-                Dim BaseTUKI As Date = New Date
-                If (IsDBNull(reader("tb1_TUKI")) = False) Then BaseTUKI = reader("tb1_TUKI")
-                Dim dbNENDO As Date = reader("tb1_NENDO")
-
                 Do While (reader.Read())
+                    Dim BaseTUKI As Date = New Date
+                    If (IsDBNull(reader("tb1_TUKI")) = False) Then BaseTUKI = reader("tb1_TUKI")
+                    Dim dbNENDO As Date = reader("tb1_NENDO")
+
                     ' A nonzero OLDHCD replaces the insurer code in both the record and keys4; "0"
                     ' counts as no old code.
-                    Dim tmpHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & reader("tb1_HCD"))
+                    Dim tmpHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & reader("tb1_TCD") & " and " & "HCD=" & reader("tb1_HCD"))
                     If (tmpHCD = "0") Then tmpHCD = ""
                     Dim strHCD As String = IIf(tmpHCD <> "", tmpHCD, reader("tb1_HCD"))
 
@@ -155,12 +155,12 @@ Partial Public Class FPDCLASSnH30
 
             reader = db.ExecuteSql2(strSQL, -1)
             If (reader.HasRows = True) Then
-                Dim BaseTUKI As Date = New Date
-                If (IsDBNull(reader("tb1_TUKI")) = False) Then BaseTUKI = reader("tb1_TUKI")
-                Dim dbNENDO As Date = reader("tb1_NENDO")
-
                 Do While (reader.Read())
-                    Dim tmpHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & reader("tb1_HCD"))
+                    Dim BaseTUKI As Date = New Date
+                    If (IsDBNull(reader("tb1_TUKI")) = False) Then BaseTUKI = reader("tb1_TUKI")
+                    Dim dbNENDO As Date = reader("tb1_NENDO")
+
+                    Dim tmpHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & reader("tb1_TCD") & " and " & "HCD=" & reader("tb1_HCD"))
                     If (tmpHCD = "0") Then tmpHCD = ""
                     Dim strHCD As String = IIf(tmpHCD <> "", tmpHCD, reader("tb1_HCD"))
 
