@@ -83,18 +83,18 @@ Partial Public Class FPDCLASSnH30
         rtn = False
         Try
             rs = db.ExecuteSql2(SQL, -1)
-            ' TUKI and NENDO are taken once here, so every record in this call gets the same keys1
-            ' year.
+            ' TUKI and NENDO are taken from each row, so every record in this call gets its own
+            ' row's keys1 year.
             If rs.HasRows Then
 
-                Dim TUKI1 As Date = New Date
-                If Not IsDBNull(rs("tb1_TUKI")) Then
-                    TUKI1 = CType(rs("tb1_TUKI"), Date)
-                End If
-                Dim NENDO1 As Date = CType(rs("tb1_NENDO"), Date)
-
                 While rs.Read
-                    Dim HCD2 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+                    Dim TUKI1 As Date = New Date
+                    If Not IsDBNull(rs("tb1_TUKI")) Then
+                        TUKI1 = CType(rs("tb1_TUKI"), Date)
+                    End If
+                    Dim NENDO1 As Date = CType(rs("tb1_NENDO"), Date)
+
+                    Dim HCD2 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                     ' An OLDHCD of "0" counts as no old code, so the current HCD is used.
                     If HCD2 = "0" Then
                         HCD2 = ""
@@ -254,14 +254,14 @@ Partial Public Class FPDCLASSnH30
             rs = db.ExecuteSql2(SQL, -1)
             If rs.HasRows Then
 
-                Dim TUKI1 As Date = New Date
-                If Not IsDBNull(rs("tb1_TUKI")) Then
-                    TUKI1 = CType(rs("tb1_TUKI"), Date)
-                End If
-                Dim NENDO1 As Date = CType(rs("tb1_NENDO"), Date)
-
                 While rs.Read
-                    Dim HCD2 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+                    Dim TUKI1 As Date = New Date
+                    If Not IsDBNull(rs("tb1_TUKI")) Then
+                        TUKI1 = CType(rs("tb1_TUKI"), Date)
+                    End If
+                    Dim NENDO1 As Date = CType(rs("tb1_NENDO"), Date)
+
+                    Dim HCD2 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                     If HCD2 = "0" Then
                         HCD2 = ""
                     End If
@@ -374,13 +374,13 @@ Partial Public Class FPDCLASSnH30
             rs = db.ExecuteSql2(SQL, -1)
             If rs.HasRows Then
 
-                Dim TUKI1 As Date = New Date
-                If Not IsDBNull(rs("tb1_TUKI")) Then
-                    TUKI1 = CType(rs("tb1_TUKI"), Date)
-                End If
-                Dim NENDO1 As Date = CType(rs("tb1_NENDO"), Date)
-
                 While rs.Read
+                    Dim TUKI1 As Date = New Date
+                    If Not IsDBNull(rs("tb1_TUKI")) Then
+                        TUKI1 = CType(rs("tb1_TUKI"), Date)
+                    End If
+                    Dim NENDO1 As Date = CType(rs("tb1_NENDO"), Date)
+
                     ' 777 stands in as the insurer code for the record and for keys4.
                     Dim PDATA4 As String = "777"
                     DCNT = DCNT + 1
