@@ -41,13 +41,13 @@ Partial Public Class FPDCLASSnH30
             dr = db.ExecuteSql2(sSql, -1)
 
             If dr.HasRows = True Then
-                Dim moveDate As Date = Nothing
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    moveDate = dr("tb1_TUKI")
-                End If
-                Dim nendo As Date = dr("tb1_NENDO")
-
                 While dr.Read = True
+                    Dim moveDate As Date = Nothing
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        moveDate = dr("tb1_TUKI")
+                    End If
+                    Dim nendo As Date = dr("tb1_NENDO")
+
                     ' Every record carries insurer code 777 in both the record and keys4, whatever
                     ' HCD the row has.
                     Dim hcd As String = "777"
@@ -177,13 +177,13 @@ Partial Public Class FPDCLASSnH30
             dr = db.ExecuteSql2(sSql, -1)
 
             If dr.HasRows = True Then
-                Dim moveDate As Date = Nothing
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    moveDate = dr("tb1_TUKI")
-                End If
-                Dim nendo As Date = dr("tb1_NENDO")
-
                 While dr.Read = True
+                    Dim moveDate As Date = Nothing
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        moveDate = dr("tb1_TUKI")
+                    End If
+                    Dim nendo As Date = dr("tb1_NENDO")
+
                     Dim hcd As String = "777"
 
                     DCNT += 1
@@ -289,13 +289,13 @@ Partial Public Class FPDCLASSnH30
             dr = db.ExecuteSql2(sSql, -1)
 
             If dr.HasRows = True Then
-                Dim moveDate As Date = Nothing
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    moveDate = dr("tb1_TUKI")
-                End If
-                Dim nendo As Date = dr("tb1_NENDO")
-
                 While dr.Read = True
+                    Dim moveDate As Date = Nothing
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        moveDate = dr("tb1_TUKI")
+                    End If
+                    Dim nendo As Date = dr("tb1_NENDO")
+
                     Dim hcd As String = "777"
 
                     DCNT += 1
@@ -401,13 +401,13 @@ Partial Public Class FPDCLASSnH30
             dr = db.ExecuteSql2(sSql, -1)
 
             If dr.HasRows = True Then
-                Dim moveDate As Date = Nothing
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    moveDate = dr("tb1_TUKI")
-                End If
-                Dim nendo As Date = dr("tb1_NENDO")
-
                 While dr.Read = True
+                    Dim moveDate As Date = Nothing
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        moveDate = dr("tb1_TUKI")
+                    End If
+                    Dim nendo As Date = dr("tb1_NENDO")
+
                     Dim hcd As String = "777"
 
                     DCNT += 1
