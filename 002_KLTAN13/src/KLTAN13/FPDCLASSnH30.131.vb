@@ -55,17 +55,17 @@ Partial Public Class FPDCLASSnH30
             DNEO_tenyu = db.ExecuteSql2(s1, -1)
 
             If DNEO_tenyu.HasRows = True Then
-                Dim wTukizenOrEmpty As Date = Nothing
-                Dim wNenTo As Date
-                If Not IsDBNull(DNEO_tenyu("tb1_TUKI")) Then
-                    wTukizenOrEmpty = CDate(DNEO_tenyu("tb1_TUKI"))
-                End If
-                wNenTo = CDate(DNEO_tenyu("tb1_NENDO"))
-
                 ' Each row gets a new index: DCNT is bumped first, then every parallel array grows
                 ' to DCNT so all of them keep the same length. ReDim Preserve copies each array
                 ' once per row.
                 Do Until Not DNEO_tenyu.Read
+                    Dim wTukizenOrEmpty As Date = Nothing
+                    Dim wNenTo As Date
+                    If Not IsDBNull(DNEO_tenyu("tb1_TUKI")) Then
+                        wTukizenOrEmpty = CDate(DNEO_tenyu("tb1_TUKI"))
+                    End If
+                    wNenTo = CDate(DNEO_tenyu("tb1_NENDO"))
+
                     ' The insurer code is fixed at 777 for every record, even when one insurer was
                     ' requested. Both the record field and keys4 use it.
                     Dim sHCD As String = "777"
@@ -193,14 +193,14 @@ Partial Public Class FPDCLASSnH30
             DNEO_tenyu = db.ExecuteSql2(s1, -1)
 
             If DNEO_tenyu.HasRows = True Then
-                Dim wTukizenOrEmpty As Date = Nothing
-                Dim wNenTo As Date
-                If Not IsDBNull(DNEO_tenyu("tb1_TUKI")) Then
-                    wTukizenOrEmpty = CDate(DNEO_tenyu("tb1_TUKI"))
-                End If
-                wNenTo = CDate(DNEO_tenyu("tb1_NENDO"))
-
                 Do Until Not DNEO_tenyu.Read
+                    Dim wTukizenOrEmpty As Date = Nothing
+                    Dim wNenTo As Date
+                    If Not IsDBNull(DNEO_tenyu("tb1_TUKI")) Then
+                        wTukizenOrEmpty = CDate(DNEO_tenyu("tb1_TUKI"))
+                    End If
+                    wNenTo = CDate(DNEO_tenyu("tb1_NENDO"))
+
                     Dim sHCD As String = "777"
                     DCNT += 1
                     ReDim Preserve ary(DCNT)
@@ -307,14 +307,14 @@ Partial Public Class FPDCLASSnH30
             DNEO_tenyu = db.ExecuteSql2(s1, -1)
 
             If DNEO_tenyu.HasRows = True Then
-                Dim wTukizenOrEmpty As Date = Nothing
-                Dim wNenTo As Date
-                If Not IsDBNull(DNEO_tenyu("tb1_TUKI")) Then
-                    wTukizenOrEmpty = CDate(DNEO_tenyu("tb1_TUKI"))
-                End If
-                wNenTo = CDate(DNEO_tenyu("tb1_NENDO"))
-
                 Do Until Not DNEO_tenyu.Read
+                    Dim wTukizenOrEmpty As Date = Nothing
+                    Dim wNenTo As Date
+                    If Not IsDBNull(DNEO_tenyu("tb1_TUKI")) Then
+                        wTukizenOrEmpty = CDate(DNEO_tenyu("tb1_TUKI"))
+                    End If
+                    wNenTo = CDate(DNEO_tenyu("tb1_NENDO"))
+
                     Dim sHCD As String = "777"
                     DCNT += 1
                     ReDim Preserve ary(DCNT)
@@ -421,14 +421,14 @@ Partial Public Class FPDCLASSnH30
             DNEO_tenyu = db.ExecuteSql2(s1, -1)
 
             If DNEO_tenyu.HasRows = True Then
-                Dim wTukizenOrEmpty As Date = Nothing
-                Dim wNenTo As Date
-                If Not IsDBNull(DNEO_tenyu("tb1_TUKI")) Then
-                    wTukizenOrEmpty = CDate(DNEO_tenyu("tb1_TUKI"))
-                End If
-                wNenTo = CDate(DNEO_tenyu("tb1_NENDO"))
-
                 Do Until Not DNEO_tenyu.Read
+                    Dim wTukizenOrEmpty As Date = Nothing
+                    Dim wNenTo As Date
+                    If Not IsDBNull(DNEO_tenyu("tb1_TUKI")) Then
+                        wTukizenOrEmpty = CDate(DNEO_tenyu("tb1_TUKI"))
+                    End If
+                    wNenTo = CDate(DNEO_tenyu("tb1_NENDO"))
+
                     Dim sHCD As String = "777"
                     DCNT += 1
                     ReDim Preserve ary(DCNT)
