@@ -40,12 +40,12 @@ Partial Public Class FPDCLASSnH30
         Try
             dr = db.ExecuteSql2(strSQL, -1)
             If dr.HasRows Then
-                Dim wTuki As Date = New Date
-                If IsDBNull(dr.Item("tb1_TUKI")) = False Then
-                    wTuki = dr.Item("tb1_TUKI")
-                End If
-                Dim wNendo As Date = dr.Item("tb1_NENDO")
                 While dr.Read
+                    Dim wTuki As Date = New Date
+                    If IsDBNull(dr.Item("tb1_TUKI")) = False Then
+                        wTuki = dr.Item("tb1_TUKI")
+                    End If
+                    Dim wNendo As Date = dr.Item("tb1_NENDO")
                     Dim sOs As String = "777"
 
                     DCNT += 1
@@ -177,12 +177,12 @@ Partial Public Class FPDCLASSnH30
         Try
             dr = db.ExecuteSql2(strSQL, -1)
             If dr.HasRows Then
-                Dim wTuki As Date = New Date
-                If IsDBNull(dr.Item("tb1_TUKI")) = False Then
-                    wTuki = dr.Item("tb1_TUKI")
-                End If
-                Dim wNendo As Date = dr.Item("tb1_NENDO")
                 While dr.Read
+                    Dim wTuki As Date = New Date
+                    If IsDBNull(dr.Item("tb1_TUKI")) = False Then
+                        wTuki = dr.Item("tb1_TUKI")
+                    End If
+                    Dim wNendo As Date = dr.Item("tb1_NENDO")
                     Dim sOs As String = "777"
 
                     DCNT += 1
