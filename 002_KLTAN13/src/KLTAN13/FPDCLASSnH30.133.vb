@@ -52,11 +52,11 @@ Partial Public Class FPDCLASSnH30
 
 
             If reader.HasRows = True Then
-                Dim nnn As Date
-                Dim TUKI As Date = #12:00:00 AM#
-                If IsDBNull(reader.Item("tb1_TUKI")) Then Else TUKI = reader.Item("tb1_TUKI") '異動情報
-                nnn = reader.Item("tb1_NENDO")
                 While reader.Read
+                    Dim nnn As Date
+                    Dim TUKI As Date = #12:00:00 AM#
+                    If IsDBNull(reader.Item("tb1_TUKI")) Then Else TUKI = reader.Item("tb1_TUKI") '異動情報
+                    nnn = reader.Item("tb1_NENDO")
                     Dim sbcd As String = "777"
 
                     ' DCNT is raised before resizing, so each row lands at index DCNT. All arrays
@@ -185,11 +185,11 @@ Partial Public Class FPDCLASSnH30
 
 
             If reader.HasRows = True Then
-                Dim nnn As Date
-                Dim TUKI As Date = #12:00:00 AM#
-                If IsDBNull(reader.Item("tb1_TUKI")) Then Else TUKI = reader.Item("tb1_TUKI") '異動情報
-                nnn = reader.Item("tb1_NENDO")
                 While reader.Read
+                    Dim nnn As Date
+                    Dim TUKI As Date = #12:00:00 AM#
+                    If IsDBNull(reader.Item("tb1_TUKI")) Then Else TUKI = reader.Item("tb1_TUKI") '異動情報
+                    nnn = reader.Item("tb1_NENDO")
                     Dim sbcd As String = "777"
 
                     DCNT = DCNT + 1
@@ -295,11 +295,11 @@ Partial Public Class FPDCLASSnH30
 
 
             If reader.HasRows = True Then
-                Dim nnn As Date
-                Dim TUKI As Date = #12:00:00 AM#
-                If IsDBNull(reader.Item("tb1_TUKI")) Then Else TUKI = reader.Item("tb1_TUKI") '異動情報
-                nnn = reader.Item("tb1_NENDO")
                 While reader.Read
+                    Dim nnn As Date
+                    Dim TUKI As Date = #12:00:00 AM#
+                    If IsDBNull(reader.Item("tb1_TUKI")) Then Else TUKI = reader.Item("tb1_TUKI") '異動情報
+                    nnn = reader.Item("tb1_NENDO")
                     Dim sbcd As String = "777"
 
                     DCNT = DCNT + 1
@@ -404,11 +404,11 @@ Partial Public Class FPDCLASSnH30
 
 
             If reader.HasRows = True Then
-                Dim nnn As Date
-                Dim TUKI As Date = #12:00:00 AM#
-                If IsDBNull(reader.Item("tb1_TUKI")) Then Else TUKI = reader.Item("tb1_TUKI") '異動情報
-                nnn = reader.Item("tb1_NENDO")
                 While reader.Read
+                    Dim nnn As Date
+                    Dim TUKI As Date = #12:00:00 AM#
+                    If IsDBNull(reader.Item("tb1_TUKI")) Then Else TUKI = reader.Item("tb1_TUKI") '異動情報
+                    nnn = reader.Item("tb1_NENDO")
                     Dim sbcd As String = "777"
 
                     DCNT = DCNT + 1
