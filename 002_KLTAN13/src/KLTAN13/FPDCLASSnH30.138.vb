@@ -61,19 +61,19 @@ Partial Public Class FPDCLASSnH30
         Try
             dbread = db.ExecuteSql2(sql, -1)
             If dbread.HasRows Then
-                Dim d年度 As Date
-                Dim d年度終 As Date
-                d年度終 = New Date
-                If IsDBNull(dbread("tb1_TUKI")) <> True Then
-                    d年度終 = dbread("tb1_TUKI")
-                End If
-                d年度 = dbread("tb1_NENDO")
                 Do While dbread.Read
+                    Dim d年度 As Date
+                    Dim d年度終 As Date
+                    d年度終 = New Date
+                    If IsDBNull(dbread("tb1_TUKI")) <> True Then
+                        d年度終 = dbread("tb1_TUKI")
+                    End If
+                    d年度 = dbread("tb1_NENDO")
                     Dim h_str As String
                     ' If the insurer master holds an old code, it replaces the current one in the
                     ' record and in keys4. An OLDHCD of "0" means there is none. The division
                     ' lookup and keys2 still use the current code.
-                    h_str = Refer("保険者マスタ", "OLDHCD", "HCD=" & dbread("tb1_HCD"))
+                    h_str = Refer("保険者マスタ", "OLDHCD", "TCD=" & dbread("tb1_TCD") & " and " & "HCD=" & dbread("tb1_HCD"))
                     If h_str = "0" Then
                         h_str = ""
                     End If
