@@ -70,23 +70,23 @@ Partial Public Class FPDCLASSnH30
         Try
             st = db.ExecuteSql2(us, -1)
             If st.HasRows Then
-                Dim LastMst As Date = New Date
-                If IsDBNull(st("tb1_TUKI")) = False Then
-                    LastMst = st("tb1_TUKI")
-                End If
-                Dim WP年度 As Date
-
-                '追加 201509
-                Dim OldHCD As String
-                Dim KQFC As Boolean
-                Dim OKCD As String
-                Dim dat As String
-
-                WP年度 = st("tb1_NENDO")
                 While st.Read
+                    Dim LastMst As Date = New Date
+                    If IsDBNull(st("tb1_TUKI")) = False Then
+                        LastMst = st("tb1_TUKI")
+                    End If
+                    Dim WP年度 As Date
+
+                    '追加 201509
+                    Dim OldHCD As String
+                    Dim KQFC As Boolean
+                    Dim OKCD As String
+                    Dim dat As String
+
+                    WP年度 = st("tb1_NENDO")
 
                     '旧保険者番号
-                    OldHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & st("tb1_HCD"))
+                    OldHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & st("tb1_TCD") & " and " & "HCD=" & st("tb1_HCD"))
                     ' An OLDHCD of "0" counts as having no old number. OKCD is then the current
                     ' HCD, and it feeds both the record and keys4.
                     If OldHCD = "0" Then OldHCD = ""
@@ -179,8 +179,8 @@ Partial Public Class FPDCLASSnH30
                     '①西暦年度
                     If LastMst = Nothing Then
                         ' The key year is taken from TUKI when it is not null, otherwise from
-                        ' NENDO. Both are read once before the loop, so every record of the call
-                        ' shares one key year.
+                        ' NENDO. Both are read from each row, so every record of the call
+                        ' gets its own row's key year.
                         keys1(DCNT) = WP年度.ToString("yyyy")
                     Else
                         keys1(DCNT) = LastMst.ToString("yyyy")
