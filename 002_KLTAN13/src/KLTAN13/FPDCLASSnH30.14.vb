@@ -60,7 +60,7 @@ Partial Public Class FPDCLASSnH30
                     ' A null NENDO throws here, because a Date cannot hold DBNull.
                     Dim wNENDO As Date = reader("tb1_NENDO")
                     '変換元保険者マスタからヘッダーの保険者番号を求める
-                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & reader("tb1_HCD"))
+                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & reader("tb1_TCD") & " and " & "HCD=" & reader("tb1_HCD"))
                     ' A "0" from the lookup is treated like an empty one, so the row's own HCD is
                     ' used.
                     If wHCD = "0" Then
@@ -203,7 +203,7 @@ Partial Public Class FPDCLASSnH30
                     End If
                     Dim wNENDO As Date = reader("tb1_NENDO")
                     '変換元保険者マスタからヘッダーの保険者番号を求める
-                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & reader("tb1_HCD"))
+                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & reader("tb1_TCD") & " and " & "HCD=" & reader("tb1_HCD"))
                     If wHCD = "0" Then
                         wHCD = ""
                     End If
@@ -318,7 +318,7 @@ Partial Public Class FPDCLASSnH30
                     End If
                     Dim wNENDO As Date = reader("tb1_NENDO")
                     '変換元保険者マスタからヘッダーの保険者番号を求める
-                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & reader("tb1_HCD"))
+                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & reader("tb1_TCD") & " and " & "HCD=" & reader("tb1_HCD"))
                     If wHCD = "0" Then
                         wHCD = ""
                     End If
