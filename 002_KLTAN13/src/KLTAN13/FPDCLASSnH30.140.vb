@@ -64,15 +64,15 @@ Partial Public Class FPDCLASSnH30
         Try
             dr = db.ExecuteSql2(SQL, -1)
             If dr.HasRows Then
-                Dim w_年度 As New DateTime
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    w_年度 = CDate(dr("tb1_TUKI"))
-                End If
-
-                Dim ntuki As DateTime = CDate(dr("tb1_NENDO"))
                 While dr.Read
+                    Dim w_年度 As New DateTime
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        w_年度 = CDate(dr("tb1_TUKI"))
+                    End If
+
+                    Dim ntuki As DateTime = CDate(dr("tb1_NENDO"))
                     ' An OLDHCD of "0" means no old code.
-                    Dim oldhcd As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim oldhcd As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If oldhcd = "0" Then
                         oldhcd = ""
                     End If
