@@ -76,18 +76,18 @@ Partial Public Class FPDCLASSnH30
             r = db.ExecuteSql2(sql, -1)
 
             If r.HasRows Then
-                Dim temp_YYYYMM As Date = New Date
-                If IsDBNull(r("tb1_TUKI")) = False Then
-                    temp_YYYYMM = r("tb1_TUKI")
-                End If
-
-                Dim ADATE As Date = r("tb1_NENDO")
-
                 Do While r.Read
+
+                    Dim temp_YYYYMM As Date = New Date
+                    If IsDBNull(r("tb1_TUKI")) = False Then
+                        temp_YYYYMM = r("tb1_TUKI")
+                    End If
+
+                    Dim ADATE As Date = r("tb1_NENDO")
 
                     ' An OLDHCD of "0" means there is no old code. The current HCD is then used
                     ' both in the record and in keys4.
-                    Dim HCD_WK As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & r("tb1_HCD"))
+                    Dim HCD_WK As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & r("tb1_TCD") & " and " & "HCD=" & r("tb1_HCD"))
                     If HCD_WK = "0" Then HCD_WK = ""
 
                     Dim HCD_WK2 As String = IIf(HCD_WK <> "", HCD_WK, r("tb1_HCD"))
