@@ -56,17 +56,17 @@ Partial Public Class FPDCLASSnH30
 
             If rd.HasRows = True Then
 
-                Dim tuki As Date = New Date
-                If IsDBNull(rd("tb1_TUKI")) = False Then tuki = rd("tb1_TUKI")
-                Dim nendo As New Date
-                nendo = rd("tb1_NENDO")
-
-
                 Do While rd.Read()
+
+
+                    Dim tuki As Date = New Date
+                    If IsDBNull(rd("tb1_TUKI")) = False Then tuki = rd("tb1_TUKI")
+                    Dim nendo As New Date
+                    nendo = rd("tb1_NENDO")
 
                     ' An OLDHCD of "0" counts as no old code. Otherwise the old code replaces HCD
                     ' in the record and in keys4.
-                    Dim shcd As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rd("tb1_HCD"))
+                    Dim shcd As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rd("tb1_TCD") & " and " & "HCD=" & rd("tb1_HCD"))
                     If shcd = "0" Then
                         shcd = ""
                     End If
