@@ -81,7 +81,7 @@ Partial Public Class FPDCLASSnH30
 
                     ' A lookup result of "0" means there is no old code, and wCD then falls back
                     ' to the current HCD.
-                    wHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & tReader("tb1_HCD"))
+                    wHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & tReader("tb1_TCD") & " and " & "HCD=" & tReader("tb1_HCD"))
                     If wHCD = "0" Then
                         wHCD = ""
                     End If
