@@ -59,17 +59,17 @@ Partial Public Class FPDCLASSnH30   '総括表作成用クラス
             dbc = db.ExecuteSql2(s文, -1)
             '該当データがある場合
             If dbc.HasRows Then
-                Dim old年度 As New DateTime(0)
-                If IsDBNull(dbc("tb1_TUKI")) = False Then
-                    old年度 = CDate(dbc("tb1_TUKI"))
-                End If
-                Dim ws年度 As New Date
-                ws年度 = dbc("tb1_NENDO")
                 Do Until dbc.Read = False
+                    Dim old年度 As New DateTime(0)
+                    If IsDBNull(dbc("tb1_TUKI")) = False Then
+                        old年度 = CDate(dbc("tb1_TUKI"))
+                    End If
+                    Dim ws年度 As New Date
+                    ws年度 = dbc("tb1_NENDO")
 
                     '特別処理▼▼▼2016/4/7CHG▼▼▼▼▼▼
 
-                    Dim Ws古HCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dbc("tb1_HCD"))
+                    Dim Ws古HCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dbc("tb1_TCD") & " and " & "HCD=" & dbc("tb1_HCD"))
                     ' An OLDHCD of "0" counts as no old code, so the record keeps its own HCD.
                     If Ws古HCD = "0" Then   ''新HCD22002で入力されているレコードの処理
                         Ws古HCD = ""
