@@ -56,18 +56,18 @@ Partial Public Class FPDCLASSnH30
 
             If dr.HasRows = True Then
 
-                Dim tTuki As DateTime = DateTime.MinValue
-                If IsDBNull(dr("tb1_TUKI")) <> True Then
-                    tTuki = CDate(dr("tb1_TUKI"))
-                End If
-
-                Dim tNendo As DateTime = CDate(dr("tb1_NENDO"))
-
                 Do Until dr.Read() = False
+
+                    Dim tTuki As DateTime = DateTime.MinValue
+                    If IsDBNull(dr("tb1_TUKI")) <> True Then
+                        tTuki = CDate(dr("tb1_TUKI"))
+                    End If
+
+                    Dim tNendo As DateTime = CDate(dr("tb1_NENDO"))
 
                     ' If the insurer master has a replacement code, the record and keys4 use it
                     ' instead of tb1_HCD. A stored "0" means there is none.
-                    Dim KouseiHcd As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim KouseiHcd As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If KouseiHcd = "0" Then KouseiHcd = ""
 
                     Dim cHCD_F As String
