@@ -116,25 +116,25 @@ Partial Public Class FPDCLASSnH30
 
 
             If myReader.HasRows Then
-                Dim procTuki As Date
-                procTuki = New Date(0)
-                If Not IsDBNull(myReader("tb1_TUKI")) Then
-                    procTuki = CDate(myReader("tb1_TUKI"))
-                End If
-
-                Dim endTuki As Date
-                endTuki = myReader("tb1_NENDO")
                 ' Each call appends to the class-level arrays, and DCNT carries over between
                 ' calls. Records start at index DCNT+1, and index 0 is never filled by this
                 ' method.
                 Do Until myReader.Read = False
+                    Dim procTuki As Date
+                    procTuki = New Date(0)
+                    If Not IsDBNull(myReader("tb1_TUKI")) Then
+                        procTuki = CDate(myReader("tb1_TUKI"))
+                    End If
+
+                    Dim endTuki As Date
+                    endTuki = myReader("tb1_NENDO")
 
 
                     Dim strHCD As String = ""
                     Dim fpdHCD As String = ""
 
                     strHCD = Refer("保険者マスタ", "OLDHCD", _
-                            "HCD=" & myReader("tb1_HCD"))
+                            "TCD=" & myReader("tb1_TCD") & " and " & "HCD=" & myReader("tb1_HCD"))
                     If strHCD = "0" Then ' ADD 2011/02/09 
                         strHCD = "" ' ADD 2011/02/09 
                     End If ' ADD 2011/02/09 
@@ -313,8 +313,8 @@ Partial Public Class FPDCLASSnH30
 
 #End Region
 
-                    ' procTuki and endTuki are set once, before the loop, so every record from
-                    ' this call gets the same keys1 year. A TUKI of DBNull leaves the New Date(0)
+                    ' procTuki and endTuki are set from each row, so every record from
+                    ' this call gets its own row's keys1 year. A TUKI of DBNull leaves the New Date(0)
                     ' sentinel, which falls back to the year of endTuki.
                     If procTuki = New Date Then
                         keys1(DCNT) = endTuki.ToString("yyyy")
