@@ -57,7 +57,7 @@ Partial Public Class FPDCLASSnH30
                         wdate = CType(rd("tb1_TUKI"), Date)
                     End If
                     tdate = CType(rd("tb1_NENDO"), Date)
-                    strHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & rd("tb1_HCD"))
+                    strHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & rd("tb1_TCD") & " and " & "HCD=" & rd("tb1_HCD"))
                     If strHCD = "0" Then
                         strHCD = ""
                     End If
