@@ -63,16 +63,16 @@ Partial Public Class FPDCLASSnH30
         Try
             dataReader = db.ExecuteSql2(sql, -1)
             If dataReader.HasRows Then
-                Dim zenseireki As Date = Nothing
-                If IsDBNull(dataReader("tb1_TUKI")) = False Then
-                    zenseireki = CType(dataReader("tb1_TUKI"), Date)
-                End If
-                Dim nendo As Date = CType(dataReader("tb1_NENDO"), Date)
-
                 While dataReader.Read
+                    Dim zenseireki As Date = Nothing
+                    If IsDBNull(dataReader("tb1_TUKI")) = False Then
+                        zenseireki = CType(dataReader("tb1_TUKI"), Date)
+                    End If
+                    Dim nendo As Date = CType(dataReader("tb1_NENDO"), Date)
+
                     ' A looked-up value of "0" counts as no replacement, so the row keeps its own
                     ' HCD for the record and keys4.
-                    Dim newHokenCD As String = Refer("保険者マスタ", "OLDHCD", ("HCD=" & dataReader("tb1_HCD")))
+                    Dim newHokenCD As String = Refer("保険者マスタ", "OLDHCD", ("TCD=" & dataReader("tb1_TCD") & " and " & "HCD=" & dataReader("tb1_HCD")))
                     If newHokenCD = "0" Then
                         newHokenCD = ""
                     End If
@@ -157,8 +157,8 @@ Partial Public Class FPDCLASSnH30
 
 
                     ' keys1 uses the year of TUKI when it was non-null, otherwise the year of
-                    ' NENDO. Both are read once before the loop, so every record from this call
-                    ' shares the same year key.
+                    ' NENDO. Both are read from each row, so every record from this call
+                    ' gets its own row's year key.
                     If zenseireki = Nothing Then
                         keys1(DCNT) = nendo.ToString("yyyy")
                     Else
