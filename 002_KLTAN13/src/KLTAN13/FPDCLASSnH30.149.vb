@@ -74,17 +74,17 @@ Partial Public Class FPDCLASSnH30
             dr = db.ExecuteSql2(stSql, -1)
             'データが取得できた場合
             If dr.HasRows = True Then
-                Dim W1日 As Date = Nothing
-                '連月の「年度」から「処理年月」のセット
-                If Not IsDBNull(dr("tb1_TUKI")) Then
-                    W1日 = CDate(dr("tb1_TUKI"))
-                End If
-
-                Dim W年度 As Date = CDate(dr("tb1_NENDO"))
-
                 While dr.Read = True
+                    Dim W1日 As Date = Nothing
+                    '連月の「年度」から「処理年月」のセット
+                    If Not IsDBNull(dr("tb1_TUKI")) Then
+                        W1日 = CDate(dr("tb1_TUKI"))
+                    End If
+
+                    Dim W年度 As Date = CDate(dr("tb1_NENDO"))
+
                     '振替時の保険者番号対応ＭＡＰ
-                    Dim w保険者No As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim w保険者No As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' A mapped old code of "0" counts as no mapping, so the row's own insurer code
                     ' is used.
                     If w保険者No = "0" Then
