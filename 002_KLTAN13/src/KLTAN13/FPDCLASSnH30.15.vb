@@ -76,18 +76,18 @@ Partial Public Class FPDCLASSnH30
 
             If (rs.HasRows) Then
 
-                Dim ww出力日付 As DateTime = Nothing
-
-                If (IsDBNull(rs.Item("tb1_TUKI")) = False) Then
-                    ww出力日付 = rs.Item("tb1_TUKI")
-                End If
-
-                Dim wwNENDO As DateTime = rs.Item("tb1_NENDO")
-
                 '順方向
                 While (rs.Read())
 
-                    Dim wwHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs.Item("tb1_HCD"))
+                    Dim ww出力日付 As DateTime = Nothing
+
+                    If (IsDBNull(rs.Item("tb1_TUKI")) = False) Then
+                        ww出力日付 = rs.Item("tb1_TUKI")
+                    End If
+
+                    Dim wwNENDO As DateTime = rs.Item("tb1_NENDO")
+
+                    Dim wwHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs.Item("tb1_TCD") & " and " & "HCD=" & rs.Item("tb1_HCD"))
 
                     ' An OLDHCD of "0" means there is no old code, so the current HCD is used
                     ' instead.
