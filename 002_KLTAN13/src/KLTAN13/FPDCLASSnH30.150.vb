@@ -65,18 +65,18 @@ Partial Public Class FPDCLASSnH30
             'SQL実行
             dr = db.ExecuteSql2(s, -1)
             If dr.HasRows = True Then
-                w_bdate = Nothing
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    w_bdate = dr("tb1_TUKI")
-                End If
-
-                tb1_Nendo = dr("tb1_NENDO")
                 Do While (dr.Read = True)
+                    w_bdate = Nothing
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        w_bdate = dr("tb1_TUKI")
+                    End If
+
+                    tb1_Nendo = dr("tb1_NENDO")
 
                     Dim s_hcd As String
                     ' When the insurer master holds an old number, that number goes into the line
                     ' and the sort key instead of HCD. "0" counts as no old number.
-                    s_hcd = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    s_hcd = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If s_hcd = "0" Then
                         s_hcd = ""
                     End If
@@ -128,8 +128,8 @@ Partial Public Class FPDCLASSnH30
                         IIf((dr("tb1_N0F269") + 0) >= (0), "0" & (Math.Abs(Decimal.Parse(dr("tb1_N0F269") + 0))).ToString("000000000000"), "-" & (Math.Abs(Decimal.Parse(dr("tb1_N0F269") + 0))).ToString("000000000000"))
                     s = s & "0000000000000"
 
-                    ' w_bdate and tb1_Nendo are not updated inside the loop, so every line gets
-                    ' the same keys1 year.
+                    ' w_bdate and tb1_Nendo are read from each row, so every line gets
+                    ' the keys1 year of its own row.
                     If w_bdate = Nothing Then
                         keys1(DCNT) = tb1_Nendo.ToString("yyyy")
                     Else
