@@ -70,16 +70,16 @@ Partial Public Class FPDCLASSnH30
             R = db.ExecuteSql2(SQL, -1)
 
             If R.HasRows = True Then
-                Dim TUKI As Date = New Date(0)
-                If IsDBNull(R("tb1_TUKI")) = False Then
-                    TUKI = R("tb1_TUKI")
-                End If
-                Dim NENDO As Date = R("tb1_NENDO")
                 While R.Read = True
+                    Dim TUKI As Date = New Date(0)
+                    If IsDBNull(R("tb1_TUKI")) = False Then
+                        TUKI = R("tb1_TUKI")
+                    End If
+                    Dim NENDO As Date = R("tb1_NENDO")
 
                     ' An OLDHCD of "0" counts as none. When present, the old number replaces HCD
                     ' in the record and keys4, while the master lookups still use the current HCD.
-                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & R("tb1_HCD"))
+                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & R("tb1_TCD") & " and " & "HCD=" & R("tb1_HCD"))
                     If OLDHCD = "0" Then OLDHCD = ""
                     Dim wHCD As String = IIf(OLDHCD <> "", OLDHCD, R("tb1_HCD"))
                     ' DCNT carries over between calls, so earlier records are kept and index 0 is
