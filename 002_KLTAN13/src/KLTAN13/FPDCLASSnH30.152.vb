@@ -86,15 +86,15 @@ Partial Public Class FPDCLASSnH30
             reader = db.ExecuteSql2(SqlString, -1)
 
             If reader.HasRows Then
-                Dim wTukin As Date = New Date
-                If Not IsDBNull(reader("tb1_TUKI")) Then
-                    wTukin = reader("tb1_TUKI")
-                End If
-                Dim wNenden As Date = reader("tb1_NENDO")
                 While reader.Read
+                    Dim wTukin As Date = New Date
+                    If Not IsDBNull(reader("tb1_TUKI")) Then
+                        wTukin = reader("tb1_TUKI")
+                    End If
+                    Dim wNenden As Date = reader("tb1_NENDO")
                     ' An OLDHCD of "0" counts as no old code, so the insurer code falls back to
                     ' tb1_HCD.
-                    Dim wHokenCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & reader("tb1_HCD"))
+                    Dim wHokenCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & reader("tb1_TCD") & " and " & "HCD=" & reader("tb1_HCD"))
                     If wHokenCD = "0" Then
                         wHokenCD = ""
                     End If
@@ -156,7 +156,7 @@ Partial Public Class FPDCLASSnH30
                     strbud = strbud & IIf((reader("tb1_N0F299") + 0) >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0F299") + 0)).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0F299") + 0)).ToString("000000000000"))
                     strbud = strbud & IIf((reader("tb1_N0F300") + 0) >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0F300") + 0)).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0F300") + 0)).ToString("000000000000"))
 
-                    ' TUKI and NENDO are read once, before the loop, so every row gets the same
+                    ' TUKI and NENDO are read from each row, so every row gets its own
                     ' year key. A null TUKI leaves wTukin at its default Date, and the key falls
                     ' back to the NENDO year.
                     If wTukin = Nothing Then
