@@ -77,19 +77,19 @@ Partial Public Class FPDCLASSnH30
             objReader = db.ExecuteSql2(sqlstr, -1)
             If objReader.HasRows = True Then
 
-                If Not IsDBNull(objReader("tb1_TUKI")) Then
-                    tuki = CDate(objReader("tb1_TUKI"))
-                Else
-                    tuki = Nothing
-                End If
-
-                nendo = CDate(objReader("tb1_NENDO"))
-
                 Do While (objReader.Read = True)
+
+                    If Not IsDBNull(objReader("tb1_TUKI")) Then
+                        tuki = CDate(objReader("tb1_TUKI"))
+                    Else
+                        tuki = Nothing
+                    End If
+
+                    nendo = CDate(objReader("tb1_NENDO"))
 
                     ' An OLDHCD of "0" means there is no reassigned code, so the current HCD is
                     ' used in the record.
-                    HCD1 = Refer("保険者マスタ", "OLDHCD", "HCD=" & objReader("tb1_HCD"))
+                    HCD1 = Refer("保険者マスタ", "OLDHCD", "TCD=" & objReader("tb1_TCD") & " and " & "HCD=" & objReader("tb1_HCD"))
                     If HCD1 = "0" Then
                         HCD1 = ""
                     End If
