@@ -64,16 +64,16 @@ Partial Public Class FPDCLASSnH30
         Try
             dr = db.ExecuteSql2(StrSQL, -1)
             If dr.HasRows Then
-                Dim dtSamplingDate As Date = New Date
-                If Not IsDBNull(dr("tb1_TUKI")) Then
-                    dtSamplingDate = dr("tb1_TUKI")
-                End If
-                Dim dtNendo As Date = dr("tb1_NENDO")
-
                 Do While dr.Read
+                    Dim dtSamplingDate As Date = New Date
+                    If Not IsDBNull(dr("tb1_TUKI")) Then
+                        dtSamplingDate = dr("tb1_TUKI")
+                    End If
+                    Dim dtNendo As Date = dr("tb1_NENDO")
+
                     ' An OLDHCD of "0" counts as no old number, so the current HCD is used. sHCD_N
                     ' feeds both the record and keys4, which keeps them in agreement.
-                    Dim sHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim sHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If sHCD = "0" Then
                         sHCD = ""
                     End If
