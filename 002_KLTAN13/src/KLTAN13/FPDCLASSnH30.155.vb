@@ -101,18 +101,18 @@ Partial Public Class FPDCLASSnH30
             red = db.ExecuteSql2(sql, -1)
 
             If red.HasRows Then
-                ' New Date equals Nothing. If TUKI is DBNull it stays so, and the year key falls
-                ' back to NENDO.
-                Dim YYYYM As Date = New Date
-                '
-                If Not IsDBNull(red.Item("tb1_TUKI")) Then
-                    YYYYM = red.Item("tb1_TUKI")
-                End If
-                '{2017/11/13 "LT809  ﾌｧｲﾙ編成､帳票作成機能改修要求 2,3 + 6,9"
-                Dim nen As Date = red.Item("tb1_NENDO")
-                ' TUKI and NENDO are read once before this loop, so every record of one call gets
-                ' the same year key. The query has no ORDER BY, so records come in database order.
+                ' TUKI and NENDO are read from each row, so every record gets its own row's
+                ' year key. The query has no ORDER BY, so records come in database order.
                 While red.Read
+                    ' New Date equals Nothing. If TUKI is DBNull it stays so, and the year key falls
+                    ' back to NENDO.
+                    Dim YYYYM As Date = New Date
+                    '
+                    If Not IsDBNull(red.Item("tb1_TUKI")) Then
+                        YYYYM = red.Item("tb1_TUKI")
+                    End If
+                    '{2017/11/13 "LT809  ﾌｧｲﾙ編成､帳票作成機能改修要求 2,3 + 6,9"
+                    Dim nen As Date = red.Item("tb1_NENDO")
 
                     '** 概要
                     '
@@ -129,7 +129,7 @@ Partial Public Class FPDCLASSnH30
 
                     '（2013/09/12追記　2-5-2を参照のこと）
                     Dim w旧保険者番号 As String
-                    w旧保険者番号 = Refer("保険者マスタ", "OLDHCD", "HCD=" & red.Item("tb1_HCD"))
+                    w旧保険者番号 = Refer("保険者マスタ", "OLDHCD", "TCD=" & red.Item("tb1_TCD") & " and " & "HCD=" & red.Item("tb1_HCD"))
                     '旧保険者番号が空欄(ゼロ)の場合は空白を入れてください。
                     If w旧保険者番号 = "0" Then
                         w旧保険者番号 = ""
