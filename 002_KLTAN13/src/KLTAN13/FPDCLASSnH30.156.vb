@@ -85,15 +85,15 @@ Partial Public Class FPDCLASSnH30
         Try
             ODR = db.ExecuteSql2(SQL, -1)
             If ODR.HasRows = True Then
-                Dim W年月 As Date = New Date()
-                Dim W年度 As Date = New Date()
-                If Not IsDBNull(ODR("tb1_TUKI")) Then
-                    W年月 = CDate(ODR("tb1_TUKI"))
-                End If
-                W年度 = CDate(ODR("tb1_NENDO"))
                 Do While ODR.Read()
+                    Dim W年月 As Date = New Date()
+                    Dim W年度 As Date = New Date()
+                    If Not IsDBNull(ODR("tb1_TUKI")) Then
+                        W年月 = CDate(ODR("tb1_TUKI"))
+                    End If
+                    W年度 = CDate(ODR("tb1_NENDO"))
                     ' An OLDHCD of "0" means no mapping, so the row's own HCD is written instead.
-                    Dim newHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & ODR("tb1_HCD"))
+                    Dim newHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & ODR("tb1_TCD") & " and " & "HCD=" & ODR("tb1_HCD"))
                     If newHCD = "0" Then
                         newHCD = ""
                     End If
