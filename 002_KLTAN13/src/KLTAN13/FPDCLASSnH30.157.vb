@@ -91,7 +91,7 @@ Partial Public Class FPDCLASSnH30
 
                     ' A stored old insurer number of "0" means there is none. When one exists, it
                     ' replaces the current number in the record and in keys4.
-                    CHKOLDHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr_NENF0.Item("tb1_HCD"))
+                    CHKOLDHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr_NENF0.Item("tb1_TCD") & " and " & "HCD=" & dr_NENF0.Item("tb1_HCD"))
 
                     If CHKOLDHCD = "0" Then
                         CHKOLDHCD = ""
