@@ -92,16 +92,16 @@ Partial Public Class FPDCLASSnH30
 
             If r.HasRows Then
                 'データがある場合
-                Dim 月 As Date = New Date
-                If Not IsDBNull(r("tb1_TUKI")) Then
-                    月 = r("tb1_TUKI")
-                End If
-                Dim 年度 As Date = r("tb1_NENDO")
-
                 Do Until r.Read = False
 
+                    Dim 月 As Date = New Date
+                    If Not IsDBNull(r("tb1_TUKI")) Then
+                        月 = r("tb1_TUKI")
+                    End If
+                    Dim 年度 As Date = r("tb1_NENDO")
+
                     'HCD
-                    s = Refer("保険者マスタ", "OLDHCD", "HCD=" & r("tb1_HCD"))
+                    s = Refer("保険者マスタ", "OLDHCD", "TCD=" & r("tb1_TCD") & " and " & "HCD=" & r("tb1_HCD"))
                     ' A result of "0" counts as no old code, so the current HCD is used instead.
                     If s = "0" Then s = ""
                     Dim H As String = IIf(s <> "", s, r("tb1_HCD"))
