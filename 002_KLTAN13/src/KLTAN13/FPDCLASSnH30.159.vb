@@ -63,15 +63,15 @@ Partial Public Class FPDCLASSnH30
             dr = db.ExecuteSql2(SQL, -1)
 
             If dr.HasRows = True Then
-                Dim wkdt As Date = New Date(0)
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    wkdt = CDate(dr("tb1_TUKI"))
-                End If
-                Dim yomidt As Date = CDate(dr.Item("tb1_NENDO"))
                 While (dr.Read = True)
+                    Dim wkdt As Date = New Date(0)
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        wkdt = CDate(dr("tb1_TUKI"))
+                    End If
+                    Dim yomidt As Date = CDate(dr.Item("tb1_NENDO"))
                     ' An OLDHCD of "0" means no old code, so the record falls back to the current
                     ' HCD.
-                    Dim iHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr.Item("tb1_HCD"))
+                    Dim iHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr.Item("tb1_TCD") & " and " & "HCD=" & dr.Item("tb1_HCD"))
                     If iHCD = "0" Then
                         iHCD = ""
                     End If
@@ -144,7 +144,7 @@ Partial Public Class FPDCLASSnH30
                     SQL = SQL & IIf(dr.Item("tb2_N0F435") + 0 >= 0, "0" & System.Math.Abs(Decimal.Parse(dr.Item("tb2_N0F435") + 0)).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr.Item("tb2_N0F435") + 0)).ToString("000000000000"))  '60繰入金
 
                     ' The TUKI year is used when it was set, otherwise the NENDO year. Both are
-                    ' read once before the loop, so every record of one call gets the same year
+                    ' read from each row, so every record gets its own row's year
                     ' key.
                     If wkdt = DateTime.MinValue Then
                         keys1(DCNT) = yomidt.ToString("yyyy")
