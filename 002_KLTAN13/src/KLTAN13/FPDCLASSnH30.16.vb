@@ -62,22 +62,22 @@ Partial Public Class FPDCLASSnH30
 
             ' When there are no rows, nothing is appended and DCNT stays unchanged.
             If dr1.HasRows Then
-                '保険者単位　　請求年月
-                Dim wTUKI As Date = New Date(0)
-                If IsDBNull(dr1("tb1_TUKI")) = False Then
-                    '存在すれば 入力された月から算出した請求月をセットする
-                    wTUKI = dr1("tb1_TUKI")
-                Else
-                    '存在しなければセットされない
-                End If
-
-                Dim wNENDO As Date = dr1("tb1_NENDO")
-
                 While dr1.Read
+
+                    '保険者単位　　請求年月
+                    Dim wTUKI As Date = New Date(0)
+                    If IsDBNull(dr1("tb1_TUKI")) = False Then
+                        '存在すれば 入力された月から算出した請求月をセットする
+                        wTUKI = dr1("tb1_TUKI")
+                    Else
+                        '存在しなければセットされない
+                    End If
+
+                    Dim wNENDO As Date = dr1("tb1_NENDO")
 
                     ' When the insurer master holds an old insurer code other than "0", it
                     ' replaces HCD in both the record and keys4.
-                    Dim wOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr1("tb1_HCD"))
+                    Dim wOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr1("tb1_TCD") & " and " & "HCD=" & dr1("tb1_HCD"))
 
                     If wOLDHCD = "0" Then wOLDHCD = ""
 
