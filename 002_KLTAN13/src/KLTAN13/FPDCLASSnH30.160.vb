@@ -80,14 +80,14 @@ Partial Public Class FPDCLASSnH30
             dr = db.ExecuteSql2(SQL, -1)
 
             If dr.HasRows Then
-                Dim TUKI As Date = New Date(0)
-                If Not IsDBNull(dr("tb1_TUKI")) Then
-                    TUKI = dr("tb1_TUKI")
-                End If
-                Dim NENDO As Date = dr("tb1_NENDO")
                 While dr.Read
+                    Dim TUKI As Date = New Date(0)
+                    If Not IsDBNull(dr("tb1_TUKI")) Then
+                        TUKI = dr("tb1_TUKI")
+                    End If
+                    Dim NENDO As Date = dr("tb1_NENDO")
                     '一瞬古いHCDに読み替え
-                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' An old code of "0" counts as none, so the current code is used.
                     If OLDHCD = "0" Then OLDHCD = ""
                     Dim HCD As String
