@@ -91,15 +91,15 @@ Partial Public Class FPDCLASSnH30
         Try
             dr = db.ExecuteSql2(SQL, -1)
             If dr.HasRows Then
-                wDate = New Date(0)
-                If Not IsDBNull(dr("tb1_TUKI")) Then _
-                    wDate = CDate(dr("tb1_TUKI"))
-                wHKNJANUM = CDate(dr("tb1_NENDO"))
-
                 Do Until dr.Read = False
+                    wDate = New Date(0)
+                    If Not IsDBNull(dr("tb1_TUKI")) Then _
+                        wDate = CDate(dr("tb1_TUKI"))
+                    wHKNJANUM = CDate(dr("tb1_NENDO"))
+
                     ' A non-empty OLDHCD other than "0" replaces the insurer code in the record
                     ' and in keys4. keys2 and the DIV lookup still use the current HCD.
-                    tmp = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    tmp = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If tmp = "0" Then tmp = ""
                     selHCD = IIf(tmp <> "", tmp, dr("tb1_HCD"))
 
