@@ -81,14 +81,14 @@ Partial Public Class FPDCLASSnH30
         Try
             RS1 = db.ExecuteSql2(SQL, -1)
             If (RS1.HasRows) Then
-                Dim s月開始日 As Date = New Date()
-                If (IsDBNull(RS1("tb1_TUKI")) = False) Then
-                    s月開始日 = RS1("tb1_TUKI")
-                End If
-                Dim s年度開始日 As Date = RS1("tb1_NENDO")
                 While RS1.Read
+                    Dim s月開始日 As Date = New Date()
+                    If (IsDBNull(RS1("tb1_TUKI")) = False) Then
+                        s月開始日 = RS1("tb1_TUKI")
+                    End If
+                    Dim s年度開始日 As Date = RS1("tb1_NENDO")
                     Dim s報告先保険者番号保存 As String
-                    s報告先保険者番号保存 = Refer("保険者マスタ", "OLDHCD", "HCD=" & RS1("tb1_HCD"))
+                    s報告先保険者番号保存 = Refer("保険者マスタ", "OLDHCD", "TCD=" & RS1("tb1_TCD") & " and " & "HCD=" & RS1("tb1_HCD"))
                     ' An old number of "0" counts as none, so the row's own insurer code is
                     ' reported.
                     If (s報告先保険者番号保存 = "0") Then
