@@ -48,18 +48,18 @@ Partial Public Class FPDCLASSnH30
         Try
             dr = db.ExecuteSql2(strSQL, -1) 'SQL実行 
             If (dr.HasRows = True) Then
-                Dim tuki As Date = New Date()
-                If (IsDBNull(dr("tb1_TUKI"))) Then
-                Else
-                    tuki = dr("tb1_TUKI") '月
-                End If
-                Dim nendo As Date = dr("tb1_NENDO") '当初年度
-
                 'キーブレイクあり
                 Do Until dr.Read = False
+                    Dim tuki As Date = New Date()
+                    If (IsDBNull(dr("tb1_TUKI"))) Then
+                    Else
+                        tuki = dr("tb1_TUKI") '月
+                    End If
+                    Dim nendo As Date = dr("tb1_NENDO") '当初年度
+
                     ' A stored old insurer code replaces the current one in both the record and
                     ' keys4, and "0" counts as none. With no old code, the current HCD is used.
-                    Dim temp1 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD")) '旧保険者コード
+                    Dim temp1 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD")) '旧保険者コード
                     If (temp1 = "0") Then temp1 = ""
                     Dim oldhcd As String = IIf(temp1 <> "", temp1, dr("tb1_HCD"))
                     ' DCNT is raised before each ReDim, so index 0 is never filled here and the
