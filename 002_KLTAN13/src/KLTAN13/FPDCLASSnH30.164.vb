@@ -42,15 +42,15 @@ Partial Public Class FPDCLASSnH30
         Try
             dbRead = db.ExecuteSql2(strSQL, -1)
             If dbRead.HasRows Then
-                Dim NENDO_SAVE As System.DateTime = New DateTime(0)
-                If Not IsDBNull(dbRead("tb1_TUKI")) Then
-                    NENDO_SAVE = CDate(dbRead("tb1_TUKI"))
-                End If
-                Dim NENDO_DATE As Date = CDate(dbRead("tb1_NENDO"))
                 While dbRead.Read = True
+                    Dim NENDO_SAVE As System.DateTime = New DateTime(0)
+                    If Not IsDBNull(dbRead("tb1_TUKI")) Then
+                        NENDO_SAVE = CDate(dbRead("tb1_TUKI"))
+                    End If
+                    Dim NENDO_DATE As Date = CDate(dbRead("tb1_NENDO"))
                     Dim WK_OLDHCD As String
                     Dim HCD_CHK As String
-                    WK_OLDHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & dbRead("tb1_HCD"))
+                    WK_OLDHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & dbRead("tb1_TCD") & " and " & "HCD=" & dbRead("tb1_HCD"))
                     If WK_OLDHCD = "0" Then
                         WK_OLDHCD = ""
                     End If
