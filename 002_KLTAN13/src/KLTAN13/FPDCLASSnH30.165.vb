@@ -89,19 +89,19 @@ Partial Public Class FPDCLASSnH30
             dr = db.ExecuteSql2(s, -1)
             If dr.HasRows = True Then
 
-                '年度対応
-                Dim month As Date = New Date()
-                If Not IsDBNull(dr("tb1_TUKI")) Then
-                    month = dr("tb1_TUKI")
-                End If
-                Dim bnen As Date = dr("tb1_NENDO")
-
-
                 While dr.Read 'ここから始まります
+                    '年度対応
+                    Dim month As Date = New Date()
+                    If Not IsDBNull(dr("tb1_TUKI")) Then
+                        month = dr("tb1_TUKI")
+                    End If
+                    Dim bnen As Date = dr("tb1_NENDO")
+
+
                     Dim wHCD As String
                     ' A Refer result of "0" is treated the same as no old number. The current HCD
                     ' is then used for the record and for keys4.
-                    wHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    wHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If wHCD = "0" Then
                         wHCD = ""
                     End If
