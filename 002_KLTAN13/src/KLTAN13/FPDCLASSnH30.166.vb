@@ -84,12 +84,12 @@ Partial Public Class FPDCLASSnH30
         Try
             w_reader = db.ExecuteSql2(w_sql, -1)
             If w_reader.HasRows Then
-                Dim w_timw As Date = New Date
-                If Not IsDBNull(w_reader("tb1_TUKI")) Then w_timw = w_reader("tb1_TUKI")
-                Dim w_nendo As Date = w_reader("tb1_NENDO")
                 While w_reader.Read()
+                    Dim w_timw As Date = New Date
+                    If Not IsDBNull(w_reader("tb1_TUKI")) Then w_timw = w_reader("tb1_TUKI")
+                    Dim w_nendo As Date = w_reader("tb1_NENDO")
                     Dim w_ws As String = Refer("保険者マスタ", _
-                             "OLDHCD", "HCD=" & w_reader("tb1_HCD"))
+                             "OLDHCD", "TCD=" & w_reader("tb1_TCD") & " and " & "HCD=" & w_reader("tb1_HCD"))
                     ' An OLDHCD of "0" means no old code. When one exists, it replaces HCD in the
                     ' record and in keys4.
                     If w_ws = "0" Then
@@ -211,8 +211,8 @@ Partial Public Class FPDCLASSnH30
                              "-" & Math.Abs(Decimal.Parse(w_Zaisyaku + 0)).ToString("000000000000"))
 
                     ' A Date equal to New Date means TUKI was null, and then the fiscal year
-                    ' supplies keys1. Both dates are read once before the loop, so every record of
-                    ' one call gets the same keys1.
+                    ' supplies keys1. Both dates are read from each row, so every record of
+                    ' one call gets its own row's keys1.
                     If w_timw = New Date Then
                         keys1(DCNT) = w_nendo.ToString("yyyy")
                     Else
