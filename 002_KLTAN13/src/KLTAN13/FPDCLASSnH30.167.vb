@@ -67,17 +67,17 @@ Partial Public Class FPDCLASSnH30
             dr = db.ExecuteSql2(SQLtxt, -1)
 
             If dr.HasRows = True Then
-                '作成日(年度)を保持
-                Dim H1 As DateTime = New DateTime
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    H1 = dr("tb1_TUKI")
-                End If
-                Dim dr_NENDO As DateTime = dr("tb1_NENDO")
-
                 ' One record is built for each row returned.
                 Do Until dr.Read = False
+                    '作成日(年度)を保持
+                    Dim H1 As DateTime = New DateTime
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        H1 = dr("tb1_TUKI")
+                    End If
+                    Dim dr_NENDO As DateTime = dr("tb1_NENDO")
+
                     '保険者番号は58年10月までの保険者コード参照（改訂前保険者番号取得）
-                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' An old code of "0" means there is no old code, so the current code is used.
                     If OLDHCD = "0" Then OLDHCD = ""
 
