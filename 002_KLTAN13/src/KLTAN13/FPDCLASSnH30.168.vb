@@ -47,19 +47,19 @@ Partial Public Class FPDCLASSnH30
 
             If Reader.HasRows = True Then
 
-                '西暦変換（年度）
-                Dim s_年度 As Date = New Date()
-                ' TUKI and NENDO are read once here, before the loop, so every record appended by
-                ' this call gets the same year key.
-                If IsDBNull(Reader.Item("tb1_TUKI")) <> True Then
-                    s_年度 = Reader.Item("tb1_TUKI")
-                End If
-                Dim s_年月 As Date = Reader.Item("tb1_NENDO")
-
                 Do Until Not Reader.Read
+                    '西暦変換（年度）
+                    Dim s_年度 As Date = New Date()
+                    ' TUKI and NENDO are read from each row, so every record appended by
+                    ' this call gets its own row's year key.
+                    If IsDBNull(Reader.Item("tb1_TUKI")) <> True Then
+                        s_年度 = Reader.Item("tb1_TUKI")
+                    End If
+                    Dim s_年月 As Date = Reader.Item("tb1_NENDO")
+
                     ' An OLDHCD of "0" means no old code. Any other value replaces HCD in
                     ' positions 9-11 and in keys4.
-                    Dim s_OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & Reader.Item("tb1_HCD"))
+                    Dim s_OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & Reader.Item("tb1_TCD") & " and " & "HCD=" & Reader.Item("tb1_HCD"))
                     If s_OLDHCD = "0" Then
                         s_OLDHCD = ""
                     End If
