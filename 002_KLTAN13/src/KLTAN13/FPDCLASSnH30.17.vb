@@ -63,15 +63,15 @@ Partial Public Class FPDCLASSnH30
         Try
             rs = db.ExecuteSql2(SqlStr, -1)
             If rs.HasRows Then
-                d_tuki = New Date(0)
-                ' TUKI and NENDO are read once, so the key year and the 2002/2022 cutoffs below
-                ' use the same dates for every row.
-                If Not IsDBNull(rs("tb1_TUKI")) Then d_tuki = rs("tb1_TUKI")
-                d_nendo = rs("tb1_NENDO")
                 While rs.Read()
+                    d_tuki = New Date(0)
+                    ' TUKI and NENDO are read from each row, so the key year and the 2002/2022 cutoffs
+                    ' below use that row's own dates.
+                    If Not IsDBNull(rs("tb1_TUKI")) Then d_tuki = rs("tb1_TUKI")
+                    d_nendo = rs("tb1_NENDO")
                     ' A nonzero OLDHCD replaces HCD in both the record and keys4. A value of "0"
                     ' counts as having no old code.
-                    w_hcd_u = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+                    w_hcd_u = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                     If w_hcd_u = "0" Then w_hcd_u = ""
                     w_hcd_s = CStr(IIf(w_hcd_u <> "", w_hcd_u, rs("tb1_HCD")))
                     ' DCNT is incremented before use, so records continue after those added by
