@@ -62,16 +62,16 @@ Partial Public Class FPDCLASSnH30
         Try
             dr = db.ExecuteSql2(sql, -1)
             If dr.HasRows = True Then
-                Dim w報告日FROM As Date = New Date
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    w報告日FROM = dr("tb1_TUKI")
-                End If
-                Dim w報告日TO As Date = dr("tb1_NENDO")
                 Do While dr.Read
+                    Dim w報告日FROM As Date = New Date
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        w報告日FROM = dr("tb1_TUKI")
+                    End If
+                    Dim w報告日TO As Date = dr("tb1_NENDO")
                     ' If the master holds an old insurer code, the record and keys4 carry that old
                     ' code. A stored "0" counts as having none.
                     Dim oldHcd As String =
-                       Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                       Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If oldHcd = "0" Then
                         oldHcd = ""
                     End If
@@ -217,14 +217,14 @@ Partial Public Class FPDCLASSnH30
         Try
             dr = db.ExecuteSql2(sql, -1)
             If dr.HasRows = True Then
-                Dim w報告日FROM As Date = New Date
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    w報告日FROM = dr("tb1_TUKI")
-                End If
-                Dim w報告日TO As Date = dr("tb1_NENDO")
                 Do While dr.Read
+                    Dim w報告日FROM As Date = New Date
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        w報告日FROM = dr("tb1_TUKI")
+                    End If
+                    Dim w報告日TO As Date = dr("tb1_NENDO")
                     Dim oldHcd As String =
-                       Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                       Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If oldHcd = "0" Then
                         oldHcd = ""
                     End If
@@ -348,14 +348,14 @@ Partial Public Class FPDCLASSnH30
         Try
             dr = db.ExecuteSql2(sql, -1)
             If dr.HasRows = True Then
-                Dim w報告日FROM As Date = New Date
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    w報告日FROM = dr("tb1_TUKI")
-                End If
-                Dim w報告日TO As Date = dr("tb1_NENDO")
                 Do While dr.Read
+                    Dim w報告日FROM As Date = New Date
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        w報告日FROM = dr("tb1_TUKI")
+                    End If
+                    Dim w報告日TO As Date = dr("tb1_NENDO")
                     Dim oldHcd As String =
-                       Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                       Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If oldHcd = "0" Then
                         oldHcd = ""
                     End If
