@@ -86,14 +86,14 @@ Partial Public Class FPDCLASSnH30
         Try
             rec = db.ExecuteSql2(sql, -1)
             If rec.HasRows Then
-                dt1 = New DateTime(0)
-                If IsDBNull(rec("tb1_TUKI")) = False Then
-                    dt1 = rec("tb1_TUKI")
-                End If
-                dtw1 = rec("tb1_NENDO")
                 While rec.Read
-                    ' OLDHCD is looked up by HCD alone, without the prefecture.
-                    w1 = Refer("保険者マスタ", "OLDHCD", "HCD=" & rec("tb1_HCD"))
+                    dt1 = New DateTime(0)
+                    If IsDBNull(rec("tb1_TUKI")) = False Then
+                        dt1 = rec("tb1_TUKI")
+                    End If
+                    dtw1 = rec("tb1_NENDO")
+                    ' OLDHCD is looked up by HCD within the prefecture.
+                    w1 = Refer("保険者マスタ", "OLDHCD", "TCD=" & rec("tb1_TCD") & " and " & "HCD=" & rec("tb1_HCD"))
                     If w1 = "0" Then
                         w1 = ""
                     End If
@@ -285,13 +285,13 @@ Partial Public Class FPDCLASSnH30
         Try
             rec = db.ExecuteSql2(sql, -1)
             If rec.HasRows Then
-                dt1 = New DateTime(0)
-                If IsDBNull(rec("tb1_TUKI")) = False Then
-                    dt1 = rec("tb1_TUKI")
-                End If
-                dtw1 = rec("tb1_NENDO")
                 While rec.Read
-                    w1 = Refer("保険者マスタ", "OLDHCD", "HCD=" & rec("tb1_HCD"))
+                    dt1 = New DateTime(0)
+                    If IsDBNull(rec("tb1_TUKI")) = False Then
+                        dt1 = rec("tb1_TUKI")
+                    End If
+                    dtw1 = rec("tb1_NENDO")
+                    w1 = Refer("保険者マスタ", "OLDHCD", "TCD=" & rec("tb1_TCD") & " and " & "HCD=" & rec("tb1_HCD"))
                     If w1 = "0" Then
                         w1 = ""
                     End If
@@ -460,13 +460,13 @@ Partial Public Class FPDCLASSnH30
         Try
             rec = db.ExecuteSql2(sql, -1)
             If rec.HasRows Then
-                dt1 = New DateTime(0)
-                If IsDBNull(rec("tb1_TUKI")) = False Then
-                    dt1 = rec("tb1_TUKI")
-                End If
-                dtw1 = rec("tb1_NENDO")
                 While rec.Read
-                    w1 = Refer("保険者マスタ", "OLDHCD", "HCD=" & rec("tb1_HCD"))
+                    dt1 = New DateTime(0)
+                    If IsDBNull(rec("tb1_TUKI")) = False Then
+                        dt1 = rec("tb1_TUKI")
+                    End If
+                    dtw1 = rec("tb1_NENDO")
+                    w1 = Refer("保険者マスタ", "OLDHCD", "TCD=" & rec("tb1_TCD") & " and " & "HCD=" & rec("tb1_HCD"))
                     If w1 = "0" Then
                         w1 = ""
                     End If
