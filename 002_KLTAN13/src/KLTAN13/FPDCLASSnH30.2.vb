@@ -201,6 +201,8 @@ Partial Public Class FPDCLASSnH30
 
         Catch ex As Exception
             Throw New Exception("Refer" & ex.Message, ex)
+        Finally
+            If myReader IsNot Nothing Then myReader.Dispose()
         End Try
 
         Return Refer
@@ -243,12 +245,14 @@ Partial Public Class FPDCLASSnH30
 
             If myReader.HasRows Then
                 myReader.Read()
-                Refer2 = Decimal.Parse(myReader(0).ToString)
+                If Not myReader.IsDBNull(0) Then Refer2 = Decimal.Parse(myReader(0).ToString)
             End If
             myReader.Dispose() 'データセットの明示的クローズ 
 
         Catch ex As Exception
             Throw New Exception("Refer2" & ex.Message, ex)
+        Finally
+            If myReader IsNot Nothing Then myReader.Dispose()
         End Try
 
         Return Refer2
@@ -317,6 +321,8 @@ Partial Public Class FPDCLASSnH30
 
         Catch ex As Exception
             Throw New Exception("NetRefer", ex)
+        Finally
+            If myReader IsNot Nothing Then myReader.Dispose()
         End Try
 
         Return NetRefer
