@@ -56,15 +56,15 @@ Partial Public Class FPDCLASSnH30
 
                 If dr.HasRows = True Then
 
-                    Dim work_TUKI As Date = Nothing
-
-                    If IsDBNull(dr("tb1_TUKI")) = False Then
-                        work_TUKI = CDate(dr("tb1_TUKI"))
-                    End If
-                    Dim sv_NENDO As Date = CDate(dr("tb1_NENDO"))
                     Do Until dr.Read <> True
+                        Dim work_TUKI As Date = Nothing
+
+                        If IsDBNull(dr("tb1_TUKI")) = False Then
+                            work_TUKI = CDate(dr("tb1_TUKI"))
+                        End If
+                        Dim sv_NENDO As Date = CDate(dr("tb1_NENDO"))
                         'oldHCD ADD 2012.2.13
-                        Dim w_oldhcd As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                        Dim w_oldhcd As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                         ' An OLDHCD of "0" means there is no old code, so the current HCD is used
                         ' for the record and key4.
                         If w_oldhcd = "0" Then
