@@ -40,7 +40,7 @@ Partial Public Class FPDCLASSnH30
                 Dim wNENDO As Date = r("tb1_NENDO")
 
                 ' 旧保険者コードがあればそれで出す
-                Dim wOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & r("tb1_HCD"))
+                Dim wOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & r("tb1_TCD") & " and " & "HCD=" & r("tb1_HCD"))
                 If wOLDHCD = "0" Then wOLDHCD = ""
                 Dim wHCD As String = IIf(wOLDHCD <> "", wOLDHCD, r("tb1_HCD"))
 
