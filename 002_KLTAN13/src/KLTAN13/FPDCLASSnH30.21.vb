@@ -57,16 +57,16 @@ Namespace KLTAN13
             Try
                 Rs = db.ExecuteSql2(SQL, -1)
                 If Rs.HasRows = True Then
-                    Dim wYMD As Date = New Date
-                    If IsDBNull(Rs("tb1_TUKI")) = False Then
-                        wYMD = Rs("tb1_TUKI")
-                    End If
-                    Dim nendo As Date = Rs("tb1_NENDO")    '★H28.1課応急処置
-
                     While Rs.Read
 
+                        Dim wYMD As Date = New Date
+                        If IsDBNull(Rs("tb1_TUKI")) = False Then
+                            wYMD = Rs("tb1_TUKI")
+                        End If
+                        Dim nendo As Date = Rs("tb1_NENDO")    '★H28.1課応急処置
+
                         '保険者で編集
-                        Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & Rs("tb1_HCD"))
+                        Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & Rs("tb1_TCD") & " and " & "HCD=" & Rs("tb1_HCD"))
                         If wHCD = "0" Then
                             wHCD = ""
                         End If
@@ -135,7 +135,7 @@ Namespace KLTAN13
                         sWk = sWk & IIf(Rs("tb1_N0Q044") >= 0, "0" & System.Math.Abs(Decimal.Parse(Rs("tb1_N0Q044"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(Rs("tb1_N0Q044"))).ToString("000000000000"))     '28.18保険者負担（入院外）
                         sWk = sWk & IIf(Rs("tb1_N0Q045") >= 0, "0" & System.Math.Abs(Decimal.Parse(Rs("tb1_N0Q045"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(Rs("tb1_N0Q045"))).ToString("000000000000"))     '28.19保険者負担（歯科）
 
-                        ' wYMD and nendo are read once before the loop, so every row gets the same
+                        ' wYMD and nendo are read from each row, so every row gets its own
                         ' keys1 year. A NULL TUKI leaves wYMD at the Date default, and the year
                         ' then comes from NENDO.
                         keys1(DCNT) = If(wYMD = #12:00:00 AM#, nendo.ToString("yyyy"), wYMD.ToString("yyyy"))
