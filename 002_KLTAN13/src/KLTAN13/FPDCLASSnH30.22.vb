@@ -61,16 +61,16 @@ Partial Public Class FPDCLASSnH30
 
             If reader.HasRows = True Then
 
-                Dim wKijyunNendo As Date = New Date(0)
-                If IsDBNull(reader("tb1_TUKI")) = False Then
-                    wKijyunNendo = reader("tb1_TUKI")
-                End If
-
-                Dim wDataNendo As Date = reader("tb1_NENDO")
-
                 While reader.Read
 
-                    Dim hcode As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & reader("tb1_HCD"))       '旧保険者番号取得
+                    Dim wKijyunNendo As Date = New Date(0)
+                    If IsDBNull(reader("tb1_TUKI")) = False Then
+                        wKijyunNendo = reader("tb1_TUKI")
+                    End If
+
+                    Dim wDataNendo As Date = reader("tb1_NENDO")
+
+                    Dim hcode As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & reader("tb1_TCD") & " and " & "HCD=" & reader("tb1_HCD"))       '旧保険者番号取得
                     ' An OLDHCD of "0" counts as no old number, so the current HCD is written
                     ' instead.
                     If hcode = "0" Then
@@ -237,16 +237,16 @@ Proc_End1:
 
             If reader.HasRows = True Then
 
-                Dim wKijyunNendo As Date = New Date(0)
-                If IsDBNull(reader("tb1_TUKI")) = False Then
-                    wKijyunNendo = reader("tb1_TUKI")
-                End If
-
-                Dim wDataNendo As Date = reader("tb1_NENDO")
-
                 While reader.Read
 
-                    Dim hcode As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & reader("tb1_HCD"))       '旧保険者番号取得
+                    Dim wKijyunNendo As Date = New Date(0)
+                    If IsDBNull(reader("tb1_TUKI")) = False Then
+                        wKijyunNendo = reader("tb1_TUKI")
+                    End If
+
+                    Dim wDataNendo As Date = reader("tb1_NENDO")
+
+                    Dim hcode As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & reader("tb1_TCD") & " and " & "HCD=" & reader("tb1_HCD"))       '旧保険者番号取得
                     If hcode = "0" Then
                         hcode = ""
                     End If
