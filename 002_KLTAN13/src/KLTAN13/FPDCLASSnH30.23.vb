@@ -77,17 +77,17 @@ Partial Public Class FPDCLASSnH30
         Try
             dr = db.ExecuteSql2(msql, -1)
             If dr.HasRows = True Then
-                dateHOGO_KIKAN = Nothing
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    dateHOGO_KIKAN = CDate(dr("tb1_TUKI"))
-                End If
-                dateHOGO_KIKAN_UMU = CDate(dr("tb1_NENDO"))
-                Dim nowHokenNo As String
                 While dr.Read = True
+                    dateHOGO_KIKAN = Nothing
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        dateHOGO_KIKAN = CDate(dr("tb1_TUKI"))
+                    End If
+                    dateHOGO_KIKAN_UMU = CDate(dr("tb1_NENDO"))
+                    Dim nowHokenNo As String
 
                     '保険者マスタから統合先を得る
                     '得た保険者番号が"0"の場合は、連番保険者。このときは、連番保険者をそのまま採用する
-                    nowHokenNo = Me.Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    nowHokenNo = Me.Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' An OLDHCD of "0" marks a sequential insurer, which keeps its own number. Any
                     ' other value replaces the read HCD in the record and in keys4.
                     If nowHokenNo = "0" Then
@@ -275,17 +275,17 @@ Partial Public Class FPDCLASSnH30
         Try
             dr = db.ExecuteSql2(msql, -1)
             If dr.HasRows = True Then
-                dateHOGO_KIKAN = Nothing
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    dateHOGO_KIKAN = CDate(dr("tb1_TUKI"))
-                End If
-                dateHOGO_KIKAN_UMU = CDate(dr("tb1_NENDO"))
-                Dim nowHokenNo As String
                 While dr.Read = True
+                    dateHOGO_KIKAN = Nothing
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        dateHOGO_KIKAN = CDate(dr("tb1_TUKI"))
+                    End If
+                    dateHOGO_KIKAN_UMU = CDate(dr("tb1_NENDO"))
+                    Dim nowHokenNo As String
 
                     '保険者マスタから統合先を得る
                     '得た保険者番号が"0"の場合は、連番保険者。このときは、連番保険者をそのまま採用する
-                    nowHokenNo = Me.Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    nowHokenNo = Me.Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If nowHokenNo = "0" Then
                         nowHokenNo = ""
                     End If
