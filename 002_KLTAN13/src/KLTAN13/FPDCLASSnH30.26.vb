@@ -54,18 +54,18 @@ Partial Public Class FPDCLASSnH30
             r1 = db.ExecuteSql2(sql, -1)
             If (r1.HasRows) Then
 
-                ' Taken once, outside the loop, so every record from this call shares the same
-                ' creation date and fiscal-year start. A null TUKI leaves Date.MinValue, which is
-                ' tested further down.
-                Dim 都道府県作成年月日 As Date = New DateTime()
-                If (IsDBNull(r1.Item("tb1_TUKI")) = False) Then
-                    都道府県作成年月日 = CType(r1.Item("tb1_TUKI"), Date)
-                End If
-
-                Dim 年度開始 As Date = CType(r1.Item("tb1_NENDO"), Date)
-
                 While r1.Read
-                    Dim 旧保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & r1.Item("tb1_HCD"))
+                    ' Taken from each row, so every record from this call gets its own row's
+                    ' creation date and fiscal-year start. A null TUKI leaves Date.MinValue, which is
+                    ' tested further down.
+                    Dim 都道府県作成年月日 As Date = New DateTime()
+                    If (IsDBNull(r1.Item("tb1_TUKI")) = False) Then
+                        都道府県作成年月日 = CType(r1.Item("tb1_TUKI"), Date)
+                    End If
+
+                    Dim 年度開始 As Date = CType(r1.Item("tb1_NENDO"), Date)
+
+                    Dim 旧保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & r1.Item("tb1_TCD") & " and " & "HCD=" & r1.Item("tb1_HCD"))
 
                     ' "0" means no old number, so the current HCD is used. Integer.Parse below
                     ' throws if the chosen number is not numeric.
