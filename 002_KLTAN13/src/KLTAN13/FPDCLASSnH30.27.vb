@@ -88,9 +88,9 @@ Partial Public Class FPDCLASSnH30
                     'H23/02/25
                     Dim OLDHCDSTR As String
                     Dim OLDHCD As String
-                    ' This lookup filters on HCD alone, unlike the DIV lookup below, which also
+                    ' Like the DIV lookup below, this lookup filters on HCD and also
                     ' matches TCD. A stored "0" counts as no old code.
-                    OLDHCDSTR = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs.Item("tb1_HCD"))
+                    OLDHCDSTR = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs.Item("tb1_TCD") & " and " & "HCD=" & rs.Item("tb1_HCD"))
                     If OLDHCDSTR = "0" Then
                         OLDHCDSTR = ""
                     End If
