@@ -70,25 +70,25 @@ Partial Public Class FPDCLASSnH30
         Try
             dr = db.ExecuteSql2(SQLTX, -1)
             If dr.HasRows Then
-                '処理年月
-                prmTUKI = New Date
-                ' New Date equals Date.MinValue, so a null processing month leaves MinValue for
-                ' the year-key test below.
-                If Not IsDBNull(dr("tb1_TUKI")) Then
-                    prmTUKI = dr("tb1_TUKI")
-                End If
-                ' prmNENDO is set once, before the loop, so every row of this call uses the same
-                ' year for the 2001-01-01 cutoff. For years on or before it the amounts are
-                ' written. After it, the first count becomes 13 spaces and each monthly amount
-                ' becomes 13 zeros. The second count is always written. Both sides are 8-digit
-                ' yyyyMMdd strings, so string order matches date order.
-                prmNENDO = dr("tb1_NENDO")
                 ' With no rows nothing is appended, and the function still returns True.
                 Do Until dr.Read = False
+                    '処理年月
+                    prmTUKI = New Date
+                    ' New Date equals Date.MinValue, so a null processing month leaves MinValue for
+                    ' the year-key test below.
+                    If Not IsDBNull(dr("tb1_TUKI")) Then
+                        prmTUKI = dr("tb1_TUKI")
+                    End If
+                    ' prmNENDO is set from each row, so every row of this call uses its own
+                    ' year for the 2001-01-01 cutoff. For years on or before it the amounts are
+                    ' written. After it, the first count becomes 13 spaces and each monthly amount
+                    ' becomes 13 zeros. The second count is always written. Both sides are 8-digit
+                    ' yyyyMMdd strings, so string order matches date order.
+                    prmNENDO = dr("tb1_NENDO")
                     '保・印
                     Dim Wk1HCD As String = Refer("保険者マスタ",
                                                  "OLDHCD",
-                                                 "HCD=" & dr("tb1_HCD"))
+                                                 "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' An old code of "0" counts as no old code, so the current insurer code is
                     ' used instead.
                     If Wk1HCD = "0" Then Wk1HCD = ""
