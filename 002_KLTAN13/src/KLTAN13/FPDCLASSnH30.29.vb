@@ -70,15 +70,15 @@ Partial Public Class FPDCLASSnH30
         Try
             dr = db.ExecuteSql2(sql, -1)
             If dr.HasRows = True Then
-                Dim ldate As DateTime = New DateTime(0)
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    ldate = dr("tb1_TUKI")
-                End If
-                Dim NENDO As DateTime = dr("tb1_NENDO")
                 While dr.Read
+                    Dim ldate As DateTime = New DateTime(0)
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        ldate = dr("tb1_TUKI")
+                    End If
+                    Dim NENDO As DateTime = dr("tb1_NENDO")
                     ' An OLDHCD of "0" counts as no old code. A real old code replaces HCD in the
                     ' line and in keys4.
-                    Dim wOLDHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim wOLDHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If wOLDHCD = "0" Then
                         wOLDHCD = ""
                     End If
