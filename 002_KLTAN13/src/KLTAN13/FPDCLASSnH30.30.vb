@@ -65,16 +65,16 @@ Partial Public Class FPDCLASSnH30
 
             If dr.HasRows Then
 
-                '1レコード目の1番目のデータの読込み
-                Dim ddc6 As Date = New Date
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    ddc6 = dr("tb1_TUKI")
-                End If
-                Dim dnen As Date = dr("tb1_NENDO")
-
                 Do While (dr.Read)
+                    'レコードごとのデータの読込み
+                    Dim ddc6 As Date = New Date
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        ddc6 = dr("tb1_TUKI")
+                    End If
+                    Dim dnen As Date = dr("tb1_NENDO")
+
                     'ﾃﾞｰﾀ部の作成
-                    Dim strHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim strHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If strHCD = "0" Then
                         strHCD = ""
                     End If
