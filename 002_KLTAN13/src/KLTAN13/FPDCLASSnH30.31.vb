@@ -64,17 +64,17 @@ Partial Public Class FPDCLASSnH30
             reader = db.ExecuteSql2(sql, -1)
 
             If reader.HasRows Then
-                Dim tuki As Date = #12:00:00 AM#
-                If IsDBNull(reader("tb1_TUKI")) = False Then
-                    tuki = CDate(reader("tb1_TUKI"))
-                End If
-                Dim rtuki As Date = reader("tb1_NENDO")
-
                 While reader.Read
+                    Dim tuki As Date = #12:00:00 AM#
+                    If IsDBNull(reader("tb1_TUKI")) = False Then
+                        tuki = CDate(reader("tb1_TUKI"))
+                    End If
+                    Dim rtuki As Date = reader("tb1_NENDO")
+
                     Dim OLDHCD As String
                     ' The master returns "0" when there is no old number. Blanking it makes the
                     ' current HCD the one used.
-                    OLDHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & reader("tb1_HCD"))
+                    OLDHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & reader("tb1_TCD") & " and " & "HCD=" & reader("tb1_HCD"))
                     If OLDHCD = "0" Then
                         OLDHCD = ""
                     End If
