@@ -49,15 +49,15 @@ Partial Public Class FPDCLASSnH30
             '件数を確認
             rs = db.ExecuteSql2(SQL_Sentence, -1)   'SQL文で結果インスタンスを応答
             If rs.HasRows = True Then
-                Dim strNendo As Date
-                Dim cHCD As String
-
-                If IsDBNull(rs("tb1_TUKI")) = False Then
-                    tuki = CType(rs("tb1_TUKI"), Date)
-                End If
-                strNendo = CType(rs("tb1_NENDO"), Date)
                 While rs.Read()         'データがある間ループする
-                    cHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+                    Dim strNendo As Date
+                    Dim cHCD As String
+
+                    If IsDBNull(rs("tb1_TUKI")) = False Then
+                        tuki = CType(rs("tb1_TUKI"), Date)
+                    End If
+                    strNendo = CType(rs("tb1_NENDO"), Date)
+                    cHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                     ' An OLDHCD of "0" counts as no old code, and the record then uses the current
                     ' HCD.
                     If cHCD = "0" Then
