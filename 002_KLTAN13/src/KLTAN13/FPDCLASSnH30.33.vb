@@ -68,15 +68,15 @@ Partial Public Class FPDCLASSnH30
         Try
             dr = db.ExecuteSql2(SqlString, -1)
             If dr.HasRows = True Then
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    MaxTUKI = CDate(dr("tb1_TUKI"))
-                Else
-                    MaxTUKI = Nothing
-                End If
-                Dim w令和年度 As Date = CDate(dr("tb1_NENDO"))
                 While dr.Read = True
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        MaxTUKI = CDate(dr("tb1_TUKI"))
+                    Else
+                        MaxTUKI = Nothing
+                    End If
+                    Dim w令和年度 As Date = CDate(dr("tb1_NENDO"))
                     ' An old insurer number "0" counts as none, and the current HCD is used.
-                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If wHCD = "0" Then
                         wHCD = ""
                     End If
