@@ -80,16 +80,16 @@ Namespace KLTAN13
                 ' True.
                 If DR.HasRows Then
 
-                    Dim TUKI As New Date(0) '保険者マスタの実施開始月
-                    If Not IsDBNull(DR("tb1_TUKI")) Then
-                        TUKI = DR("tb1_TUKI")
-                    End If
-                    Dim NENDO As Date = DR("tb1_NENDO")
-
                     '　ＤＢ→データー保存（ワーク）
                     Do Until DR.Read = False
+                        Dim TUKI As New Date(0) '保険者マスタの実施開始月
+                        If Not IsDBNull(DR("tb1_TUKI")) Then
+                            TUKI = DR("tb1_TUKI")
+                        End If
+                        Dim NENDO As Date = DR("tb1_NENDO")
+
                         '新保険者番号
-                        Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & DR("tb1_HCD"))
+                        Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & DR("tb1_TCD") & " and " & "HCD=" & DR("tb1_HCD"))
 
                         ' An OLDHCD of "0" means no earlier insurer number.
                         If OLDHCD = "0" Then OLDHCD = ""
