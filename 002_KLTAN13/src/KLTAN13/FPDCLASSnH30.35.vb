@@ -65,16 +65,16 @@ Partial Public Class FPDCLASSnH30
             '取得データをカーソルにセットする
             If DR.HasRows = True Then
 
-                Dim GUKBJBI As DateTime = Nothing
-                If IsDBNull(DR("tb1_TUKI")) = False Then
-                    GUKBJBI = DR("tb1_TUKI")
-                End If
-
-                Dim W_NENNDO As DateTime = DR("tb1_NENDO")
                 Do While DR.Read
+                    Dim GUKBJBI As DateTime = Nothing
+                    If IsDBNull(DR("tb1_TUKI")) = False Then
+                        GUKBJBI = DR("tb1_TUKI")
+                    End If
+
+                    Dim W_NENNDO As DateTime = DR("tb1_NENDO")
 
                     Dim 旧提出先保険者番号 As String
-                    旧提出先保険者番号 = Refer("保険者マスタ", "OLDHCD", "HCD=" & DR("tb1_HCD"))
+                    旧提出先保険者番号 = Refer("保険者マスタ", "OLDHCD", "TCD=" & DR("tb1_TCD") & " and " & "HCD=" & DR("tb1_HCD"))
                     If 旧提出先保険者番号 = "0" Then
                         旧提出先保険者番号 = ""
                     End If
