@@ -74,13 +74,13 @@ Partial Public Class FPDCLASSnH30
         Try
             dr = db.ExecuteSql2(sql, -1)
             If dr.HasRows Then
-                Dim tuki As Date = New Date
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    tuki = dr("tb1_TUKI")
-                End If
-                Dim wkM2 As Date = dr("tb1_NENDO")
                 While dr.Read
-                    Dim pHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim tuki As Date = New Date
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        tuki = dr("tb1_TUKI")
+                    End If
+                    Dim wkM2 As Date = dr("tb1_NENDO")
+                    Dim pHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
 
                     ' An OLDHCD of "0" means there is no previous number. The current HCD is then
                     ' used in the record and in keys4.
