@@ -63,17 +63,17 @@ Partial Public Class FPDCLASSnH30
             dr = db.ExecuteSql2(strSQL, -1)
             'データーセット
             If dr.HasRows = True Then
-                Dim ad_TUKI As Date = New Date
-                If Not IsDBNull(dr("tb1_TUKI")) Then
-                    ad_TUKI = dr("tb1_TUKI")
-                End If
-                Dim dNENDO As Date = dr("tb1_NENDO")
                 '2017/08/7 年度TABLEの健診者数、保健指導者数は2017年データから移行しない
                 'データーヨミコミ\
                 Do While dr.Read = True
+                    Dim ad_TUKI As Date = New Date
+                    If Not IsDBNull(dr("tb1_TUKI")) Then
+                        ad_TUKI = dr("tb1_TUKI")
+                    End If
+                    Dim dNENDO As Date = dr("tb1_NENDO")
                     '保険者マスタ.TCD,HCDは古いコードが小と大で異なるため、保険者番号には小をセットする
                     'そのため、保険者マスタを参照し、OLDHCDに値がある場合、保険者番号として設定する
-                    Dim strOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim strOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
 
                     ' A stored "0" means there is no old code, so the current HCD is used instead.
                     If strOLDHCD = "0" Then
