@@ -94,25 +94,25 @@ Partial Public Class FPDCLASSnH30
             If dr.HasRows = True Then
 
 
-                Dim TUKI As Date = New Date
-                Dim NENDO As Date
-
-                '直前の月  データが無かったら 納付年度の 4月
-                'DB（サーバ）に値がない場合のエラートラップ
-                If Not IsDBNull(dr("tb1_TUKI")) = True Then
-                    TUKI = dr("tb1_TUKI")
-                End If
-
-
-                NENDO = dr("tb1_NENDO")
-
-
                 ' Each row is stored at index DCNT after the increment, so the data sits at
                 ' indexes 1 to DCNT.
                 Do Until dr.Read <> True
+                    Dim TUKI As Date = New Date
+                    Dim NENDO As Date
+
+                    '直前の月  データが無かったら 納付年度の 4月
+                    'DB（サーバ）に値がない場合のエラートラップ
+                    If Not IsDBNull(dr("tb1_TUKI")) = True Then
+                        TUKI = dr("tb1_TUKI")
+                    End If
+
+
+                    NENDO = dr("tb1_NENDO")
+
+
                     'データがあれば
                     '変換後保険者コード取得
-                    Dim HCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim HCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
 
                     '共同設置保険者　対応 BEGIN
                     If HCD = "0" Then
@@ -306,8 +306,8 @@ Partial Public Class FPDCLASSnH30
                     '月データがない場合は当月
                     If TUKI = Date.MinValue Then
                         ' TUKI keeps Date.MinValue, the default from New Date, when no month was
-                        ' read, so the year of NENDO is used. TUKI and NENDO are set once before
-                        ' the loop, so every row of one call gets the same year key.
+                        ' read, so the year of NENDO is used. TUKI and NENDO are set from each row,
+                        ' so every row gets its own year key.
                         keys1(DCNT) = NENDO.ToString("yyyy")
                     Else
                         keys1(DCNT) = TUKI.ToString("yyyy")
