@@ -96,15 +96,15 @@ Partial Public Class FPDCLASSnH30
         Try
             READERS = db.ExecuteSql2(strSQL1, -1)
             If READERS.HasRows = True Then
-                Dim WYMDX As Date = Nothing
-                If IsDBNull(READERS.Item("tb1_TUKI")) = False Then
-                    WYMDX = READERS.Item("tb1_TUKI")
-                End If
-                Dim WYMDd As Date = READERS.Item("tb1_NENDO")
                 Do While READERS.Read
+                    Dim WYMDX As Date = Nothing
+                    If IsDBNull(READERS.Item("tb1_TUKI")) = False Then
+                        WYMDX = READERS.Item("tb1_TUKI")
+                    End If
+                    Dim WYMDd As Date = READERS.Item("tb1_NENDO")
                     ' An OLDHCD of "0" counts as absent. When present, OLDHCD replaces HCD in the
                     ' record and in keys4.
-                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & READERS.Item("tb1_HCD"))
+                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & READERS.Item("tb1_TCD") & " and " & "HCD=" & READERS.Item("tb1_HCD"))
                     If wHCD = "0" Then
                         wHCD = ""
                     End If
