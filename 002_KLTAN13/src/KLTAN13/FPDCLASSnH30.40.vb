@@ -81,16 +81,16 @@ Partial Public Class FPDCLASSnH30
             rs = db.ExecuteSql2(SelS, -1)           'デフォルトタイムアウト
 
             If rs.HasRows Then
-                Dim Tuki As Date = New Date(0)
-                Dim FSTnF0 As Date
-                If IsDBNull(rs("tb1_TUKI")) Then
-                Else
-                    Tuki = rs("tb1_TUKI")
-                End If
-                FSTnF0 = CDate(rs("tb1_NENDO"))
                 '
                 'While文開始
                 While rs.Read
+                    Dim Tuki As Date = New Date(0)
+                    Dim FSTnF0 As Date
+                    If IsDBNull(rs("tb1_TUKI")) Then
+                    Else
+                        Tuki = rs("tb1_TUKI")
+                    End If
+                    FSTnF0 = CDate(rs("tb1_NENDO"))
 
                     Dim SHCD As String = ""
                     Dim str_j As String = ""
@@ -99,7 +99,7 @@ Partial Public Class FPDCLASSnH30
                     'ここから
                     '==================================================
                     SHCD = Refer("保険者マスタ", "OLDHCD",
-                                 "HCD=" & rs("tb1_HCD"))
+                                 "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                     '
                     If SHCD = "0" Then
                         SHCD = ""
