@@ -83,18 +83,18 @@ Partial Public Class FPDCLASSnH30
             'データ取得
             If dr.HasRows = True Then
 
-                Dim wDate2 As New DateTime
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    wDate2 = dr("tb1_TUKI")
-                End If
-
-
-                Dim wDate As DateTime = dr("tb1_NENDO")
-
                 While dr.Read() = True
 
+                    Dim wDate2 As New DateTime
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        wDate2 = dr("tb1_TUKI")
+                    End If
+
+
+                    Dim wDate As DateTime = dr("tb1_NENDO")
+
                     ' (DB参照レコード：保険者ｸﾞﾙｰﾌﾟレコード[保険者レコードの先頭以外]：SSEQ=001～[INDEX=0～])
-                    Dim gHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim gHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' Refer returns "0" when there is no OLDHCD. Clearing it makes the record fall
                     ' back to the current HCD.
                     If gHCD = "0" Then
