@@ -61,17 +61,17 @@ Partial Public Class FPDCLASSnH30
         Try
             dr = db.ExecuteSql2(SQLtext, -1)
             If dr.HasRows Then
-                Dim dtT As New Date(0)
-                ' A null TUKI leaves dtT at tick zero, the #1/1/0001# value tested when keys1 is
-                ' set.
-                If Not IsDBNull(dr("tb1_TUKI")) Then
-                    dtT = dr("tb1_TUKI")
-                End If
-                Dim dtN As Date = dr("tb1_NENDO")
                 While dr.Read
+                    Dim dtT As New Date(0)
+                    ' A null TUKI leaves dtT at tick zero, the #1/1/0001# value tested when keys1 is
+                    ' set.
+                    If Not IsDBNull(dr("tb1_TUKI")) Then
+                        dtT = dr("tb1_TUKI")
+                    End If
+                    Dim dtN As Date = dr("tb1_NENDO")
                     '★保険者掃き出し
 
-                    Dim OLD_HCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim OLD_HCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' An OLDHCD of "0" means no former code, so the current HCD is used in both
                     ' the record and keys4.
                     If OLD_HCD = "0" Then
