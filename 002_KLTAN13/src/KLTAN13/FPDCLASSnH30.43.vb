@@ -49,18 +49,18 @@ Partial Public Class FPDCLASSnH30
         Try
             wRS = db.ExecuteSql2(SQL, -1)
             If wRS.HasRows Then
-                Dim wTuki As Date = New Date(0)
-                If IsDBNull(wRS("tb1_TUKI")) = False Then
-                    wTuki = wRS("tb1_TUKI")
-                End If
-                Dim wNENDO As Date = wRS("tb1_NENDO")
                 ' One record per row. DCNT is never reset here, so each call appends after earlier
                 ' records; starting from 0, slot 0 of every array stays unset.
                 Do Until wRS.Read = False
+                    Dim wTuki As Date = New Date(0)
+                    If IsDBNull(wRS("tb1_TUKI")) = False Then
+                        wTuki = wRS("tb1_TUKI")
+                    End If
+                    Dim wNENDO As Date = wRS("tb1_NENDO")
                     Dim wOLDHCD As String
                     ' An OLDHCD of "0" counts as none. Otherwise OLDHCD replaces HCD in the record
                     ' and in keys4, while the category and keys2 still use HCD.
-                    wOLDHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & wRS("tb1_HCD"))
+                    wOLDHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & wRS("tb1_TCD") & " and " & "HCD=" & wRS("tb1_HCD"))
                     If wOLDHCD = "0" Then
                         wOLDHCD = ""
                     End If
