@@ -56,13 +56,13 @@ Partial Public Class FPDCLASSnH30
             myReader = db.ExecuteSql2(strSQL, -1)
             If myReader.HasRows = True Then
 
-                Dim myDate2 As Date = New Date()
-                If Not IsDBNull(myReader!tb1_TUKI) Then myDate2 = myReader!tb1_TUKI
-                Dim myDate As Date = myReader!tb1_NENDO
-
                 Do While myReader.Read
+                    Dim myDate2 As Date = New Date()
+                    If Not IsDBNull(myReader!tb1_TUKI) Then myDate2 = myReader!tb1_TUKI
+                    Dim myDate As Date = myReader!tb1_NENDO
+
                     '保険者の変更を加味する
-                    Dim MySV As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & myReader!tb1_HCD)
+                    Dim MySV As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & myReader!tb1_TCD & " and " & "HCD=" & myReader!tb1_HCD)
                     ' A stored OLDHCD of "0" counts as no previous code, so the current HCD is
                     ' used instead.
                     If MySV = "0" Then MySV = ""
@@ -255,13 +255,13 @@ Partial Public Class FPDCLASSnH30
             myReader = db.ExecuteSql2(strSQL, -1)
             If myReader.HasRows = True Then
 
-                Dim myDate2 As Date = New Date()
-                If Not IsDBNull(myReader!tb1_TUKI) Then myDate2 = myReader!tb1_TUKI
-                Dim myDate As Date = myReader!tb1_NENDO
-
                 Do While myReader.Read
+                    Dim myDate2 As Date = New Date()
+                    If Not IsDBNull(myReader!tb1_TUKI) Then myDate2 = myReader!tb1_TUKI
+                    Dim myDate As Date = myReader!tb1_NENDO
+
                     '保険者の変更を加味する
-                    Dim MySV As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & myReader!tb1_HCD)
+                    Dim MySV As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & myReader!tb1_TCD & " and " & "HCD=" & myReader!tb1_HCD)
                     If MySV = "0" Then MySV = ""
 
                     ' 保険者番号
