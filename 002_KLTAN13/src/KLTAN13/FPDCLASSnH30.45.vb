@@ -39,19 +39,19 @@ Partial Public Class FPDCLASSnH30
         Try
             rs = db.ExecuteSql2(SqlMain, -1)
             If rs.HasRows Then
-                Dim TUKIDATE As New DateTime
-                If Not IsDBNull(rs.Item("tb1_TUKI")) Then
-                    TUKIDATE = CDate(rs.Item("tb1_TUKI"))
-                End If
-
-                '年度表記 20161020 timpl1.xls A28
-                Dim 年度表記 As DateTime = CDate(rs.Item("tb1_NENDO"))
-
                 '年度（西暦） YYYY <A28> （04:2016、05:2017、06:2018、・・・）
                 Do While rs.Read
+                    Dim TUKIDATE As New DateTime
+                    If Not IsDBNull(rs.Item("tb1_TUKI")) Then
+                        TUKIDATE = CDate(rs.Item("tb1_TUKI"))
+                    End If
+
+                    '年度表記 20161020 timpl1.xls A28
+                    Dim 年度表記 As DateTime = CDate(rs.Item("tb1_NENDO"))
+
                     ' Insurers with an OLDHCD are written under that old number; "0" counts as no
                     ' mapping.
-                    Dim oldHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs.Item("tb1_HCD"))
+                    Dim oldHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs.Item("tb1_TCD") & " and " & "HCD=" & rs.Item("tb1_HCD"))
                     If oldHCD = "0" Then oldHCD = ""
                     ' Only the data line and keys4 use the substituted number. The category key
                     ' and the DIV lookup keep the raw HCD.
@@ -187,17 +187,17 @@ Partial Public Class FPDCLASSnH30
         Try
             rs = db.ExecuteSql2(SqlMain, -1)
             If rs.HasRows Then
-                Dim TUKIDATE As New DateTime
-                If Not IsDBNull(rs.Item("tb1_TUKI")) Then
-                    TUKIDATE = CDate(rs.Item("tb1_TUKI"))
-                End If
-                '年度表記 20161020 timpl1.xls A28
-                Dim 年度表記 As DateTime = CDate(rs.Item("tb1_NENDO"))
-
                 '年度（西暦） YYYY <A28> （04:2016、05:2017、06:2018、・・・）
                 Do While rs.Read
+                    Dim TUKIDATE As New DateTime
+                    If Not IsDBNull(rs.Item("tb1_TUKI")) Then
+                        TUKIDATE = CDate(rs.Item("tb1_TUKI"))
+                    End If
+                    '年度表記 20161020 timpl1.xls A28
+                    Dim 年度表記 As DateTime = CDate(rs.Item("tb1_NENDO"))
+
                     '旧県外データは変換
-                    Dim oldHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs.Item("tb1_HCD"))
+                    Dim oldHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs.Item("tb1_TCD") & " and " & "HCD=" & rs.Item("tb1_HCD"))
                     ' "0" counts as no old number. The substituted number goes only into the data
                     ' line and keys4.
                     If oldHCD = "0" Then oldHCD = ""
