@@ -58,18 +58,18 @@ Partial Public Class FPDCLASSnH30
             r = db.ExecuteSql2(sql, -1)
 
             If (r.HasRows) Then
-                Dim tmp_td As DateTime = New DateTime(0)
-                If IsDBNull(r("tb1_TUKI")) = False Then
-                    tmp_td = r("tb1_TUKI")
-                End If
-
-
-                Dim tmp_ky As DateTime = r("tb1_NENDO")
                 While r.Read()
+                    Dim tmp_td As DateTime = New DateTime(0)
+                    If IsDBNull(r("tb1_TUKI")) = False Then
+                        tmp_td = r("tb1_TUKI")
+                    End If
+
+
+                    Dim tmp_ky As DateTime = r("tb1_NENDO")
 
                     ' An OLDHCD of "0" counts as no old number. The record then uses the current
                     ' HCD.
-                    Dim tmp_hihoSCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & r("tb1_HCD"))
+                    Dim tmp_hihoSCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & r("tb1_TCD") & " and " & "HCD=" & r("tb1_HCD"))
 
                     If tmp_hihoSCD = "0" Then
                         tmp_hihoSCD = ""
