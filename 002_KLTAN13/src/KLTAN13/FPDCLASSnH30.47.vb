@@ -60,15 +60,15 @@ Partial Public Class FPDCLASSnH30
         Try
             daR = db.ExecuteSql2(strSQL, -1)
             If daR.HasRows Then
-                Dim dtmTUKI As New Date
-                If IsDBNull(daR("tb1_TUKI")) = False Then
-                    dtmTUKI = daR("tb1_TUKI")
-                End If
-                Dim dtmNENDO As Date = daR("tb1_NENDO")
                 While daR.Read
+                    Dim dtmTUKI As New Date
+                    If IsDBNull(daR("tb1_TUKI")) = False Then
+                        dtmTUKI = daR("tb1_TUKI")
+                    End If
+                    Dim dtmNENDO As Date = daR("tb1_NENDO")
                     ' An OLDHCD of "0" counts as none. When an old number exists, the record and
                     ' keys4 carry it instead of the current HCD.
-                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & daR("tb1_HCD"))
+                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & daR("tb1_TCD") & " and " & "HCD=" & daR("tb1_HCD"))
                     If OLDHCD = "0" Then OLDHCD = ""
                     Dim wHCD As String = IIf(OLDHCD <> "", OLDHCD, daR("tb1_HCD"))
 
@@ -210,13 +210,13 @@ OKEND:
         Try
             daR = db.ExecuteSql2(strSQL, -1)
             If daR.HasRows Then
-                Dim dtmTUKI As New Date
-                If IsDBNull(daR("tb1_TUKI")) = False Then
-                    dtmTUKI = daR("tb1_TUKI")
-                End If
-                Dim dtmNENDO As Date = daR("tb1_NENDO")
                 While daR.Read
-                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & daR("tb1_HCD"))
+                    Dim dtmTUKI As New Date
+                    If IsDBNull(daR("tb1_TUKI")) = False Then
+                        dtmTUKI = daR("tb1_TUKI")
+                    End If
+                    Dim dtmNENDO As Date = daR("tb1_NENDO")
+                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & daR("tb1_TCD") & " and " & "HCD=" & daR("tb1_HCD"))
                     If OLDHCD = "0" Then OLDHCD = ""
                     Dim wHCD As String = IIf(OLDHCD <> "", OLDHCD, daR("tb1_HCD"))
 
