@@ -58,15 +58,15 @@ Partial Public Class FPDCLASSnH30
         Try
             RS = db.ExecuteSql2(SQL, -1)
             If RS.HasRows Then
-                Dim wToukiJyuriDate As Date = (New DateTime())
-                If IsDBNull(RS("tb1_TUKI")) = False Then
-                    wToukiJyuriDate = RS("tb1_TUKI")
-                End If
-                Dim wNendoDate As Date = RS("tb1_NENDO")
                 Do While RS.Read
+                    Dim wToukiJyuriDate As Date = (New DateTime())
+                    If IsDBNull(RS("tb1_TUKI")) = False Then
+                        wToukiJyuriDate = RS("tb1_TUKI")
+                    End If
+                    Dim wNendoDate As Date = RS("tb1_NENDO")
                     ' An OLDHCD of "0" means none. Otherwise the old number replaces HCD in the
                     ' record and in keys4, e.g. OLDHCD 45 gives "045".
-                    Dim wOldHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & RS("tb1_HCD"))
+                    Dim wOldHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & RS("tb1_TCD") & " and " & "HCD=" & RS("tb1_HCD"))
                     If wOldHCD = "0" Then
                         wOldHCD = ""
                     End If
@@ -207,13 +207,13 @@ Partial Public Class FPDCLASSnH30
         Try
             RS = db.ExecuteSql2(SQL, -1)
             If RS.HasRows Then
-                Dim wToukiJyuriDate As Date = (New DateTime())
-                If IsDBNull(RS("tb1_TUKI")) = False Then
-                    wToukiJyuriDate = RS("tb1_TUKI")
-                End If
-                Dim wNendoDate As Date = RS("tb1_NENDO")
                 Do While RS.Read
-                    Dim wOldHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & RS("tb1_HCD"))
+                    Dim wToukiJyuriDate As Date = (New DateTime())
+                    If IsDBNull(RS("tb1_TUKI")) = False Then
+                        wToukiJyuriDate = RS("tb1_TUKI")
+                    End If
+                    Dim wNendoDate As Date = RS("tb1_NENDO")
+                    Dim wOldHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & RS("tb1_TCD") & " and " & "HCD=" & RS("tb1_HCD"))
                     If wOldHCD = "0" Then
                         wOldHCD = ""
                     End If
