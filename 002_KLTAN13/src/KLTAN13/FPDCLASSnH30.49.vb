@@ -55,19 +55,19 @@ Partial Public Class FPDCLASSnH30
             Reader = db.ExecuteSql2(wSql, -1)
 
             If Reader.HasRows = True Then
-                Dim kaisiNen2 As DateTime = Nothing
-                Dim Tuki As DateTime = Nothing
-                '2014/4以降の場合は 2017年度のデータを使うこと
-                '@なぜなら実績をつかうため
-                If IsDBNull(Reader("tb1_TUKI")) = False Then
-                    Tuki = Reader("tb1_TUKI")
-                End If
-                Dim wYear As DateTime = Reader("tb1_NENDO") '対象年度を取得
-
                 Do While Reader.Read()
 
+                    Dim kaisiNen2 As DateTime = Nothing
+                    Dim Tuki As DateTime = Nothing
+                    '2014/4以降の場合は 2017年度のデータを使うこと
+                    '@なぜなら実績をつかうため
+                    If IsDBNull(Reader("tb1_TUKI")) = False Then
+                        Tuki = Reader("tb1_TUKI")
+                    End If
+                    Dim wYear As DateTime = Reader("tb1_NENDO") '対象年度を取得
+
                     '20190320 国保組合で古い保険者はカット
-                    Dim wHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & Reader("tb1_HCD"))
+                    Dim wHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & Reader("tb1_TCD") & " and " & "HCD=" & Reader("tb1_HCD"))
                     If wHCD = "0" Then
                         wHCD = ""
                     End If
@@ -171,16 +171,16 @@ Partial Public Class FPDCLASSnH30
             Reader = db.ExecuteSql2(wSql, -1)
 
             If Reader.HasRows = True Then
-                Dim kaisiNen2 As DateTime = Nothing
-                Dim Tuki As DateTime = Nothing
-                '2014/4以降の場合は 2017年度のデータを使うこと
-                '@なぜなら実績をつかうため
-                If IsDBNull(Reader("tb1_TUKI")) = False Then
-                    Tuki = Reader("tb1_TUKI")
-                End If
-                Dim wYear As DateTime = Reader("tb1_NENDO") '対象年度を取得
-
                 Do While Reader.Read()
+                    Dim kaisiNen2 As DateTime = Nothing
+                    Dim Tuki As DateTime = Nothing
+                    '2014/4以降の場合は 2017年度のデータを使うこと
+                    '@なぜなら実績をつかうため
+                    If IsDBNull(Reader("tb1_TUKI")) = False Then
+                        Tuki = Reader("tb1_TUKI")
+                    End If
+                    Dim wYear As DateTime = Reader("tb1_NENDO") '対象年度を取得
+
                     Dim wHCD = "777"
                     DCNT = DCNT + 1
                     ReDim Preserve ary(DCNT)
@@ -278,16 +278,16 @@ Partial Public Class FPDCLASSnH30
             Reader = db.ExecuteSql2(wSql, -1)
 
             If Reader.HasRows = True Then
-                Dim kaisiNen2 As DateTime = Nothing
-                Dim Tuki As DateTime = Nothing
-                '2014/4以降の場合は 2017年度のデータを使うこと
-                '@なぜなら実績をつかうため
-                If IsDBNull(Reader("tb1_TUKI")) = False Then
-                    Tuki = Reader("tb1_TUKI")
-                End If
-                Dim wYear As DateTime = Reader("tb1_NENDO") '対象年度を取得
-
                 Do While Reader.Read()
+                    Dim kaisiNen2 As DateTime = Nothing
+                    Dim Tuki As DateTime = Nothing
+                    '2014/4以降の場合は 2017年度のデータを使うこと
+                    '@なぜなら実績をつかうため
+                    If IsDBNull(Reader("tb1_TUKI")) = False Then
+                        Tuki = Reader("tb1_TUKI")
+                    End If
+                    Dim wYear As DateTime = Reader("tb1_NENDO") '対象年度を取得
+
                     Dim wHCD = "777"
                     DCNT = DCNT + 1
                     ReDim Preserve ary(DCNT)
