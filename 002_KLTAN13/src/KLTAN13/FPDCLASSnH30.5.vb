@@ -103,7 +103,7 @@ Partial Public Class FPDCLASSnH30
                     End If
                     Dim conNENDO As Date = CDate(dr.Item("tb1_NENDO"))
 
-                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr.Item("tb1_HCD"))
+                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr.Item("tb1_TCD") & " and " & "HCD=" & dr.Item("tb1_HCD"))
 
                     ' An OLDHCD of "0" means there is no old code, so the current HCD is used.
                     If OLDHCD = "0" Then
