@@ -66,17 +66,17 @@ Partial Public Class FPDCLASSnH30
             DR = db.ExecuteSql2(SQLStr, -1)
 
             If DR.HasRows = True Then
-                ' New Date(0) equals Date.MinValue, and it stays so only when TUKI is NULL, which
-                ' is the test used for keys1 below.
-                Dim keyTUKI As Date = New Date(0)
-                If (IsDBNull(DR("tb1_TUKI")) = False) Then
-                    keyTUKI = DR("tb1_TUKI")
-                End If
-                Dim keyNENDO As Date = DR("tb1_NENDO")
-
                 ' One record per row read, in the order the reader returns them. There is no ORDER
                 ' BY, so the order of records comes from the keys set below.
                 Do While DR.Read
+
+                    ' New Date(0) equals Date.MinValue, and it stays so only when TUKI is NULL, which
+                    ' is the test used for keys1 below.
+                    Dim keyTUKI As Date = New Date(0)
+                    If (IsDBNull(DR("tb1_TUKI")) = False) Then
+                        keyTUKI = DR("tb1_TUKI")
+                    End If
+                    Dim keyNENDO As Date = DR("tb1_NENDO")
 
                     Dim key0 As String = "777"
 
@@ -165,7 +165,7 @@ Partial Public Class FPDCLASSnH30
                     '"777"
                     If keyTUKI = Date.MinValue Then
                         ' keys1 is the year of TUKI, or of NENDO when TUKI is NULL. Both are read
-                        ' once before the loop, so every record of one call gets the same keys1.
+                        ' from each row, so every record gets its own row's keys1.
                         keys1(DCNT) = keyNENDO.ToString("yyyy")
                     Else
                         keys1(DCNT) = keyTUKI.ToString("yyyy")
@@ -252,13 +252,13 @@ Partial Public Class FPDCLASSnH30
             DR = db.ExecuteSql2(SQLStr, -1)
 
             If DR.HasRows = True Then
-                ' Date.MinValue marks a NULL TUKI, as in DNBOSK07.
-                Dim keyTUKI As Date = New Date(0)
-                If (IsDBNull(DR("tb1_TUKI")) = False) Then
-                    keyTUKI = DR("tb1_TUKI")
-                End If
-                Dim keyNENDO As Date = DR("tb1_NENDO")
                 Do While DR.Read
+                    ' Date.MinValue marks a NULL TUKI, as in DNBOSK07.
+                    Dim keyTUKI As Date = New Date(0)
+                    If (IsDBNull(DR("tb1_TUKI")) = False) Then
+                        keyTUKI = DR("tb1_TUKI")
+                    End If
+                    Dim keyNENDO As Date = DR("tb1_NENDO")
 
                     Dim key0 As String = "777"
 
@@ -404,15 +404,15 @@ Partial Public Class FPDCLASSnH30
             DR = db.ExecuteSql2(SQLStr, -1)
 
             If DR.HasRows = True Then
-                ' Date.MinValue marks a NULL TUKI, as in DNBOSK07.
-                Dim keyTUKI As Date = New Date(0)
-                If (IsDBNull(DR("tb1_TUKI")) = False) Then
-                    keyTUKI = DR("tb1_TUKI")
-                End If
-                Dim keyNENDO As Date = DR("tb1_NENDO")
-
-
                 Do While DR.Read
+
+
+                    ' Date.MinValue marks a NULL TUKI, as in DNBOSK07.
+                    Dim keyTUKI As Date = New Date(0)
+                    If (IsDBNull(DR("tb1_TUKI")) = False) Then
+                        keyTUKI = DR("tb1_TUKI")
+                    End If
+                    Dim keyNENDO As Date = DR("tb1_NENDO")
 
                     Dim key0 As String = "777"
 
@@ -558,15 +558,15 @@ Partial Public Class FPDCLASSnH30
             DR = db.ExecuteSql2(SQLStr, -1)
 
             If DR.HasRows = True Then
-                ' Date.MinValue marks a NULL TUKI, as in DNBOSK07.
-                Dim keyTUKI As Date = New Date(0)
-                If (IsDBNull(DR("tb1_TUKI")) = False) Then
-                    keyTUKI = DR("tb1_TUKI")
-                End If
-                Dim keyNENDO As Date = DR("tb1_NENDO")
-
-
                 Do While DR.Read
+
+
+                    ' Date.MinValue marks a NULL TUKI, as in DNBOSK07.
+                    Dim keyTUKI As Date = New Date(0)
+                    If (IsDBNull(DR("tb1_TUKI")) = False) Then
+                        keyTUKI = DR("tb1_TUKI")
+                    End If
+                    Dim keyNENDO As Date = DR("tb1_NENDO")
 
                     Dim key0 As String = "777"
 
