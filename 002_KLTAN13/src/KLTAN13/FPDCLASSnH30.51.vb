@@ -56,12 +56,12 @@ Partial Public Class FPDCLASSnH30
         Try
             rs = db.ExecuteSql2(sql, -1)
             If rs.HasRows Then
-                Dim tukidate As New Date
-                If IsDBNull(rs("tb1_TUKI")) = False Then tukidate = rs("tb1_TUKI")
-
-                Dim nendo As Date = rs("tb1_NENDO")
-
                 While rs.Read = True
+
+                    Dim tukidate As New Date
+                    If IsDBNull(rs("tb1_TUKI")) = False Then tukidate = rs("tb1_TUKI")
+
+                    Dim nendo As Date = rs("tb1_NENDO")
 
                     Dim bkNO As String = "777"
 
@@ -223,12 +223,12 @@ Partial Public Class FPDCLASSnH30
         Try
             rs = db.ExecuteSql2(sql, -1)
             If rs.HasRows Then
-                Dim tukidate As New Date
-                If IsDBNull(rs("tb1_TUKI")) = False Then tukidate = rs("tb1_TUKI")
-
-                Dim nendo As Date = rs("tb1_NENDO")
-
                 While rs.Read = True
+
+                    Dim tukidate As New Date
+                    If IsDBNull(rs("tb1_TUKI")) = False Then tukidate = rs("tb1_TUKI")
+
+                    Dim nendo As Date = rs("tb1_NENDO")
 
                     Dim bkNO As String = "777"
 
@@ -376,12 +376,12 @@ Partial Public Class FPDCLASSnH30
         Try
             rs = db.ExecuteSql2(sql, -1)
             If rs.HasRows Then
-                Dim tukidate As New Date
-                If IsDBNull(rs("tb1_TUKI")) = False Then tukidate = rs("tb1_TUKI")
-
-                Dim nendo As Date = rs("tb1_NENDO")
-
                 While rs.Read = True
+
+                    Dim tukidate As New Date
+                    If IsDBNull(rs("tb1_TUKI")) = False Then tukidate = rs("tb1_TUKI")
+
+                    Dim nendo As Date = rs("tb1_NENDO")
 
                     Dim bkNO As String = "777"
 
