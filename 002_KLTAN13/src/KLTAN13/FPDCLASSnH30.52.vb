@@ -54,12 +54,12 @@ Partial Public Class FPDCLASSnH30
         Try
             dbread = db.ExecuteSql2(StrSql, -1)
             If dbread.HasRows = True Then
-                wxym = New DateTime
-                If IsDBNull(dbread("tb1_TUKI")) = False Then
-                    wxym = CDate(dbread("tb1_TUKI"))
-                End If
-                Dim key As Date = dbread("tb1_NENDO")
                 While dbread.Read
+                    wxym = New DateTime
+                    If IsDBNull(dbread("tb1_TUKI")) = False Then
+                        wxym = CDate(dbread("tb1_TUKI"))
+                    End If
+                    Dim key As Date = dbread("tb1_NENDO")
                     Dim HCD As String = "777"
                     DCNT += 1
                     ' All seven arrays grow together so that one index refers to one record and
@@ -122,8 +122,8 @@ Partial Public Class FPDCLASSnH30
                     buf &= "0000000000000"
                     buf &= "0000000000000"
                     buf &= "0000000000000"
-                    ' TUKI and NENDO are taken once, before the loop, so every row from this call
-                    ' gets the same year key. New DateTime(0) equals the default New DateTime, so
+                    ' TUKI and NENDO are taken from each row, so every row from this call
+                    ' gets its own year key. New DateTime(0) equals the default New DateTime, so
                     ' this test detects that TUKI was NULL and falls back to the NENDO year.
                     If wxym = New DateTime(0) Then
                         keys1(DCNT) = key.ToString("yyyy")
@@ -207,12 +207,12 @@ Partial Public Class FPDCLASSnH30
         Try
             dbread = db.ExecuteSql2(StrSql, -1)
             If dbread.HasRows = True Then
-                wxym = New DateTime
-                If IsDBNull(dbread("tb1_TUKI")) = False Then
-                    wxym = CDate(dbread("tb1_TUKI"))
-                End If
-                Dim key As Date = dbread("tb1_NENDO")
                 While dbread.Read
+                    wxym = New DateTime
+                    If IsDBNull(dbread("tb1_TUKI")) = False Then
+                        wxym = CDate(dbread("tb1_TUKI"))
+                    End If
+                    Dim key As Date = dbread("tb1_NENDO")
                     Dim HCD As String = "777"
                     DCNT += 1
                     ReDim Preserve ary(DCNT)
