@@ -68,19 +68,19 @@ Partial Public Class FPDCLASSnH30
             RS = db.ExecuteSql2(sql, -1)
             If RS.HasRows Then
 
-                ' T and NEND are read once here, so every record from this call gets the same
-                ' keys1 year.
-                Dim T As Date = New Date()
-                If IsDBNull(RS.Item("tb1_TUKI")) = False Then
-                    '更新日付
-                    T = RS.Item("tb1_TUKI")
-                End If
-                Dim NEND As Date = RS.Item("tb1_NENDO") '年度を取込
-
                 ' Each row makes one 256-character record: a 61-character header, then 15 numeric
                 ' fields of 13 characters each. This holds only if the era year is 2 characters
                 ' and TCD is at most 99.
                 Do While RS.Read()
+                    ' T and NEND are read from each row, so every record from this call gets its
+                    ' own row's keys1 year.
+                    Dim T As Date = New Date()
+                    If IsDBNull(RS.Item("tb1_TUKI")) = False Then
+                        '更新日付
+                        T = RS.Item("tb1_TUKI")
+                    End If
+                    Dim NEND As Date = RS.Item("tb1_NENDO") '年度を取込
+
                     ' Each numeric field is a sign character ("0" or "-") plus 12 digits. For
                     ' example, 1234 becomes "0000000001234" and -1234 becomes "-000000001234". A
                     ' value above 12 digits makes the field longer and shifts every later field.
