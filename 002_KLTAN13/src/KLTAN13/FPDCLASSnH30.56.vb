@@ -65,13 +65,13 @@ Partial Public Class FPDCLASSnH30
 
             If Rs.HasRows Then
 
-                Dim wTUKI As Date = New Date()
-                If Not IsDBNull(Rs("tb1_TUKI")) Then wTUKI = Rs("tb1_TUKI")
-
-                Dim chkNengo As String = ""
-                Dim wDateStr As Date = Rs("tb1_NENDO") '年度
                 '******************************************************
                 Do While Rs.Read
+                    Dim wTUKI As Date = New Date()
+                    If Not IsDBNull(Rs("tb1_TUKI")) Then wTUKI = Rs("tb1_TUKI")
+
+                    Dim chkNengo As String = ""
+                    Dim wDateStr As Date = Rs("tb1_NENDO") '年度
                     ' The same fixed 777 goes into the record and into keys4, so the two always
                     ' agree.
                     Dim wKu As String = "777"
@@ -128,8 +128,8 @@ Partial Public Class FPDCLASSnH30
                     wOUT &= IIf(Rs("tb1_N0B373") >= 0, "0" & System.Math.Abs(Decimal.Parse(Rs("tb1_N0B373"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(Rs("tb1_N0B373"))).ToString("000000000000"))   '15.納付金等の額(119)                    '変わらない(13211)
                     wOUT &= IIf(Rs("tb1_N0B374") >= 0, "0" & System.Math.Abs(Decimal.Parse(Rs("tb1_N0B374"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(Rs("tb1_N0B374"))).ToString("000000000000"))   '15.納付金等の額(119)                    '変わらない(13211)
                     wOUT &= IIf(Rs("tb1_N0B375") >= 0, "0" & System.Math.Abs(Decimal.Parse(Rs("tb1_N0B375"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(Rs("tb1_N0B375"))).ToString("000000000000"))   '15.納付金等の額(119)                    '変わらない(13211)
-                    ' wTUKI and wDateStr are taken once, before the loop, so every record from
-                    ' this call gets the same keys1. When tb1_TUKI is null, wTUKI keeps the
+                    ' wTUKI and wDateStr are taken from each row, so every record from
+                    ' this call gets its own row's keys1. When tb1_TUKI is null, wTUKI keeps the
                     ' default Date, so the year of NENDO is used instead.
                     If wTUKI = #12:00:00 AM# Then
                         keys1(DCNT) = wDateStr.ToString("yyyy")
