@@ -67,15 +67,15 @@ Partial Public Class FPDCLASSnH30
             ' build each output line.
             rs = db.ExecuteSql2(sql.ToString, -1)
             If rs.HasRows() Then
-                '********** 処理月取得 **********
-                stb1TUKI = New Date
-
-                If IsDBNull(rs("tb1_TUKI")) = False Then
-                    stb1TUKI = rs("tb1_TUKI")
-                End If
-
-                stb1NENDO = rs("tb1_NENDO")
                 While rs.Read()
+                    '********** 処理月取得 **********
+                    stb1TUKI = New Date
+
+                    If IsDBNull(rs("tb1_TUKI")) = False Then
+                        stb1TUKI = rs("tb1_TUKI")
+                    End If
+
+                    stb1NENDO = rs("tb1_NENDO")
                     JobCd = "777"
                     '=== 26 ===
 
@@ -202,8 +202,8 @@ Partial Public Class FPDCLASSnH30
                                     "-" & System.Math.Abs(Decimal.Parse(rs("tb1_N0B390"))).ToString("000000000000")
                                     ))
 
-                    ' TUKI and NENDO are taken once, not per row, so every record from this call
-                    ' gets the same year key. An unset TUKI leaves the default Date, which equals
+                    ' TUKI and NENDO are taken per row, so every record from this call
+                    ' gets its own row's year key. An unset TUKI leaves the default Date, which equals
                     ' Nothing, so the NENDO year is used instead.
                     keys1(DCNT) = If(stb1TUKI = Nothing, stb1NENDO.ToString("yyyy"), stb1TUKI.ToString("yyyy"))
                     keys2(DCNT) = "124"
