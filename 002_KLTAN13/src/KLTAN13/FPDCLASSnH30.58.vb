@@ -100,11 +100,11 @@ Partial Public Class FPDCLASSnH30
         Try
             reader = db.ExecuteSql2(SqlString, -1)
             If reader.HasRows = True Then
-                Dim sk1 As Date = Date.MinValue
-                Dim nendo1 As Date
-                If IsDBNull(reader("tb1_TUKI")) = False Then sk1 = reader("tb1_TUKI")
-                nendo1 = reader("tb1_NENDO")
                 Do While reader.Read() = True
+                    Dim sk1 As Date = Date.MinValue
+                    Dim nendo1 As Date
+                    If IsDBNull(reader("tb1_TUKI")) = False Then sk1 = reader("tb1_TUKI")
+                    nendo1 = reader("tb1_NENDO")
                     ' Every record is written under insurer 777. This value feeds both the insurer
                     ' key below and the literal in the record.
                     Dim htasi As String = "777"
