@@ -64,15 +64,15 @@ Partial Public Class FPDCLASSnH30
             '-----件数取得
             rs = db.ExecuteSql2(sql, -1)
             If rs.HasRows Then
-                Dim dt As DateTime
-                dt = New DateTime
-                If Not IsDBNull(rs("tb1_TUKI")) Then
-                    dt = rs("tb1_TUKI")
-                End If
-                '生成データ日付（登録年月）
-                Dim wYMD As DateTime
-                wYMD = CDate(rs("tb1_NENDO"))
                 Do Until rs.Read() = False
+                    Dim dt As DateTime
+                    dt = New DateTime
+                    If Not IsDBNull(rs("tb1_TUKI")) Then
+                        dt = rs("tb1_TUKI")
+                    End If
+                    '生成データ日付（登録年月）
+                    Dim wYMD As DateTime
+                    wYMD = CDate(rs("tb1_NENDO"))
                     Dim sHead As String = "777"
                     '-----行列数設定
                     'キーのみ設定する。
