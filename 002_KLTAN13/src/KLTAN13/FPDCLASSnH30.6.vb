@@ -64,19 +64,19 @@ Partial Public Class FPDCLASSnH30
             w_read = db.ExecuteSql2(w_SQL, -1)
 
             If w_read.HasRows = True Then
-                '１．総括レコード
-                Dim t As Date = #1/1/1#
-                If Not IsDBNull(w_read("tb1_TUKI")) Then
-                    t = w_read("tb1_TUKI")
-                End If
-
-                ' DT is read once before the loop. Every row's 2001 cutoff below is judged by this
-                ' one value, not by that row's own NENDO.
-                Dim DT As Date = w_read("tb1_NENDO")
                 Do While w_read.Read = True
+                    '１．総括レコード
+                    Dim t As Date = #1/1/1#
+                    If Not IsDBNull(w_read("tb1_TUKI")) Then
+                        t = w_read("tb1_TUKI")
+                    End If
+
+                    ' DT is read from each row, so every row's 2001 cutoff below is judged by that
+                    ' row's own NENDO.
+                    Dim DT As Date = w_read("tb1_NENDO")
                     Dim ws_OLDHCD_分割前の保険者番号 As String
                     Dim ws_HCD_分割後の保険者番号 As String
-                    ws_OLDHCD_分割前の保険者番号 = Refer("保険者マスタ", "OLDHCD", "HCD=" & w_read("tb1_HCD"))
+                    ws_OLDHCD_分割前の保険者番号 = Refer("保険者マスタ", "OLDHCD", "TCD=" & w_read("tb1_TCD") & " and " & "HCD=" & w_read("tb1_HCD"))
                     ' An OLDHCD of "0" means the insurer was never split.
                     If ws_OLDHCD_分割前の保険者番号 = "0" Then
                         ws_OLDHCD_分割前の保険者番号 = ""
