@@ -75,14 +75,14 @@ Partial Public Class FPDCLASSnH30
         Try
             rs = db.ExecuteSql2(sql, -1)
             If rs.HasRows Then
-                Dim DTX1 As Date = New Date(0)
-                If IsDBNull(rs("tb1_TUKI")) = False Then
-                    DTX1 = rs("tb1_TUKI")
-                End If
-                Dim NENDO As Date = rs("tb1_NENDO")
-                Dim UID As String = ""
-
                 Do Until rs.Read = False
+                    Dim DTX1 As Date = New Date(0)
+                    If IsDBNull(rs("tb1_TUKI")) = False Then
+                        DTX1 = rs("tb1_TUKI")
+                    End If
+                    Dim NENDO As Date = rs("tb1_NENDO")
+                    Dim UID As String = ""
+
                     UID = "777"
                     ' DCNT is raised before it is used, so records start at index 1 and keep
                     ' counting on from earlier calls. Index 0 is never written here.
@@ -235,14 +235,14 @@ Partial Public Class FPDCLASSnH30
         Try
             rs = db.ExecuteSql2(sql, -1)
             If rs.HasRows Then
-                Dim DTX1 As Date = New Date(0)
-                If IsDBNull(rs("tb1_TUKI")) = False Then
-                    DTX1 = rs("tb1_TUKI")
-                End If
-                Dim NENDO As Date = rs("tb1_NENDO")
-                Dim UID As String = ""
-
                 Do Until rs.Read = False
+                    Dim DTX1 As Date = New Date(0)
+                    If IsDBNull(rs("tb1_TUKI")) = False Then
+                        DTX1 = rs("tb1_TUKI")
+                    End If
+                    Dim NENDO As Date = rs("tb1_NENDO")
+                    Dim UID As String = ""
+
                     UID = "777"
                     DCNT += 1
 
