@@ -81,11 +81,11 @@ Partial Public Class FPDCLASSnH30
             RR = db.ExecuteSql2(strSQL, -1)
 
             If RR.HasRows = True Then
-                gstyy = Nothing
-                If IsDBNull(RR("tb1_TUKI")) = False Then gstyy = RR("tb1_TUKI")
-                dt = RR("tb1_NENDO")
-
                 While RR.Read
+                    gstyy = Nothing
+                    If IsDBNull(RR("tb1_TUKI")) = False Then gstyy = RR("tb1_TUKI")
+                    dt = RR("tb1_NENDO")
+
                     Dim HCD As String = "777"
                     '調書ファイル項目  整備
 
@@ -173,8 +173,8 @@ Partial Public Class FPDCLASSnH30
                     strDAT = strDAT & IIf(RR("tb1_N0B465") >= 0, "0" & Math.Abs(Decimal.Parse(RR("tb1_N0B465"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(RR("tb1_N0B465"))).ToString("000000000000"))
 
 
-                    ' gstyy and dt are read once before the loop, so every record from this call
-                    ' gets the same year key. TUKI takes precedence when it is not null.
+                    ' gstyy and dt are read from each row, so every record from this call
+                    ' gets its own row's year key. TUKI takes precedence when it is not null.
                     If gstyy = Nothing Then
                         keys1(DCNT) = dt.ToString("yyyy")
                     Else
