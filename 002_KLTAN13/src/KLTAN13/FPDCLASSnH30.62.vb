@@ -41,14 +41,14 @@ Partial Public Class FPDCLASSnH30
             ' With no rows, nothing is appended, DCNT keeps its value and the method still returns
             ' True.
             If READER.HasRows = True Then
-                Dim 提出月 As Date = New Date
-                Dim nendo As Date
-                ' 提出月 stays New Date when TUKI is null, and that value is what the #12:00:00 AM#
-                ' test below detects.
-                If IsDBNull(READER("tb1_TUKI")) = False Then 提出月 = READER("tb1_TUKI")
-                nendo = READER("tb1_NENDO")
                 '
                 While READER.Read()
+                    Dim 提出月 As Date = New Date
+                    Dim nendo As Date
+                    ' 提出月 stays New Date when TUKI is null, and that value is what the #12:00:00 AM#
+                    ' test below detects.
+                    If IsDBNull(READER("tb1_TUKI")) = False Then 提出月 = READER("tb1_TUKI")
+                    nendo = READER("tb1_NENDO")
                     ' Layout: a 61-character header (2 data class, 4 zeros, 2 prefecture, "777",
                     ' "B ", 2 record type, "2", yyMMdd, "0000", "0", then 13, 13 and 8 spaces).
                     ' Then fifteen 13-character fields follow, 256 characters in all.
@@ -160,8 +160,8 @@ Partial Public Class FPDCLASSnH30
 
                     '定性情報
                     If 提出月 = #12:00:00 AM# Then
-                        ' 提出月 and nendo are read once before the loop, so every record of this
-                        ' call gets the same keys1.
+                        ' 提出月 and nendo are read from each row, so every record of this
+                        ' call gets its own row's keys1.
                         keys1(DCNT) = nendo.ToString("yyyy")
                     Else
                         keys1(DCNT) = 提出月.ToString("yyyy")
@@ -213,12 +213,12 @@ Partial Public Class FPDCLASSnH30
         Try
             READER = db.ExecuteSql2(Sqlst, -1)
             If READER.HasRows = True Then
-                Dim 提出月 As Date = New Date
-                Dim nendo As Date
-                If IsDBNull(READER("tb1_TUKI")) = False Then 提出月 = READER("tb1_TUKI")
-                nendo = READER("tb1_NENDO")
                 '
                 While READER.Read()
+                    Dim 提出月 As Date = New Date
+                    Dim nendo As Date
+                    If IsDBNull(READER("tb1_TUKI")) = False Then 提出月 = READER("tb1_TUKI")
+                    nendo = READER("tb1_NENDO")
                     Dim データー部 As String
                     Dim datex As String
                     Dim num As Integer
@@ -333,12 +333,12 @@ Partial Public Class FPDCLASSnH30
         Try
             READER = db.ExecuteSql2(Sqlst, -1)
             If READER.HasRows = True Then
-                Dim 提出月 As Date = New Date
-                Dim nendo As Date
-                If IsDBNull(READER("tb1_TUKI")) = False Then 提出月 = READER("tb1_TUKI")
-                nendo = READER("tb1_NENDO")
                 '
                 While READER.Read()
+                    Dim 提出月 As Date = New Date
+                    Dim nendo As Date
+                    If IsDBNull(READER("tb1_TUKI")) = False Then 提出月 = READER("tb1_TUKI")
+                    nendo = READER("tb1_NENDO")
                     Dim データー部 As String
                     Dim datex As String
                     Dim num As Integer
