@@ -78,14 +78,14 @@ Namespace KLTAN13
             Try
                 rsA = db.ExecuteSql2(sqlA, -1)
                 If (rsA.HasRows) Then
-                    Dim per As Date = New Date(0)
-                    If Not IsDBNull(rsA("tb1_TUKI")) Then
-                        per = rsA("tb1_TUKI")
-                    End If
-                    Dim strPER As Date = rsA("tb1_NENDO")
                     While rsA.Read
+                        Dim per As Date = New Date(0)
+                        If Not IsDBNull(rsA("tb1_TUKI")) Then
+                            per = rsA("tb1_TUKI")
+                        End If
+                        Dim strPER As Date = rsA("tb1_NENDO")
                         ' A stored OLDHCD of "0" means there is no old insurer number.
-                        Dim strHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rsA("tb1_HCD"))
+                        Dim strHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rsA("tb1_TCD") & " and " & "HCD=" & rsA("tb1_HCD"))
                         If strHCD = "0" Then
                             strHCD = ""
                         End If
