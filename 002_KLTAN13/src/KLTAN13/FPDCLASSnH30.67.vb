@@ -76,13 +76,13 @@ Partial Public Class FPDCLASSnH30
         Try
             Reader = db.ExecuteSql2(mySql, -1)
             If Reader.HasRows Then
-                Dim w_tougetsu As DateTime = New DateTime
-                If Not IsDBNull(Reader.Item("tb1_TUKI")) Then
-                    w_tougetsu = Reader.Item("tb1_TUKI")
-                End If
-                Dim w_nendo As DateTime = Reader.Item("tb1_NENDO")
                 Do While Reader.Read()
-                    w_oldhcd = Refer("保険者マスタ", "OLDHCD", "HCD=" & Reader.Item("tb1_HCD"))
+                    Dim w_tougetsu As DateTime = New DateTime
+                    If Not IsDBNull(Reader.Item("tb1_TUKI")) Then
+                        w_tougetsu = Reader.Item("tb1_TUKI")
+                    End If
+                    Dim w_nendo As DateTime = Reader.Item("tb1_NENDO")
+                    w_oldhcd = Refer("保険者マスタ", "OLDHCD", "TCD=" & Reader.Item("tb1_TCD") & " and " & "HCD=" & Reader.Item("tb1_HCD"))
                     ' An OLDHCD of "0" means no old number, so the current HCD is used.
                     If w_oldhcd = "0" Then w_oldhcd = ""
                     w_hcd = IIf(w_oldhcd <> "", w_oldhcd, Reader.Item("tb1_HCD"))
