@@ -86,17 +86,17 @@ Partial Public Class FPDCLASSnH30
 
             MyReader = db.ExecuteSql2(sqlstr, -1)
             If MyReader.HasRows Then
-                Dim tuki As Date = New Date
-
-                If IsDBNull(MyReader("tb1_TUKI")) = False Then
-                    tuki = CType(MyReader("tb1_TUKI"), Date)
-                End If
-                Dim nnd As Date = CType(MyReader("tb1_NENDO"), Date)
                 Do While MyReader.Read
-                    ' This lookup matches on HCD alone, while the DIV lookup below also matches
+                    Dim tuki As Date = New Date
+
+                    If IsDBNull(MyReader("tb1_TUKI")) = False Then
+                        tuki = CType(MyReader("tb1_TUKI"), Date)
+                    End If
+                    Dim nnd As Date = CType(MyReader("tb1_NENDO"), Date)
+                    ' Like the DIV lookup below, this lookup matches on HCD and also matches
                     ' TCD.
                     Dim pOLDHCD As String = Refer("保険者マスタ", "OLDHCD", _
-                                                  "HCD=" & MyReader("tb1_HCD"))
+                                                  "TCD=" & MyReader("tb1_TCD") & " and " & "HCD=" & MyReader("tb1_HCD"))
                     ' An OLDHCD of "0" counts as no old code, so the current HCD is kept.
                     If pOLDHCD = "0" Then
                         pOLDHCD = ""
