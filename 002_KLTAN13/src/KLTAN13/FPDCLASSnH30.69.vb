@@ -64,13 +64,13 @@ Partial Public Class FPDCLASSnH30
         Try
             R = db.ExecuteSql2(SQLSTR, -1)
             If R.HasRows Then
-                Dim W月 As DateTime = New DateTime()
-                If IsDBNull(R("tb1_TUKI")) = False Then
-                    W月 = R("tb1_TUKI")
-                End If
-                Dim 年度 As DateTime = R("tb1_NENDO")
                 Do While R.Read
-                    Dim W保険者 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & R("tb1_HCD"))
+                    Dim W月 As DateTime = New DateTime()
+                    If IsDBNull(R("tb1_TUKI")) = False Then
+                        W月 = R("tb1_TUKI")
+                    End If
+                    Dim 年度 As DateTime = R("tb1_NENDO")
+                    Dim W保険者 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & R("tb1_TCD") & " and " & "HCD=" & R("tb1_HCD"))
                     ' An OLDHCD of "0" means there is no old number, so the row's own HCD is used.
                     If W保険者 = "0" Then W保険者 = ""
                     Dim W保険者番号 As String = IIf(W保険者 <> "", W保険者, R("tb1_HCD"))
@@ -131,8 +131,8 @@ Partial Public Class FPDCLASSnH30
 
                     'あとは、テーブルからの単純な文字列です。
                     If W月 = Nothing Then
-                        ' W月 and 年度 are read once before the loop, so every record from one call
-                        ' gets the same year key.
+                        ' W月 and 年度 are read from each row, so every record from one call
+                        ' gets its own row's year key.
                         keys1(DCNT) = 年度.ToString("yyyy")
                     Else
                         keys1(DCNT) = W月.ToString("yyyy")
