@@ -65,15 +65,15 @@ Partial Public Class FPDCLASSnH30
             objcmd = db.ExecuteSql2(strSQL, -1)
 
             If objcmd.HasRows Then
-                Dim wkFRYYMM As Date = New Date
-                If Not IsDBNull(objcmd!tb1_TUKI) Then
-                    wkFRYYMM = objcmd!tb1_TUKI
-                End If
-                Dim frYY As Date = objcmd!tb1_NENDO
-
                 Do While objcmd.Read
+                    Dim wkFRYYMM As Date = New Date
+                    If Not IsDBNull(objcmd!tb1_TUKI) Then
+                        wkFRYYMM = objcmd!tb1_TUKI
+                    End If
+                    Dim frYY As Date = objcmd!tb1_NENDO
+
                     '保険者コード
-                    objhcd = Refer("保険者マスタ", "OLDHCD", "HCD=" & objcmd!tb1_HCD)
+                    objhcd = Refer("保険者マスタ", "OLDHCD", "TCD=" & objcmd!tb1_TCD & " and " & "HCD=" & objcmd!tb1_HCD)
                     ' An OLDHCD of "0" counts as no old code, so the current HCD is used.
                     ' Otherwise the old code goes into both the record and keys4.
                     If objhcd = "0" Then
