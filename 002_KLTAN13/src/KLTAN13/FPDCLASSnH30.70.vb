@@ -65,16 +65,16 @@ Partial Public Class FPDCLASSnH30
         Try
             DTR_NENC0 = db.ExecuteSql2(wSQL, -1)
             If DTR_NENC0.HasRows = True Then
-                Dim w打切年月 As Date = New DateTime(0)
-                If IsDBNull(DTR_NENC0("tb1_TUKI")) = False Then
-                    w打切年月 = DTR_NENC0("tb1_TUKI")
-                End If
-                Dim w処理年度 As Date = DTR_NENC0("tb1_NENDO")
                 While DTR_NENC0.Read
+                    Dim w打切年月 As Date = New DateTime(0)
+                    If IsDBNull(DTR_NENC0("tb1_TUKI")) = False Then
+                        w打切年月 = DTR_NENC0("tb1_TUKI")
+                    End If
+                    Dim w処理年度 As Date = DTR_NENC0("tb1_NENDO")
                     Dim kakuho As String = ""
                     ' An old insurer code of "0" or empty means none, and the current HCD is used
                     ' for the record and keys4.
-                    kakuho = Refer("保険者マスタ", "OLDHCD", "HCD=" & DTR_NENC0("tb1_HCD"))
+                    kakuho = Refer("保険者マスタ", "OLDHCD", "TCD=" & DTR_NENC0("tb1_TCD") & " and " & "HCD=" & DTR_NENC0("tb1_HCD"))
                     If kakuho = "0" Then
                         kakuho = ""
                     End If
