@@ -74,18 +74,18 @@ Partial Public Class FPDCLASSnH30
 
             If drI.HasRows Then
 
-                ' New DateTime(0) equals Nothing for a DateTime, so a null TUKI is caught by the
-                ' Nothing test below and keys1 falls back to NENDO.
-                Dim TUKI As DateTime = New DateTime(0)
-                If IsDBNull(drI("tb1_TUKI")) = False Then
-                    TUKI = CDate(drI("tb1_TUKI"))
-                End If
-
-                Dim Nendo As DateTime = CDate(drI("tb1_NENDO"))
-
                 Do Until drI.Read() = False
 
-                    wHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & drI("tb1_HCD")) 'H29
+                    ' New DateTime(0) equals Nothing for a DateTime, so a null TUKI is caught by the
+                    ' Nothing test below and keys1 falls back to NENDO.
+                    Dim TUKI As DateTime = New DateTime(0)
+                    If IsDBNull(drI("tb1_TUKI")) = False Then
+                        TUKI = CDate(drI("tb1_TUKI"))
+                    End If
+
+                    Dim Nendo As DateTime = CDate(drI("tb1_NENDO"))
+
+                    wHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & drI("tb1_TCD") & " and " & "HCD=" & drI("tb1_HCD")) 'H29
                     Dim wkHCD As String
                     ' A "0" from the master counts as no old insurer number, so the current HCD is
                     ' used.
