@@ -59,15 +59,15 @@ Partial Public Class FPDCLASSnH30
             dr = db.ExecuteSql2(sql, -1)
 
             If dr.HasRows = True Then
-                Dim dt As DateTime = New DateTime
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    dt = dr("tb1_TUKI")
-                End If
-                Dim dtnendo As DateTime
-                dtnendo = dr("tb1_NENDO")
                 Do While dr.Read
+                    Dim dt As DateTime = New DateTime
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        dt = dr("tb1_TUKI")
+                    End If
+                    Dim dtnendo As DateTime
+                    dtnendo = dr("tb1_NENDO")
                     '   2016/07/02 移管先保険者番号を設定
-                    Dim hcd_target As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim hcd_target As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' A lookup result of "0" means the insurer has not moved, so the original HCD
                     ' is kept.
                     If hcd_target = "0" Then hcd_target = ""
