@@ -79,7 +79,7 @@ Partial Public Class FPDCLASSnH30
                     ' A nonzero OLDHCD replaces HCD, and a stored "0" counts as no old number. The
                     ' same gHcd9 feeds record columns 9-11 and keys4, so the record and its sort
                     ' key always agree.
-                    Dim w保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr1.Item("tb1_HCD"))
+                    Dim w保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr1.Item("tb1_TCD") & " and " & "HCD=" & dr1.Item("tb1_HCD"))
                     If w保険者番号 = "0" Then w保険者番号 = ""
                     Dim gHcd9 As String = IIf(w保険者番号 <> "", w保険者番号, dr1.Item("tb1_HCD"))
 
