@@ -71,17 +71,17 @@ Partial Public Class FPDCLASSnH30
 
             If reader.HasRows Then
 
-                Dim BUF2 As DateTime = New DateTime(0)
-
-                If IsDBNull(reader("tb1_TUKI")) = False Then
-                    BUF2 = CDate(reader("tb1_TUKI"))
-                End If
-
-                Dim BUF As DateTime = CDate(reader("tb1_NENDO"))
-
                 While reader.Read
 
-                    Dim bufOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & reader("tb1_HCD"))
+                    Dim BUF2 As DateTime = New DateTime(0)
+
+                    If IsDBNull(reader("tb1_TUKI")) = False Then
+                        BUF2 = CDate(reader("tb1_TUKI"))
+                    End If
+
+                    Dim BUF As DateTime = CDate(reader("tb1_NENDO"))
+
+                    Dim bufOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & reader("tb1_TCD") & " and " & "HCD=" & reader("tb1_HCD"))
 
                     ' An OLDHCD of "0" counts as no old code, so the current HCD is written in its
                     ' place.
