@@ -64,16 +64,16 @@ Partial Public Class FPDCLASSnH30
 
             drTbl = db.ExecuteSql2(USQL, -1)
             If drTbl.HasRows Then
-                dtMin = New Date(0)
-                If IsDBNull(drTbl("tb1_TUKI")) = False Then
-                    dtMin = drTbl("tb1_TUKI")
-                End If
-                Dim dtNENDO As Date = drTbl("tb1_NENDO")
                 Do While drTbl.Read
+                    dtMin = New Date(0)
+                    If IsDBNull(drTbl("tb1_TUKI")) = False Then
+                        dtMin = drTbl("tb1_TUKI")
+                    End If
+                    Dim dtNENDO As Date = drTbl("tb1_NENDO")
 
                     ' An OLDHCD of "0" counts as no old number, so the current HCD is used for the
                     ' record and the keys.
-                    Dim LHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & drTbl("tb1_HCD"))
+                    Dim LHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & drTbl("tb1_TCD") & " and " & "HCD=" & drTbl("tb1_HCD"))
                     If LHCD = "0" Then
                         LHCD = ""
                     End If
