@@ -91,7 +91,7 @@ Partial Public Class FPDCLASSnH30
                     nendo = CDate(dr("tb1_NENDO"))
                     '二次受診率テーブルではＨＣＤが数値で設定されている
                     '入力画面で旧ＨＣＤが設定されている場合は保険者番号が設定されているはず
-                    aryHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    aryHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' An OLDHCD of "0" counts as no old code, so the numeric HCD is used instead.
                     If aryHCD = "0" Then
                         aryHCD = ""
