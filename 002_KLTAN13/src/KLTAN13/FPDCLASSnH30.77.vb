@@ -64,16 +64,16 @@ Partial Public Class FPDCLASSnH30
             'ＳＱＬ文の実行
             R = db.ExecuteSql2(sqlStr, -1)
             If R.HasRows = True Then
-                dt1_TUKI = Nothing
-                If IsDBNull(R("tb1_TUKI")) = False Then
-                    dt1_TUKI = R("tb1_TUKI")
-                End If
-
-                Dim dt1_NENDO As Date = R("tb1_NENDO")
                 Do Until R.Read = False
+                    dt1_TUKI = Nothing
+                    If IsDBNull(R("tb1_TUKI")) = False Then
+                        dt1_TUKI = R("tb1_TUKI")
+                    End If
+
+                    Dim dt1_NENDO As Date = R("tb1_NENDO")
                     ' A master OLDHCD value of "0" counts as no old number, so the current HCD is
                     ' written instead.
-                    work1 = Refer("保険者マスタ", "OLDHCD", "HCD=" & R("tb1_HCD"))
+                    work1 = Refer("保険者マスタ", "OLDHCD", "TCD=" & R("tb1_TCD") & " and " & "HCD=" & R("tb1_HCD"))
                     If work1 = "0" Then
                         work1 = ""
                     End If
@@ -202,8 +202,8 @@ Partial Public Class FPDCLASSnH30
                                                System.Math.Abs(Decimal.Parse(R("tb1_N0C210") + 0)).ToString("000000000000"))
 
 
-                    ' dt1_TUKI and dt1_NENDO are set once, before the loop, so every record from
-                    ' one call gets the same key year.
+                    ' dt1_TUKI and dt1_NENDO are set from each row, so every record from
+                    ' one call gets its own row's key year.
                     If dt1_TUKI = Nothing Then
                         keys1(DCNT) = dt1_NENDO.ToString("yyyy")
                     Else
