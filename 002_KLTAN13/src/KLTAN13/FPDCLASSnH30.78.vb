@@ -57,17 +57,17 @@ Partial Public Class FPDCLASSnH30
         Try
             tb1 = db.ExecuteSql2(ss, -1)
             If tb1.HasRows() Then
-                Dim hihoDate As New DateTime
-                If Not IsDBNull(tb1.Item("tb1_TUKI")) Then
-                    hihoDate = tb1.Item("tb1_TUKI")
-                End If
-
-                Dim nendoDate As DateTime = tb1.Item("tb1_NENDO")
-
                 While tb1.Read = True
 
+                    Dim hihoDate As New DateTime
+                    If Not IsDBNull(tb1.Item("tb1_TUKI")) Then
+                        hihoDate = tb1.Item("tb1_TUKI")
+                    End If
+
+                    Dim nendoDate As DateTime = tb1.Item("tb1_NENDO")
+
                     ' An OLDHCD of "0" is treated as no value.
-                    Dim HCD123 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & tb1.Item("tb1_HCD"))
+                    Dim HCD123 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & tb1.Item("tb1_TCD") & " and " & "HCD=" & tb1.Item("tb1_HCD"))
                     If HCD123 = "0" Then
                         HCD123 = ""
                     End If
