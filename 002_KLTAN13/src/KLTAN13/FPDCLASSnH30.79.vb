@@ -67,15 +67,15 @@ Partial Public Class FPDCLASSnH30
 
 			rs = db.ExecuteSql2(Sql, -1)
 			If rs.HasRows Then
-				Dim wTUKI As Date = New Date
-				If IsDBNull(rs.Item("tb1_TUKI")) = False Then
-					wTUKI = CDate(rs.Item("tb1_TUKI"))
-				End If
-				Dim nendo As Date = CDate(rs.Item("tb1_NENDO"))
 				While rs.Read
+					Dim wTUKI As Date = New Date
+					If IsDBNull(rs.Item("tb1_TUKI")) = False Then
+						wTUKI = CDate(rs.Item("tb1_TUKI"))
+					End If
+					Dim nendo As Date = CDate(rs.Item("tb1_NENDO"))
 					Dim hcd As String
 					hcd = Refer("保険者マスタ",
-											"OLDHCD", "HCD=" & rs!tb1_HCD)
+											"OLDHCD", "TCD=" & rs!tb1_TCD & " and " & "HCD=" & rs!tb1_HCD)
 					' A "0" from the lookup means there is no old number, so the current HCD is
 					' used as the insurer number.
 					If hcd = "0" Then
