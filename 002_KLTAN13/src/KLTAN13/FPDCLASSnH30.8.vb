@@ -101,7 +101,7 @@ Partial Public Class FPDCLASSnH30
 
                     ' An OLDHCD of "0" counts as no old number. When an old number exists, it
                     ' replaces HCD in the 主体 field and in keys4.
-                    Dim wstr As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & s("tb1_HCD"))
+                    Dim wstr As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & s("tb1_TCD") & " and " & "HCD=" & s("tb1_HCD"))
                     If wstr = "0" Then
                         wstr = ""
                     End If
