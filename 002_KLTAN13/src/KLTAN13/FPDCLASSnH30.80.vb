@@ -74,15 +74,15 @@ Partial Public Class FPDCLASSnH30
             rsmy = db.ExecuteSql2(sql, -1)
 
             If rsmy.HasRows = True Then
-                Dim dtTUKI As Date
-                If IsDBNull(rsmy("tb1_TUKI")) = False Then
-                    dtTUKI = rsmy("tb1_TUKI")
-                End If
-                Dim dtNendo As Date ' 年度
-                dtNendo = rsmy("tb1_NENDO")
                 Do Until rsmy.Read() = False
+                    Dim dtTUKI As Date
+                    If IsDBNull(rsmy("tb1_TUKI")) = False Then
+                        dtTUKI = rsmy("tb1_TUKI")
+                    End If
+                    Dim dtNendo As Date ' 年度
+                    dtNendo = rsmy("tb1_NENDO")
 
-                    Dim hcd = Refer("保険者マスタ", "OLDHCD", "HCD=" & rsmy("tb1_HCD"))
+                    Dim hcd = Refer("保険者マスタ", "OLDHCD", "TCD=" & rsmy("tb1_TCD") & " and " & "HCD=" & rsmy("tb1_HCD"))
                     ' A lookup result of "0" counts as no old insurer code, so the row's own HCD
                     ' is used instead.
                     If hcd = "0" Then
