@@ -53,18 +53,18 @@ Partial Public Class FPDCLASSnH30
         Try
             Reader = db.ExecuteSql2(sql1, -1)
             If Reader.HasRows Then
-                'CSV出力用
-                Dim WORK1200 As Date = New Date
-
-                If Not IsDBNull(Reader("tb1_TUKI")) Then
-                    WORK1200 = CDate(Reader("tb1_TUKI"))
-                End If
-
-                '元号取得
-                Dim y As Date = CDate(Reader("tb1_NENDO"))
                 Do Until Reader.Read = False
+                    'CSV出力用
+                    Dim WORK1200 As Date = New Date
 
-                    Dim W_SHICHOSON As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & Reader("tb1_HCD"))
+                    If Not IsDBNull(Reader("tb1_TUKI")) Then
+                        WORK1200 = CDate(Reader("tb1_TUKI"))
+                    End If
+
+                    '元号取得
+                    Dim y As Date = CDate(Reader("tb1_NENDO"))
+
+                    Dim W_SHICHOSON As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & Reader("tb1_TCD") & " and " & "HCD=" & Reader("tb1_HCD"))
                     ' An OLDHCD of "0" counts as no old number, and the record falls back to HCD.
                     If W_SHICHOSON = "0" Then
                         W_SHICHOSON = ""
