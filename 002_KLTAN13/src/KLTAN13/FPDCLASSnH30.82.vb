@@ -76,19 +76,19 @@ Partial Public Class FPDCLASSnH30
 
             If sqlRs.HasRows = True Then
 
-                Dim w異動日 As Date = New Date()
-                If Not IsDBNull(sqlRs("tb1_TUKI")) Then
-                    w異動日 = CDate(sqlRs("tb1_TUKI"))
-                End If
-                Dim dateDate1 As Date
-                dateDate1 = CDate(sqlRs("tb1_NENDO"))
-
                 Do Until sqlRs.Read = False
+                    Dim w異動日 As Date = New Date()
+                    If Not IsDBNull(sqlRs("tb1_TUKI")) Then
+                        w異動日 = CDate(sqlRs("tb1_TUKI"))
+                    End If
+                    Dim dateDate1 As Date
+                    dateDate1 = CDate(sqlRs("tb1_NENDO"))
+
                     Dim W旧保険者番号 As String
 
                     ' An OLDHCD of "0" means the insurer has no old code, so the current HCD is
                     ' used.
-                    W旧保険者番号 = Refer("保険者マスタ", "OLDHCD", "HCD=" & sqlRs("tb1_HCD"))
+                    W旧保険者番号 = Refer("保険者マスタ", "OLDHCD", "TCD=" & sqlRs("tb1_TCD") & " and " & "HCD=" & sqlRs("tb1_HCD"))
                     If W旧保険者番号 = "0" Then
                         W旧保険者番号 = ""
                     End If
