@@ -81,17 +81,17 @@ Partial Public Class FPDCLASSnH30
         Try
             dr = db.ExecuteSql2(SelSQL, -1)
             If dr.HasRows Then
-                ' New Date(0) equals #1/1/0001#, the value tested below to mean that TUKI was
-                ' absent.
-                Dim 年月日 As Date = New Date(0)
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    年月日 = dr("tb1_TUKI")
-                End If
-                Dim 年度 As Date = dr("tb1_NENDO")
                 Do Until dr.Read = False
+                    ' New Date(0) equals #1/1/0001#, the value tested below to mean that TUKI was
+                    ' absent.
+                    Dim 年月日 As Date = New Date(0)
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        年月日 = dr("tb1_TUKI")
+                    End If
+                    Dim 年度 As Date = dr("tb1_NENDO")
                     ' A nonzero OLDHCD replaces HCD as the insurer code in both the record and
                     ' keys4. "0" counts as no old code.
-                    Dim 保険者コード As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim 保険者コード As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If 保険者コード = "0" Then
                         保険者コード = ""
                     End If
