@@ -70,14 +70,14 @@ Partial Public Class FPDCLASSnH30
             Dim KOT3 As String
             ds = db.ExecuteSql2(w_str, -1)
             If (ds.HasRows) Then
-                pDTs = New DateTime(0)
-                If IsDBNull(ds.Item("tb1_TUKI")) = False Then
-                    pDTs = ds.Item("tb1_TUKI")       ' 審査年月
-                End If
-                pDTm = ds.Item("tb1_NENDO")       ' データ作成年月
                 ' 改頁制御キー：都道府県番号,保険者コード  input .key2,key3
                 Do Until ds.Read = False
-                    HOSNAME = Refer("保険者マスタ", "OLDHCD", "HCD=" & ds.Item("tb1_HCD"))
+                    pDTs = New DateTime(0)
+                    If IsDBNull(ds.Item("tb1_TUKI")) = False Then
+                        pDTs = ds.Item("tb1_TUKI")       ' 審査年月
+                    End If
+                    pDTm = ds.Item("tb1_NENDO")       ' データ作成年月
+                    HOSNAME = Refer("保険者マスタ", "OLDHCD", "TCD=" & ds.Item("tb1_TCD") & " and " & "HCD=" & ds.Item("tb1_HCD"))
                     If HOSNAME = "0" Then
                         HOSNAME = ""
                     End If
@@ -141,8 +141,8 @@ Partial Public Class FPDCLASSnH30
                     ' 保険者コード        　key4
                     If pDTs = #12:00:00 AM# Then
                         ' pDTs keeps DateTime(0) when TUKI is null, which equals midnight. The
-                        ' year then comes from NENDO instead. Both values are read once, so every
-                        ' record of a call gets the same year.
+                        ' year then comes from NENDO instead. Both values are read from each row, so
+                        ' every record gets its own row's year.
                         keys1(DCNT) = pDTm.ToString("yyyy")
                     Else
                         keys1(DCNT) = pDTs.ToString("yyyy")
