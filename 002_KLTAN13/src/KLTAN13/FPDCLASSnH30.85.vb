@@ -97,12 +97,12 @@ Partial Public Class FPDCLASSnH30
             ''keyを得る
             If wrkr.HasRows() Then
                 ''最初のレコードから計算開始
-                Dim gTUKI As DateTime = New DateTime
-                If IsDBNull(wrkr("tb1_TUKI")) = False Then gTUKI = wrkr("tb1_TUKI")
-                Dim g年度 As DateTime = wrkr("tb1_NENDO")
                 Do Until wrkr.Read() = False
+                    Dim gTUKI As DateTime = New DateTime
+                    If IsDBNull(wrkr("tb1_TUKI")) = False Then gTUKI = wrkr("tb1_TUKI")
+                    Dim g年度 As DateTime = wrkr("tb1_NENDO")
                     '上記から当該都道府県、保険者詳細を得る
-                    wHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & wrkr("tb1_HCD"))      '旧保険者番号をリターン
+                    wHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & wrkr("tb1_TCD") & " and " & "HCD=" & wrkr("tb1_HCD"))      '旧保険者番号をリターン
                     ' An old code of "0" counts as none, so the current code is used in the output
                     ' fields.
                     If wHCD = "0" Then wHCD = ""                                  '矯正
