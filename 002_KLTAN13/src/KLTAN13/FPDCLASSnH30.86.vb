@@ -63,16 +63,16 @@ Partial Public Class FPDCLASSnH30
             '
             dr = db.ExecuteSql2(strSQL1, -1)
             If dr.HasRows Then
-                Dim wTUKI As Date = DateTime.MinValue
-                If Not IsDBNull(dr("tb1_TUKI")) Then
-                    wTUKI = dr("tb1_TUKI")
-                End If
-                Dim S_NENDO As Date = dr("tb1_NENDO")
-
                 Do Until dr.Read = False
+                    Dim wTUKI As Date = DateTime.MinValue
+                    If Not IsDBNull(dr("tb1_TUKI")) Then
+                        wTUKI = dr("tb1_TUKI")
+                    End If
+                    Dim S_NENDO As Date = dr("tb1_NENDO")
+
                     ' An OLDHCD of "0" means there is no old number; when one exists, it replaces
                     ' HCD in the record and in keys4.
-                    Dim wOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim wOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If wOLDHCD = "0" Then
                         wOLDHCD = ""
                     End If
