@@ -116,7 +116,7 @@ Partial Public Class FPDCLASSnH30
                     Dim nenyear As DateTime = rs.Item("tb1_NENDO") '年度
                     ' A master OLDHCD of "0" counts as none. The record and keys4 then use the
                     ' current HCD.
-                    oldChk = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs!tb1_HCD)
+                    oldChk = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs!tb1_TCD & " and " & "HCD=" & rs!tb1_HCD)
                     If oldChk = "0" Then
                         oldChk = ""
                     End If
