@@ -76,13 +76,13 @@ Partial Public Class FPDCLASSnH30
         Try
             rs = db.ExecuteSql2(sql, -1)
             If rs.HasRows Then
-                Dim DTTUKI As Date = New Date()
-                If IsDBNull(rs("tb1_TUKI")) = False Then
-                    DTTUKI = CDate(rs("tb1_TUKI"))
-                End If
-                Dim DTNENDO As Date = CDate(rs("tb1_NENDO"))
                 While rs.Read
-                    Dim index As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+                    Dim DTTUKI As Date = New Date()
+                    If IsDBNull(rs("tb1_TUKI")) = False Then
+                        DTTUKI = CDate(rs("tb1_TUKI"))
+                    End If
+                    Dim DTNENDO As Date = CDate(rs("tb1_NENDO"))
+                    Dim index As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                     ' A stored OLDHCD of "0" counts as no old code, so the row's own HCD is used.
                     If index = "0" Then
                         index = ""
