@@ -79,18 +79,18 @@ Partial Public Class FPDCLASSnH30
             DBDR1 = Me.db.ExecuteSql2(spSQL, -1)
             With DBDR1
                 If .HasRows = True Then
-                    Dim 作成年月 As Date = New Date
-                    Dim NENDO As Date
-
-                    If IsDBNull(DBDR1("tb1_TUKI")) = False Then
-                        作成年月 = DBDR1("tb1_TUKI")
-                    End If
-
-                    NENDO = DBDR1("tb1_NENDO")
-
                     Do Until .Read = False
+                        Dim 作成年月 As Date = New Date
+                        Dim NENDO As Date
+
+                        If IsDBNull(DBDR1("tb1_TUKI")) = False Then
+                            作成年月 = DBDR1("tb1_TUKI")
+                        End If
+
+                        NENDO = DBDR1("tb1_NENDO")
+
                         ' This lookup runs one extra query for each row read.
-                        Dim 旧保険者ﾊﾞﾝｺﾞｳ As String = Me.Refer("保険者マスタ", "OLDHCD", "HCD=" & DBDR1("tb1_HCD"))
+                        Dim 旧保険者ﾊﾞﾝｺﾞｳ As String = Me.Refer("保険者マスタ", "OLDHCD", "TCD=" & DBDR1("tb1_TCD") & " and " & "HCD=" & DBDR1("tb1_HCD"))
                         If 旧保険者ﾊﾞﾝｺﾞｳ = "0" Then
                             旧保険者ﾊﾞﾝｺﾞｳ = ""
                         End If
@@ -156,8 +156,8 @@ Partial Public Class FPDCLASSnH30
                         sData &= IIf(DBDR1("tb2_N0C420") + 0 >= 0, "0" & Math.Abs(Decimal.Parse(DBDR1("tb2_N0C420") + 0)).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(DBDR1("tb2_N0C420") + 0)).ToString("000000000000")) '精神入院の決定点数                
                         'キーをセット
                         If 作成年月 = Nothing Then
-                            ' 作成年月 and NENDO are read once before the loop, so every record from
-                            ' one call gets the same year key.
+                            ' 作成年月 and NENDO are read from each row, so every record from
+                            ' one call gets its own row's year key.
                             Me.keys1(Me.DCNT) = NENDO.ToString("yyyy")
                         Else
                             Me.keys1(Me.DCNT) = 作成年月.ToString("yyyy")
