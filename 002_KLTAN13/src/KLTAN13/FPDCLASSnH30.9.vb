@@ -67,11 +67,11 @@ Partial Public Class FPDCLASSnH30
         Try
             rs = db.ExecuteSql2(sql, -1)
             If rs.HasRows Then
-                Dim td As Date = New Date
-                If IsDBNull(rs("tb1_TUKI")) = False Then td = rs("tb1_TUKI")
-                Dim taisyo_dt As Date = rs("tb1_NENDO")
                 Do While rs.Read
-                    Dim hdm As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs("tb1_HCD"))
+                    Dim td As Date = New Date
+                    If IsDBNull(rs("tb1_TUKI")) = False Then td = rs("tb1_TUKI")
+                    Dim taisyo_dt As Date = rs("tb1_NENDO")
+                    Dim hdm As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs("tb1_TCD") & " and " & "HCD=" & rs("tb1_HCD"))
                     If hdm = "0" Then hdm = ""
                     ' A nonzero OLDHCD replaces the row's own HCD in the record and in keys4.
                     Dim w As String = IIf(hdm <> "", hdm, rs("tb1_HCD"))
