@@ -100,20 +100,20 @@ Partial Public Class FPDCLASSnH30
         Try
             Dr = db.ExecuteSql2(sb, -1)
 
-            ' TUKI and ND are read once here, so every record from this call gets the same year
-            ' key.
+            ' TUKI and ND are read from each row, so every record from this call gets its own
+            ' row's year key.
             If Dr.HasRows Then
-                Dim TUKI As Date = Nothing
-                If (Not IsDBNull(Dr("tb1_TUKI"))) Then
-                    TUKI = Dr("tb1_TUKI")
-                End If
-                Dim ND As Date = Dr("tb1_NENDO")
-                Dim HCD As String
-
                 Do While Dr.Read
+                    Dim TUKI As Date = Nothing
+                    If (Not IsDBNull(Dr("tb1_TUKI"))) Then
+                        TUKI = Dr("tb1_TUKI")
+                    End If
+                    Dim ND As Date = Dr("tb1_NENDO")
+                    Dim HCD As String
+
                     ' An OLDHCD of "0" means no old code. The record and keys4 then use the
                     ' current HCD, while keys2 and the DIV lookup always use the current HCD.
-                    HCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & Dr("tb1_HCD"))
+                    HCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & Dr("tb1_TCD") & " and " & "HCD=" & Dr("tb1_HCD"))
                     If HCD = "0" Then
                         HCD = ""
                     End If
