@@ -90,16 +90,16 @@ Partial Public Class FPDCLASSnH30
             DR = db.ExecuteSql2(SQL, -1)
 
             If DR.HasRows Then
-                Dim Tsuki As DateTime = Nothing
-                If Not IsDBNull(DR("tb1_TUKI")) Then
-                    Tsuki = CType(DR("tb1_TUKI"), Date)
-                End If
-                Dim wNENDO As DateTime = CType(DR("tb1_NENDO"), Date)
                 While DR.Read
+                    Dim Tsuki As DateTime = Nothing
+                    If Not IsDBNull(DR("tb1_TUKI")) Then
+                        Tsuki = CType(DR("tb1_TUKI"), Date)
+                    End If
+                    Dim wNENDO As DateTime = CType(DR("tb1_NENDO"), Date)
                     ' When the insurer master has an OLDHCD for this insurer, that number goes
                     ' into the record and keys4 in place of HCD. A result of "0" counts as no old
                     ' number.
-                    Dim TBLCHK As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & DR("tb1_HCD"))
+                    Dim TBLCHK As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & DR("tb1_TCD") & " and " & "HCD=" & DR("tb1_HCD"))
                     If TBLCHK = "0" Then TBLCHK = ""
                     Dim wHCD As String = IIf(TBLCHK <> "", TBLCHK, DR("tb1_HCD"))
 
@@ -159,7 +159,7 @@ Partial Public Class FPDCLASSnH30
                     cwk &= IIf(DR("tb2_N0C450") + 0 >= 0, "0" & Math.Abs(Decimal.Parse(DR("tb2_N0C450") + 0)).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(DR("tb2_N0C450") + 0)).ToString("000000000000")) '支出合計額(N0C0450)
                     If Tsuki = CType(Nothing, Date) Then
                         ' The year comes from TUKI when it was set, otherwise from NENDO. Both are
-                        ' read once before the loop, so every row of this call gets the same year.
+                        ' read from each row, so every row of this call gets its own row's year.
                         keys1(DCNT) = wNENDO.ToString("yyyy")           '計算式期をセット_年(平成31年作成)
                     Else
                         keys1(DCNT) = Tsuki.ToString("yyyy")           '計算式期をセット_年(平成31年作成)
