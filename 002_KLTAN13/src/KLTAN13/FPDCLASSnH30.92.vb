@@ -90,17 +90,17 @@ Partial Public Class FPDCLASSnH30
             s = db.ExecuteSql2(SQL1, -1)
 
             If s.HasRows = True Then
-                Dim wTUKI As Date = Nothing
-                If Not IsDBNull(s("tb1_TUKI")) Then
-                    wTUKI = CDate(s("tb1_TUKI"))
-                End If
-                '2023ID34 報告書提出年度のバグ修正
-                Dim wDate As Date = CDate(s("tb1_NENDO"))
                 Do While s.Read
+                    Dim wTUKI As Date = Nothing
+                    If Not IsDBNull(s("tb1_TUKI")) Then
+                        wTUKI = CDate(s("tb1_TUKI"))
+                    End If
+                    '2023ID34 報告書提出年度のバグ修正
+                    Dim wDate As Date = CDate(s("tb1_NENDO"))
                     '
                     'V8.0.0
                     '
-                    DC_div = Refer("保険者マスタ", "OLDHCD", "HCD=" & s("tb1_HCD"))
+                    DC_div = Refer("保険者マスタ", "OLDHCD", "TCD=" & s("tb1_TCD") & " and " & "HCD=" & s("tb1_HCD"))
                     If (DC_div = "0") Then
                         DC_div = ""
                     End If
@@ -170,8 +170,8 @@ Partial Public Class FPDCLASSnH30
 
                     '年度
                     If wTUKI = Nothing Then
-                        ' wTUKI and wDate are read once before the loop, so every record from one
-                        ' call carries the same year key. TUKI is used when it is not null.
+                        ' wTUKI and wDate are read from each row, so every record from one
+                        ' call carries its own row's year key. TUKI is used when it is not null.
                         keys1(DCNT) = wDate.ToString("yyyy")
                     Else
                         keys1(DCNT) = wTUKI.ToString("yyyy")
