@@ -81,18 +81,18 @@ Partial Public Class FPDCLASSnH30
         Try
             dr = db.ExecuteSql2(buf, -1)
             If (dr.HasRows = True) Then
-                Dim dat1 As Date = Nothing
-                '最初データのみ
-                If Not (IsDBNull(dr("tb1_TUKI"))) Then
-                    dat1 = CDate(dr("tb1_TUKI"))
-                End If
-                '出力年度
-                Dim dat2 As Date = CDate(dr("tb1_NENDO"))
                 Do Until dr.Read = False
+                    Dim dat1 As Date = Nothing
+                    '行ごと
+                    If Not (IsDBNull(dr("tb1_TUKI"))) Then
+                        dat1 = CDate(dr("tb1_TUKI"))
+                    End If
+                    '出力年度
+                    Dim dat2 As Date = CDate(dr("tb1_NENDO"))
 
                     ' An OLDHCD of "0" counts as none, so the current HCD is used. Otherwise the
                     ' old code takes its place in the record and in keys4.
-                    Dim wHCD As String = Me.Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD")) '
+                    Dim wHCD As String = Me.Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD")) '
                     If (wHCD = "0") Then
                         wHCD = ""
                     End If
@@ -202,8 +202,8 @@ Partial Public Class FPDCLASSnH30
                     '年度データセット
                     If (dat1 = CDate(Nothing)) Then
                         ' keys1 is the year of the TUKI date when one was read, otherwise the year
-                        ' of NENDO. Both are set once before the loop, so every record of one call
-                        ' gets the same year.
+                        ' of NENDO. Both are set from each row, so every record of one call
+                        ' gets its own row's year.
                         keys1(DCNT) = dat2.ToString("yyyy")
                     Else
                         keys1(DCNT) = dat1.ToString("yyyy")
