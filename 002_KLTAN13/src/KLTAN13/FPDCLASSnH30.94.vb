@@ -136,16 +136,16 @@ Partial Public Class FPDCLASSnH30
 
             rs1 = db.ExecuteSql2(SQL, -1)
             If rs1.HasRows = True Then
-                If IsDBNull(rs1("tb1_TUKI")) Then
-                    w54年度 = Nothing
-                Else
-                    w54年度 = rs1("tb1_TUKI")
-                End If
-                w年度 = rs1("tb1_NENDO")
                 Do Until rs1.Read = False
+                    If IsDBNull(rs1("tb1_TUKI")) Then
+                        w54年度 = Nothing
+                    Else
+                        w54年度 = rs1("tb1_TUKI")
+                    End If
+                    w年度 = rs1("tb1_NENDO")
                     ' An OLDHCD of "0" means there is no old code. When an old code exists, it
                     ' replaces HCD in the record and in keys4.
-                    whcd = Refer("保険者マスタ", "OLDHCD", "HCD=" & rs1("tb1_HCD"))
+                    whcd = Refer("保険者マスタ", "OLDHCD", "TCD=" & rs1("tb1_TCD") & " and " & "HCD=" & rs1("tb1_HCD"))
                     If whcd = "0" Then
                         whcd = ""
                     End If
@@ -205,8 +205,8 @@ Partial Public Class FPDCLASSnH30
                     wrec = wrec & IIf(rs1("tb2_N0C495") + 0 >= 0, "0" & Math.Abs(Decimal.Parse(rs1("tb2_N0C495") + 0)).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rs1("tb2_N0C495") + 0)).ToString("000000000000"))
                     '保険者対象者調査は年度ベースで考える
                     If w54年度 = Nothing Then
-                        ' The year key comes from w54年度 or w年度, which are read once before the
-                        ' loop, so every record added by one call gets the same keys1.
+                        ' The year key comes from w54年度 or w年度, which are read from each
+                        ' row, so every record added by one call gets its own row's keys1.
                         keys1(DCNT) = w年度.ToString("yyyy") '年度セット
                     Else
                         keys1(DCNT) = w54年度.ToString("yyyy") '年度セット
