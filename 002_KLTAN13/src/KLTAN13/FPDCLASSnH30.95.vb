@@ -65,18 +65,18 @@ Partial Public Class FPDCLASSnH30
         Try
             ds = db.ExecuteSql2(strSQL.ToString, -1)
             If ds.HasRows Then
-                Dim d月 As DateTime = New DateTime(0)
-                If Not IsDBNull(ds("tb1_TUKI")) Then
-                    d月 = CType(ds("tb1_TUKI"), Date)
-                End If
-
-                Dim D年度 As DateTime = CType(ds("tb1_NENDO"), Date)
-
-                Dim ws旧保険者 As String
-                Dim ws保険者 As String
                 Do While ds.Read
+                    Dim d月 As DateTime = New DateTime(0)
+                    If Not IsDBNull(ds("tb1_TUKI")) Then
+                        d月 = CType(ds("tb1_TUKI"), Date)
+                    End If
 
-                    ws旧保険者 = Refer("保険者マスタ", "OLDHCD", "HCD=" & ds("tb1_HCD"))
+                    Dim D年度 As DateTime = CType(ds("tb1_NENDO"), Date)
+
+                    Dim ws旧保険者 As String
+                    Dim ws保険者 As String
+
+                    ws旧保険者 = Refer("保険者マスタ", "OLDHCD", "TCD=" & ds("tb1_TCD") & " and " & "HCD=" & ds("tb1_HCD"))
                     If ws旧保険者 = "0" Then ws旧保険者 = ""
                     ' When the insurer master holds an old insurer number other than "0", that
                     ' number replaces HCD. It is used in both the output line and keys4, so the
