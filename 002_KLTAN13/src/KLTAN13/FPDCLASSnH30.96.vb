@@ -99,15 +99,15 @@ Partial Public Class FPDCLASSnH30
 
             If myReader.HasRows Then
 
-                '前回作成年月Get
-                Dim s月1 As DateTime = New DateTime(0)
-                If IsDBNull(myReader("tb1_TUKI")) = False Then
-                    s月1 = myReader("tb1_TUKI")  '[データ作成]記録
-                End If
-                Dim s年度Date As Date = myReader("tb1_NENDO")
                 While myReader.Read
+                    '前回作成年月Get
+                    Dim s月1 As DateTime = New DateTime(0)
+                    If IsDBNull(myReader("tb1_TUKI")) = False Then
+                        s月1 = myReader("tb1_TUKI")  '[データ作成]記録
+                    End If
+                    Dim s年度Date As Date = myReader("tb1_NENDO")
                     '新保険者コード取得
-                    Dim s新保険者C As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & myReader("tb1_HCD"))
+                    Dim s新保険者C As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & myReader("tb1_TCD") & " and " & "HCD=" & myReader("tb1_HCD"))
                     If s新保険者C = "0" Then
                         s新保険者C = ""
                     End If
