@@ -71,11 +71,11 @@ Partial Public Class FPDCLASSnH30
         Try
             odbReader1 = db.ExecuteSql2(WHERE, -1) '必ず"Finally"で"odbReader1.Dispose()"すること
             If odbReader1.HasRows = True Then
-                Dim dtu As Date = New DateTime(0)
-                If IsDBNull(odbReader1("tb1_TUKI")) = False Then dtu = CType(odbReader1("tb1_TUKI"), Date)
-                Dim dtn As Date = CType(odbReader1("tb1_NENDO"), Date)
                 Do While odbReader1.Read
-                    Dim gHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & odbReader1("tb1_HCD"))
+                    Dim dtu As Date = New DateTime(0)
+                    If IsDBNull(odbReader1("tb1_TUKI")) = False Then dtu = CType(odbReader1("tb1_TUKI"), Date)
+                    Dim dtn As Date = CType(odbReader1("tb1_NENDO"), Date)
+                    Dim gHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & odbReader1("tb1_TCD") & " and " & "HCD=" & odbReader1("tb1_HCD"))
                     ' An OLDHCD of "0" means there is no old code, and the row's own HCD is used
                     ' instead.
                     If gHCD = "0" Then gHCD = ""
