@@ -77,14 +77,14 @@ Partial Public Class FPDCLASSnH30
             reader = db.ExecuteSql2(sql, -1)
 
             If reader.HasRows Then
-                Dim nendo_ As Date = New Date
-                If Not IsDBNull(reader.Item("tb1_TUKI")) Then
-                    nendo_ = CType(reader.Item("tb1_TUKI"), Date)
-                End If
-                Dim A_NENDO As Date = CType(reader.Item("tb1_NENDO"), Date)
                 While reader.Read
+                    Dim nendo_ As Date = New Date
+                    If Not IsDBNull(reader.Item("tb1_TUKI")) Then
+                        nendo_ = CType(reader.Item("tb1_TUKI"), Date)
+                    End If
+                    Dim A_NENDO As Date = CType(reader.Item("tb1_NENDO"), Date)
                     '旧保険者番号
-                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & reader.Item("tb1_HCD"))
+                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & reader.Item("tb1_TCD") & " and " & "HCD=" & reader.Item("tb1_HCD"))
                     ' An OLDHCD of "0" counts as no old number, so the current HCD is used.
                     If OLDHCD = "0" Then
                         OLDHCD = ""
