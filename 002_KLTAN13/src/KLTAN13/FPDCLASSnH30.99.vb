@@ -64,16 +64,16 @@ Partial Public Class FPDCLASSnH30
         Try
             dr = db.ExecuteSql2(sql, -1)
             If dr.HasRows = True Then
-                Dim m年度 As Date = New Date(0)
-                If IsDBNull(dr.Item("tb1_TUKI")) = False Then
-                    m年度 = dr.Item("tb1_TUKI")
-                End If
-
-                Dim z年度 As Date = dr.Item("tb1_NENDO")
-                Dim hcd As String = ""
                 Do Until dr.Read() <> True
+                    Dim m年度 As Date = New Date(0)
+                    If IsDBNull(dr.Item("tb1_TUKI")) = False Then
+                        m年度 = dr.Item("tb1_TUKI")
+                    End If
+
+                    Dim z年度 As Date = dr.Item("tb1_NENDO")
+                    Dim hcd As String = ""
                     Dim w和暦 As String
-                    hcd = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr.Item("tb1_HCD"))
+                    hcd = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr.Item("tb1_TCD") & " and " & "HCD=" & dr.Item("tb1_HCD"))
                     If hcd = "0" Then
                         hcd = ""
                     End If
