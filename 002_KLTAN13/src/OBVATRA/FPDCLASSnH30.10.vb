@@ -68,19 +68,19 @@ Partial Public Class FPDCLASSnH30
         DNB2OS04 = False
         Try
             r = db.ExecuteSql2(sqlstr, -1)
-            ' KSNGP and NENDO are read once here, and every record in this call uses them.
+            ' KSNGP and NENDO are read from each row, and each record in this call uses its own.
             If r.HasRows Then
-                ' If TUKI is null, KSNGP keeps the default date, and the test below falls back to
-                ' NENDO's year.
-                KSNGP = New Date
-                If IsDBNull(r("tb1_TUKI")) = False Then
-                    KSNGP = CDate(r("tb1_TUKI"))
-                End If
-                NENDO = CDate(r("tb1_NENDO"))
-
                 While r.Read ' レコードの取得
+                    ' If TUKI is null, KSNGP keeps the default date, and the test below falls back to
+                    ' NENDO's year.
+                    KSNGP = New Date
+                    If IsDBNull(r("tb1_TUKI")) = False Then
+                        KSNGP = CDate(r("tb1_TUKI"))
+                    End If
+                    NENDO = CDate(r("tb1_NENDO"))
+
                     Dim OLDHCD As String
-                    OLDHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & r("tb1_HCD"))
+                    OLDHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & r("tb1_TCD") & " and " & "HCD=" & r("tb1_HCD"))
                     ' An OLDHCD of "0" counts as no old number. Otherwise the old number replaces
                     ' HCD in both the record and keys4.
                     If OLDHCD = "0" Then
