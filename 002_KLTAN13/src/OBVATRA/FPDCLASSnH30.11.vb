@@ -82,17 +82,17 @@ Partial Public Class FPDCLASSnH30
             If dr.HasRows = True Then
 
 
-                If Not IsDBNull(dr.Item("tb1_TUKI")) Then
-                    申請年月 = dr.Item("tb1_TUKI")
-                End If
-
-
-                年度 = dr.Item("tb1_NENDO")
-
                 Do While dr.Read
 
+                    If Not IsDBNull(dr.Item("tb1_TUKI")) Then
+                        申請年月 = dr.Item("tb1_TUKI")
+                    End If
+
+
+                    年度 = dr.Item("tb1_NENDO")
+
                     Dim 連番 As String = ""
-                    連番 = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr.Item("tb1_HCD"))
+                    連番 = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr.Item("tb1_TCD") & " and " & "HCD=" & dr.Item("tb1_HCD"))
                     ' A "0" from 保険者マスタ counts as no OLDHCD, so the row's own HCD is used as the
                     ' insurer number.
                     If 連番 = "0" Then 連番 = ""
@@ -277,17 +277,17 @@ Partial Public Class FPDCLASSnH30
             If dr.HasRows = True Then
 
 
-                If Not IsDBNull(dr.Item("tb1_TUKI")) Then
-                    申請年月 = dr.Item("tb1_TUKI")
-                End If
-
-
-                年度 = dr.Item("tb1_NENDO")
-
                 Do While dr.Read
 
+                    If Not IsDBNull(dr.Item("tb1_TUKI")) Then
+                        申請年月 = dr.Item("tb1_TUKI")
+                    End If
+
+
+                    年度 = dr.Item("tb1_NENDO")
+
                     Dim 連番 As String = ""
-                    連番 = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr.Item("tb1_HCD"))
+                    連番 = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr.Item("tb1_TCD") & " and " & "HCD=" & dr.Item("tb1_HCD"))
                     If 連番 = "0" Then 連番 = ""
 
                     Dim w_連番 As String = IIf(連番 <> "", 連番, dr.Item("tb1_HCD"))
@@ -456,17 +456,17 @@ Partial Public Class FPDCLASSnH30
             If dr.HasRows = True Then
 
 
-                If Not IsDBNull(dr.Item("tb1_TUKI")) Then
-                    申請年月 = dr.Item("tb1_TUKI")
-                End If
-
-
-                年度 = dr.Item("tb1_NENDO")
-
                 Do While dr.Read
 
+                    If Not IsDBNull(dr.Item("tb1_TUKI")) Then
+                        申請年月 = dr.Item("tb1_TUKI")
+                    End If
+
+
+                    年度 = dr.Item("tb1_NENDO")
+
                     Dim 連番 As String = ""
-                    連番 = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr.Item("tb1_HCD"))
+                    連番 = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr.Item("tb1_TCD") & " and " & "HCD=" & dr.Item("tb1_HCD"))
                     If 連番 = "0" Then 連番 = ""
 
                     Dim w_連番 As String = IIf(連番 <> "", 連番, dr.Item("tb1_HCD"))
