@@ -78,16 +78,16 @@ Partial Public Class FPDCLASSnH30
             If RS.HasRows Then    'if.20
 
                 '##20160312追加
-                Dim tmpDate As DateTime = New DateTime(0) '20160312追加
-                If Not IsDBNull(RS.Item("tb1_TUKI")) Then
-                    tmpDate = RS.Item("tb1_TUKI")
-                End If
-                Dim minDate As DateTime = RS.Item("tb1_NENDO")
-                '##20160312追加
 
                 While RS.Read = True   'while.1
+                    '##20160312追加
+                    Dim tmpDate As DateTime = New DateTime(0) '20160312追加
+                    If Not IsDBNull(RS.Item("tb1_TUKI")) Then
+                        tmpDate = RS.Item("tb1_TUKI")
+                    End If
+                    Dim minDate As DateTime = RS.Item("tb1_NENDO")
                     '### 20200803 保険者内の集約 ########################
-                    Dim strhcd As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & RS.Item("tb1_HCD"))
+                    Dim strhcd As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & RS.Item("tb1_TCD") & " and " & "HCD=" & RS.Item("tb1_HCD"))
                     ' An OLDHCD of "0" means no merge, and the row keeps its own HCD.
                     If strhcd = "0" Then strhcd = ""
                     ' The merged code goes into the record and keys4, so rows for old and new
