@@ -56,19 +56,19 @@ Partial Public Class FPDCLASSnH30
         Try
             objDr = db.ExecuteSql2(SQLSTR, -1)
             If objDr.HasRows Then
-                ' keys1 for every row comes from these two values, which are read once before the
-                ' loop. When TUKI is null, DKYM stays at Date.MinValue and the year of NENDO is
-                ' used instead.
-                Dim DKYM As DateTime = New DateTime
-                If IsDBNull(objDr("tb1_TUKI")) = False Then
-                    DKYM = objDr("tb1_TUKI")
-                End If
-                Dim SNENDO As Date = objDr("tb1_NENDO")
                 While objDr.Read
+                    ' keys1 for every row comes from these two values, which are read from that
+                    ' row. When TUKI is null, DKYM stays at Date.MinValue and the year of NENDO is
+                    ' used instead.
+                    Dim DKYM As DateTime = New DateTime
+                    If IsDBNull(objDr("tb1_TUKI")) = False Then
+                        DKYM = objDr("tb1_TUKI")
+                    End If
+                    Dim SNENDO As Date = objDr("tb1_NENDO")
 
                     ' A missing old code or "0" means none. When an old code exists, it replaces
                     ' the current code in both the record and keys4.
-                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & objDr("tb1_HCD"))
+                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & objDr("tb1_TCD") & " and " & "HCD=" & objDr("tb1_HCD"))
                     If OLDHCD = "0" Then
                         OLDHCD = ""
                     End If
