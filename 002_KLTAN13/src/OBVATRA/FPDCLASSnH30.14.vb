@@ -97,19 +97,19 @@ Partial Public Class FPDCLASSnH30
 
             If dr.HasRows Then
 
-                ' New Date(0) is the same value as #12:00:00 AM# (1 Jan 0001). It marks "no TUKI"
-                ' for the key-year choice further down.
-                s_NENDO = New Date(0)
-                If Not IsDBNull(dr("tb1_TUKI")) Then
-                    s_NENDO = dr("tb1_TUKI")
-                End If
-                d_NENDO = dr("tb1_NENDO")
-
                 Do Until Not dr.Read
 
-                    ' The old code is looked up by HCD alone, without TCD. A result of "0" or ""
+                    ' New Date(0) is the same value as #12:00:00 AM# (1 Jan 0001). It marks "no TUKI"
+                    ' for the key-year choice further down.
+                    s_NENDO = New Date(0)
+                    If Not IsDBNull(dr("tb1_TUKI")) Then
+                        s_NENDO = dr("tb1_TUKI")
+                    End If
+                    d_NENDO = dr("tb1_NENDO")
+
+                    ' The old code is looked up by TCD and HCD. A result of "0" or ""
                     ' means no mapping, and the current HCD is kept.
-                    Dim w_hcd_05 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim w_hcd_05 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If w_hcd_05 = "0" Then
                         w_hcd_05 = ""
                     End If
@@ -220,8 +220,8 @@ Partial Public Class FPDCLASSnH30
 
                     'キー
                     If s_NENDO = #12:00:00 AM# Then
-                        ' With TUKI null, the key year comes from NENDO. Both are read once before
-                        ' the loop, so every record in this call gets the same keys1.
+                        ' With TUKI null, the key year comes from NENDO. Both are read from each
+                        ' row, so every record in this call gets its own row's keys1.
                         keys1(DCNT) = d_NENDO.ToString("yyyy")
                     Else
                         keys1(DCNT) = s_NENDO.ToString("yyyy")
@@ -334,16 +334,16 @@ Partial Public Class FPDCLASSnH30
             ' An empty result appends nothing and still returns True.
             If dr.HasRows Then
 
-                s_NENDO = New Date(0)
-                If Not IsDBNull(dr("tb1_TUKI")) Then
-                    s_NENDO = dr("tb1_TUKI")
-                End If
-                d_NENDO = dr("tb1_NENDO")
-
                 Do Until Not dr.Read
 
+                    s_NENDO = New Date(0)
+                    If Not IsDBNull(dr("tb1_TUKI")) Then
+                        s_NENDO = dr("tb1_TUKI")
+                    End If
+                    d_NENDO = dr("tb1_NENDO")
+
                     ' As in DNB4OS06, "0" or "" from OLDHCD keeps the current HCD.
-                    Dim w_hcd_07 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim w_hcd_07 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If w_hcd_07 = "0" Then
                         w_hcd_07 = ""
                     End If
@@ -543,16 +543,16 @@ Partial Public Class FPDCLASSnH30
 
             If dr.HasRows Then
 
-                s_NENDO = New Date(0)
-                If Not IsDBNull(dr("tb1_TUKI")) Then
-                    s_NENDO = dr("tb1_TUKI")
-                End If
-                d_NENDO = dr("tb1_NENDO")
-
                 Do Until Not dr.Read
 
+                    s_NENDO = New Date(0)
+                    If Not IsDBNull(dr("tb1_TUKI")) Then
+                        s_NENDO = dr("tb1_TUKI")
+                    End If
+                    d_NENDO = dr("tb1_NENDO")
+
                     ' As in DNB4OS06, "0" or "" from OLDHCD keeps the current HCD.
-                    Dim w_hcd_05 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim w_hcd_05 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If w_hcd_05 = "0" Then
                         w_hcd_05 = ""
                     End If
