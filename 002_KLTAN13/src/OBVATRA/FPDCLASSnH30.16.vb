@@ -98,18 +98,18 @@ Partial Public Class FPDCLASSnH30
             dr = db.ExecuteSql2(SQLstr, -1)
 
             If dr.HasRows Then
-                確定年度 = New System.DateTime(0)
-                If IsDBNull(dr("tb1_TUKI")) Then
-                Else
-                    確定年度 = dr("tb1_TUKI")
-                End If
-                iwNENDO = dr("tb1_NENDO")
                 While dr.Read
+                    確定年度 = New System.DateTime(0)
+                    If IsDBNull(dr("tb1_TUKI")) Then
+                    Else
+                        確定年度 = dr("tb1_TUKI")
+                    End If
+                    iwNENDO = dr("tb1_NENDO")
 
                     ' Where the master holds an old insurer code, that code is used both in the
                     ' record and in keys4. An OLDHCD of "0" or empty counts as none, and the code
                     ' read from NENB0 is kept.
-                    workHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    workHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If workHCD = "0" Then
                         workHCD = ""
                     End If
