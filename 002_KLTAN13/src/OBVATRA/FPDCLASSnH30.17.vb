@@ -69,16 +69,16 @@ Partial Public Class FPDCLASSnH30
             'Query実行
             DR = db.ExecuteSql2(strSQL, -1)
             If DR.HasRows Then
-                Dim wT As Date = New Date
-                If Not IsDBNull(DR.Item("tb1_TUKI")) Then
-                    wT = DR.Item("tb1_TUKI")
-                End If
-
-                Dim wNendo As Date = DR.Item("tb1_NENDO")
-
                 Do Until DR.Read = False
+                    Dim wT As Date = New Date
+                    If Not IsDBNull(DR.Item("tb1_TUKI")) Then
+                        wT = DR.Item("tb1_TUKI")
+                    End If
+
+                    Dim wNendo As Date = DR.Item("tb1_NENDO")
+
                     ' An old insurer number of "0" counts as none, so the current HCD is used.
-                    Dim 保険者マスタの旧保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & DR.Item("tb1_HCD"))
+                    Dim 保険者マスタの旧保険者番号 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & DR.Item("tb1_TCD") & " and " & "HCD=" & DR.Item("tb1_HCD"))
                     If 保険者マスタの旧保険者番号 = "0" Then
                         保険者マスタの旧保険者番号 = ""
                     End If
