@@ -61,20 +61,20 @@ Partial Public Class FPDCLASSnH30
         Try
             dr = db.ExecuteSql2(S0, -1)
             If dr.HasRows Then
-                Dim T1s As Date
-                Dim T0s As New Date
-
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    T0s = dr("tb1_TUKI")
-                End If
-
-                T1s = dr("tb1_NENDO")
-
                 Do Until Not dr.Read
+
+                    Dim T1s As Date
+                    Dim T0s As New Date
+
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        T0s = dr("tb1_TUKI")
+                    End If
+
+                    T1s = dr("tb1_NENDO")
 
                     Dim W0HCD As String
 
-                    W0HCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    W0HCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' An OLDHCD of "0" counts as no old code, so the current HCD is used.
                     If W0HCD = "0" Then W0HCD = ""
 
