@@ -114,15 +114,15 @@ Partial Public Class FPDCLASSnH30
             dr = db.ExecuteSql2(s, -1)
 
             If dr.HasRows Then
-                Dim saishuu2 As New DateTime(0)
-                If Not IsDBNull(dr("tb1_TUKI")) Then
-                    saishuu2 = dr("tb1_TUKI")
-                End If
-                Dim d年度2 As DateTime = dr("tb1_NENDO")
                 While dr.Read() = True
+                    Dim saishuu2 As New DateTime(0)
+                    If Not IsDBNull(dr("tb1_TUKI")) Then
+                        saishuu2 = dr("tb1_TUKI")
+                    End If
+                    Dim d年度2 As DateTime = dr("tb1_NENDO")
                     Dim h保険者コード2 As String
                     Dim h保険者マスタ2 As String = ""
-                    h保険者マスタ2 = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    h保険者マスタ2 = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If h保険者マスタ2 = "0" Then '保険者コードを3ケタにするために 必要
                         h保険者マスタ2 = ""
                     End If
