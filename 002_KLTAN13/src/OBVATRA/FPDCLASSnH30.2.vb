@@ -67,17 +67,17 @@ Namespace KLTAN13
                 Dim bw_TCD As Integer
                 Reader = db.ExecuteSql2(where, -1)
                 If Reader.HasRows = True Then
-                    W_TUKI = Nothing
-                    If Not (IsDBNull(Reader("tb1_TUKI"))) Then
-                        W_TUKI = Reader("tb1_TUKI")
-                    End If
-                    W_NENDO = Reader("tb1_NENDO")
-
                     While Reader.Read
+
+                        W_TUKI = Nothing
+                        If Not (IsDBNull(Reader("tb1_TUKI"))) Then
+                            W_TUKI = Reader("tb1_TUKI")
+                        End If
+                        W_NENDO = Reader("tb1_NENDO")
 
                         ' An OLDHCD of "0" counts as no old code. When an old code exists, it
                         ' replaces HCD in the record and in keys4.
-                        Dim W_OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & Reader("tb1_HCD"))
+                        Dim W_OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & Reader("tb1_TCD") & " and " & "HCD=" & Reader("tb1_HCD"))
                         If W_OLDHCD = "0" Then
                             W_OLDHCD = ""
                         End If
