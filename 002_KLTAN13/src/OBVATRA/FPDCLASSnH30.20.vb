@@ -79,15 +79,15 @@ Partial Public Class FPDCLASSnH30
             drINPUTCSV = db.ExecuteSql2(SqlStr, -1)
 
             If drINPUTCSV.HasRows() Then
-                Dim TUKI As Date = Nothing
-                If Not IsDBNull(drINPUTCSV("tb1_TUKI")) Then
-                    TUKI = drINPUTCSV("tb1_TUKI")
-                End If
-                Dim NENDO As Date = drINPUTCSV("tb1_NENDO")
                 Do While drINPUTCSV.Read()
+                    Dim TUKI As Date = Nothing
+                    If Not IsDBNull(drINPUTCSV("tb1_TUKI")) Then
+                        TUKI = drINPUTCSV("tb1_TUKI")
+                    End If
+                    Dim NENDO As Date = drINPUTCSV("tb1_NENDO")
 
                     ' An OLDHCD of "0" counts as no old code, so the current HCD is kept.
-                    Dim TBLHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & drINPUTCSV("tb1_HCD"))
+                    Dim TBLHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & drINPUTCSV("tb1_TCD") & " and " & "HCD=" & drINPUTCSV("tb1_HCD"))
                     If TBLHCD = "0" Then
                         TBLHCD = ""
                     End If
@@ -241,14 +241,14 @@ Partial Public Class FPDCLASSnH30
             drINPUTCSV = db.ExecuteSql2(SqlStr, -1)
 
             If drINPUTCSV.HasRows() Then
-                Dim TUKI As Date = Nothing
-                If Not IsDBNull(drINPUTCSV("tb1_TUKI")) Then
-                    TUKI = drINPUTCSV("tb1_TUKI")
-                End If
-                Dim NENDO As Date = drINPUTCSV("tb1_NENDO")
                 Do While drINPUTCSV.Read()
+                    Dim TUKI As Date = Nothing
+                    If Not IsDBNull(drINPUTCSV("tb1_TUKI")) Then
+                        TUKI = drINPUTCSV("tb1_TUKI")
+                    End If
+                    Dim NENDO As Date = drINPUTCSV("tb1_NENDO")
 
-                    Dim TBLHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & drINPUTCSV("tb1_HCD"))
+                    Dim TBLHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & drINPUTCSV("tb1_TCD") & " and " & "HCD=" & drINPUTCSV("tb1_HCD"))
                     If TBLHCD = "0" Then
                         TBLHCD = ""
                     End If
