@@ -53,15 +53,15 @@ Partial Public Class FPDCLASSnH30
         Try
             rd = db.ExecuteSql2(SqlTxt, -1)
             If rd.HasRows Then
-                Dim chouhyou As Date = New Date(0)
-                If Not IsDBNull(rd("tb1_TUKI")) Then
-                    chouhyou = rd("tb1_TUKI")
-                End If
-                Dim nendo As Date = rd("tb1_NENDO")
                 Do While rd.Read
+                    Dim chouhyou As Date = New Date(0)
+                    If Not IsDBNull(rd("tb1_TUKI")) Then
+                        chouhyou = rd("tb1_TUKI")
+                    End If
+                    Dim nendo As Date = rd("tb1_NENDO")
                     ' A nonzero OLDHCD from the master replaces the insurer code in the record and
                     ' in keys4. A result of "0" means there is no old code.
-                    Dim hcd As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rd("tb1_HCD"))
+                    Dim hcd As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rd("tb1_TCD") & " and " & "HCD=" & rd("tb1_HCD"))
                     If hcd = "0" Then hcd = ""
                     Dim nhcd As String = CStr(IIf(hcd <> "", hcd, rd("tb1_HCD")))
                     ' DCNT is raised before the arrays are resized, so slot 0 is never filled and
