@@ -54,12 +54,12 @@ Partial Public Class FPDCLASSnH30
         Try
             myReader = db.ExecuteSql2(strSELECT, -1)            'SELECT実行
             If myReader.HasRows Then
-                Dim w_TUKI As DateTime = New Date
-                If Not IsDBNull(myReader("tb1_TUKI")) Then
-                    w_TUKI = CDate(myReader("tb1_TUKI"))
-                End If
-                Dim w_NENDO As DateTime = CDate(myReader("tb1_NENDO"))
                 Do While myReader.Read
+                    Dim w_TUKI As DateTime = New Date
+                    If Not IsDBNull(myReader("tb1_TUKI")) Then
+                        w_TUKI = CDate(myReader("tb1_TUKI"))
+                    End If
+                    Dim w_NENDO As DateTime = CDate(myReader("tb1_NENDO"))
                     Dim wZyutyu As String = "777" '抽出
                     ' The counter is raised before resizing, so each new record sits at index DCNT
                     ' and every array grows by exactly one per row.
@@ -150,7 +150,7 @@ Partial Public Class FPDCLASSnH30
                     strWrite &= "0000000000000"                                             '個人負担額(千円)⑧診療報酬明細書の発行(10        含情格47-49)
                     ' A Date compared with Nothing is compared with its default value, so this
                     ' branch means no month was stored and the year comes from NENDO. Both dates
-                    ' are read once before the loop, so every row of one call gets the same year
+                    ' are read from each row, so every row of one call gets its own year
                     ' key.
                     If w_TUKI = Nothing Then
                         keys1(DCNT) = w_NENDO.ToString("yyyy")
@@ -217,12 +217,12 @@ Partial Public Class FPDCLASSnH30
         Try
             myReader = db.ExecuteSql2(strSELECT, -1)            'SELECT実行
             If myReader.HasRows Then
-                Dim w_TUKI As DateTime = New Date
-                If Not IsDBNull(myReader("tb1_TUKI")) Then
-                    w_TUKI = CDate(myReader("tb1_TUKI"))
-                End If
-                Dim w_NENDO As DateTime = CDate(myReader("tb1_NENDO"))
                 Do While myReader.Read
+                    Dim w_TUKI As DateTime = New Date
+                    If Not IsDBNull(myReader("tb1_TUKI")) Then
+                        w_TUKI = CDate(myReader("tb1_TUKI"))
+                    End If
+                    Dim w_NENDO As DateTime = CDate(myReader("tb1_NENDO"))
                     Dim wZyutyu As String = "777" '抽出
                     DCNT = DCNT + 1
                     ReDim Preserve ary(DCNT)
@@ -325,12 +325,12 @@ Partial Public Class FPDCLASSnH30
         Try
             myReader = db.ExecuteSql2(strSELECT, -1)            'SELECT実行
             If myReader.HasRows Then
-                Dim w_TUKI As DateTime = New Date
-                If Not IsDBNull(myReader("tb1_TUKI")) Then
-                    w_TUKI = CDate(myReader("tb1_TUKI"))
-                End If
-                Dim w_NENDO As DateTime = CDate(myReader("tb1_NENDO"))
                 Do While myReader.Read
+                    Dim w_TUKI As DateTime = New Date
+                    If Not IsDBNull(myReader("tb1_TUKI")) Then
+                        w_TUKI = CDate(myReader("tb1_TUKI"))
+                    End If
+                    Dim w_NENDO As DateTime = CDate(myReader("tb1_NENDO"))
                     Dim wZyutyu As String = "777" '抽出
                     DCNT = DCNT + 1
                     ReDim Preserve ary(DCNT)
@@ -432,12 +432,12 @@ Partial Public Class FPDCLASSnH30
         Try
             myReader = db.ExecuteSql2(strSELECT, -1)            'SELECT実行
             If myReader.HasRows Then
-                Dim w_TUKI As DateTime = New Date
-                If Not IsDBNull(myReader("tb1_TUKI")) Then
-                    w_TUKI = CDate(myReader("tb1_TUKI"))
-                End If
-                Dim w_NENDO As DateTime = CDate(myReader("tb1_NENDO"))
                 Do While myReader.Read
+                    Dim w_TUKI As DateTime = New Date
+                    If Not IsDBNull(myReader("tb1_TUKI")) Then
+                        w_TUKI = CDate(myReader("tb1_TUKI"))
+                    End If
+                    Dim w_NENDO As DateTime = CDate(myReader("tb1_NENDO"))
                     Dim wZyutyu As String = "777" '抽出
                     DCNT = DCNT + 1
                     ReDim Preserve ary(DCNT)
