@@ -34,10 +34,10 @@ Partial Public Class FPDCLASSnH30
             rtn = db.ExecuteSql2(strSQL, -1)
             If rtn.HasRows Then
                 'データ有り
-                Dim asd_tuki As New Date(0)
-                If (IsDBNull(rtn("tb1_TUKI")) = False) Then asd_tuki = rtn("tb1_TUKI")
-                Dim 年度 As Date = rtn("tb1_NENDO")
                 While rtn.Read ' データを１行ずつ読み込む
+                    Dim asd_tuki As New Date(0)
+                    If (IsDBNull(rtn("tb1_TUKI")) = False) Then asd_tuki = rtn("tb1_TUKI")
+                    Dim 年度 As Date = rtn("tb1_NENDO")
                     Dim 変換テーブルNo As String = "777"
                     DCNT = DCNT + 1
                     ReDim Preserve ary(DCNT)
@@ -141,10 +141,10 @@ Partial Public Class FPDCLASSnH30
             rtn = db.ExecuteSql2(strSQL, -1)
             If rtn.HasRows Then
                 'データ有り
-                Dim asd_tuki As New Date(0)
-                If (IsDBNull(rtn("tb1_TUKI")) = False) Then asd_tuki = rtn("tb1_TUKI")
-                Dim 年度 As Date = rtn("tb1_NENDO")
                 While rtn.Read ' データを１行ずつ読み込む
+                    Dim asd_tuki As New Date(0)
+                    If (IsDBNull(rtn("tb1_TUKI")) = False) Then asd_tuki = rtn("tb1_TUKI")
+                    Dim 年度 As Date = rtn("tb1_NENDO")
                     Dim 変換テーブルNo As String = "777"
                     DCNT = DCNT + 1
                     ReDim Preserve ary(DCNT)
@@ -239,10 +239,10 @@ Partial Public Class FPDCLASSnH30
             rtn = db.ExecuteSql2(strSQL, -1)
             If rtn.HasRows Then
                 'データ有り
-                Dim asd_tuki As New Date(0)
-                If (IsDBNull(rtn("tb1_TUKI")) = False) Then asd_tuki = rtn("tb1_TUKI")
-                Dim 年度 As Date = rtn("tb1_NENDO")
                 While rtn.Read ' データを１行ずつ読み込む
+                    Dim asd_tuki As New Date(0)
+                    If (IsDBNull(rtn("tb1_TUKI")) = False) Then asd_tuki = rtn("tb1_TUKI")
+                    Dim 年度 As Date = rtn("tb1_NENDO")
                     Dim 変換テーブルNo As String = "777"
                     DCNT = DCNT + 1
                     ReDim Preserve ary(DCNT)
