@@ -46,13 +46,13 @@ Partial Public Class FPDCLASSnH30
         Try
             reader = db.ExecuteSql2(sql, -1)
             If reader.HasRows Then
-                Dim t As Date = New Date
-                If IsDBNull(reader("tb1_TUKI")) = False Then
-                    t = CDate(reader("tb1_TUKI"))
-                End If
-                Dim d1 As Date = CDate(reader("tb1_NENDO"))
-
                 Do While reader.Read()
+                    Dim t As Date = New Date
+                    If IsDBNull(reader("tb1_TUKI")) = False Then
+                        t = CDate(reader("tb1_TUKI"))
+                    End If
+                    Dim d1 As Date = CDate(reader("tb1_NENDO"))
+
                     Dim 高額番号1 As String = "777"
                     DCNT += 1
                     ' DCNT is incremented before use and never reset here, so index 0 stays empty
