@@ -24,16 +24,15 @@ Partial Public Class FPDCLASSnH30
             For I = 0 To inBufCnt1
                 ' The trailing space in "C " is part of the match, so a bare "C" is skipped.
                 ' AndAlso stops at the first failed test, so DSPFLG runs only for rows that pass
-                ' both code checks. Column 29 is then compared with the range as text, inclusive
-                ' at both ends. Both must share one format and width: as text, "2023/4/1" sorts
-                ' after "2023/10/1".
+                ' both code checks. Column 29 and both bounds are then parsed and compared as
+                ' dates, inclusive at both ends.
                 If SRSRW = SRTWK(I, 4) AndAlso DRCD01 = SRTWK(I, 5) AndAlso DSPFLG(SRTWK, I) = True Then
 
                     '収穫販売年度　確定時点(-- if 来年度の確定データが入っている時)
-                    If (Not (SRTWK(I, 29) < g開始年度 Or SRTWK(I, 29) > g終了年度)) Then
-                        ' This implicit String-to-Date conversion follows the current culture, and
-                        ' text it cannot read throws and aborts the whole call. It runs only after
-                        ' the range test, so rows outside the range are never converted.
+                    If (Not (DateTime.Parse(SRTWK(I, 29)) < DateTime.Parse(g開始年度) Or DateTime.Parse(SRTWK(I, 29)) > DateTime.Parse(g終了年度))) Then
+                        ' This implicit String-to-Date conversion follows the current culture, as
+                        ' does the range test above, where text it cannot read already throws and
+                        ' aborts the whole call.
                         Dim DTWRK1 As Date = SRTWK(I, 29)
                         ' Column 0 keeps the source text as it is, not the parsed date.
                         NENCS(CH1, 0) = SRTWK(I, 29)
@@ -304,7 +303,7 @@ Partial Public Class FPDCLASSnH30
                 If SRSRW = SRTWK(I, 4) AndAlso DRCD01 = SRTWK(I, 5) AndAlso DSPFLG(SRTWK, I) = True Then
 
                     '収穫販売年度　確定時点(-- if 来年度の確定データが入っている時
-                    If (Not (SRTWK(I, 29) < g開始年度 Or SRTWK(I, 29) > g終了年度)) Then
+                    If (Not (DateTime.Parse(SRTWK(I, 29)) < DateTime.Parse(g開始年度) Or DateTime.Parse(SRTWK(I, 29)) > DateTime.Parse(g終了年度))) Then
                         ' A date text the current culture cannot read aborts the call, leaving
                         ' earlier rows in NENCS2.
                         Dim DTWRK1 As Date = SRTWK(I, 29)
@@ -469,7 +468,7 @@ Partial Public Class FPDCLASSnH30
                 If SRSRW = SRTWK(I, 4) AndAlso DRCD01 = SRTWK(I, 5) AndAlso DSPFLG(SRTWK, I) = True Then
 
                     '収穫販売年度　確定時点(-- if 来年度の確定データが入っている時
-                    If (Not (SRTWK(I, 29) < g開始年度 Or SRTWK(I, 29) > g終了年度)) Then
+                    If (Not (DateTime.Parse(SRTWK(I, 29)) < DateTime.Parse(g開始年度) Or DateTime.Parse(SRTWK(I, 29)) > DateTime.Parse(g終了年度))) Then
                         Dim DTWRK1 As Date = SRTWK(I, 29)
                         NENCS3(CH1, 0) = SRTWK(I, 29)
                         NENCS3(CH1, 1) = ""
@@ -626,7 +625,7 @@ Partial Public Class FPDCLASSnH30
                 If SRSRW = SRTWK(I, 4) AndAlso DRCD01 = SRTWK(I, 5) AndAlso DSPFLG(SRTWK, I) = True Then
 
                     '収穫販売年度　確定時点(-- if 来年度の確定データが入っている時
-                    If (Not (SRTWK(I, 29) < g開始年度 Or SRTWK(I, 29) > g終了年度)) Then
+                    If (Not (DateTime.Parse(SRTWK(I, 29)) < DateTime.Parse(g開始年度) Or DateTime.Parse(SRTWK(I, 29)) > DateTime.Parse(g終了年度))) Then
                         Dim DTWRK1 As Date = SRTWK(I, 29)
                         NENCS4(CH1, 0) = SRTWK(I, 29)
                         NENCS4(CH1, 1) = ""
