@@ -80,20 +80,20 @@ Partial Public Class FPDCLASSnH30
 
             '<-----経理日付検索
             If dr.HasRows = True Then
-                Dim CHK_TUKI As Date = New Date(0)
-                If IsDBNull(dr("tb1_TUKI")) = True Then
-                Else
-                    CHK_TUKI = dr("tb1_TUKI")
-                End If
-
-                '経理日付検索----->
-                Dim WKKENNEN As Date = dr("tb1_NENDO")
                 Do Until dr.Read = False
+                    Dim CHK_TUKI As Date = New Date(0)
+                    If IsDBNull(dr("tb1_TUKI")) = True Then
+                    Else
+                        CHK_TUKI = dr("tb1_TUKI")
+                    End If
+
+                    '経理日付検索----->
+                    Dim WKKENNEN As Date = dr("tb1_NENDO")
 
 
                     Dim WKJPNO As String
                     ' A result of "0" counts as no old code. In that case the current HCD is used.
-                    WKJPNO = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    WKJPNO = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If WKJPNO = "0" Then
                         WKJPNO = ""
                     End If
