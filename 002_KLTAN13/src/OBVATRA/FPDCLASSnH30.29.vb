@@ -63,20 +63,20 @@ Partial Public Class FPDCLASSnH30
 
             If objrs1.HasRows Then
 
-                Dim tuki As Date '' データ月
-                Dim nendo As Date '' データ年度
-
-                tuki = New DateTime
-                If IsDBNull(objrs1("tb1_TUKI")) = False Then
-                    tuki = objrs1("tb1_TUKI")
-                End If
-
-                nendo = objrs1("tb1_NENDO")
-
                 While objrs1.Read
 
+                    Dim tuki As Date '' データ月
+                    Dim nendo As Date '' データ年度
+
+                    tuki = New DateTime
+                    If IsDBNull(objrs1("tb1_TUKI")) = False Then
+                        tuki = objrs1("tb1_TUKI")
+                    End If
+
+                    nendo = objrs1("tb1_NENDO")
+
                     '名寄せ
-                    Dim hcd3 As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & objrs1("tb1_HCD"))
+                    Dim hcd3 As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & objrs1("tb1_TCD") & " and " & "HCD=" & objrs1("tb1_HCD"))
                     ' An OLDHCD of "0" counts as having no merged code. Otherwise the old code
                     ' replaces HCD in both the record and keys4.
                     If hcd3 = "0" Then
