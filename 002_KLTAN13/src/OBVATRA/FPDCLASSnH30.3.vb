@@ -69,18 +69,18 @@ Partial Public Class FPDCLASSnH30
             ' With no rows, the arrays and DCNT are left unchanged.
             If dreader.HasRows = True Then
 
-                Dim TUKI As Date = New DateTime
-                If IsDBNull(dreader("tb1_TUKI")) = False Then
-                    TUKI = CDate(dreader("tb1_TUKI"))
-                End If
-                Dim NENDO As Date = CDate(dreader("tb1_NENDO"))
-
                 'レコード分繰り返し
                 Do Until dreader.Read = False
 
+                    Dim TUKI As Date = New DateTime
+                    If IsDBNull(dreader("tb1_TUKI")) = False Then
+                        TUKI = CDate(dreader("tb1_TUKI"))
+                    End If
+                    Dim NENDO As Date = CDate(dreader("tb1_NENDO"))
+
                     ' When the master holds an old code, it replaces the current one in both the
                     ' record and keys4. A value of "0" counts as no old code.
-                    Dim wOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dreader("tb1_HCD"))
+                    Dim wOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dreader("tb1_TCD") & " and " & "HCD=" & dreader("tb1_HCD"))
                     If wOLDHCD = "0" Then
                         wOLDHCD = ""
                     End If
