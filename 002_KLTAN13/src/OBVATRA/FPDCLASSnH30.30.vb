@@ -69,13 +69,13 @@ Partial Public Class FPDCLASSnH30
         Try
             dr = db.ExecuteSql2(sqlstr, -1)
             If dr.HasRows Then
-                Dim WK_tb1_TUKI As Date = New Date(0)
-                If Not IsDBNull(dr("tb1_TUKI")) Then
-                    WK_tb1_TUKI = dr("tb1_TUKI")
-                End If
-                Dim WK_tb1_NENDO As Date = dr("tb1_NENDO")
                 While dr.Read
-                    Dim WK_HCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim WK_tb1_TUKI As Date = New Date(0)
+                    If Not IsDBNull(dr("tb1_TUKI")) Then
+                        WK_tb1_TUKI = dr("tb1_TUKI")
+                    End If
+                    Dim WK_tb1_NENDO As Date = dr("tb1_NENDO")
+                    Dim WK_HCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' An OLDHCD of "0" counts as no old number, and the current HCD is used for
                     ' the record and keys4.
                     If WK_HCD = "0" Then
