@@ -82,15 +82,15 @@ Partial Public Class FPDCLASSnH30
             dr1 = db.ExecuteSql2(SQL, -1)
 
             If dr1.HasRows Then
-                Dim k作成年月 As Date = New Date
-                If Not IsDBNull(dr1("tb1_TUKI")) Then
-                    k作成年月 = dr1("tb1_TUKI")
-                End If
-                Dim i実施年月 As Date = dr1("tb1_NENDO")
-
-
                 While dr1.Read
-                    Dim oHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr1("tb1_HCD"))
+                    Dim k作成年月 As Date = New Date
+                    If Not IsDBNull(dr1("tb1_TUKI")) Then
+                        k作成年月 = dr1("tb1_TUKI")
+                    End If
+                    Dim i実施年月 As Date = dr1("tb1_NENDO")
+
+
+                    Dim oHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr1("tb1_TCD") & " and " & "HCD=" & dr1("tb1_HCD"))
                     If oHCD = "0" Then
                         oHCD = ""
                     End If
