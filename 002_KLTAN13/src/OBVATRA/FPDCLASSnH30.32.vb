@@ -62,15 +62,15 @@ Partial Public Class FPDCLASSnH30
             Dim dTUKI As Date
             oreadef = db.ExecuteSql2(s, -1)
             If oreadef.HasRows = True Then
-                dTUKI = New Date
-                If IsDBNull(oreadef("tb1_TUKI")) = False Then
-                    dTUKI = oreadef("tb1_TUKI")
-                End If
-
-                Dim dNENDO As Date = oreadef("tb1_NENDO")
                 Do Until oreadef.Read = False
+                    dTUKI = New Date
+                    If IsDBNull(oreadef("tb1_TUKI")) = False Then
+                        dTUKI = oreadef("tb1_TUKI")
+                    End If
+
+                    Dim dNENDO As Date = oreadef("tb1_NENDO")
                     ' An OLDHCD of "0" is treated the same as no OLDHCD.
-                    Dim s規格一括コード As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & oreadef("tb1_HCD"))
+                    Dim s規格一括コード As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & oreadef("tb1_TCD") & " and " & "HCD=" & oreadef("tb1_HCD"))
                     If s規格一括コード = "0" Then
                         s規格一括コード = ""
                     End If
