@@ -75,16 +75,16 @@ Partial Public Class FPDCLASSnH30
             Reader = db.ExecuteSql2(SR, -1)
             If Reader.HasRows = False Then
             Else
-                Dim d As Date = New Date
-                If IsDBNull(Reader("tb1_TUKI")) Then
-                Else
-                    d = (Reader("tb1_TUKI"))
-                End If
-                Dim e As Date = (Reader("tb1_NENDO"))
                 Do While Reader.Read()
+                    Dim d As Date = New Date
+                    If IsDBNull(Reader("tb1_TUKI")) Then
+                    Else
+                        d = (Reader("tb1_TUKI"))
+                    End If
+                    Dim e As Date = (Reader("tb1_NENDO"))
                     ' If the insurer has an OLDHCD, it replaces HCD in the record and in keys4. An
                     ' OLDHCD of "0" means there is none.
-                    Dim nn As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & Reader("tb1_HCD"))
+                    Dim nn As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & Reader("tb1_TCD") & " and " & "HCD=" & Reader("tb1_HCD"))
                     If nn = "0" Then
                         nn = ""
                     End If
