@@ -84,7 +84,7 @@ Partial Public Class FPDCLASSnH30
                     ' An OLDHCD of "0" counts as none; otherwise the old number replaces tb1_HCD
                     ' in the record number and keys4. The division field and keys2 still use
                     ' tb1_HCD.
-                    oldHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & dtr.Item("tb1_HCD"))
+                    oldHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & dtr.Item("tb1_TCD") & " and " & "HCD=" & dtr.Item("tb1_HCD"))
                     If oldHCD = "0" Then oldHCD = ""
                     hcd = IIf(oldHCD <> "", oldHCD, dtr.Item("tb1_HCD"))
 
