@@ -64,16 +64,16 @@ Partial Public Class FPDCLASSnH30
 
             rd = db.ExecuteSql2(SW1, -1)
             If rd.HasRows = True Then
-                Dim CHY As DateTime = New Date()
-                If IsDBNull(rd!tb1_TUKI) = False Then
-                    CHY = rd!tb1_TUKI
-                End If
-                Dim dtNEN As New Date
-                dtNEN = rd!tb1_NENDO
                 Do Until rd.Read = False
+                    Dim CHY As DateTime = New Date()
+                    If IsDBNull(rd!tb1_TUKI) = False Then
+                        CHY = rd!tb1_TUKI
+                    End If
+                    Dim dtNEN As New Date
+                    dtNEN = rd!tb1_NENDO
                     ' An OLDHCD of "0" counts as none. When one is set, it replaces HCD in the
                     ' line text and in keys4. The DIV lookup and keys2 still use the current HCD.
-                    Dim sOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & rd!tb1_HCD)
+                    Dim sOLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & rd!tb1_TCD & " and " & "HCD=" & rd!tb1_HCD)
                     If sOLDHCD = "0" Then
                         sOLDHCD = ""
                     End If
