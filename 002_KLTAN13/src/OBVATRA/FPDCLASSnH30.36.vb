@@ -177,7 +177,7 @@ Partial Public Class FPDCLASSnH30
                     ' When the insurer master has a nonzero OLDHCD, that code replaces HCD in the
                     ' record body and in keys4. The DIV lookup further down still uses the current
                     ' HCD.
-                    Dim WK_OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & WK_DBDATA("tb1_HCD"))
+                    Dim WK_OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & WK_DBDATA("tb1_TCD") & " and " & "HCD=" & WK_DBDATA("tb1_HCD"))
                     If WK_OLDHCD = "0" Then WK_OLDHCD = ""
                     Dim WK_HCD As String = IIf(WK_OLDHCD <> "", WK_OLDHCD, WK_DBDATA("tb1_HCD"))
 
@@ -330,7 +330,7 @@ Partial Public Class FPDCLASSnH30
                     End If
                     Dim WK_NENDO As Date = WK_DBDATA("tb1_NENDO")
 
-                    Dim WK_OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & WK_DBDATA("tb1_HCD"))
+                    Dim WK_OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & WK_DBDATA("tb1_TCD") & " and " & "HCD=" & WK_DBDATA("tb1_HCD"))
                     If WK_OLDHCD = "0" Then WK_OLDHCD = ""
                     Dim WK_HCD As String = IIf(WK_OLDHCD <> "", WK_OLDHCD, WK_DBDATA("tb1_HCD"))
 
