@@ -66,16 +66,16 @@ Partial Public Class FPDCLASSnH30
 
             'データが存在する場合
             If reader.HasRows = True Then
-                If Not IsDBNull(reader("tb1_TUKI")) = True Then
-                    dtno = CDate(reader("tb1_TUKI"))
-                End If
-
-                Dim aメイン年度 As Date = reader("tb1_NENDO")
-
                 Do Until reader.Read = False
 
+                    If Not IsDBNull(reader("tb1_TUKI")) = True Then
+                        dtno = CDate(reader("tb1_TUKI"))
+                    End If
+
+                    Dim aメイン年度 As Date = reader("tb1_NENDO")
+
                     '変換IDが設定されている場合（旧保険者番号を設定する）
-                    hid = Refer("保険者マスタ", "OLDHCD", "HCD=" & reader("tb1_HCD"))
+                    hid = Refer("保険者マスタ", "OLDHCD", "TCD=" & reader("tb1_TCD") & " and " & "HCD=" & reader("tb1_HCD"))
                     ' An old number of "0" counts as none, so the current code is used.
                     If hid = "0" Then hid = ""
                     hk = IIf(hid <> "", hid, reader("tb1_HCD"))
