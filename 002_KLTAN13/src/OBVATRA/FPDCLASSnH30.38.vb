@@ -60,16 +60,16 @@ Partial Public Class FPDCLASSnH30
         Try
             exists = db.ExecuteSql2(sql, -1)
             If exists.HasRows Then
-                Dim ListDate(1) As Date
-                ListDate(0) = New DateTime(0)
-                If IsDBNull(exists("tb1_TUKI")) = False Then
-                    ListDate(0) = exists("tb1_TUKI")
-                End If
-                ListDate(1) = exists("tb1_NENDO")
-                Dim HH As String
-                Dim ListHml As String
                 While exists.Read = True
-                    HH = Refer("保険者マスタ", "OLDHCD", "HCD=" & exists("tb1_HCD"))
+                    Dim ListDate(1) As Date
+                    ListDate(0) = New DateTime(0)
+                    If IsDBNull(exists("tb1_TUKI")) = False Then
+                        ListDate(0) = exists("tb1_TUKI")
+                    End If
+                    ListDate(1) = exists("tb1_NENDO")
+                    Dim HH As String
+                    Dim ListHml As String
+                    HH = Refer("保険者マスタ", "OLDHCD", "TCD=" & exists("tb1_TCD") & " and " & "HCD=" & exists("tb1_HCD"))
                     ' An OLDHCD of "0" counts as absent, and the current HCD is used instead.
                     If HH = "0" Then
                         HH = ""
