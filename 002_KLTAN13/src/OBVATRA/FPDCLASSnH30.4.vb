@@ -72,17 +72,17 @@ Partial Public Class FPDCLASSnH30
             dttbl = db.ExecuteSql2(gsqlstr, -1)
 
             If dttbl.HasRows = True Then
-                g変更年月 = New Date
-                If IsDBNull(dttbl("tb1_TUKI")) = False Then
-                    g変更年月 = dttbl("tb1_TUKI")
-                End If
-
-                g年度 = dttbl("tb1_NENDO")
                 While dttbl.Read = True
+                    g変更年月 = New Date
+                    If IsDBNull(dttbl("tb1_TUKI")) = False Then
+                        g変更年月 = dttbl("tb1_TUKI")
+                    End If
+
+                    g年度 = dttbl("tb1_NENDO")
                     Dim tcdAndHcd As String
                     ' An OLDHCD of "0" counts as no old code, so the row's own HCD is output
                     ' instead.
-                    tcdAndHcd = Refer("保険者マスタ", "OLDHCD", "HCD=" & dttbl("tb1_HCD"))
+                    tcdAndHcd = Refer("保険者マスタ", "OLDHCD", "TCD=" & dttbl("tb1_TCD") & " and " & "HCD=" & dttbl("tb1_HCD"))
                     If tcdAndHcd = "0" Then tcdAndHcd = ""
 
                     Dim hcdOutput As String
