@@ -71,17 +71,17 @@ Partial Public Class FPDCLASSnH30
             dr = db.ExecuteSql2(sql, -1)
 
             If dr.HasRows Then
-                '月
-                Dim W_STUKI1 As New Date
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    W_STUKI1 = dr("tb1_TUKI")
-                End If
-                '年度
-                Dim W_SNDO As Date = dr("tb1_NENDO")
-
                 Do While dr.Read
+                    '月
+                    Dim W_STUKI1 As New Date
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        W_STUKI1 = dr("tb1_TUKI")
+                    End If
+                    '年度
+                    Dim W_SNDO As Date = dr("tb1_NENDO")
+
                     '-------------------------------------------------
-                    Dim OldHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim OldHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' An OLDHCD of "0" counts as no former code. Otherwise the former code
                     ' replaces HCD in field B and in keys4.
                     If (OldHCD = "0") Then
@@ -276,17 +276,17 @@ Partial Public Class FPDCLASSnH30
             dr = db.ExecuteSql2(sql, -1)
 
             If dr.HasRows Then
-                '月
-                Dim W_STUKI1 As New Date
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    W_STUKI1 = dr("tb1_TUKI")
-                End If
-                '年度
-                Dim W_SNDO As Date = dr("tb1_NENDO")
-
                 Do While dr.Read
+                    '月
+                    Dim W_STUKI1 As New Date
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        W_STUKI1 = dr("tb1_TUKI")
+                    End If
+                    '年度
+                    Dim W_SNDO As Date = dr("tb1_NENDO")
+
                     '-------------------------------------------------
-                    Dim OldHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim OldHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If (OldHCD = "0") Then
                         OldHCD = ""
                     End If
