@@ -92,7 +92,7 @@ Partial Public Class FPDCLASSnH30
                     ' CDate throws on a null NENDO. Unlike TUKI, a null NENDO is not tolerated.
                     W_NENDO = CDate(ado_rs("tb1_NENDO"))
                     '
-                    SV保険者番号 = Refer("保険者マスタ", "OLDHCD", "HCD=" & ado_rs("tb1_HCD"))
+                    SV保険者番号 = Refer("保険者マスタ", "OLDHCD", "TCD=" & ado_rs("tb1_TCD") & " and " & "HCD=" & ado_rs("tb1_HCD"))
                     '
                     If SV保険者番号 = "0" Then
                         ' An OLDHCD of "0" counts as no old number, so the current HCD is written
