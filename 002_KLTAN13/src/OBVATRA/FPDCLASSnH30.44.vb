@@ -69,13 +69,13 @@ Partial Public Class FPDCLASSnH30
             RS = db.ExecuteSql2(s, -1)
             If RS.HasRows Then
 
-                Dim changeDate As Date = Nothing
-                If Not IsDBNull(RS("tb1_TUKI")) Then changeDate = RS("tb1_TUKI")
-                Dim NENDOdate As Date = RS("tb1_NENDO")
-
                 Do While RS.Read()
 
-                    Dim NEWHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & RS("tb1_HCD"))
+                    Dim changeDate As Date = Nothing
+                    If Not IsDBNull(RS("tb1_TUKI")) Then changeDate = RS("tb1_TUKI")
+                    Dim NENDOdate As Date = RS("tb1_NENDO")
+
+                    Dim NEWHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & RS("tb1_TCD") & " and " & "HCD=" & RS("tb1_HCD"))
                     If NEWHCD = "0" Then NEWHCD = ""
                     Dim HCD As String = IIf(NEWHCD <> "", NEWHCD, RS("tb1_HCD"))
 
