@@ -68,18 +68,18 @@ Partial Public Class FPDCLASSnH30
             reader = db.ExecuteSql2(sql, -1)
             If reader.HasRows = True Then
 
-                Dim w過年度 As New Date
-                If Not IsDBNull(reader("tb1_TUKI")) Then
-                    w過年度 = CDate(reader("tb1_TUKI"))
-                End If
-
-                Dim 診療年度開始 As Date = CDate(reader("tb1_NENDO"))
                 While reader.Read
+                    Dim w過年度 As New Date
+                    If Not IsDBNull(reader("tb1_TUKI")) Then
+                        w過年度 = CDate(reader("tb1_TUKI"))
+                    End If
+
+                    Dim 診療年度開始 As Date = CDate(reader("tb1_NENDO"))
 
 
                     '保険者番号'
 
-                    w保険者番号 = Refer("保険者マスタ", "OLDHCD", "HCD=" & reader("tb1_HCD"))
+                    w保険者番号 = Refer("保険者マスタ", "OLDHCD", "TCD=" & reader("tb1_TCD") & " and " & "HCD=" & reader("tb1_HCD"))
 
                     ' An old number of "0" means there is none, so the current insurer code is
                     ' used.
