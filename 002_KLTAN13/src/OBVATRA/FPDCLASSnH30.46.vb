@@ -75,19 +75,19 @@ Partial Public Class FPDCLASSnH30
         Try
             dr = db.ExecuteSql2(sql, -1)
             If dr.HasRows Then
-                Dim d1 As Date = New Date(0)
-
-                If Not IsDBNull(dr("tb1_TUKI")) Then
-                    d1 = CDate(dr("tb1_TUKI"))
-                End If
-
-                ' dtNENDO and d1 are read once before the loop, so every row of this call gets the
-                ' same year cutoff and the same year sort key.
-                Dim dtNENDO As Date = dr("tb1_NENDO")
-
                 While dr.Read
+                    Dim d1 As Date = New Date(0)
+
+                    If Not IsDBNull(dr("tb1_TUKI")) Then
+                        d1 = CDate(dr("tb1_TUKI"))
+                    End If
+
+                    ' dtNENDO and d1 are read from each row, so every row of this call gets its
+                    ' own year cutoff and its own year sort key.
+                    Dim dtNENDO As Date = dr("tb1_NENDO")
+
                     '引き継ぎ元の保険者番号をHITを返す'古い保険者番号も見る
-                    wk = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    wk = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' A "0" from the master is treated the same as no old number.
                     If wk = "0" Then
                         wk = ""
