@@ -66,7 +66,7 @@ Partial Public Class FPDCLASSnH30
                     Dim tn As DateTime = dr("tb1_NENDO")
 
 
-                    Dim wyno As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim wyno As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     ' An OLDHCD of "0" counts as absent, so the current HCD is used. The same
                     ' wwyno feeds both the record and keys4, which keeps them in step.
                     If wyno = "0" Then wyno = ""
