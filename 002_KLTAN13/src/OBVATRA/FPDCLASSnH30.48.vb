@@ -49,13 +49,13 @@ Partial Public Class FPDCLASSnH30
 
             Reader = db.ExecuteSql2(sql, -1)
             If Reader.HasRows = True Then
-                Dim data, ido As Date
-                ido = New Date
-                If IsDBNull(Reader("tb1_TUKI")) = False Then ido = CDate(Reader("tb1_TUKI"))
-                data = CDate(Reader("tb1_NENDO"))
                 While Reader.Read
+                    Dim data, ido As Date
+                    ido = New Date
+                    If IsDBNull(Reader("tb1_TUKI")) = False Then ido = CDate(Reader("tb1_TUKI"))
+                    data = CDate(Reader("tb1_NENDO"))
                     'データ件数定義()
-                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & Reader("tb1_HCD"))
+                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & Reader("tb1_TCD") & " and " & "HCD=" & Reader("tb1_HCD"))
                     If wHCD = "0" Then wHCD = ""
                     Dim wHCD2 As String = IIf(wHCD <> "", wHCD, Reader("tb1_HCD"))
                     DCNT += 1
@@ -112,7 +112,7 @@ Partial Public Class FPDCLASSnH30
                     'キー
                     If ido = Nothing Then
                         ' The year key uses ido when TUKI was set, and otherwise data. Both are
-                        ' read once before the loop, so every record from one call gets the same
+                        ' read from each row, so every record from one call gets its own row's
                         ' year key.
                         keys1(DCNT) = data.ToString("yyyy")
                     Else
