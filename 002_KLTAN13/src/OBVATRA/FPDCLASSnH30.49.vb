@@ -86,17 +86,17 @@ Partial Public Class FPDCLASSnH30
 
             If dr.HasRows = True Then
 
-                Dim age As Date = New Date
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    age = dr("tb1_TUKI")
-                End If
-                Dim a8 As Date
-                a8 = dr("tb1_NENDO")
-
                 While dr.Read
+                    Dim age As Date = New Date
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        age = dr("tb1_TUKI")
+                    End If
+                    Dim a8 As Date
+                    a8 = dr("tb1_NENDO")
+
                     ' A nonzero OLDHCD in the insurer master replaces the current code in the
                     ' record and the sort keys. "0" is treated as no old code.
-                    Dim hs As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    Dim hs As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If hs = "0" Then
                         hs = ""
                     End If
