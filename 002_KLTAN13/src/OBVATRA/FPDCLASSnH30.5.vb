@@ -94,17 +94,17 @@ Partial Public Class FPDCLASSnH30
 
             ODR = db.ExecuteSql2(SQL, -1)
             If ODR.HasRows = True Then
-                Dim tukinen As Date = Nothing
-                If IsDBNull(ODR("tb1_TUKI")) Then
-                Else
-                    tukinen = ODR("tb1_TUKI")
-                End If
-                Dim NENDO As Date = ODR("tb1_NENDO")
                 While ODR.Read
+                    Dim tukinen As Date = Nothing
+                    If IsDBNull(ODR("tb1_TUKI")) Then
+                    Else
+                        tukinen = ODR("tb1_TUKI")
+                    End If
+                    Dim NENDO As Date = ODR("tb1_NENDO")
 
                     ' An OLDHCD of "0" means there is no former insurer number. When one exists,
                     ' it replaces HCD in both the record and the sort key.
-                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & ODR("tb1_HCD"))
+                    Dim wHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & ODR("tb1_TCD") & " and " & "HCD=" & ODR("tb1_HCD"))
                     If wHCD = "0" Then
                         wHCD = ""
                     End If
