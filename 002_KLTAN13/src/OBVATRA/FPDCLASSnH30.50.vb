@@ -53,17 +53,17 @@ Partial Public Class FPDCLASSnH30
         Try
             rd = db.ExecuteSql2(SC, -1)
             If rd.HasRows = True Then
-                ' p and nendo are read once, outside the loop. Every record from this call
-                ' therefore gets the same keys1 year.
-                Dim p As New DateTime(0)
-                If IsDBNull(rd("tb1_TUKI")) = False Then
-                    p = rd("tb1_TUKI")
-                End If
-
-                Dim nendo As Date = rd("tb1_NENDO")
                 While rd.Read = True
+                    ' p and nendo are read from each row, so every record from this call
+                    ' gets the keys1 year of its own row.
+                    Dim p As New DateTime(0)
+                    If IsDBNull(rd("tb1_TUKI")) = False Then
+                        p = rd("tb1_TUKI")
+                    End If
+
+                    Dim nendo As Date = rd("tb1_NENDO")
                     Dim w_HCD As String
-                    w_HCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & rd("tb1_HCD"))
+                    w_HCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & rd("tb1_TCD") & " and " & "HCD=" & rd("tb1_HCD"))
                     ' An OLDHCD of "0" means there is no old number. When OLDHCD is set, it
                     ' replaces HCD in both the record and keys4.
                     If w_HCD = "0" Then w_HCD = ""
@@ -215,15 +215,15 @@ RTN:
         Try
             rd = db.ExecuteSql2(SC, -1)
             If rd.HasRows = True Then
-                Dim p As New DateTime(0)
-                If IsDBNull(rd("tb1_TUKI")) = False Then
-                    p = rd("tb1_TUKI")
-                End If
-
-                Dim nendo As Date = rd("tb1_NENDO")
                 While rd.Read = True
+                    Dim p As New DateTime(0)
+                    If IsDBNull(rd("tb1_TUKI")) = False Then
+                        p = rd("tb1_TUKI")
+                    End If
+
+                    Dim nendo As Date = rd("tb1_NENDO")
                     Dim w_HCD As String
-                    w_HCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & rd("tb1_HCD"))
+                    w_HCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & rd("tb1_TCD") & " and " & "HCD=" & rd("tb1_HCD"))
                     If w_HCD = "0" Then w_HCD = ""
                     Dim W_HOKEN As String = IIf(w_HCD <> "", w_HCD, rd("tb1_HCD"))
                     DCNT += 1
