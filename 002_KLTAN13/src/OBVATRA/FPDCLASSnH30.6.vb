@@ -67,17 +67,17 @@ Partial Public Class FPDCLASSnH30
         Try
             dm = db.ExecuteSql2(strSql, -1)
             If dm.HasRows Then
-                Dim mDte As Date = New Date(0)
-                If IsDBNull(dm("tb1_TUKI")) = False Then
-                    mDte = CDate(dm("tb1_TUKI"))
-                End If
-                ' This date is read once, before the loop. The 2008 and 2018 cut-offs below are
-                ' therefore decided once per call and apply to every row alike.
-                Dim gDTE As Date = CDate(dm("tb1_NENDO"))
                 Do While dm.Read
+                    Dim mDte As Date = New Date(0)
+                    If IsDBNull(dm("tb1_TUKI")) = False Then
+                        mDte = CDate(dm("tb1_TUKI"))
+                    End If
+                    ' This date is read from each row. The 2008 and 2018 cut-offs below are
+                    ' therefore decided per row, by that row's own date.
+                    Dim gDTE As Date = CDate(dm("tb1_NENDO"))
                     Dim m保険者コード As String
                     '   旧保険者コードにあげる。
-                    m保険者コード = Refer("保険者マスタ", "OLDHCD", "HCD=" & dm("tb1_HCD"))
+                    m保険者コード = Refer("保険者マスタ", "OLDHCD", "TCD=" & dm("tb1_TCD") & " and " & "HCD=" & dm("tb1_HCD"))
                     ' An old code of "0" counts as no old code, so the current HCD is used
                     ' instead.
                     If m保険者コード = "0" Then
