@@ -81,19 +81,19 @@ Partial Public Class FPDCLASSnH30
         Try
             sc = db.ExecuteSql2(SqlTxt, -1)
             If sc.HasRows Then
-                Dim MinDate As Date = New Date
-
-                If Not IsDBNull(sc("tb1_TUKI")) Then
-                    MinDate = CDate(sc("tb1_TUKI"))
-                End If
-
-                Dim youDate As Date = CDate(sc("tb1_NENDO"))
-
                 While sc.Read()
+
+                    Dim MinDate As Date = New Date
+
+                    If Not IsDBNull(sc("tb1_TUKI")) Then
+                        MinDate = CDate(sc("tb1_TUKI"))
+                    End If
+
+                    Dim youDate As Date = CDate(sc("tb1_NENDO"))
 
                     ' An OLDHCD of "0" counts as none. Otherwise the old code replaces HCD in the
                     ' line and in keys4.
-                    Dim oldHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & sc("tb1_HCD"))
+                    Dim oldHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & sc("tb1_TCD") & " and " & "HCD=" & sc("tb1_HCD"))
                     If oldHCD = "0" Then oldHCD = ""
                     Dim uHCD As String = IIf(oldHCD <> "", oldHCD, sc("tb1_HCD"))
 
@@ -140,8 +140,8 @@ Partial Public Class FPDCLASSnH30
                     ﾜｰｸｽﾄﾘﾝｸﾞ2 = ﾜｰｸｽﾄﾘﾝｸﾞ2 & IIf(sc("tb1_N0P014") >= 0, "0" & Math.Abs(Decimal.Parse(sc("tb1_N0P014"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(sc("tb1_N0P014"))).ToString("000000000000")) 'N0P014
                     ﾜｰｸｽﾄﾘﾝｸﾞ2 = ﾜｰｸｽﾄﾘﾝｸﾞ2 & IIf(sc("tb1_N0P015") >= 0, "0" & Math.Abs(Decimal.Parse(sc("tb1_N0P015"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(sc("tb1_N0P015"))).ToString("000000000000")) 'N0P015
 
-                    ' MinDate and youDate are taken once before the loop, so every line from this
-                    ' call gets the same keys1. MinDate stays at the Date default when TUKI is
+                    ' MinDate and youDate are taken from each row, so every line from this
+                    ' call gets its own row's keys1. MinDate stays at the Date default when TUKI is
                     ' null, and then the year comes from NENDO.
                     If MinDate = New Date() Then
                         keys1(DCNT) = youDate.ToString("yyyy")
