@@ -78,16 +78,16 @@ Partial Public Class FPDCLASSnH30
 
             If dr.HasRows = True Then
                 ' 最初の月度の処理
-                iDataTuki = New Date(0)
-                If IsDBNull(dr("tb1_TUKI")) = False Then
-                    iDataTuki = dr("tb1_TUKI")
-                End If
-                iDataNendo = dr("tb1_NENDO")
                 While dr.Read '抽出データの読込
+                    iDataTuki = New Date(0)
+                    If IsDBNull(dr("tb1_TUKI")) = False Then
+                        iDataTuki = dr("tb1_TUKI")
+                    End If
+                    iDataNendo = dr("tb1_NENDO")
 
                     ' A stored OLDHCD replaces the current code in the record and in keys4. A
                     ' result of "0" means none, so HCD is kept.
-                    tHCD = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr("tb1_HCD"))
+                    tHCD = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr("tb1_TCD") & " and " & "HCD=" & dr("tb1_HCD"))
                     If tHCD = "0" Then
                         tHCD = ""
                     End If
@@ -151,8 +151,8 @@ Partial Public Class FPDCLASSnH30
                     WRECNO = WRECNO & IIf(dr("tb1_N0P030") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0P030"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0P030"))).ToString("000000000000"))
 
                     ' New Date(0) equals Date.MinValue, so NENDO is used when TUKI was null. Both
-                    ' values are set outside the loop, so every record from one call gets the same
-                    ' keys1.
+                    ' values are set from each row, so every record from one call gets its own
+                    ' row's keys1.
                     If iDataTuki = Date.MinValue Then
                         keys1(DCNT) = iDataNendo.ToString("yyyy")
                     Else
