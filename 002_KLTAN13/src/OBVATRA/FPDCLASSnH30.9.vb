@@ -67,21 +67,21 @@ Partial Public Class FPDCLASSnH30
 
 
             If reader.HasRows = True Then
-                '月
-                Dim myGetsuDt As DateTime = New DateTime(0)
-                ' New DateTime(0) equals DateTime.MinValue, which marks a null TUKI, so the year
-                ' key falls back to NENDO.
-                If Not IsDBNull(reader.Item("tb1_TUKI")) Then
-                    myGetsuDt = reader.Item("tb1_TUKI")
-                End If
-
-                Dim nendo As Date = reader.Item("tb1_NENDO")
-
                 Do While reader.Read()
+
+                    '月
+                    Dim myGetsuDt As DateTime = New DateTime(0)
+                    ' New DateTime(0) equals DateTime.MinValue, which marks a null TUKI, so the year
+                    ' key falls back to NENDO.
+                    If Not IsDBNull(reader.Item("tb1_TUKI")) Then
+                        myGetsuDt = reader.Item("tb1_TUKI")
+                    End If
+
+                    Dim nendo As Date = reader.Item("tb1_NENDO")
 
                     ' A stored old insurer number replaces HCD in both the record and keys4. A
                     ' value of "0" means there is none.
-                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & reader.Item("tb1_HCD"))
+                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & reader.Item("tb1_TCD") & " and " & "HCD=" & reader.Item("tb1_HCD"))
                     If OLDHCD = "0" Then OLDHCD = ""
 
                     Dim myHokenshaBangou As String = IIf(OLDHCD <> "", OLDHCD, reader.Item("tb1_HCD"))
