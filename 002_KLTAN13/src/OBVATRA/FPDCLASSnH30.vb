@@ -78,7 +78,7 @@ Partial Public Class FPDCLASSnH30
 
                     '-------------------------------------------------------------
                     '承継保険者の振替
-                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "HCD=" & dr!tb1_HCD)
+                    Dim OLDHCD As String = Refer("保険者マスタ", "OLDHCD", "TCD=" & dr!tb1_TCD & " and " & "HCD=" & dr!tb1_HCD)
                     ' An OLDHCD of "0" counts as no predecessor, so the row's own HCD is used.
                     If OLDHCD = "0" Then
                         OLDHCD = ""
