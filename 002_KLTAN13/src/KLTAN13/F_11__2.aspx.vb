@@ -104,8 +104,6 @@ Public Class F_11帳票2
             Response.End()
 
 
-            con1.Disconnect()
-
             ds.Dispose()
 
             ds1 = Nothing
@@ -114,6 +112,8 @@ Public Class F_11帳票2
         Catch exp As Exception
             JMsgBox("Page_Load", exp.Message)
 
+        Finally
+            con1.Disconnect()
         End Try
 
     End Sub
