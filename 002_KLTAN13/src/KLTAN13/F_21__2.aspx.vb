@@ -95,12 +95,13 @@ Public Class F_21帳票2
             ' Response.End ends the request by raising ThreadAbortException. The empty Catch below
             ' takes that exception so that a normal PDF send is not reported through JMsgBox.
             Response.End()
-            C_DbIf.Disconnect()
             C_DSet.Dispose()
             C_DSour = Nothing
         Catch ex As System.Threading.ThreadAbortException
         Catch ex As Exception
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            C_DbIf.Disconnect()
         End Try
     End Sub
     Private Function Sql_Select_Set() As String
