@@ -82,13 +82,14 @@ Public Class F_22帳票2
             Response.End()
             ''-------PDF出力的なこと終り------------------
 
-            MainLM.Disconnect()
             ds.Dispose()
             reportSource = Nothing
         Catch ex As System.Threading.ThreadAbortException
         Catch ex As Exception
             ' Any other failure is shown as a browser alert naming this method.
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            MainLM.Disconnect()
         End Try
     End Sub
 
