@@ -103,7 +103,6 @@ Public Class N4帳票01
             ' finished download is not reported as an error.
             Response.End()
 
-            ODBC.Disconnect()
             dsDATA.Dispose()
             rdsDATA = Nothing
 
@@ -111,6 +110,8 @@ Public Class N4帳票01
         Catch ex As Exception
             ' Any other failure is shown in the browser as an alert naming this method.
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            ODBC.Disconnect()
         End Try
 
     End Sub
