@@ -128,7 +128,6 @@ Public Class KB_1印刷
             ' below takes that exception so it is not reported as an error alongside the PDF.
             Response.End()
 
-            db_handle.Disconnect()
             ds_ReportDataSource.Dispose()
 
 
@@ -139,6 +138,8 @@ Public Class KB_1印刷
             ' Any other failure, such as a connection, SQL or render error, is written to the page
             ' as an alert and no PDF is sent.
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            db_handle.Disconnect()
         End Try
     End Sub
 
