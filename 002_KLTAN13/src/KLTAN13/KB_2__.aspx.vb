@@ -100,8 +100,6 @@ Partial Public Class KB_2印刷
             ' reached.
             Response.End()
 
-            '切断
-            cn.Disconnect()
             ds.Dispose()
 
             MyDataSource = Nothing
@@ -111,6 +109,9 @@ Partial Public Class KB_2印刷
             ' Any other error, including a failed connect or a missing report file, is shown as a
             ' browser alert instead of the PDF.
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            '切断
+            cn.Disconnect()
         End Try
 
     End Sub
