@@ -97,7 +97,6 @@ Partial Public Class N1帳票01
             ' treats that exception as normal completion.
             Response.End()
             '成功
-            dbc.Disconnect()                'ＤＢのクローズ
 
             dtds.Dispose()
             ds = Nothing
@@ -109,6 +108,8 @@ Partial Public Class N1帳票01
             ' Any other failure is shown to the user as a browser alert instead of the PDF.
             JMsgBox("Page_Load", ex.Message)
 
+        Finally
+            dbc.Disconnect()                'ＤＢのクローズ
         End Try
 
     End Sub
