@@ -103,7 +103,6 @@ Public Class N2帳票01
             ' Response.End ends the request by raising ThreadAbortException. The empty catch below
             ' absorbs it, so a successful download is not reported as an error through JMsgBox.
             Response.End()
-            Call odbc.Disconnect()
 
             ds.Dispose()
             rd = Nothing
@@ -111,6 +110,8 @@ Public Class N2帳票01
         Catch resp As Threading.ThreadAbortException
         Catch ex As Exception
             Call JMsgBox("Page_Load", ex.Message)
+        Finally
+            Call odbc.Disconnect()
         End Try
     End Sub
     '*****************************************************************************************
