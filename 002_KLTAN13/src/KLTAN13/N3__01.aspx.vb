@@ -95,13 +95,14 @@ Public Class N3帳票01
             Response.End()
 
             '終了
-            odbcDB.Disconnect()
             ds.Dispose()
             rds = Nothing
 
         Catch exTAE As System.Threading.ThreadAbortException
         Catch Err As Exception
             JMsgBox("Page_Load", Err.Message)
+        Finally
+            odbcDB.Disconnect()
         End Try
     End Sub
 
