@@ -99,7 +99,6 @@ Public Class V2帳票02
             ' reported as an error.
             Response.End()
 
-            objDb.Disconnect()
             ds.Dispose()
             rds = Nothing
 
@@ -107,6 +106,8 @@ Public Class V2帳票02
         Catch ex As Exception
             ' Any other failure reaches the browser as an alert instead of a server error page.
             Me.JMsgBox("Page_Load", ex.Message)
+        Finally
+            objDb.Disconnect()
         End Try
     End Sub
 
