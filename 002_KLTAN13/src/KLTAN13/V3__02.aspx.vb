@@ -95,13 +95,13 @@ Public Class V3帳票02
             ' below swallows it so JMsgBox never reports it as an error.
             Response.End()
 
-            OdbcAccess.Disconnect()
-
             ds.Dispose()
             rds = Nothing
         Catch ex As System.Threading.ThreadAbortException
         Catch ex As Exception
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            OdbcAccess.Disconnect()
         End Try
 
     End Sub
