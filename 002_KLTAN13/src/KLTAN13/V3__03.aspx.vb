@@ -107,7 +107,6 @@ Public Class V3帳票03
             ' script is written after the PDF bytes.
             Response.End()
 
-            cl_OdbcDbIf.Disconnect()
             objDataset.Dispose()
             ds1 = Nothing
 
@@ -115,6 +114,8 @@ Public Class V3帳票03
         Catch ex As Exception
             ' Other failures are reported to the user as a browser alert instead of a PDF.
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            cl_OdbcDbIf.Disconnect()
         End Try
 
     End Sub
