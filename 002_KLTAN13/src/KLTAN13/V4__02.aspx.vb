@@ -96,8 +96,6 @@ Public Class V4帳票02
             ' must stay ahead of the general one, or the abort would reach JMsgBox.
             Response.End()
 
-            Oracle.Disconnect()
-
             Ds.Dispose()
             rds = Nothing
 
@@ -108,6 +106,8 @@ Public Class V4帳票02
             ' For any other failure, an alert script is written into the response instead of a
             ' PDF.
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            Oracle.Disconnect()
         End Try
 
 
