@@ -92,12 +92,13 @@ Public Class 別M印刷年2
             Response.BinaryWrite(bytes)
             Response.End()
 
-            objOutDbIf.Disconnect()
             ds1.Dispose()
             ds = Nothing
         Catch ex1 As System.Threading.ThreadAbortException
         Catch ex As Exception
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            objOutDbIf.Disconnect()
         End Try
 
     End Sub
