@@ -90,7 +90,6 @@ Public Class 集N印刷11
             ' Response.End stops the page by raising ThreadAbortException.
             Response.End()
 
-            dbW.Disconnect()
             Ds.Dispose()
             ReportDataSource1 = Nothing
 
@@ -98,6 +97,8 @@ Public Class 集N印刷11
         Catch ex As Exception
             ' The error text is sent to the browser as an alert, not rethrown.
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            dbW.Disconnect()
         End Try
     End Sub
 
