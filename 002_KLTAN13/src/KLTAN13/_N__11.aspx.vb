@@ -107,7 +107,6 @@ Public Class 別N印刷11
             ' that end the request without being shown as an error alert.
             Response.End()
 
-            objDb.Disconnect()
             klds.Dispose()
             rsv = Nothing
 
@@ -118,6 +117,8 @@ Public Class 別N印刷11
             ' Other errors reach the user only as a browser alert written into the response.
             JMsgBox("Page_Load", ex.Message)
 
+        Finally
+            objDb.Disconnect()
         End Try
 
     End Sub
