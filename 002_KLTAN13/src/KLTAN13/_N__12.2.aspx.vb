@@ -89,7 +89,6 @@ Public Class 集N印刷12
             ' Response.End raises ThreadAbortException, and the empty catch below absorbs it.
             Response.End()
 
-            dbW.Disconnect()
             Ds.Dispose()
             ReportDataSource1 = Nothing
 
@@ -97,6 +96,8 @@ Public Class 集N印刷12
         Catch ex As Exception
             ' Any other failure is shown to the user as a browser alert.
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            dbW.Disconnect()
         End Try
     End Sub
 
