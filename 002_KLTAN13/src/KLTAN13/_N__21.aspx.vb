@@ -101,13 +101,14 @@ Public Class 別N印刷21
             ' absorbs it, so it is not reported as an error by JMsgBox.
             Response.End()
 
-            Odbc.Disconnect()
             Ds1.Dispose()
             Rd1 = Nothing
 
         Catch ex As System.Threading.ThreadAbortException
         Catch ex As Exception
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            Odbc.Disconnect()
         End Try
     End Sub
 
