@@ -88,7 +88,6 @@ Public Class 別N印刷22
             ' Response.End ends the request by raising ThreadAbortException. The first Catch
             ' ignores it, so no alert is appended to the PDF.
             Response.End()
-            dbif.Disconnect()
             dst.Dispose()
             rds = Nothing
         Catch ex As System.Threading.ThreadAbortException
@@ -96,6 +95,8 @@ Public Class 別N印刷22
         Catch ex As Exception
             JMsgBox("Page_Load", ex.Message)
             Exit Sub
+        Finally
+            dbif.Disconnect()
         End Try
 
     End Sub
