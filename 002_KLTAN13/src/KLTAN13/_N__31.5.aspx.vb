@@ -96,13 +96,14 @@ Public Class 集N印刷31
             ' success; the first Catch swallows that exception so it is not shown as an error.
             Response.End()
 
-            buDbClass.Disconnect()
             p_Dst.Dispose()
             p_rds = Nothing
         Catch ext As Threading.ThreadAbortException
             '何もしない
         Catch ex As Exception
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            buDbClass.Disconnect()
         End Try
     End Sub
 
