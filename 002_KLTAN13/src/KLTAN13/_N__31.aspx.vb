@@ -94,7 +94,6 @@ Public Class 別N印刷31
             ' finished PDF is not followed by an error alert.
             Response.End()
 
-            dbif.Disconnect()
             ds.Dispose()
             rds = Nothing
 
@@ -104,6 +103,8 @@ Public Class 別N印刷31
             'ｴﾗｰ時のﾒｯｾｰｼﾞ処理
             JMsgBox("Page_Load", ex.Message)
 
+        Finally
+            dbif.Disconnect()
         End Try
 
     End Sub
