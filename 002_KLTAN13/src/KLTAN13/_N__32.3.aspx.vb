@@ -91,13 +91,14 @@ Public Class 集N印刷32
             ' on success; the first Catch swallows it so no error alert appears.
             Response.End()
 
-            buDbClass.Disconnect()
             p_Dst.Dispose()
             p_rds = Nothing
         Catch ext As Threading.ThreadAbortException
             '何もしない
         Catch ex As Exception
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            buDbClass.Disconnect()
         End Try
     End Sub
 
