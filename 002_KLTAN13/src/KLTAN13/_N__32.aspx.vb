@@ -93,7 +93,6 @@ Public Class 別N印刷32
             ' alert.
             Response.End()
 
-            dbif.Disconnect()
             ds.Dispose()
             rds = Nothing
 
@@ -103,6 +102,8 @@ Public Class 別N印刷32
             'ｴﾗｰ時のﾒｯｾｰｼﾞ処理
             JMsgBox("Page_Load", ex.Message)
 
+        Finally
+            dbif.Disconnect()
         End Try
 
     End Sub
