@@ -90,7 +90,6 @@ Public Class 別N印刷年11
             ' statements after this line do not run once the PDF has been written.
             Response.End()
 
-            odbDB.Disconnect()
             ds.Dispose()
             rds = Nothing
 
@@ -101,6 +100,8 @@ Public Class 別N印刷年11
         Catch ex As Exception
             JMsgBox("Page_Load", ex.Message)
             Exit Sub
+        Finally
+            odbDB.Disconnect()
         End Try
 
     End Sub
