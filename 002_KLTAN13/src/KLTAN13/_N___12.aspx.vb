@@ -97,9 +97,6 @@ Partial Public Class 別N印刷年12
             ' swallows it so a successful download is not reported through JMsgBox.
             Response.End()
 
-            '４．データベースの切断
-            dbif.Disconnect()
-
             ds.Dispose()
             ds1 = Nothing
 
@@ -107,6 +104,9 @@ Partial Public Class 別N印刷年12
         Catch ex As Exception
             'エラーメッセージの表示　テストの時だけ使用
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            '４．データベースの切断
+            dbif.Disconnect()
         End Try
 
     End Sub
