@@ -92,7 +92,6 @@ Public Class 別N印刷年22
             ' swallows it so that it is not shown as an error alert.
             Response.End()
 
-            dbif.Disconnect()
             dbds.Dispose()
             ds2 = Nothing
         Catch ex As System.Threading.ThreadAbortException
@@ -100,6 +99,8 @@ Public Class 別N印刷年22
         Catch ex As Exception
             ' Any other error appears as a browser alert instead of the PDF.
             Call JMsgBox("Page_Load", ex.Message)
+        Finally
+            dbif.Disconnect()
         End Try
     End Sub
     '-------------------------------------------------------------------
