@@ -110,13 +110,14 @@ Partial Public Class 集U印刷01
             ' PDF gets no alert appended.
             Response.End()
 
-            objDbIf.Disconnect()
             ds.Dispose()
             reportDS = Nothing
 
         Catch ex As System.Threading.ThreadAbortException
         Catch oExcept As Exception
             JMsgBox("Page_Load", oExcept.Message)
+        Finally
+            objDbIf.Disconnect()
         End Try
 
     End Sub
