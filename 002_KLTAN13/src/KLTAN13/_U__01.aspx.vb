@@ -102,13 +102,14 @@ Public Class 別U印刷01
             ' Catch swallows so it is never shown as an error alert.
             Response.End()
 
-            db_DAL.Disconnect()
             ds.Dispose()
             rds = Nothing
 
         Catch ex As Threading.ThreadAbortException
         Catch ex As Exception
             Call JMsgBox("Page_Load", ex.Message)
+        Finally
+            db_DAL.Disconnect()
         End Try
 
     End Sub
