@@ -123,8 +123,6 @@ Public Class 別U印刷年
             ' is not reported as an error.
             Response.End()
 
-            'データベース切断
-            dbIf.Disconnect()
             ds.Dispose()                             'リソースの開放
             srds = Nothing
         Catch ex As Threading.ThreadAbortException
@@ -132,6 +130,9 @@ Public Class 別U印刷年
         Catch ex As Exception
             ' Any other failure is shown as a browser alert in place of the PDF.
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            'データベース切断
+            dbIf.Disconnect()
         End Try
 
     End Sub
