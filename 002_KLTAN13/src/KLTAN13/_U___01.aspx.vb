@@ -86,13 +86,14 @@ Public Class 別U印刷年01
             ' an error.
             Response.End()
 
-            rv.Disconnect()
             ds.Dispose()
             rds = Nothing
         Catch ex As System.Threading.ThreadAbortException
         Catch ex As Exception
             JMsgBox("Page_Load", ex.Message)
             Exit Sub
+        Finally
+            rv.Disconnect()
         End Try
     End Sub
     ''' <summary>
