@@ -93,8 +93,6 @@ Public Class 集V印刷11
             ' below ignores it, so it is not reported as an error.
             Response.End()
 
-            odf.Disconnect()
-
             ds.Dispose()
             rd = Nothing
 
@@ -105,6 +103,8 @@ Public Class 集V印刷11
             ' Any other failure is shown as a browser alert instead of a PDF.
             JMsgBox("Page_Load", ex.Message)
             Exit Try
+        Finally
+            odf.Disconnect()
         End Try
 
     End Sub
