@@ -98,14 +98,14 @@ Public Class 集V印刷12
             ' alert is written after the PDF bytes.
             Response.End()
 
-            wodb.Disconnect()
-
             wds.Dispose()
             wrds = Nothing
         Catch ex As System.Threading.ThreadAbortException
             'なにもしない
         Catch ex As Exception
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            wodb.Disconnect()
         End Try
     End Sub
 
