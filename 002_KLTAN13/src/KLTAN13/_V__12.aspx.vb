@@ -110,7 +110,6 @@ Partial Public Class 別V印刷12
             ' error.
             Response.End()
 
-            MyDB.Disconnect()
             ds.Dispose()
             dSource = Nothing
         Catch ex As System.Threading.ThreadAbortException
@@ -119,6 +118,8 @@ Partial Public Class 別V印刷12
             ' The alert script is written into the response in place of the PDF.
             Call JMsgBox("Page_Load", ex.Message)
             Exit Sub
+        Finally
+            MyDB.Disconnect()
         End Try
 
     End Sub
