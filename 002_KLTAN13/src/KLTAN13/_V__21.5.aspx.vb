@@ -110,13 +110,14 @@ Public Class 集V印刷21
             '----ここまでPDFで出力----------
 
             '開放
-            odbc.Disconnect()
             ds10.Dispose()
             rds = Nothing
         Catch ee As Threading.ThreadAbortException
         Catch ex As Exception
             ' On failure, the response is a script alert in place of a PDF.
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            odbc.Disconnect()
         End Try
 
     End Sub
