@@ -94,7 +94,6 @@ Public Class 別V印刷21
             ' Catch swallows so a completed PDF is not reported as an error.
             Response.End()
 
-            cCom.Disconnect()
             ds1.Dispose()
             ds2 = Nothing
         Catch ex As System.Threading.ThreadAbortException
@@ -103,6 +102,8 @@ Public Class 別V印刷21
             ' On a failure the browser gets a script alert in place of the PDF.
             Call JMsgBox("Page_Load", ex.Message)
             Exit Sub
+        Finally
+            cCom.Disconnect()
         End Try
     End Sub
 
