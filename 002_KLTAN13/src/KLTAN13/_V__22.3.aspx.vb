@@ -101,7 +101,6 @@ Public Class 集V印刷22
 
             Response.End()
 
-            da.Disconnect()
             ds.Dispose()
             rds = Nothing
 
@@ -109,6 +108,8 @@ Public Class 集V印刷22
         Catch ex As Exception
             JMsgBox("Page_Load", ex.Message)
             Exit Sub
+        Finally
+            da.Disconnect()
         End Try
 
     End Sub
