@@ -99,7 +99,6 @@ Public Class 集V印刷31
 
 
             '後処理
-            odbcDB.Disconnect()
             ds.Dispose()
             datasource = Nothing
 
@@ -107,6 +106,8 @@ Public Class 集V印刷31
             'Response.End()の補足Catch
         Catch ex As Exception
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            odbcDB.Disconnect()
         End Try
 
     End Sub
