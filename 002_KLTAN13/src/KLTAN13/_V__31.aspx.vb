@@ -96,7 +96,6 @@ Partial Public Class 別V印刷31
             Response.End()
 
             ''disposeする
-            objDB.Disconnect()
             ds.Dispose()
 
             rds = Nothing
@@ -106,6 +105,8 @@ Partial Public Class 別V印刷31
         Catch ex As Exception
             ' Any other error writes an alert script into the response instead of a PDF.
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            objDB.Disconnect()
         End Try
 
     End Sub
