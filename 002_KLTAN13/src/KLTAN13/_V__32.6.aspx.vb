@@ -100,13 +100,14 @@ Public Class 集V印刷32
             ' absorbs it so it is not reported to the user as an error.
             Response.End()
 
-            Db1.Disconnect()
             DataSet1.Dispose()
             rptDs = Nothing
         Catch ex As System.Threading.ThreadAbortException
         Catch ex As Exception
             JMsgBox("Page_Load", ex.Message)
             Exit Sub
+        Finally
+            Db1.Disconnect()
         End Try
 
 
