@@ -99,7 +99,6 @@ Public Class 別V印刷年11
             Response.End()
 
             '終了処理
-            mdb.Disconnect()
             ds.Dispose()
             rptds = Nothing
         Catch ex As System.Threading.ThreadAbortException
@@ -107,6 +106,8 @@ Public Class 別V印刷年11
         Catch ex As Exception
             ' Any other failure is shown as a browser alert instead of the PDF.
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            mdb.Disconnect()
         End Try
     End Sub
 
