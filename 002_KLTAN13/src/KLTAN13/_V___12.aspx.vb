@@ -87,7 +87,6 @@ Public Class 別V印刷年12
                 Response.End()
             End With
 
-            dbif.Disconnect()
             ds.Dispose()
             RptDs = Nothing
 
@@ -95,6 +94,8 @@ Public Class 別V印刷年12
             Exit Sub
         Catch ex As Exception
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            dbif.Disconnect()
         End Try
 
     End Sub
