@@ -114,8 +114,6 @@ Public Class 別V印刷年21
                 'Response.End()はスレッドの作用を中断するため、ThreadAbortExceptionが発生します
                 Response.End()
 
-                db_access.Disconnect()
-
                 ds.Dispose()
                 rs = Nothing
 
@@ -130,6 +128,7 @@ Public Class 別V印刷年21
             Call JMsgBox("Page_Load", ex.Message)
 
         Finally
+            db_access.Disconnect()
 
         End Try
 
