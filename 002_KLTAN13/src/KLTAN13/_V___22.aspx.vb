@@ -90,7 +90,6 @@ Public Class 別V印刷年22
             ' the PDF bytes are the last thing written to the response.
             Response.End()
 
-            db_handle.Disconnect()
             myDs.Dispose()
             myReportDs = Nothing
 
@@ -103,6 +102,8 @@ Public Class 別V印刷年22
             JMsgBox("Page_Load", ex.Message)
             Exit Sub
 
+        Finally
+            db_handle.Disconnect()
         End Try
 
     End Sub
