@@ -84,13 +84,14 @@ Public Class 入老印刷3
             ' Response.End raises ThreadAbortException, and the empty catch below keeps it away
             ' from JMsgBox.
             Response.End()
-            db.Disconnect()
             ds.Dispose()
             データセット = Nothing
         Catch ex As Threading.ThreadAbortException
         Catch ex As Exception
             ' Any other error is written as a script alert, and no PDF is sent.
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            db.Disconnect()
         End Try
 
     End Sub
