@@ -102,7 +102,6 @@ Public Class 入老印刷年3
                 Response.End()
 
                 '終了Ｃｌｅａｒ
-                Call dba.Disconnect()
                 ds.Dispose()
                 rds = Nothing
             End With
@@ -112,6 +111,8 @@ Public Class 入老印刷年3
         Catch ex As Exception
             ' Errors are shown to the user as a browser alert and are not rethrown.
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            Call dba.Disconnect()
         End Try
 
     End Sub
