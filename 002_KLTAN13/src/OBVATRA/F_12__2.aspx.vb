@@ -76,12 +76,13 @@ Public Class F_12帳票2
             ' Response.End stops the request by raising ThreadAbortException. The empty first
             ' Catch takes it, so a finished PDF is never followed by the error alert.
             Response.End()
-            oDbIf.Disconnect()
             ds.Dispose()
             rds = Nothing
         Catch ex As System.Threading.ThreadAbortException
         Catch ex As Exception
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            oDbIf.Disconnect()
         End Try
     End Sub
 
