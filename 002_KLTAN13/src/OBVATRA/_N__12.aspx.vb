@@ -120,7 +120,6 @@ Public Class 別N印刷12
             ' ------------------- 
             '  オブジェクト破棄
             ' -------------------
-            dbKokuho.Disconnect()
             ds.Dispose()
             MyDataSource = Nothing
 
@@ -129,6 +128,8 @@ Public Class 別N印刷12
             ' Any other failure, including a connect or query error, is shown to the user as a
             ' browser alert.
             Call JMsgBox("Page_Load", ex.Message)
+        Finally
+            dbKokuho.Disconnect()
         End Try
 
     End Sub
