@@ -88,7 +88,6 @@ Public Class 事N印刷減免
             ' general handler cannot append an alert after the PDF.
             Response.End()
 
-            Db.Disconnect()
             ds.Dispose()
             rds = Nothing
 
@@ -97,6 +96,8 @@ Public Class 事N印刷減免
             ' The alert script is written instead of a PDF.
             JMsgBox("Page_Load", ex.Message)
             Exit Sub
+        Finally
+            Db.Disconnect()
         End Try
 
     End Sub
