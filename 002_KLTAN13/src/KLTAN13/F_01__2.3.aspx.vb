@@ -217,12 +217,15 @@ Partial Public Class F_01画面2
                 targetReader.Read()
                 Call Gamen_Set(targetReader)
             End If
-            db.Disconnect()
-            targetReader.Dispose()
             Return True
         Catch ex As Exception
             JMsgBox("Data_Set", ex.Message)
             Exit Function
+        Finally
+            db.Disconnect()
+            If Not targetReader Is Nothing Then
+                targetReader.Dispose()
+            End If
         End Try
     End Function
 
