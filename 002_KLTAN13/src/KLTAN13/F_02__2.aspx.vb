@@ -309,13 +309,15 @@ Partial Public Class F_02画面2
                 dbDataReader.Read()
                 Gamen_Set(dbDataReader)
             End If
-            db.Disconnect()
-
-            dbDataReader.Dispose()
 
             blnRtn = True
         Catch ex As Exception
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            db.Disconnect()
+            If Not dbDataReader Is Nothing Then
+                dbDataReader.Dispose()
+            End If
         End Try
 
         Return blnRtn
