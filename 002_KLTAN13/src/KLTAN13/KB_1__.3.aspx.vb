@@ -542,14 +542,15 @@ Partial Public Class KB_1画面
                 Gamen_Set(dr)                                                       '画面項目に読込データ設定
             End If                                                               'END IF
 
-            db.Disconnect()                                                         'KOKUHO_DBの切断
-
-            dr.Dispose()                                                            'drの破棄
-
             retValue = True
 
         Catch ex As Exception
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            db.Disconnect()                                                         'KOKUHO_DBの切断
+            If Not dr Is Nothing Then
+                dr.Dispose()                                                        'drの破棄
+            End If
         End Try
 
         Return retValue                                                             '関数の戻り値
