@@ -179,13 +179,15 @@ Public Class 別U画面年
                 Gamen_Set(objReader)
             End If
 
-            db.Disconnect()
-            objReader.Dispose()
-
             up = True
 
         Catch ex As Exception
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            db.Disconnect()
+            If Not objReader Is Nothing Then
+                objReader.Dispose()
+            End If
         End Try
         Return up
     End Function
