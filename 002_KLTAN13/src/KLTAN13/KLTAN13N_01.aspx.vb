@@ -204,13 +204,16 @@ Partial Public Class N01画面01
                 Rs.Read()
                 Call Gamen_Set(Rs)
             End If
-            '接続の切断
-            Db.Disconnect()
-            Rs.Dispose()
             flg = True
         Catch ex As Exception
             ' The error is only shown. Page_Load does not check the False return.
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            '接続の切断
+            Db.Disconnect()
+            If Not Rs Is Nothing Then
+                Rs.Dispose()
+            End If
         End Try
         Return flg
     End Function
