@@ -218,17 +218,19 @@ Public Class N01画面01M
                 '画面にデータを設定
                 Call Gamen_Set(Rs)
             End If
-            db.Disconnect()
-
             ' Success returns True even when no row was found. The catch path returns False after
             ' showing the error.
-            Rs.Dispose()
             res = True
 
         Catch oExcept As Exception
             JMsgBox("Data_Set", oExcept.Message)
             Exit Function
 
+        Finally
+            db.Disconnect()
+            If Not Rs Is Nothing Then
+                Rs.Dispose()
+            End If
         End Try
 
         Return res
