@@ -215,12 +215,15 @@ Partial Public Class N02画面01
                 rs.Read()
                 Gamen_Set(rs)
             End If
-            db.Disconnect()
-            rs.Dispose()
             Data_Set = True
             Exit Function
         Catch ex As Exception
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            db.Disconnect()
+            If Not rs Is Nothing Then
+                rs.Dispose()
+            End If
         End Try
     End Function
 
