@@ -216,12 +216,14 @@ Partial Public Class N03画面01
                 Call Gamen_Set(Rd)
             End If
 
-            Call MyDB.Disconnect()
-            Call Rd.Dispose()
-
             blnReturn = True
         Catch ex As Exception
             Call JMsgBox("Data_Set", ex.Message)
+        Finally
+            Call MyDB.Disconnect()
+            If Not Rd Is Nothing Then
+                Call Rd.Dispose()
+            End If
         End Try
 
         Return blnReturn
