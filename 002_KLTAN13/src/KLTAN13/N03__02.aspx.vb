@@ -206,11 +206,14 @@ Public Class N03画面02
                 Rs.Read()
                 Gamen_Set(Rs)
             End If
-            Cn.Disconnect()
-            Rs.Dispose()
             rtn = True
         Catch ex As Exception
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            Cn.Disconnect()
+            If Rs IsNot Nothing Then
+                Rs.Dispose()
+            End If
         End Try
         Return rtn
     End Function
