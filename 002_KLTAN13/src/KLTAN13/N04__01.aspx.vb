@@ -235,12 +235,15 @@ Public Class N04画面01
                 Call Gamen_Set(Rs)
             End If
 
-            DB.Disconnect()
-            Rs.Dispose()
             Data_Set = True
 
         Catch exp As Exception
             JMsgBox("Data_Set", exp.Message)
+        Finally
+            DB.Disconnect()
+            If Not Rs Is Nothing Then
+                Rs.Dispose()
+            End If
         End Try
 
     End Function
