@@ -374,13 +374,16 @@ Partial Public Class V01画面02
                 dr.Read()
                 Gamen_Set(dr)
             End If
-            db.Disconnect()
-            dr.Dispose()
             Data_Set = True
         Catch ex As Exception
             ' Errors are shown through JMsgBox and the function returns False. Unlike the overload
             ' that takes db, this one does not rethrow.
             Call JMsgBox("Data_Set", ex.Message)
+        Finally
+            db.Disconnect()
+            If dr IsNot Nothing Then
+                dr.Dispose()
+            End If
         End Try
 
     End Function
