@@ -320,14 +320,16 @@ Partial Public Class V01画面02M
                 Call Gamen_Set(dr)
             End If
 
-            db1.Disconnect()
-            dr.Dispose()
-
             Data_Set = True
 
         Catch oExcept As Exception
             ' エラーが発生した場合の処理
             JMsgBox("Data_Set", oExcept.Message)
+        Finally
+            db1.Disconnect()
+            If Not dr Is Nothing Then
+                dr.Dispose()
+            End If
         End Try
 
     End Function
