@@ -268,14 +268,15 @@ Partial Public Class V02画面02
 
             End If
 
-            odbc.Disconnect()
-
-            dcmd.Dispose()
-
             Data_Set = True
 
         Catch ex As Exception
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            odbc.Disconnect()
+            If dcmd IsNot Nothing Then
+                dcmd.Dispose()
+            End If
         End Try
 
         Return Data_Set
