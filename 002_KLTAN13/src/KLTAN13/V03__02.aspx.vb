@@ -289,13 +289,15 @@ Partial Public Class V03画面02
                 Gamen_Set(dbReader)
             End If
 
-            ｃOdbcDbIf.Disconnect()
-            dbReader.Dispose()
-
             flg = True
 
         Catch ex As Exception
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            ｃOdbcDbIf.Disconnect()
+            If dbReader IsNot Nothing Then
+                dbReader.Dispose()
+            End If
         End Try
 
         Return flg
