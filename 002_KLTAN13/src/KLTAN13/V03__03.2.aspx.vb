@@ -288,16 +288,19 @@ Partial Public Class V03画面03
                 dbReader.Read()
                 Call Gamen_Set(dbReader)
             End If
-            '   DBクローズ
-            Db_con.Disconnect()
-            '   データリーダー破棄
-            dbReader.Dispose()
 
             ' True means the query ran, whether or not a row was found. False is returned only
             ' after an exception, which is shown to the user rather than rethrown.
             rtnVal = True
         Catch ex As System.Exception
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            '   DBクローズ
+            Db_con.Disconnect()
+            '   データリーダー破棄
+            If Not dbReader Is Nothing Then
+                dbReader.Dispose()
+            End If
         End Try
 
         Return rtnVal
