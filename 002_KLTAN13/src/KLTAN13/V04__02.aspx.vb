@@ -306,14 +306,17 @@ Partial Public Class V04画面02
                 Call Gamen_Set(odbReader)
 
             End If
-            ' データベースから切断する
-            db.Disconnect()
-            odbReader.Dispose()
 
             blnReturn = True
 
         Catch ex As Exception
             Call JMsgBox("Data_Set", ex.Message)
+        Finally
+            ' データベースから切断する
+            db.Disconnect()
+            If odbReader IsNot Nothing Then
+                odbReader.Dispose()
+            End If
         End Try
 
         Return blnReturn
