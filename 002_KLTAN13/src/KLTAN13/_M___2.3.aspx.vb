@@ -229,14 +229,15 @@ Partial Public Class 別M画面年2
                 Call Gamen_Set(dr)
             End If
 
-            db1.Disconnect()
-
-            dr.Dispose()
-
             rtn = True
 
         Catch ex As Exception
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            db1.Disconnect()
+            If Not dr Is Nothing Then
+                dr.Dispose()
+            End If
         End Try
 
         Return rtn
