@@ -208,11 +208,14 @@ Public Class 別N画面11
                 rs.Read()
                 Gamen_Set(rs)
             End If
-            db.Disconnect()
-            rs.Dispose()
             戻り値 = True
         Catch ex As Exception
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            db.Disconnect()
+            If Not rs Is Nothing Then
+                rs.Dispose()
+            End If
         End Try
         Return 戻り値
     End Function
