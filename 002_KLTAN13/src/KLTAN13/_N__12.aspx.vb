@@ -198,8 +198,6 @@ Public Class 別N画面12
                 '画面セット
                 Gamen_Set(OL_Rd)
             End If
-            db1.Disconnect()
-            OL_Rd.Dispose()
 
             Data_Set = True
 
@@ -207,6 +205,11 @@ Public Class 別N画面12
 
         Catch ex As System.Exception
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            db1.Disconnect()
+            If Not OL_Rd Is Nothing Then
+                OL_Rd.Dispose()
+            End If
         End Try
 
     End Function
