@@ -256,16 +256,17 @@ Public Class 別N画面22
                 Call Gamen_Set(dr)
             End If
 
-            db.Disconnect()
-
-            dr.Dispose()
-
             Data_Set = True
 
         Catch ex As Exception
             ' The error is shown in the browser, and the page still renders with whatever was set
             ' before the failure.
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            db.Disconnect()
+            If Not dr Is Nothing Then
+                dr.Dispose()
+            End If
         End Try
     End Function
 
