@@ -204,15 +204,18 @@ Public Class 別N画面32
                 '画面表示
                 Call Gamen_Set(Rd)
             End If
-            'データベース切断
-            db.Disconnect()
-            Rd.Dispose()
             Data_Set = True
 
         Catch ex As Exception
             Call JMsgBox("Data_Set", ex.Message)
             Exit Function
 
+        Finally
+            'データベース切断
+            db.Disconnect()
+            If Not Rd Is Nothing Then
+                Rd.Dispose()
+            End If
         End Try
     End Function
 
