@@ -223,13 +223,15 @@ Public Class 別N画面年11
                 Gamen_Set(sdr)
             End If
 
-            db_edit.Disconnect()
-            sdr.Dispose()
-
             Data_Set = True
 
         Catch ex As Exception
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            db_edit.Disconnect()
+            If Not sdr Is Nothing Then
+                sdr.Dispose()
+            End If
         End Try
 
     End Function
