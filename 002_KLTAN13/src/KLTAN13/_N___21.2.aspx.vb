@@ -257,14 +257,15 @@ Public Class 別N画面年21
             End If
 
 
-            '   ▽データベースから切断する(Disconnect)
-            db.Disconnect()
-
-            RecData.Dispose()
-
             strReturnValue = True
         Catch ex As Exception
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            '   ▽データベースから切断する(Disconnect)
+            db.Disconnect()
+            If Not RecData Is Nothing Then
+                RecData.Dispose()
+            End If
         End Try
 
         Return strReturnValue
