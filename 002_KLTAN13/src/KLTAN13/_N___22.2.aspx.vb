@@ -193,13 +193,16 @@ Public Class 別N画面年22
                 myReader.Read()
                 Gamen_Set(myReader)
             End If
-            db_private.Disconnect()
-            myReader.Dispose()
 
             Data_Set = True
 
         Catch ex As Exception
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            db_private.Disconnect()
+            If Not myReader Is Nothing Then
+                myReader.Dispose()
+            End If
         End Try
         Return Data_Set
 
