@@ -195,14 +195,15 @@ Partial Class 別U画面
                 Call Gamen_Set(dbReader)
             End If
 
-            '切断
-            Call db.Disconnect()
-
-            dbReader.Dispose()
-
             Data_Set = True
         Catch ex As Exception
             Call JMsgBox("Data_Set", ex.Message)
+        Finally
+            '切断
+            Call db.Disconnect()
+            If Not dbReader Is Nothing Then
+                dbReader.Dispose()
+            End If
         End Try
     End Function
 
