@@ -200,11 +200,14 @@ nextCtl:
                 Rd.Read()
                 Gamen_Set(Rd)
             End If
-            db.Disconnect()
-            Rd.Dispose()
             ret = True
         Catch autoEx As Exception
             JMsgBox("Data_Set", autoEx.Message)
+        Finally
+            db.Disconnect()
+            If Not Rd Is Nothing Then
+                Rd.Dispose()
+            End If
         End Try
 
         Return ret
