@@ -211,12 +211,14 @@ Public Class 別U画面02
                 rs.Read()
                 Call Gamen_Set(rs)                      '画面セット２
             End If
-            db.Disconnect()
-
-            rs.Dispose()                                'オブジェクト破棄
             Data_Set = True
         Catch ex As System.Exception
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            db.Disconnect()
+            If rs IsNot Nothing Then
+                rs.Dispose()                            'オブジェクト破棄
+            End If
         End Try
 
     End Function
