@@ -208,12 +208,15 @@ Public Class 別U画面年01
                 rd.Read()
                 Call Gamen_Set(rd)
             End If
-            db.Disconnect()
-            rd.Dispose()
 
             rc = True
         Catch ex As Exception
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            db.Disconnect()
+            If rd IsNot Nothing Then
+                rd.Dispose()
+            End If
         End Try
 
         Return rc
