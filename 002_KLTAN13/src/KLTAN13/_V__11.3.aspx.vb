@@ -240,12 +240,15 @@ Partial Public Class 別V画面11
                 Gamen_Set(dr)
             End If
 
-            db.Disconnect()
-            dr.Dispose()
             Data_Set = True
 
         Catch ex As Exception
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            db.Disconnect()
+            If Not dr Is Nothing Then
+                dr.Dispose()
+            End If
         End Try
     End Function
 
