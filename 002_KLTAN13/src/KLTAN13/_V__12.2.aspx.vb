@@ -251,11 +251,6 @@ Public Class 別V画面12
 
             End If
 
-            ' This is reached only on success. On an exception, the connection and reader are left
-            ' to the catch path, which does not close them.
-            db1.Disconnect()
-            Rs.Dispose()
-
             Data_Set = True
         Catch oExcept As Exception
             'エラー時
@@ -263,6 +258,11 @@ Public Class 別V画面12
 
             Exit Function
 
+        Finally
+            db1.Disconnect()
+            If Rs IsNot Nothing Then
+                Rs.Dispose()
+            End If
         End Try
 
 
