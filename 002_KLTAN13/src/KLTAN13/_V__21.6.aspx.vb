@@ -211,12 +211,15 @@ Partial Public Class 別V画面21
                 Gamen_Set(dr)
             End If
 
-            dr.Dispose()
-            db.Disconnect()
             Data_Set = True
 
         Catch ex As Exception
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            If Not dr Is Nothing Then
+                dr.Dispose()
+            End If
+            db.Disconnect()
         End Try
     End Function
 
