@@ -230,9 +230,6 @@ Public Class 別V画面22
                 rs.Read()
                 Gamen_Set(rs)
             End If
-            ' DBの切断
-            cn.Disconnect()
-            rs.Dispose()
             Return True
 
         Catch ex As Exception
@@ -240,6 +237,12 @@ Public Class 別V画面22
             ' ReadOnlySet regardless.
             JMsgBox("Data_Set", ex.Message)
             Return False
+        Finally
+            ' DBの切断
+            cn.Disconnect()
+            If Not rs Is Nothing Then
+                rs.Dispose()
+            End If
         End Try
 
     End Function
