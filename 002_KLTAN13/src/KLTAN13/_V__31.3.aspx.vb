@@ -220,15 +220,17 @@ Partial Public Class 別V画面31
                 Call Gamen_Set(accdb1)
             End If
 
-            cnDB.Disconnect()
-            accdb1.Dispose()
-
             blnDataSet = True
 
         Catch ex As Exception
             ' The error is reported here and not rethrown, so Page_Load carries on with the
             ' remaining setup.
             Call JMsgBox("Data_Set", ex.Message)
+        Finally
+            cnDB.Disconnect()
+            If accdb1 IsNot Nothing Then
+                accdb1.Dispose()
+            End If
         End Try
 
         Return blnDataSet
