@@ -257,12 +257,15 @@ Partial Public Class 別V画面32
                 Gamen_Set(dr)
             End If
 
-            db1.Disconnect()
-            dr.Dispose()
             Data_Set = True
         Catch ex As Exception
             ' Errors are shown to the user, and the function returns False instead of throwing.
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            db1.Disconnect()
+            If dr IsNot Nothing Then
+                dr.Dispose()
+            End If
         End Try
 
     End Function
