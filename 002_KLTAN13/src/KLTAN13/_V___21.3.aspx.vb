@@ -200,12 +200,14 @@ Partial Public Class 別V画面年21
                 dr.Read()
                 Gamen_Set(dr)
             End If
-            db.Disconnect()
-
-            dr.Dispose()
             r = True
         Catch ex As Exception
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            db.Disconnect()
+            If Not dr Is Nothing Then
+                dr.Dispose()
+            End If
         End Try
         Return r
     End Function
