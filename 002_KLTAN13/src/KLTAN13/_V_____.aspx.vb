@@ -259,13 +259,15 @@ Public Class 別V画面年22
                 Call Gamen_Set(Rd)
             End If
 
-            'OdbcDB切断
-            Db.Disconnect()
-            Rd.Dispose() '後処理
-
             blnRtn = True
         Catch ex As Exception
             Call JMsgBox("Data_Set", ex.Message)
+        Finally
+            'OdbcDB切断
+            Db.Disconnect()
+            If Rd IsNot Nothing Then
+                Rd.Dispose() '後処理
+            End If
         End Try
 
         Return blnRtn
