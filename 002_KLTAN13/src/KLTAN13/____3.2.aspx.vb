@@ -153,12 +153,15 @@ Public Class 入老画面3
                 Rd.Read()
                 Call Gamen_Set(Rd)
             End If
-            db.Disconnect()
-            Rd.Dispose()
             Data_Set = True
         Catch ex As Exception
             ' Errors here are shown to the user and swallowed, so the page still renders.
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            db.Disconnect()
+            If Rd IsNot Nothing Then
+                Rd.Dispose()
+            End If
         End Try
     End Function
     '更新処理用
