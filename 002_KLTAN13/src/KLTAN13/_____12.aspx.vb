@@ -222,12 +222,15 @@ Public Class 別N画面年12
                 '画面にセット
                 Gamen_Set(Rd)
             End If
-            db.Disconnect()
-            Rd.Dispose()
             Data_Set = True
 
         Catch ex As Exception
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            db.Disconnect()
+            If Not Rd Is Nothing Then
+                Rd.Dispose()
+            End If
         End Try
 
     End Function
