@@ -176,15 +176,17 @@ Public Class 入老画面年3
                 Call Gamen_Set(myReader)
             End If
 
-            db.Disconnect()
-
-            myReader.Dispose()
             Return True
 
         Catch ex As Exception
             ' Errors here show an alert and return False instead of propagating, so the page still
             ' renders.
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            db.Disconnect()
+            If Not myReader Is Nothing Then
+                myReader.Dispose()
+            End If
         End Try
     End Function
 
