@@ -238,12 +238,15 @@ Public Class 別N画面21
                 Gamen_Set(Rd)
             End If
 
-            db1.Disconnect()
-            Rd.Dispose()
             Data_Set = True
 
         Catch ex As Exception
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            db1.Disconnect()
+            If Not Rd Is Nothing Then
+                Rd.Dispose()
+            End If
         End Try
 
     End Function
