@@ -124,10 +124,13 @@ Public Class ERR様
                 Call Gamen_Set(Rd)
 
             End If
-            odbclib.Disconnect()
-            Rd.Dispose()
         Catch ex As Exception
             JMsgBox("Data_Set", ex.Message)
+        Finally
+            odbclib.Disconnect()
+            If Not Rd Is Nothing Then
+                Rd.Dispose()
+            End If
         End Try
 
         Return True
