@@ -215,13 +215,14 @@ Partial Public Class 別N画面31
                 Gamen_Set(dr) '画面表示
             End If
 
-            ' Disconnect and Dispose run only on the success path.
-            db.Disconnect()
-            dr.Dispose()
-
             Data_Set = True
         Catch ex As Exception
             Call JMsgBox("Data_Set", ex.Message)
+        Finally
+            db.Disconnect()
+            If dr IsNot Nothing Then
+                dr.Dispose()
+            End If
         End Try
     End Function
 
