@@ -28,10 +28,6 @@ Partial Public Class 別V画面年11
                 '画面にデータを表示
                 Call Gamen_Set(dr)
             End If
-            'DB切断
-            cn.Disconnect()
-            '後処理
-            dr.Dispose()
 
             ' True is returned whether or not a row was found. False means an exception occurred
             ' and has already been shown through JMsgBox.
@@ -39,6 +35,13 @@ Partial Public Class 別V画面年11
         Catch ex As Exception
             '例外が発生した時の処理
             Call JMsgBox("Data_Set", ex.Message)
+        Finally
+            'DB切断
+            cn.Disconnect()
+            '後処理
+            If Not dr Is Nothing Then
+                dr.Dispose()
+            End If
         End Try
 
     End Function
