@@ -249,13 +249,16 @@ Public Class 別V画面年12
                 Call Gamen_Set(Rs)                              '画面セット
 
             End If
-            odbc_db.Disconnect()                          'DB切断
-            Rs.Dispose()                                    'DBオブジェクト破棄
 
             Data_Set = True                                 '読込完
         Catch ex As Exception
             JMsgBox("Data_Set", ex.Message)                 'エラー通知
 
+        Finally
+            odbc_db.Disconnect()                          'DB切断
+            If Not Rs Is Nothing Then
+                Rs.Dispose()                                'DBオブジェクト破棄
+            End If
         End Try
 
     End Function
