@@ -106,9 +106,6 @@ Public Class N3帳票02
             Dim bytes As Byte() = ReportViewer1.LocalReport.Render("PDF", Nothing, _
             encoding, mimeType, extension, Nothing, warnings)
 
-            'データベース接続の解除
-            dbaccess.Disconnect()
-
             'Invokeが終わったらオブジェクトを解放
             ds.Dispose()
             rds = Nothing
@@ -125,6 +122,9 @@ Public Class N3帳票02
         Catch ex As Exception
             JMsgBox("Page_Load", ex.Message)
 
+        Finally
+            'データベース接続の解除
+            dbaccess.Disconnect()
         End Try
 
     End Sub
