@@ -101,10 +101,9 @@ Public Class V1帳票02
 
             ' Now that you have all the bytes representing the PDF report, buffer it and send it to the client.
             Response.ContentType = "Application/pdf"
-            ' Disconnect and Dispose run only on this path. An exception earlier in the Try skips
-            ' them and goes straight to JMsgBox.
+            ' Dispose runs only on this path. An exception earlier in the Try skips it and goes
+            ' straight to JMsgBox; Disconnect runs in the Finally.
             Response.BinaryWrite(Bytes)
-            OdbcDB.Disconnect()
             dstbl.Dispose()
             ReportDataSource = Nothing
             ' Must stay last in the Try. Response.End stops the request by throwing
@@ -119,6 +118,8 @@ Public Class V1帳票02
         Catch ex As Exception
             JMsgBox("Page_Load", ex.Message)
 
+        Finally
+            OdbcDB.Disconnect()
         End Try
     End Sub
     ''' <summary>
