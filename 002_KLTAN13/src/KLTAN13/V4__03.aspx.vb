@@ -87,7 +87,6 @@ Public Class V4帳票03
             ''PDFに書き出し
             Dim bytes As Byte() = ReportViewer1.LocalReport.Render("PDF")
 
-            Odbc.Disconnect()
             ds.Dispose()
             rd = Nothing
 
@@ -104,6 +103,8 @@ Public Class V4帳票03
         Catch ex As Exception
             ' Any other failure sends an alert script instead of the PDF.
             Call JMsgBox("Page_Load", ex.Message)
+        Finally
+            Odbc.Disconnect()
         End Try
     End Sub
 
