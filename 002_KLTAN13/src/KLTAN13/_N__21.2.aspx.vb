@@ -112,7 +112,6 @@ Public Class 集N印刷21
             ' The whole PDF is built in memory before any byte is written.
             Response.BinaryWrite(bytes)
 
-            db1.Disconnect()
             dsu.Dispose()
             rd1 = Nothing
 
@@ -127,6 +126,8 @@ Public Class 集N印刷21
             ' script is appended after the PDF bytes.
             Call JMsgBox("Page_Load", ex.Message)
 
+        Finally
+            db1.Disconnect()
         End Try
     End Sub
 
