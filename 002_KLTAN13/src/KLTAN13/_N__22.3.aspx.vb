@@ -109,7 +109,6 @@ Public Class 集N印刷22
             Response.ContentType = "Application/pdf"
             Response.BinaryWrite(bytes)
 
-            db1.Disconnect()
             dsu.Dispose()
             rd1 = Nothing
 
@@ -124,6 +123,8 @@ Public Class 集N印刷22
             ' written for real failures.
             Call JMsgBox("Page_Load", ex.Message)
 
+        Finally
+            db1.Disconnect()
         End Try
     End Sub
 
