@@ -93,10 +93,6 @@ Partial Public Class 別N印刷年21
             Dim warnings As Microsoft.Reporting.WebForms.Warning() = Nothing
             Dim bytes As Byte() = ReportViewer1.LocalReport.Render("PDF", Nothing, mimeType, encoding, extension, streamids, warnings)
 
-            ' The connection is closed only after rendering, because the report reads the DataSet
-            ' built from this connection.
-            jj1.Disconnect()
-
             Ds.Dispose()
             Rds = Nothing
 
@@ -110,7 +106,9 @@ Partial Public Class 別N印刷年21
         Catch ex As Exception
             JMsgBox("Page_Load", ex.Message)
         Finally
-
+            ' The connection is closed only after rendering, because the report reads the DataSet
+            ' built from this connection.
+            jj1.Disconnect()
         End Try
 
     End Sub
