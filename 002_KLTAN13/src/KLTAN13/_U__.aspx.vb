@@ -80,13 +80,13 @@ Public Class 別U印刷
             ' below keeps a normal finish from showing as an error.
             Response.End() 'Procedureの実行終了
 
-            dbif.Disconnect()                                   ' ODBCクローズ
-
             ds.Dispose()
             rds = Nothing
         Catch ex As System.Threading.ThreadAbortException
         Catch ex As Exception
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            dbif.Disconnect()                                   ' ODBCクローズ
         End Try
     End Sub
 
