@@ -95,7 +95,6 @@ Public Class 別V印刷11
             Response.ContentType = "Application/pdf"
             Response.BinaryWrite(PDFBinaryData)
 
-            dba1.Disconnect()
             '破棄
             ds1.Dispose()
             rd1 = Nothing
@@ -108,6 +107,8 @@ Public Class 別V印刷11
         Catch ex As Exception
             ' Any other failure is reported to the browser as a script alert, and no PDF is sent.
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            dba1.Disconnect()
         End Try
 
     End Sub
