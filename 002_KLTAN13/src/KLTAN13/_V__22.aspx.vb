@@ -83,7 +83,6 @@ Public Class 別V印刷22
             Dim bytes As Byte() = ReportViewer1.LocalReport.Render(
             "PDF", Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
 
-            db1.Disconnect()
             ds.Dispose()
             rds = Nothing
 
@@ -99,6 +98,8 @@ Public Class 別V印刷22
         Catch ex As Exception
             JMsgBox("Page_Load", ex.Message)
             Exit Sub
+        Finally
+            db1.Disconnect()
         End Try
     End Sub
 
