@@ -94,7 +94,6 @@ Public Class 別V印刷32
             Response.ContentType = "Application/pdf"
             Response.BinaryWrite(bytes)
 
-            dbm.Disconnect()
             dst.Dispose()
             ds = Nothing
 
@@ -107,6 +106,8 @@ Public Class 別V印刷32
             ' The error appears as a browser alert with both strings escaped for a JavaScript
             ' literal.
             JMsgBox("Page_Load", ex.Message)
+        Finally
+            dbm.Disconnect()
         End Try
 
     End Sub
