@@ -79,6 +79,20 @@ Public Class FpdMonthlyTests
         Assert.Equal(出力.Select(Function(l) l.Remove(16, 6)), A表出力(HCD).Select(Function(l) l.Remove(16, 6)))
     End Sub
 
+    <Fact>
+    Public Sub A表の旧保険者番号は同じ都道府県の行から取る()
+        Const HCD As Integer = 872
+        '他の都道府県（98）の同じ保険者番号に旧番号 5 がある
+        fd.db.ExecuteSql5("INSERT INTO 保険者マスタ (TCD, HCD, OLDHCD, DIV, HNM) VALUES (98, ?, 5, 1, 'テスト')", New Object() {HCD})
+        Try
+            保険者(HCD)
+            fd.db.ExecuteSql5("INSERT INTO GETUA0 (NENDO, TUKI, TCD, HCD, CHKKEY, DIV, SEL) VALUES (?, ?, ?, ?, 'K', 0, 0)", New Object() {"2023/01/01", 年月, TCD, HCD})
+            Assert.All(A表出力(HCD), Sub(l) Assert.Equal(TCD & HCD.ToString, l.Substring(6, 5)))
+        Finally
+            fd.db.ExecuteSql5("DELETE FROM 保険者マスタ WHERE TCD = 98 AND HCD = ?", New Object() {HCD})
+        End Try
+    End Sub
+
     '出力市町村：A表の DGAOS01～15、並べ替えてデータファイルへ
     Private Function A表出力(ByVal hcd As Integer) As String()
         Dim ファイル As String = Path.Combine(作業, "DATA")

@@ -5,7 +5,7 @@ Imports KLTAN13
 ''' <summary>
 ''' 集計メニュー TSMENU：集V前（別表集Ｖの行を作る）と集V集計50（別表Ｖの月の行を期間で足して入れる）、
 ''' 集U前と集U集計01・02（別表Ｕを区分ごとに期間で足して別表集Ｕのその区分の行へ）をページのボタンで。
-''' 集計の前に TSMENU の集V印刷22 を押して別窓に開く PDF（画面の期間と区分の行）も。
+''' 集V集計61（保険者ごとの明細を引く）、集計の前に TSMENU の集V印刷22 を押して別窓に開く PDF（画面の期間と区分の行）も。
 ''' 行は TCD 99・HCD 961（見本データに無い保険者）に作り、終わりに消します。
 ''' </summary>
 Public Class TSMENUTests
@@ -50,6 +50,41 @@ Public Class TSMENUTests
                 HttpContext.Current = Nothing
                 db.ExecuteSql5("DELETE FROM 別表集V WHERE TCD = ? AND HCD = ?", New Object() {TCD, HCD})
                 db.ExecuteSql5("DELETE FROM 別表V WHERE TCD = ? AND HCD = ?", New Object() {TCD, HCD})
+                db.ExecuteSql5("DELETE FROM log情報 WHERE USERID = 'test-smenu'", New Object() {})
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub 集V集計61は保険者ごとに自分の明細だけを引く()
+        Using db As New OdbcDbIf
+            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            Try
+                ' 二つの保険者の別表集Ｖ（V_3 1000）と 4 月の別表Ｖ（V_3 300）：どちらも 700 になる
+                For Each h As Integer In {HCD, HCD + 1}
+                    db.ExecuteSql5("INSERT INTO 別表集V (TCD, HCD, DIV, 区分, V_3) VALUES (?, ?, 0, 0, 1000)", New Object() {TCD, h})
+                    db.ExecuteSql5("INSERT INTO 別表V (NENDO, TUKI, TCD, HCD, DIV, 区分, V_3) VALUES (?, ?, ?, ?, 0, 0, 300)", New Object() {#1/1/2019#, #4/1/2019#, TCD, h})
+                Next
+
+                Dim pm As New ClsCommon.Param_Struct
+                pm.guserid = "test-smenu"
+                pm.gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = TCD
+                pm.gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = HCD
+                pm.gﾈﾝｹﾞﾂ = #5/1/2019#
+                pm.gﾈﾝﾄﾞ = #1/1/2019#
+                PageHarness.NewSession().Session("Param") = pm
+                Dim pg As TSMENU = PageHarness.NewPage(Of TSMENU)()
+                PageHarness.Invoke(pg, "Page_Load", pg, EventArgs.Empty)
+                CType(pg.FindControl("年月1"), TextBox).Text = "2019/04"
+                PageHarness.Invoke(pg, "集計_Click", pg.FindControl("集V集計61"), EventArgs.Empty)
+
+                Assert.Equal("集V集計61が終了しました。", CType(pg.FindControl("MSG1"), Label).Text)
+                Dim t As DataTable = db.ExecuteSql("SELECT V_3 FROM 別表集V WHERE TCD = ? AND HCD IN (?, ?)", New Object() {TCD, HCD, HCD + 1})
+                Assert.Equal({700D, 700D}, t.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("V_3"))))
+            Finally
+                HttpContext.Current = Nothing
+                db.ExecuteSql5("DELETE FROM 別表集V WHERE TCD = ? AND HCD IN (?, ?)", New Object() {TCD, HCD, HCD + 1})
+                db.ExecuteSql5("DELETE FROM 別表V WHERE TCD = ? AND HCD IN (?, ?)", New Object() {TCD, HCD, HCD + 1})
                 db.ExecuteSql5("DELETE FROM log情報 WHERE USERID = 'test-smenu'", New Object() {})
             End Try
         End Using
