@@ -193,8 +193,6 @@ Partial Public Class ClsPrint
             Dim PdfFile As String = "Pdf" & Me.gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("d3") & Date.Now.ToString("yyyyMMddhhmmssfff") & ".pdf"
             Using newStream As New FileStream(PdfPath & "/" & PdfFile, FileMode.Create)
                 newStream.Write(newbytes, 0, newbytes.Length)
-                newStream.Close()
-                newStream.Dispose()
             End Using
 
             gPdfFile = PdfPath & "/" & PdfFile

@@ -78,7 +78,6 @@ Partial Public Class ClsSummn
                 End If
 
             End If
-            dbADR.Dispose()
         Catch ex As Exception
             ' The method name is prefixed to the message and the original exception is kept as the
             ' inner exception.

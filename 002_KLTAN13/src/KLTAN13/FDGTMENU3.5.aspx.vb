@@ -844,8 +844,6 @@ Partial Public Class FDGTMENU3
 
             End If
 
-            dbRead.Dispose()
-
         Catch ex As Exception
             Throw New Exception("Refer2 " & ex.Message, ex)
         Finally

@@ -154,7 +154,6 @@ Partial Public Class FPDCLASSg
             Else
                 html = ""
             End If
-            MyRdr.Dispose()
         Catch ex As Exception
             Throw New Exception("Refer", ex)
 
@@ -188,7 +187,6 @@ Partial Public Class FPDCLASSg
                 MyRdr.Read()
                 If Not MyRdr.IsDBNull(0) Then html = MyRdr(0)
             End If
-            MyRdr.Dispose()
         Catch ex As Exception
             Throw New Exception("Refer2 " & ex.Message, ex)
 
@@ -235,7 +233,6 @@ Partial Public Class FPDCLASSg
             Else
                 html = 1
             End If
-            MyRdr.Dispose()
         Catch ex As Exception
             Throw New Exception("NetRefer", ex)
         Finally

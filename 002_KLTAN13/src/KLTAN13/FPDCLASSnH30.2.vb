@@ -197,7 +197,6 @@ Partial Public Class FPDCLASSnH30
                     Refer = ""
                 End If
             End If
-            myReader.Dispose()      'データセットの明示的クローズ 
 
         Catch ex As Exception
             Throw New Exception("Refer" & ex.Message, ex)
@@ -247,7 +246,6 @@ Partial Public Class FPDCLASSnH30
                 myReader.Read()
                 If Not myReader.IsDBNull(0) Then Refer2 = Decimal.Parse(myReader(0).ToString)
             End If
-            myReader.Dispose() 'データセットの明示的クローズ 
 
         Catch ex As Exception
             Throw New Exception("Refer2" & ex.Message, ex)
@@ -317,7 +315,6 @@ Partial Public Class FPDCLASSnH30
                 NetRefer = Decimal.Parse(myReader(0).ToString)
             Else NetRefer = 1
             End If
-            myReader.Dispose() 'データセットの明示的クローズ 
 
         Catch ex As Exception
             Throw New Exception("NetRefer", ex)
