@@ -403,14 +403,14 @@ Partial Public Class ClsKousing
                     ' month digits, so "06" means June whatever the year or day. DateAdd with "m"
                     ' and -1 steps back one calendar month and clamps the day to the end of a
                     ' shorter month.
-                    SQLupd &= ",N_901 =  '" & Replace(If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表N", "N_901", "TCD = " & strTCD & " And HCD = " & strHCD _
-                                                                       & " And 区分 = " & gikbn1 & " And TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", "")) & "", "'", "''") & "'"
+                    SQLupd &= ",N_901 =  '" & SqlLiteral(If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表N", "N_901", "TCD = " & strTCD & " And HCD = " & strHCD _
+                                                                       & " And 区分 = " & gikbn1 & " And TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", ""))) & "'"
                     ' Same June rule and previous-month source as N_901.
-                    SQLupd &= ",N_902 =  '" & Replace(If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表N", "N_902", "TCD = " & strTCD & " And HCD = " & strHCD _
-                                                                       & " And 区分 = " & gikbn1 & " And TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", "")) & "", "'", "''") & "'"
+                    SQLupd &= ",N_902 =  '" & SqlLiteral(If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表N", "N_902", "TCD = " & strTCD & " And HCD = " & strHCD _
+                                                                       & " And 区分 = " & gikbn1 & " And TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", ""))) & "'"
                     ' Same June rule and previous-month source as N_901.
-                    SQLupd &= ",N_903 =  '" & Replace(If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表N", "N_903", "TCD = " & strTCD & " And HCD = " & strHCD _
-                                                                       & " And 区分 = " & gikbn1 & " And TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", "")) & "", "'", "''") & "'"
+                    SQLupd &= ",N_903 =  '" & SqlLiteral(If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表N", "N_903", "TCD = " & strTCD & " And HCD = " & strHCD _
+                                                                       & " And 区分 = " & gikbn1 & " And TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", ""))) & "'"
                     ' The update targets a single row by its key PKSEQ, so rows for other
                     ' categories or months are untouched. It runs while the reader is still open
                     ' on the select.

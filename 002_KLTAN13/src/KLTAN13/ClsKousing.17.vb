@@ -227,9 +227,9 @@ Partial Public Class ClsKousing
                     ' written as empty and last month's row is not read. In any other month it is
                     ' copied from the row one month earlier for the same TCD, HCD and 区分. DateAdd goes
                     ' back across a year boundary, so January reads December.
-                    SQL += ",N_901 =  '" & (CStr(If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表N", "N_901", "TCD = " & W_TCD & "" & " And " & "HCD = " & W_HCD & " And 区分 = " & gikbn1 & " And " & "TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", ""))) & "").Replace("'", "''") & "'"
-                    SQL += ",N_902 =  '" & (CStr(If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表N", "N_902", "TCD = " & W_TCD & "" & " And " & "HCD = " & W_HCD & " And 区分 = " & gikbn1 & " And " & "TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", ""))) & "").Replace("'", "''") & "'"
-                    SQL += ",N_903 =  '" & (CStr(If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表N", "N_903", "TCD = " & W_TCD & "" & " And " & "HCD = " & W_HCD & " And 区分 = " & gikbn1 & " And " & "TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", ""))) & "").Replace("'", "''") & "'"
+                    SQL += ",N_901 =  '" & SqlLiteral(If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表N", "N_901", "TCD = " & W_TCD & "" & " And " & "HCD = " & W_HCD & " And 区分 = " & gikbn1 & " And " & "TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", ""))) & "'"
+                    SQL += ",N_902 =  '" & SqlLiteral(If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表N", "N_902", "TCD = " & W_TCD & "" & " And " & "HCD = " & W_HCD & " And 区分 = " & gikbn1 & " And " & "TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", ""))) & "'"
+                    SQL += ",N_903 =  '" & SqlLiteral(If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表N", "N_903", "TCD = " & W_TCD & "" & " And " & "HCD = " & W_HCD & " And 区分 = " & gikbn1 & " And " & "TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", ""))) & "'"
                     ' PKSEQ limits the update to the one row just read.
                     SQL += " where PKSEQ = " & dr("tb1_PKSEQ") & ";"
 

@@ -318,9 +318,9 @@ Partial Public Class ClsKousing
                     ' HCD, 区分 and month. Example: for 2024/07 the value is read from 2024/06, and
                     ' for 2024/06 it becomes ''. The month here comes from explicit yyyyMMdd text
                     ' at offset 4, unlike the default-text read used by the period flags.
-                    strsql &= ",V_901 =  '" & Replace("" & If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表V", "V_901", "TCD = " & myTCD & " And HCD = " & myHCD & " And 区分 = " & gikbn1.ToString & " And TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", "")), "'", "''") & "'"
-                    strsql &= ",V_902 =  '" & Replace("" & If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表V", "V_902", "TCD = " & myTCD & " And HCD = " & myHCD & " And 区分 = " & gikbn1.ToString & " And TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", "")), "'", "''") & "'"
-                    strsql &= ",V_903 =  '" & Replace("" & If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表V", "V_903", "TCD = " & myTCD & " And HCD = " & myHCD & " And 区分 = " & gikbn1.ToString & " And TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", "")), "'", "''") & "'"
+                    strsql &= ",V_901 =  '" & SqlLiteral(If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表V", "V_901", "TCD = " & myTCD & " And HCD = " & myHCD & " And 区分 = " & gikbn1.ToString & " And TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", ""))) & "'"
+                    strsql &= ",V_902 =  '" & SqlLiteral(If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表V", "V_902", "TCD = " & myTCD & " And HCD = " & myHCD & " And 区分 = " & gikbn1.ToString & " And TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", ""))) & "'"
+                    strsql &= ",V_903 =  '" & SqlLiteral(If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表V", "V_903", "TCD = " & myTCD & " And HCD = " & myHCD & " And 区分 = " & gikbn1.ToString & " And TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", ""))) & "'"
 
 
                     ' Each summary row is updated on its own, by the key read in the SELECT.

@@ -628,11 +628,11 @@ Partial Public Class ClsKousing
                     '※V_117A
                     strSQL_Update &= ",V_117A =  " & 0
                     '※V_901
-                    strSQL_Update &= ",V_901 =  '" & Replace(If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表V", "V_901", "TCD = " & wuse_tcd & " And HCD = " & wuse_hcd & " And 区分 = " & gikbn1 & " And TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", "")) & "", "'", "''") & "'"
+                    strSQL_Update &= ",V_901 =  '" & SqlLiteral(If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表V", "V_901", "TCD = " & wuse_tcd & " And HCD = " & wuse_hcd & " And 区分 = " & gikbn1 & " And TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", ""))) & "'"
                     '※V_902
-                    strSQL_Update &= ",V_902 =  '" & Replace(If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表V", "V_902", "TCD = " & wuse_tcd & " And HCD = " & wuse_hcd & " And 区分 = " & gikbn1 & " And TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", "")) & "", "'", "''") & "'"
+                    strSQL_Update &= ",V_902 =  '" & SqlLiteral(If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表V", "V_902", "TCD = " & wuse_tcd & " And HCD = " & wuse_hcd & " And 区分 = " & gikbn1 & " And TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", ""))) & "'"
                     '※V_903
-                    strSQL_Update &= ",V_903 =  '" & Replace(If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表V", "V_903", "TCD = " & wuse_tcd & " And HCD = " & wuse_hcd & " And 区分 = " & gikbn1 & " And TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", "")) & "", "'", "''") & "'"
+                    strSQL_Update &= ",V_903 =  '" & SqlLiteral(If(gﾈﾝｹﾞﾂ.ToString("yyyyMMdd").ToString.Substring(4, 2) = "06", "", Refer("別表V", "V_903", "TCD = " & wuse_tcd & " And HCD = " & wuse_hcd & " And 区分 = " & gikbn1 & " And TUKI = '" & DateAdd("m", -1, gﾈﾝｹﾞﾂ) & "'", ""))) & "'"
                     ' In June, V_901 to V_903 above are written as empty strings. In every other
                     ' month they are copied from the row one month earlier. That month comes from
                     ' DateAdd; for example, 2019/07/01 gives 2019/06/01, and a 31st steps back to
