@@ -456,8 +456,8 @@ Partial Public Class FPDCLASSg
                         dtcnt = HYOU_SEARCH_FPD("SRTWK", i, "GETUES", MdataKey)
                         ''≪ISOF減価償却累計額≫
                         GETUES(dtcnt, 113) = IIf(GETUES(dtcnt, 1) >= "20021001",
-                                                 Long.Parse(SRTWK(i, 18)).ToString("000000000000").ToString, GETUES(dtcnt, 113)) ''減価償却累計額-17.警報装置－今期
-                        ' Column 113 above is replaced, from source column 18, only when column 1
+                                                 Long.Parse(SRTWK(i, 20)).ToString("000000000000").ToString, GETUES(dtcnt, 113)) ''減価償却累計額-17.警報装置－今期
+                        ' Column 113 above is replaced, from source column 20, only when column 1
                         ' is at or after "20021001". Otherwise it keeps its existing value,
                         ' possibly the one from DGEIS06, so the result depends on which method ran
                         ' earlier.
