@@ -137,7 +137,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("DNEOSK06 " + ex.Message, ex)
         Finally
-            RS1.Dispose()
+            If RS1 IsNot Nothing Then RS1.Dispose()
         End Try
 NextStep:
         DNEOSK06 = True
@@ -248,7 +248,7 @@ NextStep:
         Catch ex As Exception
             Throw New Exception("DNEOSK07 " + ex.Message, ex)
         Finally
-            RS1.Dispose()
+            If RS1 IsNot Nothing Then RS1.Dispose()
         End Try
 NextStep:
         DNEOSK07 = True
@@ -359,7 +359,7 @@ NextStep:
         Catch ex As Exception
             Throw New Exception("DNEOSK08 " + ex.Message, ex)
         Finally
-            RS1.Dispose()
+            If RS1 IsNot Nothing Then RS1.Dispose()
         End Try
 NextStep:
         DNEOSK08 = True
@@ -470,7 +470,7 @@ NextStep:
         Catch ex As Exception
             Throw New Exception("DNEOSK09 " + ex.Message, ex)
         Finally
-            RS1.Dispose()
+            If RS1 IsNot Nothing Then RS1.Dispose()
         End Try
 NextStep:
         DNEOSK09 = True
