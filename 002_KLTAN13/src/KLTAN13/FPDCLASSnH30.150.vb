@@ -150,7 +150,9 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("DNFOS18 " + ex.Message, ex)
         Finally
-            dr.Dispose()
+            If dr IsNot Nothing Then
+                dr.Dispose()
+            End If
         End Try
         DNFOS18 = True
     End Function
