@@ -16,6 +16,9 @@ Namespace KLTAN13
             Dim MT As String = ""
             Dim gyymm As String = ""
 
+            If g開始年月 IsNot Nothing Then g開始年月 = g開始年月.Replace("'", "''")
+            If g終了年月 IsNot Nothing Then g終了年月 = g終了年月.Replace("'", "''")
+
 
 #Region "日医FD"
 
