@@ -24,6 +24,8 @@ Partial Public Class FPDCLASSg
         selSQL = selSQL & ",tb1.G0E164 as tb1_G0E164"
         selSQL = selSQL & ",tb1.G0E165 as tb1_G0E165"
         selSQL = selSQL & " from GETUE0 as tb1 "
+        If g開始年月 IsNot Nothing Then g開始年月 = g開始年月.Replace("'", "''")
+        If g終了年月 IsNot Nothing Then g終了年月 = g終了年月.Replace("'", "''")
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "" Then
             selSQL = selSQL & " where " _
         & " tb1.TUKI between '" & g開始年月 & "' and '" & g終了年月 & "' " _
