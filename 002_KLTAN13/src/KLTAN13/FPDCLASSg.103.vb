@@ -26,6 +26,8 @@ Partial Public Class FPDCLASSg
         strSQL += ",tb1.G0E180 as tb1_G0E180"
 
         strSQL += " from GETUE0 as tb1 "
+        If g開始年月 IsNot Nothing Then g開始年月 = g開始年月.Replace("'", "''")
+        If g終了年月 IsNot Nothing Then g終了年月 = g終了年月.Replace("'", "''")
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "" Then
             strSQL += " where  tb1.TUKI between '" & g開始年月 & "' and '" & g終了年月 & "'   and   tb1.TCD=" & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & _
             " and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " & _
