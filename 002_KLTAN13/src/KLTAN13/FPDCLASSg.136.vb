@@ -35,6 +35,8 @@ Partial Public Class FPDCLASSg
 
         msg += " from GETUF02 as tb1 "
 
+        If g開始年月 IsNot Nothing Then g開始年月 = g開始年月.Replace("'", "''")
+        If g終了年月 IsNot Nothing Then g終了年月 = g終了年月.Replace("'", "''")
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "" Then
             msg += " where " & " tb1.TUKI between '" & g開始年月 & "' and '" & g終了年月 & "' " & "  and  " & " tb1.TCD=" & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString()
 
