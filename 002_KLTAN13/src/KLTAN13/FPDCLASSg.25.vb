@@ -35,6 +35,8 @@ Partial Public Class FPDCLASSg
         strSQL += ",tb1.G0B134 as tb1_G0B134"
         strSQL += ",tb1.G0B135 as tb1_G0B135"
         strSQL += " from GETUB0 as tb1 "
+        If g開始年月 IsNot Nothing Then g開始年月 = g開始年月.Replace("'", "''")
+        If g終了年月 IsNot Nothing Then g終了年月 = g終了年月.Replace("'", "''")
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "" Then
             strSQL &= " where " _
                    & " tb1.TUKI between '" & g開始年月 & "' and '" & g終了年月 & "' " _
