@@ -34,6 +34,8 @@ Partial Public Class FPDCLASSg
         SQL += ",tb1.G0C329 as tb1_G0C329"
         SQL += ",tb1.G0C330 as tb1_G0C330"
         SQL += " from GETUC04 as tb1 "
+        If g開始年月 IsNot Nothing Then g開始年月 = g開始年月.Replace("'", "''")
+        If g終了年月 IsNot Nothing Then g終了年月 = g終了年月.Replace("'", "''")
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "" Then
             SQL += " where " _
                         & " tb1.TUKI between '" & g開始年月 & "' and '" & g終了年月 & "' " _
