@@ -180,6 +180,8 @@ Partial Public Class FPDCLASSnH30
                & ",tb1.W7 as tb1_W7" _
                & ",tb1.W8 as tb1_W8"
         strSQL &= " from 入所老人年 as tb1 "
+        If g開始年度 IsNot Nothing Then g開始年度 = g開始年度.Replace("'", "''")
+        If g終了年度 IsNot Nothing Then g終了年度 = g終了年度.Replace("'", "''")
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "" Then
             strSQL &= " WHERE tb1.NENDO BETWEEN '" & g開始年度 & "' AND '" & g終了年度 & "' AND EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD=tb1.HCD) AND (tb1.HCD<>901 AND tb1.HCD<>902 AND tb1.HCD<>903 AND tb1.HCD<>904 AND tb1.HCD<>905 AND tb1.HCD<>906 AND tb1.HCD<>907 AND tb1.HCD<>908 AND tb1.HCD<>909 AND tb1.HCD<>910 AND tb1.HCD<>911 AND tb1.HCD<>912 AND tb1.HCD<>913 AND tb1.HCD<>914)"
         Else
