@@ -24,6 +24,8 @@ Partial Public Class FPDCLASSnH30
         wSql += ",tb1.HCD as tb1_HCD"
         wSql += ",tb1.TUKI As tb1_TUKI"
         wSql += " from NENB02 as tb1 "
+        If g開始年度 IsNot Nothing Then g開始年度 = g開始年度.Replace("'", "''")
+        If g終了年度 IsNot Nothing Then g終了年度 = g終了年度.Replace("'", "''")
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "" Then
             '20210223都道府県に合併は無い。横浜市と川崎市が別々に送っているだけ
             wSql += " where "
@@ -150,6 +152,8 @@ Partial Public Class FPDCLASSnH30
         wSql += ",tb1.TCD as tb1_TCD"
         wSql += ",tb1.TUKI As tb1_TUKI"
         wSql += " from NENB県 as tb1 "
+        If g開始年度 IsNot Nothing Then g開始年度 = g開始年度.Replace("'", "''")
+        If g終了年度 IsNot Nothing Then g終了年度 = g終了年度.Replace("'", "''")
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "" Then
             wSql += " where "
             wSql += " tb1.NENDO between '" & g開始年度 & "'" & " and " & "'" & g終了年度 & "'"
@@ -257,6 +261,8 @@ Partial Public Class FPDCLASSnH30
         wSql += ",tb1.TCD as tb1_TCD"
         wSql += ",tb1.TUKI As tb1_TUKI"
         wSql += " from NENB県 as tb1 "
+        If g開始年度 IsNot Nothing Then g開始年度 = g開始年度.Replace("'", "''")
+        If g終了年度 IsNot Nothing Then g終了年度 = g終了年度.Replace("'", "''")
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "" Then
             wSql += " where "
             wSql += " tb1.NENDO between '" & g開始年度 & "'" & " and " & "'" & g終了年度 & "'"
