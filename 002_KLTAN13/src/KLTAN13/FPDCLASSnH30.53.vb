@@ -23,6 +23,8 @@ Namespace KLTAN13
             SelectSql += ",tb1.TUKI As tb1_TUKI"
             SelectSql += " from NENB県 as tb1 "
 
+            If g開始年度 IsNot Nothing Then g開始年度 = g開始年度.Replace("'", "''")
+            If g終了年度 IsNot Nothing Then g終了年度 = g終了年度.Replace("'", "''")
             If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "" Then
                 SelectSql += " where " _
                 & " tb1.NENDO between '" & g開始年度 & "' and '" & g終了年度 & "' " _
@@ -156,6 +158,8 @@ Namespace KLTAN13
             SelectSql += ",tb1.TUKI As tb1_TUKI"
             SelectSql += " from NENB県 as tb1 "
 
+            If g開始年度 IsNot Nothing Then g開始年度 = g開始年度.Replace("'", "''")
+            If g終了年度 IsNot Nothing Then g終了年度 = g終了年度.Replace("'", "''")
             If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "" Then
                 SelectSql += " where " _
                 & " tb1.NENDO between '" & g開始年度 & "' and '" & g終了年度 & "' " _
@@ -285,6 +289,8 @@ Namespace KLTAN13
             SelectSql += ",tb1.TUKI As tb1_TUKI"
             SelectSql += " from NENB県 as tb1 "
 
+            If g開始年度 IsNot Nothing Then g開始年度 = g開始年度.Replace("'", "''")
+            If g終了年度 IsNot Nothing Then g終了年度 = g終了年度.Replace("'", "''")
             If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "" Then
                 SelectSql += " where " _
                 & " tb1.NENDO between '" & g開始年度 & "' and '" & g終了年度 & "' " _
