@@ -35,6 +35,8 @@ Partial Public Class FPDCLASSnH30
         s &= ",tb1.TUKI As tb1_TUKI"
         s &= " from NENF0 as tb1 "
 
+        If g開始年度 IsNot Nothing Then g開始年度 = g開始年度.Replace("'", "''")
+        If g終了年度 IsNot Nothing Then g終了年度 = g終了年度.Replace("'", "''")
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "" Then
             s &= " where " _
                 & " tb1.NENDO between '" & g開始年度 & "' and '" & g終了年度 & "' " _
