@@ -137,7 +137,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("GetWareki " & ex.Message, ex)
         Finally
-            tdr.Dispose()
+            If tdr IsNot Nothing Then tdr.Dispose()
         End Try
     End Function
 
@@ -166,7 +166,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("GetWarekiYM " & ex.Message, ex)
         Finally
-            tdr.Dispose()
+            If tdr IsNot Nothing Then tdr.Dispose()
         End Try
     End Function
 
