@@ -180,7 +180,7 @@ Partial Public Class FPDCLASSnH30
             ' Prefixes the method name and keeps the original exception as the inner exception.
             Throw New Exception("DNAOS06 " & ex.Message, ex)
         Finally
-            s.Dispose()
+            If s IsNot Nothing Then s.Dispose()
         End Try
         DNAOS06 = True
     End Function
