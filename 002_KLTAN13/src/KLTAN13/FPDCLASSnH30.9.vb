@@ -166,7 +166,7 @@ Partial Public Class FPDCLASSnH30
             ' the inner one.
             Throw New Exception("DNAOS08 " & ex.Message, ex)
         Finally
-            rs.Dispose()
+            If rs IsNot Nothing Then rs.Dispose()
 
         End Try
         ﾉﾝ = True
