@@ -165,7 +165,7 @@ Partial Public Class FPDCLASSnH30
             ' Prefixes the method name and keeps the original exception as InnerException.
             Throw New Exception("DNB3OS04 " & ex.Message, ex)
         Finally
-            rs.Dispose()
+            If rs IsNot Nothing Then rs.Dispose()
         End Try
         DNB3OS04 = True
     End Function
