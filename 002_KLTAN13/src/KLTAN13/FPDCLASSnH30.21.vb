@@ -158,7 +158,7 @@ Namespace KLTAN13
                 ' the inner exception.
                 Throw New Exception("DNB4OS03 " + ex.Message, ex)
             Finally
-                Rs.Dispose()
+                If Rs IsNot Nothing Then Rs.Dispose()
             End Try
 RTN:
             DNB4OS03 = True
