@@ -222,7 +222,7 @@ Partial Public Class FPDCLASSnH30
         Finally
             ' Runs on both success and failure, so the reader is released before an exception
             ' reaches the caller.
-            r1.Dispose()
+            If r1 IsNot Nothing Then r1.Dispose()
         End Try
 pass:
         DNBOS01 = True
