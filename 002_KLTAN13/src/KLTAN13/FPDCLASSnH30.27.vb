@@ -248,7 +248,7 @@ Partial Public Class FPDCLASSnH30
             Throw New Exception("DNBOS02 " & ex.Message, ex)
 
         Finally
-            rs.Dispose()
+            If rs IsNot Nothing Then rs.Dispose()
 
         End Try
 
