@@ -273,7 +273,7 @@ Partial Public Class FPDCLASSnH30
             ' exception.
             Throw New Exception("DNBOS04 " & ex.Message, ex)
         Finally
-            dr.Dispose()
+            If dr IsNot Nothing Then dr.Dispose()
         End Try
         ' Failures surface only as exceptions, so True here means every row was appended.
         Return True
