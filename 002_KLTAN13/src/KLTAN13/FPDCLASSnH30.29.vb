@@ -163,7 +163,7 @@ Partial Public Class FPDCLASSnH30
             ' Prefixes the method name and keeps the original exception as the inner one.
             Throw New Exception("DNBOS05 " & ex.Message, ex)
         Finally
-            dr.Dispose()
+            If dr IsNot Nothing Then dr.Dispose()
         End Try
         DNBOS05 = True
     End Function
