@@ -179,7 +179,7 @@ Partial Public Class FPDCLASSnH30
 
         Finally
 
-            reader.Dispose()
+            If reader IsNot Nothing Then reader.Dispose()
 
         End Try
 
