@@ -419,7 +419,7 @@ Namespace KLTAN13
                 ' exception.
                 Throw New Exception("DNBOS10 " & ex.Message, ex)
             Finally
-                DR.Dispose()
+                If DR IsNot Nothing Then DR.Dispose()
             End Try
 
             DNBOS10 = True
