@@ -212,7 +212,7 @@ Partial Public Class FPDCLASSnH30
             ' the inner exception.
             Throw New Exception("DNBOS15 " + ex.Message, ex)
         Finally
-            dr.Dispose()
+            If dr IsNot Nothing Then dr.Dispose()
         End Try
         ' This is also reached when the query returns no rows, so an empty selection still returns
         ' True and adds nothing to the arrays.
