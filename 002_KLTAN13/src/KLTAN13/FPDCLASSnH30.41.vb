@@ -209,7 +209,7 @@ Partial Public Class FPDCLASSnH30
             ' inner exception.
             Throw New Exception("DNBOS20 " + ex.Message, ex)
         Finally
-            dr.Dispose()
+            If dr IsNot Nothing Then dr.Dispose()
         End Try
 
     End Function
