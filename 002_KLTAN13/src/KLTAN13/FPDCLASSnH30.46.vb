@@ -161,7 +161,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("DNBOS29 " & ex.Message, ex)
         Finally
-            r.Dispose()
+            If r IsNot Nothing Then r.Dispose()
         End Try
         DNBOS29 = True
     End Function
