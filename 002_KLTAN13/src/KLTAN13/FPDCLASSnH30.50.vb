@@ -195,7 +195,7 @@ Partial Public Class FPDCLASSnH30
             ' form can be identified.
             Throw New Exception("DNBOSK07 " & oExcept.Message, oExcept)
         Finally
-            DR.Dispose()
+            If DR IsNot Nothing Then DR.Dispose()
         End Try
 
     End Function
@@ -349,7 +349,7 @@ Partial Public Class FPDCLASSnH30
         Catch oExcept As Exception
             Throw New Exception("DNBOSK08 " & oExcept.Message, oExcept)
         Finally
-            DR.Dispose()
+            If DR IsNot Nothing Then DR.Dispose()
         End Try
 
     End Function
@@ -504,7 +504,7 @@ Partial Public Class FPDCLASSnH30
         Catch oExcept As Exception
             Throw New Exception("DNBOSK09 " & oExcept.Message, oExcept)
         Finally
-            DR.Dispose()
+            If DR IsNot Nothing Then DR.Dispose()
         End Try
 
     End Function
@@ -656,7 +656,7 @@ Partial Public Class FPDCLASSnH30
         Catch oExcept As Exception
             Throw New Exception("DNBOSK10 " & oExcept.Message, oExcept)
         Finally
-            DR.Dispose()
+            If DR IsNot Nothing Then DR.Dispose()
         End Try
 
     End Function
