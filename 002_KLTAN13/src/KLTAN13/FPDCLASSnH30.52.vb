@@ -145,7 +145,7 @@ Partial Public Class FPDCLASSnH30
             ' inner exception.
             Throw New Exception("DNBOSK17 " & ex.Message, ex)
         Finally
-            dbread.Dispose()
+            If dbread IsNot Nothing Then dbread.Dispose()
         End Try
         Return True
     End Function
@@ -274,7 +274,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("DNBOSK18 " & ex.Message, ex)
         Finally
-            dbread.Dispose()
+            If dbread IsNot Nothing Then dbread.Dispose()
         End Try
         Return True
     End Function
