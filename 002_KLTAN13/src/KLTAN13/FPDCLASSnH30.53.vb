@@ -134,7 +134,7 @@ Namespace KLTAN13
                 Throw New Exception("DNBOSK19 " & ex.Message, ex)
 
             Finally
-                dr.Dispose()
+                If dr IsNot Nothing Then dr.Dispose()
 
             End Try
 
@@ -268,7 +268,7 @@ Namespace KLTAN13
                 Throw New Exception("DNBOSK20 " & ex.Message, ex)
 
             Finally
-                dr.Dispose()
+                If dr IsNot Nothing Then dr.Dispose()
 
             End Try
 
@@ -400,7 +400,7 @@ Namespace KLTAN13
                 Throw New Exception("DNBOSK21 " & ex.Message, ex)
 
             Finally
-                dr.Dispose()
+                If dr IsNot Nothing Then dr.Dispose()
 
             End Try
 
