@@ -124,7 +124,7 @@ Partial Public Class FPDCLASSnH30
             ' one.
             Throw New Exception("DNBOSK22 " & ex.Message, ex)
         Finally
-            ds.Dispose()
+            If ds IsNot Nothing Then ds.Dispose()
         End Try
         ' True is returned whenever no exception occurs, including when no rows match.
         RtnFlag = True
@@ -255,7 +255,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("DNBOSK23 " & ex.Message, ex)
         Finally
-            ds.Dispose()
+            If ds IsNot Nothing Then ds.Dispose()
         End Try
         RtnFlag = True
         Return RtnFlag
