@@ -199,7 +199,7 @@ Partial Public Class FPDCLASSnH30
             ' Prefixes the method name and keeps the original exception as the inner exception.
             Throw New Exception("DNBOSK31 " & ex.Message, ex)
         Finally
-            RR.Dispose()
+            If RR IsNot Nothing Then RR.Dispose()
         End Try
 
         DNBOSK31 = True
