@@ -184,7 +184,7 @@ Partial Public Class FPDCLASSnH30
         Finally
             ' Runs on success and on failure, so the reader is released even when a row fails to
             ' format.
-            READER.Dispose()
+            If READER IsNot Nothing Then READER.Dispose()
         End Try
         ' Reached only when no exception was thrown.
         DNBOSK32 = True
@@ -305,7 +305,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("DNBOSK33 " & ex.Message, ex)
         Finally
-            READER.Dispose()
+            If READER IsNot Nothing Then READER.Dispose()
         End Try
         DNBOSK33 = True
     End Function
@@ -425,7 +425,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("DNBOSK34 " & ex.Message, ex)
         Finally
-            READER.Dispose()
+            If READER IsNot Nothing Then READER.Dispose()
         End Try
         DNBOSK34 = True
     End Function
