@@ -183,7 +183,7 @@ Namespace KLTAN13
                 ' as the inner exception.
                 Throw New Exception("DNCOS01 " & ex.Message, ex)
             Finally
-                rsA.Dispose()
+                If rsA IsNot Nothing Then rsA.Dispose()
             End Try
             ret = True
             Return ret
