@@ -216,7 +216,7 @@ Partial Public Class FPDCLASSnH30
             Throw New Exception("DNCOS03 " + ex.Message, ex)
         Finally
             'クローズ
-            MyReader.Dispose()
+            If MyReader IsNot Nothing Then MyReader.Dispose()
         End Try
         ' Failures throw instead of returning, so this method only ever returns True.
         returnCode = True
