@@ -152,7 +152,7 @@ Partial Public Class FPDCLASSnH30
             ' inner exception.
             Throw New Exception("DNCOS04 " + ex.Message, ex)
         Finally
-            R.Dispose()
+            If R IsNot Nothing Then R.Dispose()
         End Try
         DNCOS04 = True
     End Function
