@@ -152,7 +152,7 @@ Partial Public Class FPDCLASSnH30
             ' The message gets the method name, and the cause is kept as the inner exception.
             Throw New Exception("DNCOS05 " & OTP.Message, OTP)
         Finally
-            DTR_NENC0.Dispose()
+            If DTR_NENC0 IsNot Nothing Then DTR_NENC0.Dispose()
         End Try
         Return True
     End Function
