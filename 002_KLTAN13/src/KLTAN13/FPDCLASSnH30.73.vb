@@ -167,7 +167,7 @@ Partial Public Class FPDCLASSnH30
             ' The method name is prefixed and the original exception is kept as InnerException.
             Throw New Exception("DNCOS09 " & ex.Message, ex)
         Finally
-            dr1.Dispose()
+            If dr1 IsNot Nothing Then dr1.Dispose()
         End Try
 
         Return True
