@@ -158,7 +158,7 @@ Partial Public Class FPDCLASSnH30
 		Catch ex As Exception
 			Throw New Exception("DNCOS17 " & ex.Message, ex)
 		Finally
-			rs.Dispose()
+			If rs IsNot Nothing Then rs.Dispose()
 		End Try
 EexitH:
 		' A failure throws with a "DNCOS17" prefix instead of returning False.
