@@ -173,7 +173,7 @@ Partial Public Class FPDCLASSnH30
             ' the inner one.
             Throw New Exception("DNCOS18 " + ex.Message, ex)
         Finally
-            rsmy.Dispose()
+            If rsmy IsNot Nothing Then rsmy.Dispose()
         End Try
         DNCOS18 = True
     End Function
