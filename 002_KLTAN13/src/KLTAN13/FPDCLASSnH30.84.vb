@@ -165,7 +165,7 @@ Partial Public Class FPDCLASSnH30
             ' inner exception.
             Throw New Exception("DNCOS23 " & ex.Message, ex)
         Finally
-            ds.Dispose()
+            If ds IsNot Nothing Then ds.Dispose()
         End Try
 
         DNCOS23 = True
