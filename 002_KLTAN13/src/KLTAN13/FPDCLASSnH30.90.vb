@@ -205,7 +205,7 @@ Partial Public Class FPDCLASSnH30
             ' The original exception is kept as the inner exception.
             Throw New Exception("DNCOS29 " + ex.Message, ex)
         Finally
-            Dr.Dispose()
+            If Dr IsNot Nothing Then Dr.Dispose()
         End Try
         Return True
 
