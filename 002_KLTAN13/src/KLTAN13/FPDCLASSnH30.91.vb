@@ -181,7 +181,7 @@ Partial Public Class FPDCLASSnH30
             ' InnerException.
             Throw New Exception("DNCOS30 " & ex.Message, ex)
         Finally
-            DR.Dispose()
+            If DR IsNot Nothing Then DR.Dispose()
         End Try
 
         DNCOS30 = True
