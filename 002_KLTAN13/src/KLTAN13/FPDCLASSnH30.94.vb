@@ -226,7 +226,7 @@ Partial Public Class FPDCLASSnH30
             ' the inner exception.
             Throw New Exception("DNCOS33 " & ex.Message, ex)
         Finally
-            rs1.Dispose()
+            If rs1 IsNot Nothing Then rs1.Dispose()
         End Try
         ' True is returned only when no exception was raised. An empty result still returns True
         ' and adds no records.
