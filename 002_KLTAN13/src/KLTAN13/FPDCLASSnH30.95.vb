@@ -169,7 +169,7 @@ Partial Public Class FPDCLASSnH30
             ' as the inner exception.
             Throw New Exception("DNCOS34 " + ex.Message, ex)
         Finally
-            ds.Dispose()
+            If ds IsNot Nothing Then ds.Dispose()
         End Try
 out:
         Return True
