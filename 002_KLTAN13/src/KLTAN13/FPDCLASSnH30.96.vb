@@ -197,7 +197,7 @@ Partial Public Class FPDCLASSnH30
             ' the method name.
             Throw New Exception("DNCOS37 " & ex.Message, ex)
         Finally
-            myReader.Dispose()
+            If myReader IsNot Nothing Then myReader.Dispose()
         End Try
         Return True
 
