@@ -148,7 +148,7 @@ Partial Public Class FPDCLASSnH30
             ' the message so the failing query can be identified.
             Throw New Exception("DNCOS38 " & ex.Message, ex)
         Finally
-            odbReader1.Dispose()
+            If odbReader1 IsNot Nothing Then odbReader1.Dispose()
         End Try
         DNCOS38 = True
     End Function
