@@ -174,8 +174,8 @@ Partial Public Class FPDCLASSnH30
             ' Keep the inner exception so the original ODBC or parse error can still be traced.
             Throw New Exception("DNE2OS03 " & ex.Message, ex)
         Finally
-            ' Releases the reader on every path, including after a failure while reading rows.
-            rssq.Dispose()
+            ' Releases the reader on every path where one was opened, including after a failure while reading rows.
+            If rssq IsNot Nothing Then rssq.Dispose()
         End Try
 
         DNE2OS03 = True
@@ -329,7 +329,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("DNE2OS04 " & ex.Message, ex)
         Finally
-            rssq.Dispose()
+            If rssq IsNot Nothing Then rssq.Dispose()
         End Try
 
         DNE2OS04 = True
@@ -484,7 +484,7 @@ Partial Public Class FPDCLASSnH30
             ' The method name prefix shows which form failed when the three forms run in sequence.
             Throw New Exception("DNE2OS05 " & ex.Message, ex)
         Finally
-            rssq.Dispose()
+            If rssq IsNot Nothing Then rssq.Dispose()
         End Try
 
         DNE2OS05 = True
