@@ -140,7 +140,7 @@ Partial Public Class FPDCLASSnH30
             ' exception stays as InnerException.
             Throw New Exception("DNE2OS10 " + ex.Message, ex)
         Finally
-            RS.Dispose()
+            If RS IsNot Nothing Then RS.Dispose()
         End Try
         DNE2OS10 = True
 
@@ -254,7 +254,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("DNE2OS11 " + ex.Message, ex)
         Finally
-            RS.Dispose()
+            If RS IsNot Nothing Then RS.Dispose()
         End Try
         DNE2OS11 = True
 
