@@ -180,7 +180,7 @@ Partial Public Class FPDCLASSnH30
             ' exception.
             Throw New Exception("DNE2OS12 " & ex.Message, ex)
         Finally
-            rs.Dispose()
+            If rs IsNot Nothing Then rs.Dispose()
 
         End Try
 
@@ -331,7 +331,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("DNE2OS13 " & ex.Message, ex)
         Finally
-            rs.Dispose()
+            If rs IsNot Nothing Then rs.Dispose()
 
         End Try
 
