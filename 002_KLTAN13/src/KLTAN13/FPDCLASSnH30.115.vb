@@ -187,7 +187,7 @@ Partial Public Class FPDCLASSnH30
             ' inner exception.
             Throw New Exception("DNEOS02 " & ex.Message, ex)
         Finally
-            dr.Dispose()
+            If dr IsNot Nothing Then dr.Dispose()
         End Try
 
         ' Errors are thrown rather than returned as False. An empty result still returns True.
