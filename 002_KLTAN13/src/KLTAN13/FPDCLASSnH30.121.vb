@@ -250,7 +250,9 @@ Namespace KLTAN13
                 ' as InnerException.
                 Throw New Exception("DNEOS08 " + ex.Message, ex)
             Finally
-                objReader.Dispose()
+                If objReader IsNot Nothing Then
+                    objReader.Dispose()
+                End If
             End Try
             DNEOS08 = True
             Return DNEOS08
