@@ -172,7 +172,7 @@ Partial Public Class FPDCLASSnH30
             ' Prefixes the method name and keeps the original exception as InnerException.
             Throw New Exception("DNEOS13 " + ex.Message, ex)
         Finally
-            dr.Dispose()
+            If dr IsNot Nothing Then dr.Dispose()
         End Try
 
         ' Reached whenever no exception occurs, including when no row matched.
@@ -312,7 +312,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("DNEOS14 " + ex.Message, ex)
         Finally
-            dr.Dispose()
+            If dr IsNot Nothing Then dr.Dispose()
         End Try
 
         Return True
