@@ -123,7 +123,7 @@ Partial Public Class FPDCLASSnH30
             ' Prefixes the method name and keeps the original as the inner exception.
             Throw New Exception("DNEOS15 " & ex.Message, ex)
         Finally
-            reader.Dispose()
+            If (reader IsNot Nothing) Then reader.Dispose()
         End Try
 
         result = True
@@ -223,7 +223,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("DNEOS16 " & ex.Message, ex)
         Finally
-            reader.Dispose()
+            If (reader IsNot Nothing) Then reader.Dispose()
         End Try
 
         result = True
