@@ -172,7 +172,7 @@ Partial Public Class FPDCLASSnH30
             ' The original exception is kept as the inner exception.
             Throw New Exception("DNEOS19" & " " & ex.Message, ex)
         Finally
-            rs.Dispose()
+            If rs IsNot Nothing Then rs.Dispose()
         End Try
         rtn = True
         Return rtn
@@ -321,7 +321,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("DNEOS20" & " " & ex.Message, ex)
         Finally
-            rs.Dispose()
+            If rs IsNot Nothing Then rs.Dispose()
         End Try
         rtn = True
         Return rtn
@@ -439,7 +439,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("DNEOSK01" & " " & ex.Message, ex)
         Finally
-            rs.Dispose()
+            If rs IsNot Nothing Then rs.Dispose()
         End Try
         rtn = True
         Return rtn
