@@ -192,7 +192,7 @@ Partial Public Class FPDCLASSnH30
             ' the inner one.
             Throw New Exception("DNFOS06 " & ex.Message, ex)
         Finally
-            r.Dispose()
+            If r IsNot Nothing Then r.Dispose()
         End Try
 
         ' Also True when no rows matched, because errors are thrown rather than returned as False.
