@@ -173,7 +173,7 @@ Partial Public Class FPDCLASSnH30
             ' exception.
             Throw New Exception("DNFOS08 " & ex.Message, ex)
         Finally
-            rd.Dispose()
+            If rd IsNot Nothing Then rd.Dispose()
         End Try
 
         ' Reached only when no exception occurred; a query with no rows still returns True.
