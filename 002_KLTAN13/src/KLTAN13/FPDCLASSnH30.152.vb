@@ -180,7 +180,9 @@ Partial Public Class FPDCLASSnH30
             ' the inner exception.
             Throw New Exception("DNFOS20 " & ex.Message, ex)
         Finally
-            reader.Dispose()
+            If reader IsNot Nothing Then
+                reader.Dispose()
+            End If
         End Try
         DNFOS20 = True
 
