@@ -270,7 +270,7 @@ Partial Public Class FPDCLASSnH30
             ' inner exception.
             Throw New Exception("DNFOS24 " & ex.Message, ex)
         Finally
-            red.Dispose()
+            If red IsNot Nothing Then red.Dispose()
         End Try
 
         DNFOS24 = True
