@@ -180,7 +180,7 @@ Partial Public Class FPDCLASSnH30
             ' inner one.
             Throw New Exception("DNFOS26 " & ex.Message, ex)
         Finally
-            ODR.Dispose()
+            If ODR IsNot Nothing Then ODR.Dispose()
         End Try
 
         DNFOS26 = True
