@@ -240,7 +240,9 @@ Partial Public Class FPDCLASSnH30
             Throw New Exception("DNFOS32 " + ex.Message, ex)
 
         Finally
-            RS1.Dispose()
+            If RS1 IsNot Nothing Then
+                RS1.Dispose()
+            End If
         End Try
         DNFOS32 = True
     End Function
