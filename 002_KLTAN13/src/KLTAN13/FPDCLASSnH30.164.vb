@@ -151,7 +151,9 @@ Partial Public Class FPDCLASSnH30
             ' inner exception.
             Throw New Exception("DNFOS34 " + ex.Message, ex)
         Finally
-            dbRead.Dispose()
+            If dbRead IsNot Nothing Then
+                dbRead.Dispose()
+            End If
         End Try
         ' A failure always leaves by an exception, so any normal return is True.
         DNFOS34 = True
