@@ -235,7 +235,7 @@ Partial Public Class FPDCLASSnH30
             ' Prefixes the method name and keeps the original exception as the inner one.
             Throw New Exception("DNFOS36 " & ex.Message, ex)
         Finally
-            w_reader.Dispose()
+            If w_reader IsNot Nothing Then w_reader.Dispose()
         End Try
         DNFOS36 = True
 
