@@ -178,7 +178,9 @@ Partial Public Class FPDCLASSnH30
             Throw New Exception("DNFOS38 " & ex.Message, ex)
 
         Finally
-            Reader.Dispose()
+            If Reader IsNot Nothing Then
+                Reader.Dispose()
+            End If
         End Try
 
         ' This line is reached only when no exception occurs. An empty result still returns True
