@@ -142,7 +142,7 @@ Partial Public Class FPDCLASSnH30
             ' inner exception.
             Throw New Exception("FDNNOS062 " & ex.Message, ex)
         Finally
-            Rs.Dispose()
+            If Rs IsNot Nothing Then Rs.Dispose()
         End Try
         Return True
     End Function
@@ -283,7 +283,7 @@ Partial Public Class FPDCLASSnH30
             ' As in FDNNOS062, rows appended before the failure remain in the arrays.
             Throw New Exception("FDNNOS073 " & ex.Message, ex)
         Finally
-            Rs.Dispose()
+            If Rs IsNot Nothing Then Rs.Dispose()
         End Try
         Return True
     End Function
