@@ -131,7 +131,7 @@ Partial Public Class FPDCLASSnH30
             ' exception.
             Throw New Exception("FDNNOS083 " & e.Message, e)
         Finally
-            reader.Dispose()
+            If reader IsNot Nothing Then reader.Dispose()
         End Try
 
         FDNNOS083 = True
@@ -234,7 +234,7 @@ Partial Public Class FPDCLASSnH30
         Catch e As Exception
             Throw New Exception("FDNNOS092 " & e.Message, e)
         Finally
-            reader.Dispose()
+            If reader IsNot Nothing Then reader.Dispose()
         End Try
 
         FDNNOS092 = True
@@ -336,7 +336,7 @@ Partial Public Class FPDCLASSnH30
         Catch e As Exception
             Throw New Exception("FDNNOS102 " & e.Message, e)
         Finally
-            reader.Dispose()
+            If reader IsNot Nothing Then reader.Dispose()
         End Try
 
         FDNNOS102 = True
