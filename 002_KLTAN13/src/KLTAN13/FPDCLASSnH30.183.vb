@@ -174,7 +174,7 @@ Partial Public Class FPDCLASSnH30
 
         Finally
             'データリーダーは通常の if end if では close されない下記必要
-            myReader.Dispose()
+            If myReader IsNot Nothing Then myReader.Dispose()
         End Try
 
         ' True is also returned when no rows match, and then nothing is appended.
@@ -323,7 +323,7 @@ Partial Public Class FPDCLASSnH30
 
         Finally
             'データリーダーは通常の if end if では close されない下記必要
-            myReader.Dispose()
+            If myReader IsNot Nothing Then myReader.Dispose()
         End Try
 
         ' Returns True even when no rows match.
