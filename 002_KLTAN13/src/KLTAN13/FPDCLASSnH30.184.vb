@@ -138,7 +138,7 @@ Partial Public Class FPDCLASSnH30
             ' and the original exception is kept as the inner exception.
             Throw New Exception("FDNUOS06 " & ex.Message, ex)
         Finally
-            RS.Dispose()
+            If RS IsNot Nothing Then RS.Dispose()
         End Try
         FDNUOS06 = True
     End Function
@@ -247,7 +247,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("FDNUOS07 " & ex.Message, ex)
         Finally
-            RS.Dispose()
+            If RS IsNot Nothing Then RS.Dispose()
         End Try
         FDNUOS07 = True
     End Function
@@ -352,7 +352,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("FDNUOS08 " & ex.Message, ex)
         Finally
-            RS.Dispose()
+            If RS IsNot Nothing Then RS.Dispose()
         End Try
         FDNUOS08 = True
     End Function
