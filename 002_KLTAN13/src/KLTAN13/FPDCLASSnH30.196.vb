@@ -140,7 +140,7 @@ Partial Public Class FPDCLASSnH30
             ' as InnerException.
             Throw New Exception("FDNWOS06 " & ex.Message, ex)
         Finally
-            dr06.Dispose()
+            If dr06 IsNot Nothing Then dr06.Dispose()
         End Try
 
         FDNWOS06 = True
@@ -266,7 +266,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("FDNWOS072 " & ex.Message, ex)
         Finally
-            dr072.Dispose()
+            If dr072 IsNot Nothing Then dr072.Dispose()
         End Try
 
         FDNWOS072 = True
@@ -384,7 +384,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("FDNWOS08 " & ex.Message, ex)
         Finally
-            dr08.Dispose()
+            If dr08 IsNot Nothing Then dr08.Dispose()
         End Try
 
         FDNWOS08 = True
@@ -502,7 +502,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("FDNWOS09 " & ex.Message, ex)
         Finally
-            dr09.Dispose()
+            If dr09 IsNot Nothing Then dr09.Dispose()
         End Try
 
         FDNWOS09 = True
