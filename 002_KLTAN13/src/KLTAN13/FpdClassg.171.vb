@@ -214,7 +214,7 @@ Partial Public Class FPDCLASSg
             ' The inner exception is kept, so the original stack trace remains available.
             Throw New Exception(" FDGWOS043 " & ex.Message, ex)
         Finally
-            myReader.Dispose()
+            If myReader IsNot Nothing Then myReader.Dispose()
         End Try
 
         FDGWOS043 = True
@@ -373,7 +373,7 @@ Partial Public Class FPDCLASSg
         Catch ex As Exception
             Throw New Exception(" FDGWOS053 " & ex.Message, ex)
         Finally
-            myReader.Dispose()
+            If myReader IsNot Nothing Then myReader.Dispose()
         End Try
 
         FDGWOS053 = True
