@@ -227,7 +227,7 @@ Partial Public Class TGMENU
             ' exception after Connect succeeded).
             If dbOpen = True Then
                 db.Disconnect()
-                Dr.Dispose()
+                If Dr IsNot Nothing Then Dr.Dispose()
             End If
             ' The db object is disposed on every path, including when Connect itself fails.
             db.Dispose()
