@@ -164,7 +164,7 @@ Partial Public Class TKMENU
         Finally
             If wAtoCls Then
                 odbc.Disconnect()
-                OdbcDS.Dispose()
+                If OdbcDS IsNot Nothing Then OdbcDS.Dispose()
             End If
             odbc.Dispose()
 
