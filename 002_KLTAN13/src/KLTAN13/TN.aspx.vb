@@ -727,7 +727,7 @@ Public Class TNMENU
         Finally
             If wpConnect = True Then
                 db_handle.Disconnect()
-                wdr.Dispose()
+                If wdr IsNot Nothing Then wdr.Dispose()
             End If
             db_handle.Dispose()
         End Try
