@@ -203,7 +203,7 @@ Partial Public Class FPDCLASSg
         Catch ex As Exception
             Throw New Exception("DGEOS11 " & ex.Message, ex)
         Finally
-            dr.Dispose()
+            If dr IsNot Nothing Then dr.Dispose()
         End Try
         Return True
     End Function
