@@ -593,8 +593,8 @@ Partial Public Class ClsKousing
             ' InnerException. Callers see failure only as this exception.
             Throw New Exception("F_01集2 " & ex.Message, ex)
         Finally
-            ' The reader is disposed on both the normal path and the error path.
-            dr_01.Dispose()
+            ' The reader, once opened, is disposed on both the normal path and the error path.
+            If dr_01 IsNot Nothing Then dr_01.Dispose()
         End Try
 
         Return ret
