@@ -102,7 +102,7 @@ Partial Public Class ClsSumm
             ' exception.
             Throw New Exception("事V408更新 " & ex.Message, ex)
         Finally
-            dw.Dispose()
+            If dw IsNot Nothing Then dw.Dispose()
         End Try
 
     End Function
@@ -187,7 +187,7 @@ Partial Public Class ClsSumm
         Catch ex As Exception
             Throw New Exception("事V409更新 " & ex.Message, ex)
         Finally
-            dw.Dispose()
+            If dw IsNot Nothing Then dw.Dispose()
         End Try
 
     End Function
@@ -272,7 +272,7 @@ Partial Public Class ClsSumm
         Catch ex As Exception
             Throw New Exception("事V410更新 " & ex.Message, ex)
         Finally
-            dw.Dispose()
+            If dw IsNot Nothing Then dw.Dispose()
         End Try
 
     End Function
@@ -361,7 +361,7 @@ Partial Public Class ClsSumm
         Catch ex As Exception
             Throw New Exception("事V411更新 " & ex.Message, ex)
         Finally
-            dw.Dispose()
+            If dw IsNot Nothing Then dw.Dispose()
         End Try
 
     End Function
