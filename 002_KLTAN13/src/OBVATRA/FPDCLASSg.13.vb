@@ -287,7 +287,7 @@ Partial Public Class FPDCLASSg
             ' as the inner exception.
             Throw New Exception("DGCOS37 " & ex.Message, ex)
         Finally
-            dr.Dispose()
+            If dr IsNot Nothing Then dr.Dispose()
         End Try
         Return rtn
 
