@@ -249,7 +249,7 @@ Partial Public Class FPDCLASSnH30
             ' the inner exception.
             Throw New Exception("DNBOS03 " & ex.Message, ex)
         Finally
-            dr.Dispose()
+            If dr IsNot Nothing Then dr.Dispose()
         End Try
         ' True is returned even when no rows match. Failure reaches the caller only as the
         ' exception thrown above, never as False.
