@@ -159,7 +159,7 @@ Partial Public Class FPDCLASSnH30
             ' inner exception.
             Throw New Exception("DNBOS12 " + ex.Message, ex)
         Finally
-            DR.Dispose()
+            If DR IsNot Nothing Then DR.Dispose()
         End Try
         ' Returns True whenever no exception occurs, including when no rows matched.
         Return True
