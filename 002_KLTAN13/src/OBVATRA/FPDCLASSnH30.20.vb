@@ -174,7 +174,7 @@ Partial Public Class FPDCLASSnH30
             ' Prefixes the method name and keeps the original exception as the inner one.
             Throw New Exception("DNBOS23 " & ex.Message, ex)
         Finally
-            drINPUTCSV.Dispose()
+            If drINPUTCSV IsNot Nothing Then drINPUTCSV.Dispose()
         End Try
         DNBOS23 = True
     End Function
@@ -314,7 +314,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("DNBOS24 " & ex.Message, ex)
         Finally
-            drINPUTCSV.Dispose()
+            If drINPUTCSV IsNot Nothing Then drINPUTCSV.Dispose()
         End Try
         DNBOS24 = True
     End Function
