@@ -172,7 +172,7 @@ Partial Public Class FPDCLASSnH30
             ' exception is kept as InnerException.
             Throw New Exception("DNBOSK03 " & ex.Message, ex)
         Finally
-            myReader.Dispose()
+            If myReader IsNot Nothing Then myReader.Dispose()
         End Try
         DNBOSK03 = True
         Exit Function
@@ -279,7 +279,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("DNBOSK04 " & ex.Message, ex)
         Finally
-            myReader.Dispose()
+            If myReader IsNot Nothing Then myReader.Dispose()
         End Try
         DNBOSK04 = True
         Exit Function
@@ -387,7 +387,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("DNBOSK05 " & ex.Message, ex)
         Finally
-            myReader.Dispose()
+            If myReader IsNot Nothing Then myReader.Dispose()
         End Try
         DNBOSK05 = True
         Exit Function
@@ -494,7 +494,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("DNBOSK06 " & ex.Message, ex)
         Finally
-            myReader.Dispose()
+            If myReader IsNot Nothing Then myReader.Dispose()
         End Try
         DNBOSK06 = True
         Exit Function
