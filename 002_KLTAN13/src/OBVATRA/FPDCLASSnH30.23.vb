@@ -107,7 +107,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("DNBOSK11 " & ex.Message, ex)
         Finally
-            rtn.Dispose()
+            If rtn IsNot Nothing Then rtn.Dispose()
         End Try
         DNBOSK11 = True
     End Function
@@ -203,7 +203,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("DNBOSK12 " & ex.Message, ex)
         Finally
-            rtn.Dispose()
+            If rtn IsNot Nothing Then rtn.Dispose()
         End Try
         DNBOSK12 = True
     End Function
@@ -297,7 +297,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("DNBOSK13 " & ex.Message, ex)
         Finally
-            rtn.Dispose()
+            If rtn IsNot Nothing Then rtn.Dispose()
         End Try
         DNBOSK13 = True
     End Function
