@@ -171,7 +171,7 @@ Partial Public Class FPDCLASSnH30
             ' inner exception.
             Throw New Exception("DNAOS07 " & ex.Message, ex)
         Finally
-            dreader.Dispose()
+            If dreader IsNot Nothing Then dreader.Dispose()
         End Try
 
         DNAOS07 = True
