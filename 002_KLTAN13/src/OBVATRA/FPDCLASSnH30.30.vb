@@ -154,7 +154,7 @@ Partial Public Class FPDCLASSnH30
             ' returned.
             Throw New Exception("DNCOS15 " & ex.Message, ex)
         Finally
-            dr.Dispose()
+            If dr IsNot Nothing Then dr.Dispose()
         End Try
 Check_END:
         RTN = True
