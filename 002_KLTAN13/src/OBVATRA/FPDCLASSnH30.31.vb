@@ -197,7 +197,7 @@ Partial Public Class FPDCLASSnH30
             ' inner exception.
             Throw New Exception("DNCOS19 " & ex.Message, ex)
         Finally
-            dr1.Dispose()
+            If dr1 IsNot Nothing Then dr1.Dispose()
         End Try
         ' True is returned whenever no exception occurs, even when no rows matched and nothing was
         ' added.
