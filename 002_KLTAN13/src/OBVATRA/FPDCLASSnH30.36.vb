@@ -268,7 +268,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("DNE2OS01 " + ex.Message, ex)
         Finally
-            WK_DBDATA.Dispose()
+            If WK_DBDATA IsNot Nothing Then WK_DBDATA.Dispose()
         End Try
 
         DNE2OS01 = True
@@ -396,7 +396,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("DNE2OS02 " + ex.Message, ex)
         Finally
-            WK_DBDATA.Dispose()
+            If WK_DBDATA IsNot Nothing Then WK_DBDATA.Dispose()
         End Try
 
         DNE2OS02 = True
