@@ -203,7 +203,7 @@ Partial Public Class FPDCLASSnH30
             ' The method name is prefixed and the original exception is kept as the inner one.
             Throw New Exception("DNAOS09 " & ex.Message, ex)
         Finally
-            dttbl.Dispose()
+            If dttbl IsNot Nothing Then dttbl.Dispose()
         End Try
 
         DNAOS09 = True
