@@ -221,7 +221,7 @@ Partial Public Class FPDCLASSnH30
             ' the original exception is kept as the inner one.
             Throw New Exception("DNFOS01 " + ex.Message, ex)
         Finally
-            ado_rs.Dispose()
+            If ado_rs IsNot Nothing Then ado_rs.Dispose()
         End Try
 
         ' True is reached only when every row was formatted without an exception.
