@@ -160,7 +160,7 @@ Partial Public Class FPDCLASSnH30
             ' Keeps the original exception as inner and prefixes the method name.
             Throw New Exception("DNFOS14 " & ex.Message, ex)
         Finally
-            dr.Dispose()
+            If dr IsNot Nothing Then dr.Dispose()
         End Try
 
         ' Any failure leaves by the rethrow above, so a normal return always gives True, even when
