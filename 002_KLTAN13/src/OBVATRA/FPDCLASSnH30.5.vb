@@ -236,7 +236,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("DNAOS10 " & ex.Message, ex)
         Finally
-            ODR.Dispose()
+            If ODR IsNot Nothing Then ODR.Dispose()
         End Try
         DNAOS10 = True
     End Function
