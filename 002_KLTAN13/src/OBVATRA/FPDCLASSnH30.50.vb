@@ -159,7 +159,7 @@ Partial Public Class FPDCLASSnH30
             Throw New Exception("DNFOS39 " & ex.Message, ex)
 
         Finally
-            rd.Dispose()
+            If rd IsNot Nothing Then rd.Dispose()
         End Try
 RTN:
         RET = True
@@ -292,7 +292,7 @@ RTN:
             Throw New Exception("DNFOS40 " & ex.Message, ex)
 
         Finally
-            rd.Dispose()
+            If rd IsNot Nothing Then rd.Dispose()
         End Try
 RTN:
         RET = True
