@@ -123,7 +123,7 @@ Partial Public Class FPDCLASSnH30
             ' result.
             Throw New Exception("FDNVOS092 " & ex.Message, ex)
         Finally
-            myReader.Dispose()
+            If myReader IsNot Nothing Then myReader.Dispose()
         End Try
         FDNVOS092 = True
     End Function
@@ -216,7 +216,7 @@ Partial Public Class FPDCLASSnH30
         Catch ex As Exception
             Throw New Exception("FDNVOS102 " & ex.Message, ex)
         Finally
-            myReader.Dispose()
+            If myReader IsNot Nothing Then myReader.Dispose()
         End Try
         FDNVOS102 = True
 
