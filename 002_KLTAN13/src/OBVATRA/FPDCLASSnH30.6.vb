@@ -179,7 +179,7 @@ Partial Public Class FPDCLASSnH30
             ' inner one.
             Throw New Exception("DNAOS12 " & ex.Message, ex)
         Finally
-            dm.Dispose()
+            If dm IsNot Nothing Then dm.Dispose()
         End Try
 isEND:
         Return True
