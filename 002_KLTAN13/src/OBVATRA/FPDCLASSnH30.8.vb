@@ -172,7 +172,7 @@ Partial Public Class FPDCLASSnH30
             ' The method name is prefixed to the message so the failing form can be traced.
             Throw New Exception("DNB2OS02 " & ex.Message, ex)
         Finally
-            dr.Dispose()
+            If dr IsNot Nothing Then dr.Dispose()
 
         End Try
 
