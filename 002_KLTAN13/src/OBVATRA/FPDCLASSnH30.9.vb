@@ -184,7 +184,7 @@ Partial Public Class FPDCLASSnH30
         Finally
 
             'readerを閉じる
-            reader.Dispose()
+            If reader IsNot Nothing Then reader.Dispose()
 
         End Try
 
