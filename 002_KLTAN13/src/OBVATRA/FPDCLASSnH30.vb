@@ -201,7 +201,7 @@ Partial Public Class FPDCLASSnH30
             Throw New System.Exception("DNAOS03 " + ex.Message, ex)
 
         Finally
-            dr.Dispose()
+            If dr IsNot Nothing Then dr.Dispose()
         End Try
         '--------------------------------------------------
 
