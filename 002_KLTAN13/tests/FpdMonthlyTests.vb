@@ -135,6 +135,25 @@ Public Class FpdMonthlyTests
     End Sub
 
     <Fact>
+    Public Sub E表11の警報装置の減価償却累計額は警報装置の欄から取る()
+        '欄 k（1～15）に k*1000+7。17.警報装置は 8 番目（SRTWK の 20 列）、15.ｶｰﾃﾝｳｨｰﾙは 6 番目
+        Dim 金額 As String = String.Concat(Enumerable.Range(1, 15).Select(Function(k) (k * 1000 + 7).ToString("0000000000000")))
+        Dim ファイル As String = Path.Combine(作業, "DATA")
+        File.WriteAllText(ファイル, "05050699873E 01126121505063" & Space(34) & String.Concat(Enumerable.Repeat("0000000000000", 15)) & vbCrLf &
+                                    "05050699873E 11126121505063" & Space(34) & 金額 & vbCrLf, sjis)
+        fd.DCNT = 0
+        fd.WORK_SET()
+        fd.DIWKTXT(ファイル, 1)
+        fd.SRTWKYM()
+        fd.SRTDPYM()
+        '入力市町村のとおり DGEIS01（表を取る）から DGEIS11 まで
+        For Each n As Integer In {1, 2, 3, 4, 5, 6, 9, 10, 11}
+            CallByName(fd, "DGEIS" & n.ToString("00"), CallType.Method, 年月, 年月)
+        Next
+        Assert.Equal("000000008007", fd.GETUES(0, 113))
+    End Sub
+
+    <Fact>
     Public Sub C表のＣＳＶに表の行が出る()
         Const HCD As Integer = 872
         fd.db.ExecuteSql5("INSERT INTO CC_01 (NENDO, TUKI, TCD, HCD, DIV, 区分, CC_011, CC_012, CC_013, CC_019, CC_018, CC_020, CC_038, CC_039, CC_105, CC_106) " &
