@@ -91,12 +91,12 @@ Partial Public Class FPDCLASSnH30
                     w += "             " 'レセプトハードディスク
                     w += "        " '予備
 
-                    ' IIf evaluates both branches, so the amount is parsed even for rows before
-                    ' 2018, and a null value throws whatever the year. Each field is a sign then
+                    ' The amount is parsed only for rows from 2018, where a null value throws;
+                    ' earlier rows write zeros. Each field is a sign then
                     ' 12 digits: -45 gives "-000000000045", 1234 gives "0000000001234".
-                    w &= IIf(jNNDO.ToString("yyyyMMdd") >= "20180101", IIf(rs("tb1_N0A181") >= 0, "0" & Math.Abs(Decimal.Parse(rs("tb1_N0A181"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rs("tb1_N0A181"))).ToString("000000000000")), "0000000000000") '被保険者数
-                    w &= IIf(jNNDO.ToString("yyyyMMdd") >= "20180101", IIf(rs("tb1_N0A182") >= 0, "0" & Math.Abs(Decimal.Parse(rs("tb1_N0A182"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rs("tb1_N0A182"))).ToString("000000000000")), "0000000000000") '扶養者数
-                    w &= IIf(jNNDO.ToString("yyyyMMdd") >= "20180101", IIf(rs("tb1_N0A183") >= 0, "0" & Math.Abs(Decimal.Parse(rs("tb1_N0A183"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rs("tb1_N0A183"))).ToString("000000000000")), "0000000000000") '被保険者数
+                    w &= If(jNNDO.ToString("yyyyMMdd") >= "20180101", IIf(rs("tb1_N0A181") >= 0, "0" & Math.Abs(Decimal.Parse(rs("tb1_N0A181"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rs("tb1_N0A181"))).ToString("000000000000")), "0000000000000") '被保険者数
+                    w &= If(jNNDO.ToString("yyyyMMdd") >= "20180101", IIf(rs("tb1_N0A182") >= 0, "0" & Math.Abs(Decimal.Parse(rs("tb1_N0A182"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rs("tb1_N0A182"))).ToString("000000000000")), "0000000000000") '扶養者数
+                    w &= If(jNNDO.ToString("yyyyMMdd") >= "20180101", IIf(rs("tb1_N0A183") >= 0, "0" & Math.Abs(Decimal.Parse(rs("tb1_N0A183"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rs("tb1_N0A183"))).ToString("000000000000")), "0000000000000") '被保険者数
                     w += "0000000000000"      '改組前・新設以外
                     w += "0000000000000"      '新設分
                     w += "0000000000000"
