@@ -191,7 +191,7 @@ Partial Public Class FPDCLASSnH30
                     sDat &= IIf(dr("tb1_N0F095") >= 0, "0" & Abs(Decimal.Parse(dr("tb1_N0F095"))).ToString("000000000000"), "-" & Abs(Decimal.Parse(dr("tb1_N0F095"))).ToString("000000000000"))
                     '本月　繰出　Ⅰ　事務費分(円)
                     '(※　平成13年1月以降は「0000000000000」固定)
-                    sDat &= IIf(t_nendo.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F096") >= 0, "0" & Abs(Decimal.Parse(dr("tb1_N0F096"))).ToString("000000000000"), "-" & Abs(Decimal.Parse(dr("tb1_N0F096"))).ToString("000000000000")), "0000000000000")
+                    sDat &= If(t_nendo.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F096") >= 0, "0" & Abs(Decimal.Parse(dr("tb1_N0F096"))).ToString("000000000000"), "-" & Abs(Decimal.Parse(dr("tb1_N0F096"))).ToString("000000000000")), "0000000000000")
                     '本月　繰出　Ⅰ　保険料軽減分(円)
                     sDat &= IIf(dr("tb1_N0F097") >= 0, "0" & Abs(Decimal.Parse(dr("tb1_N0F097"))).ToString("000000000000"), "-" & Abs(Decimal.Parse(dr("tb1_N0F097"))).ToString("000000000000"))
                     '本月　繰出　Ⅰ　低所得者保険料軽減繰入金分(円)
@@ -206,7 +206,7 @@ Partial Public Class FPDCLASSnH30
                     sDat &= IIf(dr("tb1_N0F102") >= 0, "0" & Abs(Decimal.Parse(dr("tb1_N0F102"))).ToString("000000000000"), "-" & Abs(Decimal.Parse(dr("tb1_N0F102"))).ToString("000000000000"))
                     '本月　繰出　Ⅲ　健康保険組合及び私立学校教職員共済の組合員等に係る被扶養者数の特例
                     '(※　平成13年1月以降は「0000000000000」固定)
-                    sDat &= IIf(t_nendo.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F103") >= 0, "0" & Abs(Decimal.Parse(dr("tb1_N0F103"))).ToString("000000000000"), "-" & Abs(Decimal.Parse(dr("tb1_N0F103"))).ToString("000000000000")), "0000000000000")
+                    sDat &= If(t_nendo.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F103") >= 0, "0" & Abs(Decimal.Parse(dr("tb1_N0F103"))).ToString("000000000000"), "-" & Abs(Decimal.Parse(dr("tb1_N0F103"))).ToString("000000000000")), "0000000000000")
                     '国保財政共同安定化事業の事業費納付金額等(円)
                     sDat &= "0000000000000"
                     '国保財政共同安定化事業の事業費納付金額等＋繰出
