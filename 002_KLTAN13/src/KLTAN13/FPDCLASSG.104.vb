@@ -120,9 +120,9 @@ Partial Public Class FPDCLASSg
                     W_INPUT = W_INPUT & "             "
                     W_INPUT = W_INPUT & "             "
                     W_INPUT = W_INPUT & "        "
-                    W_INPUT = W_INPUT & IIf(OYMD2.ToString("yyyyMMdd") >= "20080101", "0000000000000", _
+                    W_INPUT = W_INPUT & If(OYMD2.ToString("yyyyMMdd") >= "20080101", "0000000000000", _
                              IIf(dr("tb1_G0E166") + 0 >= 0, ("0" & Math.Abs(Decimal.Parse(dr("tb1_G0E166") + 0)).ToString("000000000000").ToString), "-" & Math.Abs(Decimal.Parse(dr("tb1_G0E166") + 0)).ToString("000000000000").ToString))
-                    W_INPUT = W_INPUT & IIf(OYMD2.ToString("yyyyMMdd") >= "20080101", "0000000000000", _
+                    W_INPUT = W_INPUT & If(OYMD2.ToString("yyyyMMdd") >= "20080101", "0000000000000", _
                              IIf(dr("tb1_G0E167") + 0 >= 0, ("0" & Math.Abs(Decimal.Parse(dr("tb1_G0E167") + 0)).ToString("000000000000").ToString), "-" & Math.Abs(Decimal.Parse(dr("tb1_G0E167") + 0)).ToString("000000000000").ToString))
                     W_INPUT = W_INPUT & "0000000000000"
                     W_INPUT = W_INPUT & "0000000000000"
