@@ -158,7 +158,7 @@ Partial Public Class FPDCLASSg
                     ' From a TUKI of 2002-12 on, this amount is written as thirteen zeros whatever
                     ' G0F089 holds. The yyyyMMdd strings compare correctly as text because both
                     ' have a fixed width.
-                    SW = SW & IIf(日付TUKI.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(com1("tb1_G0F089") >= 0, "0" & Math.Abs(Decimal.Parse(com1("tb1_G0F089"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(com1("tb1_G0F089"))).ToString("000000000000").ToString))
+                    SW = SW & If(日付TUKI.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(com1("tb1_G0F089") >= 0, "0" & Math.Abs(Decimal.Parse(com1("tb1_G0F089"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(com1("tb1_G0F089"))).ToString("000000000000").ToString))
 
                     SW = SW & IIf(com1("tb1_G0F090") >= 0, "0" & Math.Abs(Decimal.Parse(com1("tb1_G0F090"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(com1("tb1_G0F090"))).ToString("000000000000").ToString)
                     'KURIAGE  20150301 START
