@@ -126,11 +126,11 @@ Partial Public Class FPDCLASSg
                     ' on, G0A061/G0A062 are written as zeros and G0A069 carries the value; before
                     ' that date it is the reverse. The yyyyMMdd strings have fixed width, so
                     ' comparing them as text orders them by date.
-                    aryd = aryd & IIf(datesinryo.ToString("yyyyMMdd").ToString >= "20000401",
+                    aryd = aryd & If(datesinryo.ToString("yyyyMMdd").ToString >= "20000401",
                                   "0000000000000",
                                   IIf(rs("tb1_G0A061") >= 0,
                                   "0" & Math.Abs(Decimal.Parse(rs("tb1_G0A061"))).ToString("000000000000").ToString(), "-" & Math.Abs(Decimal.Parse(rs("tb1_G0A061"))).ToString("000000000000").ToString()))       '新法給付費件数
-                    aryd = aryd & IIf(datesinryo.ToString("yyyyMMdd").ToString >= "20000401",
+                    aryd = aryd & If(datesinryo.ToString("yyyyMMdd").ToString >= "20000401",
                                   "0000000000000",
                                   IIf(rs("tb1_G0A062") >= 0,
                                   "0" & Math.Abs(Decimal.Parse(rs("tb1_G0A062"))).ToString("000000000000").ToString(), "-" & Math.Abs(Decimal.Parse(rs("tb1_G0A062"))).ToString("000000000000").ToString()))       '新法給付費点数
@@ -144,7 +144,7 @@ Partial Public Class FPDCLASSg
                     aryd &= "0000000000000"      'その他給付費（国保）
                     aryd &= "0000000000000"      'その他給付費（退職）
 
-                    aryd = aryd & IIf(datesinryo.ToString("yyyyMMdd").ToString >= "20000401",
+                    aryd = aryd & If(datesinryo.ToString("yyyyMMdd").ToString >= "20000401",
                                   IIf(rs("tb1_G0A069") >= 0,
                                   "0" & Math.Abs(Decimal.Parse(rs("tb1_G0A069"))).ToString("000000000000").ToString(), "-" & Math.Abs(Decimal.Parse(rs("tb1_G0A069"))).ToString("000000000000").ToString()),
                                   "0000000000000")
