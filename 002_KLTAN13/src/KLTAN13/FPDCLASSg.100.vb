@@ -137,9 +137,9 @@ Partial Public Class FPDCLASSg
                     ' lines on different days.
                     sFILE &= DateTime.Today.ToString("yyMMdd").ToString
                     sFILE &= GetWarekiYM(dr.Item("tb1_TUKI")).Substring(5, 4)
-                    ' IIf evaluates all its arguments, so Refer runs for every row, and each
-                    ' amount below is parsed even when its branch is not taken. A NULL amount
-                    ' column therefore fails the whole call.
+                    ' IIf evaluates all its arguments, so Refer runs for every row. The amounts
+                    ' below that depend on the date are parsed only on the branch taken; a NULL
+                    ' amount column that is parsed fails the whole call.
                     sFILE &= IIf(dr.Item("tb1_HCD") >= "001" And dr.Item("tb1_HCD") <= "887" _
                                                 , Refer("保険者マスタ", "DIV", "TCD=" & dr.Item("tb1_TCD") & " and " & "HCD" & "=" & dr.Item("tb1_HCD")) _
                                                 , " ")
@@ -148,12 +148,12 @@ Partial Public Class FPDCLASSg
                     ' digits. From a NENDO of 2000-01-01 on, G0E150 and G0E147 fill these columns
                     ' and the later G0E147, G0E148 and G0E149 columns are zeros. Before that date,
                     ' these columns are 13 blanks and the later ones carry the amounts.
-                    sFILE &= IIf(rts_NDATE.ToString("yyyyMMdd") >= "20000101" _
+                    sFILE &= If(rts_NDATE.ToString("yyyyMMdd") >= "20000101" _
                                                 , IIf(dr.Item("tb1_G0E150") >= 0 _
                                                         , "0" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E150"))).ToString("000000000000").ToString _
                                                         , "-" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E150"))).ToString("000000000000").ToString) _
                                                 , "             ")
-                    sFILE &= IIf(rts_NDATE.ToString("yyyyMMdd") >= "20000101" _
+                    sFILE &= If(rts_NDATE.ToString("yyyyMMdd") >= "20000101" _
                                                 , IIf(dr.Item("tb1_G0E147") >= 0 _
                                                         , "0" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E147"))).ToString("000000000000").ToString _
                                                         , "-" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E147"))).ToString("000000000000").ToString) _
@@ -190,21 +190,21 @@ Partial Public Class FPDCLASSg
                     ' These two fixed zero amounts hold their columns in the layout.
                     sFILE &= "0000000000000"
                     sFILE &= "0000000000000"
-                    sFILE &= IIf(rts_NDATE.ToString("yyyyMMdd") >= "20000101" _
+                    sFILE &= If(rts_NDATE.ToString("yyyyMMdd") >= "20000101" _
                                                 , "0000000000000" _
                                                 , IIf(dr.Item("tb1_G0E147") >= 0 _
                                                         , "0" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E147"))).ToString("000000000000").ToString _
                                                         , "-" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E147"))).ToString("000000000000").ToString _
                                                     )
                                         )
-                    sFILE &= IIf(rts_NDATE.ToString("yyyyMMdd") >= "20000101" _
+                    sFILE &= If(rts_NDATE.ToString("yyyyMMdd") >= "20000101" _
                                                 , "0000000000000" _
                                                 , IIf(dr.Item("tb1_G0E148") >= 0 _
                                                         , "0" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E148"))).ToString("000000000000").ToString _
                                                         , "-" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E148"))).ToString("000000000000").ToString _
                                                     )
                                         )
-                    sFILE &= IIf(rts_NDATE.ToString("yyyyMMdd") >= "20000101" _
+                    sFILE &= If(rts_NDATE.ToString("yyyyMMdd") >= "20000101" _
                                                 , "0000000000000" _
                                                 , IIf(dr.Item("tb1_G0E149") >= 0 _
                                                         , "0" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E149"))).ToString("000000000000").ToString _
