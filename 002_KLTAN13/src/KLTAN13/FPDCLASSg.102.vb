@@ -119,7 +119,7 @@ Partial Public Class FPDCLASSg
                     KEYNO = KEYNO & "0000000000000"
                     KEYNO = KEYNO & "0000000000000"
 
-                    KEYNO = KEYNO & IIf(tuki.ToString("yyyyMMdd").ToString >= "20021001" And Nendo.ToString("yyyyMMdd") < "20080101", _
+                    KEYNO = KEYNO & If(tuki.ToString("yyyyMMdd").ToString >= "20021001" And Nendo.ToString("yyyyMMdd") < "20080101", _
                                         IIf(dr("tb1_G0E156") >= 0, "0" & Math.Abs(Decimal.Parse(CStr(dr("tb1_G0E156")))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(CStr(dr("tb1_G0E156")))).ToString("000000000000").ToString), _
                                        "0000000000000")
 
@@ -127,21 +127,21 @@ Partial Public Class FPDCLASSg
                     KEYNO = KEYNO & "0000000000000"
                     KEYNO = KEYNO & "0000000000000"
 
-                    KEYNO = KEYNO & IIf(Nendo.ToString("yyyyMMdd") >= "20080101", _
+                    KEYNO = KEYNO & If(Nendo.ToString("yyyyMMdd") >= "20080101", _
                                         "0000000000000", _
                                         IIf(dr("tb1_G0E160") + 0 >= 0, "0" & Math.Abs(Decimal.Parse(CStr(dr("tb1_G0E160") + 0))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(CStr(dr("tb1_G0E160") + 0))).ToString("000000000000").ToString))
 
-                    KEYNO = KEYNO & IIf(Nendo.ToString("yyyyMMdd") >= "20080101", _
+                    KEYNO = KEYNO & If(Nendo.ToString("yyyyMMdd") >= "20080101", _
                                         "0000000000000", _
                                         IIf(dr("tb1_G0E161") + 0 >= 0, "0" & Math.Abs(Decimal.Parse(CStr(dr("tb1_G0E161") + 0))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(CStr(dr("tb1_G0E161") + 0))).ToString("000000000000").ToString))
 
                     KEYNO = KEYNO & IIf(dr("tb1_G0E162") + 0 >= 0, "0" & Math.Abs(Decimal.Parse(CStr(dr("tb1_G0E162") + 0))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(CStr(dr("tb1_G0E162") + 0))).ToString("000000000000").ToString)
 
-                    KEYNO = KEYNO & IIf(Nendo.ToString("yyyyMMdd") >= "20080101", _
+                    KEYNO = KEYNO & If(Nendo.ToString("yyyyMMdd") >= "20080101", _
                                         "0000000000000", _
                                         IIf(dr("tb1_G0E163") + 0 >= 0, "0" & Math.Abs(Decimal.Parse(CStr(dr("tb1_G0E163") + 0))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(CStr(dr("tb1_G0E163") + 0))).ToString("000000000000").ToString))
 
-                    KEYNO = KEYNO & IIf(Nendo.ToString("yyyyMMdd") >= "20080101", _
+                    KEYNO = KEYNO & If(Nendo.ToString("yyyyMMdd") >= "20080101", _
                                         "0000000000000", _
                                         IIf(dr("tb1_G0E164") + 0 >= 0, "0" & Math.Abs(Decimal.Parse(CStr(dr("tb1_G0E164") + 0))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(CStr(dr("tb1_G0E164") + 0))).ToString("000000000000").ToString))
 
