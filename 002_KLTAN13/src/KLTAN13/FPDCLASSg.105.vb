@@ -153,9 +153,9 @@ Partial Public Class FPDCLASSg
                     '調剤④（3 6 ）： 149 - 220
                     s &= IIf(dataReader("tb1_G0E182") + 0 >= 0, "0" & Math.Abs(Decimal.Parse(dataReader("tb1_G0E182") + 0)).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dataReader("tb1_G0E182") + 0)).ToString("000000000000").ToString)
                     '入院補食⑤（3～ 4 ）： 221 - 288
-                    s &= IIf(nendodate.ToString("yyyyMMdd") >= "20180101", IIf(dataReader("tb1_G0E183") + 0 >= 0, "0" & Math.Abs(Decimal.Parse(dataReader("tb1_G0E183") + 0)).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dataReader("tb1_G0E183") + 0)).ToString("000000000000").ToString), "0000000000000")
+                    s &= If(nendodate.ToString("yyyyMMdd") >= "20180101", IIf(dataReader("tb1_G0E183") + 0 >= 0, "0" & Math.Abs(Decimal.Parse(dataReader("tb1_G0E183") + 0)).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dataReader("tb1_G0E183") + 0)).ToString("000000000000").ToString), "0000000000000")
                     '食事生活療養標準負担額⑥（3 6 ）： 289 - 360
-                    s &= IIf(nendodate.ToString("yyyyMMdd") >= "20180101", IIf(dataReader("tb1_G0E184") + 0 >= 0, "0" & Math.Abs(Decimal.Parse(dataReader("tb1_G0E184") + 0)).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dataReader("tb1_G0E184") + 0)).ToString("000000000000").ToString), "0000000000000")
+                    s &= If(nendodate.ToString("yyyyMMdd") >= "20180101", IIf(dataReader("tb1_G0E184") + 0 >= 0, "0" & Math.Abs(Decimal.Parse(dataReader("tb1_G0E184") + 0)).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dataReader("tb1_G0E184") + 0)).ToString("000000000000").ToString), "0000000000000")
                     'その他⑦（3 6 ）： 361 - 432
                     s += "0000000000000"
                     '転帰月日（8 ） ： 433
