@@ -119,7 +119,7 @@ Partial Public Class FPDCLASSg
                     sss = sss & IIf(wk("tb1_G0F095") >= 0, "0" + Math.Abs(Decimal.Parse(wk("tb1_G0F095"))).ToString("000000000000").ToString, "-" + Math.Abs(Decimal.Parse(wk("tb1_G0F095"))).ToString("000000000000").ToString)
                     ' From December 2002 onward G0F096 is written as 13 zeros whatever its value.
                     ' G0F103 below follows the same rule.
-                    sss = sss & IIf(g2OS.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(wk("tb1_G0F096") >= 0, "0" + Math.Abs(Decimal.Parse(wk("tb1_G0F096"))).ToString("000000000000").ToString, "-" + Math.Abs(Decimal.Parse(wk("tb1_G0F096"))).ToString("000000000000").ToString))
+                    sss = sss & If(g2OS.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(wk("tb1_G0F096") >= 0, "0" + Math.Abs(Decimal.Parse(wk("tb1_G0F096"))).ToString("000000000000").ToString, "-" + Math.Abs(Decimal.Parse(wk("tb1_G0F096"))).ToString("000000000000").ToString))
                     sss = sss & IIf(wk("tb1_G0F097") >= 0, "0" + Math.Abs(Decimal.Parse(wk("tb1_G0F097"))).ToString("000000000000").ToString, "-" + Math.Abs(Decimal.Parse(wk("tb1_G0F097"))).ToString("000000000000").ToString)
 
                     sss = sss & IIf(wk("tb1_G0F098") >= 0, "0" + Math.Abs(Decimal.Parse(wk("tb1_G0F098"))).ToString("000000000000").ToString, "-" + Math.Abs(Decimal.Parse(wk("tb1_G0F098"))).ToString("000000000000").ToString)
@@ -127,7 +127,7 @@ Partial Public Class FPDCLASSg
                     sss = sss & IIf(wk("tb1_G0F100") >= 0, "0" + Math.Abs(Decimal.Parse(wk("tb1_G0F100"))).ToString("000000000000").ToString, "-" + Math.Abs(Decimal.Parse(wk("tb1_G0F100"))).ToString("000000000000").ToString)
                     sss = sss & IIf(wk("tb1_G0F101") >= 0, "0" + Math.Abs(Decimal.Parse(wk("tb1_G0F101"))).ToString("000000000000").ToString, "-" + Math.Abs(Decimal.Parse(wk("tb1_G0F101"))).ToString("000000000000").ToString)
                     sss = sss & IIf(wk("tb1_G0F102") >= 0, "0" + Math.Abs(Decimal.Parse(wk("tb1_G0F102"))).ToString("000000000000").ToString, "-" + Math.Abs(Decimal.Parse(wk("tb1_G0F102"))).ToString("000000000000").ToString)
-                    sss = sss & IIf(g2OS.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(wk("tb1_G0F103") >= 0, "0" + Math.Abs(Decimal.Parse(wk("tb1_G0F103"))).ToString("000000000000").ToString, "-" + Math.Abs(Decimal.Parse(wk("tb1_G0F103"))).ToString("000000000000").ToString))
+                    sss = sss & If(g2OS.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(wk("tb1_G0F103") >= 0, "0" + Math.Abs(Decimal.Parse(wk("tb1_G0F103"))).ToString("000000000000").ToString, "-" + Math.Abs(Decimal.Parse(wk("tb1_G0F103"))).ToString("000000000000").ToString))
                     ' Two trailing amount fields are always zero, 13 characters each.
                     sss = sss + "0000000000000"
                     sss = sss + "0000000000000"
