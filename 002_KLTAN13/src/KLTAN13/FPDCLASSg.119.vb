@@ -181,13 +181,13 @@ Partial Public Class FPDCLASSg
                     tempstr &= IIf(RS("tb1_G0F131") >= 0, "0" & Math.Abs(Decimal.Parse(RS("tb1_G0F131"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(RS("tb1_G0F131"))).ToString("000000000000").ToString)
 
                     '24.訪問系における請求額（居宅介護）（H14.12以降）(12桁N)
-                    tempstr &= IIf(wDate.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(RS("tb1_G0F132") >= 0, "0" & Math.Abs(Decimal.Parse(RS("tb1_G0F132"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(RS("tb1_G0F132"))).ToString("000000000000").ToString))
+                    tempstr &= If(wDate.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(RS("tb1_G0F132") >= 0, "0" & Math.Abs(Decimal.Parse(RS("tb1_G0F132"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(RS("tb1_G0F132"))).ToString("000000000000").ToString))
                     '25.訪問系における請求額（重度訪問介護）（H14.12以降）(12桁N)
-                    tempstr &= IIf(wDate.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(RS("tb1_G0F133") >= 0, "0" & Math.Abs(Decimal.Parse(RS("tb1_G0F133"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(RS("tb1_G0F133"))).ToString("000000000000").ToString))
+                    tempstr &= If(wDate.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(RS("tb1_G0F133") >= 0, "0" & Math.Abs(Decimal.Parse(RS("tb1_G0F133"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(RS("tb1_G0F133"))).ToString("000000000000").ToString))
                     '26.訪問系における請求額（同行援護）（H14.12以降）(12桁N)
-                    tempstr &= IIf(wDate.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(RS("tb1_G0F134") >= 0, "0" & Math.Abs(Decimal.Parse(RS("tb1_G0F134"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(RS("tb1_G0F134"))).ToString("000000000000").ToString))
+                    tempstr &= If(wDate.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(RS("tb1_G0F134") >= 0, "0" & Math.Abs(Decimal.Parse(RS("tb1_G0F134"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(RS("tb1_G0F134"))).ToString("000000000000").ToString))
                     '27.訪問系における請求額（行動援護）（H14.12以降）(12桁N)
-                    tempstr &= IIf(wDate.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(RS("tb1_G0F135") >= 0, "0" & Math.Abs(Decimal.Parse(RS("tb1_G0F135"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(RS("tb1_G0F135"))).ToString("000000000000").ToString))
+                    tempstr &= If(wDate.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(RS("tb1_G0F135") >= 0, "0" & Math.Abs(Decimal.Parse(RS("tb1_G0F135"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(RS("tb1_G0F135"))).ToString("000000000000").ToString))
 
                     '1レコードに対応するｷｰを取得
                     If IsDBNull(wDate) Then
