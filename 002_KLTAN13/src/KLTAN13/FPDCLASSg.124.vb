@@ -140,7 +140,7 @@ Partial Public Class FPDCLASSg
                     DGFOS14data = DGFOS14data & IIf(rdDGFOS14("tb1_G0F197") >= 0, "0" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F197"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F197"))).ToString("000000000000").ToString)
 
                     '       ⑬後期高齢者支援金等分
-                    DGFOS14data = DGFOS14data & IIf(tNENDO.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(rdDGFOS14("tb1_G0F198") >= 0, "0" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F198"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F198"))).ToString("000000000000").ToString))
+                    DGFOS14data = DGFOS14data & If(tNENDO.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(rdDGFOS14("tb1_G0F198") >= 0, "0" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F198"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F198"))).ToString("000000000000").ToString))
 
                     'ー般第一期(納期)|⑭一般保険料
                     DGFOS14data = DGFOS14data & IIf(rdDGFOS14("tb1_G0F199") >= 0, "0" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F199"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F199"))).ToString("000000000000").ToString)
@@ -149,7 +149,7 @@ Partial Public Class FPDCLASSg
                     DGFOS14data = DGFOS14data & IIf(rdDGFOS14("tb1_G0F200") >= 0, "0" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F200"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F200"))).ToString("000000000000").ToString)
 
                     '          ⑯後期高齢者支援金等分
-                    DGFOS14data = DGFOS14data & IIf(tNENDO.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(rdDGFOS14("tb1_G0F201") >= 0, "0" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F201"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F201"))).ToString("000000000000").ToString))
+                    DGFOS14data = DGFOS14data & If(tNENDO.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(rdDGFOS14("tb1_G0F201") >= 0, "0" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F201"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F201"))).ToString("000000000000").ToString))
 
                     'ー般第二期(納期)|⑭一般保険料
                     DGFOS14data = DGFOS14data & IIf(rdDGFOS14("tb1_G0F202") >= 0, "0" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F202"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F202"))).ToString("000000000000").ToString)
@@ -161,7 +161,7 @@ Partial Public Class FPDCLASSg
                     DGFOS14data = DGFOS14data & IIf(rdDGFOS14("tb1_G0F204") >= 0, "0" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F204"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F204"))).ToString("000000000000").ToString)
 
                     '退職第一期(納期)|⑭一般保険料
-                    DGFOS14data = DGFOS14data & IIf(tNENDO.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(rdDGFOS14("tb1_G0F205") >= 0, "0" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F205"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F205"))).ToString("000000000000").ToString))
+                    DGFOS14data = DGFOS14data & If(tNENDO.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(rdDGFOS14("tb1_G0F205") >= 0, "0" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F205"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F205"))).ToString("000000000000").ToString))
 
                     '          ⑮介護納付金分
                     DGFOS14data = DGFOS14data & IIf(rdDGFOS14("tb1_G0F206") >= 0, "0" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F206"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F206"))).ToString("000000000000").ToString)
@@ -170,7 +170,7 @@ Partial Public Class FPDCLASSg
                     DGFOS14data = DGFOS14data & IIf(rdDGFOS14("tb1_G0F207") >= 0, "0" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F207"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F207"))).ToString("000000000000").ToString)
 
                     '退職第二期(納期)|⑭一般保険料
-                    DGFOS14data = DGFOS14data & IIf(tNENDO.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(rdDGFOS14("tb1_G0F208") >= 0, "0" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F208"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F208"))).ToString("000000000000").ToString))
+                    DGFOS14data = DGFOS14data & If(tNENDO.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(rdDGFOS14("tb1_G0F208") >= 0, "0" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F208"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F208"))).ToString("000000000000").ToString))
 
                     '          ⑮介護納付金分
                     DGFOS14data = DGFOS14data & IIf(rdDGFOS14("tb1_G0F209") >= 0, "0" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F209"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdDGFOS14("tb1_G0F209"))).ToString("000000000000").ToString)
