@@ -128,7 +128,7 @@ Partial Public Class FPDCLASSg
                     '前月繰越金額（Ｇ０Ａ８１）
                     '-------------------------------------------------
                     '請求年月が2018年04月以降であれば返還請求資格を対象とする
-                    layT &= IIf((Refer("運用環境", "SYSTEM", "") = 2 Or
+                    layT &= If((Refer("運用環境", "SYSTEM", "") = 2 Or
                                  Refer("運用環境", "SYSTEM", "") = 3) And
                                 rsn.Item("tb1_TUKI") >= "2018/04/01",
                                 IIf((rsn.Item("tb1_G0A181") + 0) >= 0,
@@ -140,7 +140,7 @@ Partial Public Class FPDCLASSg
                     '前月繰越金額（Ｇ０Ａ８２）
                     '-------------------------------------------------
                     '請求年月が2018年04月以降であれば返還請求資格を対象とする
-                    layT &= IIf((Refer("運用環境", "SYSTEM", "") = 2 Or
+                    layT &= If((Refer("運用環境", "SYSTEM", "") = 2 Or
                                  Refer("運用環境", "SYSTEM", "") = 3) And
                                 rsn.Item("tb1_TUKI") >= "2018/04/01",
                                 IIf((rsn.Item("tb1_G0A182") + 0) >= 0,
@@ -152,7 +152,7 @@ Partial Public Class FPDCLASSg
                     '前月繰越金額（Ｇ０Ａ８３）
                     '-------------------------------------------------
                     '請求年月が2018年04月以降であれば返還請求資格を対象とする
-                    layT &= IIf((Refer("運用環境", "SYSTEM", "") = 2 Or
+                    layT &= If((Refer("運用環境", "SYSTEM", "") = 2 Or
                                  Refer("運用環境", "SYSTEM", "") = 3) And
                                 rsn.Item("tb1_TUKI") >= "2018/04/01",
                                 IIf((rsn.Item("tb1_G0A183") + 0) >= 0,
