@@ -153,21 +153,21 @@ Partial Public Class FPDCLASSg
                     DGAOS01_str = DGAOS01_str & "0000000000000"         '返還対象実延人員計 13桁　[0固定]
 
                     '----- 2012/04/19 現場指摘№２１（画面必須チェック）修正 -------------Start
-                    DGAOS01_str = DGAOS01_str & IIf(tb1_TUKI.ToString("yyyyMMdd").ToString() >= "20021001", _
+                    DGAOS01_str = DGAOS01_str & If(tb1_TUKI.ToString("yyyyMMdd").ToString() >= "20021001", _
                                                                   "0000000000000", _
                                                                   IIf(DGAOS01_rs("tb1_G0A005") >= 0, ("0" & Math.Abs(Decimal.Parse(DGAOS01_rs("tb1_G0A005"))).ToString("000000000000").ToString()), _
                                                                       ("-" & Math.Abs(Decimal.Parse(DGAOS01_rs("tb1_G0A005"))).ToString("000000000000").ToString())))
                     '----- 2012/04/19 現場指摘№２１（画面必須チェック）修正 -------------End
 
                     '----- 2012/04/19 現場指摘№２１（画面必須チェック）修正 -------------Start
-                    DGAOS01_str = DGAOS01_str & IIf(tb1_TUKI.ToString("yyyyMMdd").ToString() >= "20021001", _
+                    DGAOS01_str = DGAOS01_str & If(tb1_TUKI.ToString("yyyyMMdd").ToString() >= "20021001", _
                                                                   "0000000000000", _
                                                                   IIf(DGAOS01_rs("tb1_G0A006") >= 0, ("0" & Math.Abs(Decimal.Parse(DGAOS01_rs("tb1_G0A006"))).ToString("000000000000").ToString()), _
                                                                       ("-" & Math.Abs(Decimal.Parse(DGAOS01_rs("tb1_G0A006"))).ToString("000000000000").ToString())))
                     '----- 2012/04/19 現場指摘№２１（画面必須チェック）修正 -------------End
 
                     '----- 2012/04/19 現場指摘№２１（画面必須チェック）修正 -------------Start
-                    DGAOS01_str = DGAOS01_str & IIf(tb1_TUKI.ToString("yyyyMMdd").ToString() >= "20021001", _
+                    DGAOS01_str = DGAOS01_str & If(tb1_TUKI.ToString("yyyyMMdd").ToString() >= "20021001", _
                                                                   "0000000000000", _
                                                                   IIf(DGAOS01_rs("tb1_G0A007") >= 0, ("0" & Math.Abs(Decimal.Parse(DGAOS01_rs("tb1_G0A007"))).ToString("000000000000").ToString()), _
                                                                       ("-" & Math.Abs(Decimal.Parse(DGAOS01_rs("tb1_G0A007"))).ToString("000000000000").ToString())))
@@ -184,21 +184,21 @@ Partial Public Class FPDCLASSg
                     DGAOS01_str = DGAOS01_str & "0000000000000"         '返還対象延件数計 13桁　[0固定]
 
                     '----- 2012/04/19 現場指摘№２１（画面必須チェック）修正 -------------Start
-                    DGAOS01_str = DGAOS01_str & IIf(tb1_TUKI.ToString("yyyyMMdd").ToString() >= "20021001", _
+                    DGAOS01_str = DGAOS01_str & If(tb1_TUKI.ToString("yyyyMMdd").ToString() >= "20021001", _
                                                                   "0000000000000", _
                                                                   IIf(DGAOS01_rs("tb1_G0A013") >= 0, ("0" & Math.Abs(Decimal.Parse(DGAOS01_rs("tb1_G0A013"))).ToString("000000000000").ToString()), _
                                                                       ("-" & Math.Abs(Decimal.Parse(DGAOS01_rs("tb1_G0A013"))).ToString("000000000000").ToString())))
                     '----- 2012/04/19 現場指摘№２１（画面必須チェック）修正 -------------End
 
                     '----- 2012/04/19 現場指摘№２１（画面必須チェック）修正 -------------Start
-                    DGAOS01_str = DGAOS01_str & IIf(tb1_TUKI.ToString("yyyyMMdd").ToString() >= "20021001", _
+                    DGAOS01_str = DGAOS01_str & If(tb1_TUKI.ToString("yyyyMMdd").ToString() >= "20021001", _
                                                                   "0000000000000", _
                                                                   IIf(DGAOS01_rs("tb1_G0A014") >= 0, ("0" & Math.Abs(Decimal.Parse(DGAOS01_rs("tb1_G0A014"))).ToString("000000000000").ToString()), _
                                                                       ("-" & Math.Abs(Decimal.Parse(DGAOS01_rs("tb1_G0A014"))).ToString("000000000000").ToString())))
                     '----- 2012/04/19 現場指摘№２１（画面必須チェック）修正 -------------End
 
                     '----- 2012/04/19 現場指摘№２１（画面必須チェック）修正 -------------Start
-                    DGAOS01_str = DGAOS01_str & IIf(tb1_TUKI.ToString("yyyyMMdd").ToString() >= "20021001", _
+                    DGAOS01_str = DGAOS01_str & If(tb1_TUKI.ToString("yyyyMMdd").ToString() >= "20021001", _
                                                                   "0000000000000", _
                                                                   IIf(DGAOS01_rs("tb1_G0A015") >= 0, ("0" & Math.Abs(Decimal.Parse(DGAOS01_rs("tb1_G0A015"))).ToString("000000000000").ToString()), _
                                                                       ("-" & Math.Abs(Decimal.Parse(DGAOS01_rs("tb1_G0A015"))).ToString("000000000000").ToString())))
