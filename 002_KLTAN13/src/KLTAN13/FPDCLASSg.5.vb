@@ -112,17 +112,17 @@ Partial Public Class FPDCLASSg
                     ' From October 2002 onward, G0A017 to G0A019 and G0A025 to G0A027 are written
                     ' as thirteen zeros instead of their values. The yyyyMMdd strings are fixed
                     ' width, so comparing them as text orders them the same as dates.
-                    kanriNo &= (IIf(該当年月.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(rdr("tb1_G0A017") >= 0, "0" & Math.Abs(Decimal.Parse(rdr("tb1_G0A017"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdr("tb1_G0A017"))).ToString("000000000000").ToString)))
-                    kanriNo &= (IIf(該当年月.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(rdr("tb1_G0A018") >= 0, "0" & Math.Abs(Decimal.Parse(rdr("tb1_G0A018"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdr("tb1_G0A018"))).ToString("000000000000").ToString)))
-                    kanriNo &= (IIf(該当年月.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(rdr("tb1_G0A019") >= 0, "0" & Math.Abs(Decimal.Parse(rdr("tb1_G0A019"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdr("tb1_G0A019"))).ToString("000000000000").ToString)))
+                    kanriNo &= (If(該当年月.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(rdr("tb1_G0A017") >= 0, "0" & Math.Abs(Decimal.Parse(rdr("tb1_G0A017"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdr("tb1_G0A017"))).ToString("000000000000").ToString)))
+                    kanriNo &= (If(該当年月.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(rdr("tb1_G0A018") >= 0, "0" & Math.Abs(Decimal.Parse(rdr("tb1_G0A018"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdr("tb1_G0A018"))).ToString("000000000000").ToString)))
+                    kanriNo &= (If(該当年月.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(rdr("tb1_G0A019") >= 0, "0" & Math.Abs(Decimal.Parse(rdr("tb1_G0A019"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdr("tb1_G0A019"))).ToString("000000000000").ToString)))
                     kanriNo &= (IIf(rdr("tb1_G0A020") >= 0, "0" & Math.Abs(Decimal.Parse(rdr("tb1_G0A020"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdr("tb1_G0A020"))).ToString("000000000000").ToString))
                     kanriNo &= "0000000000000"
                     kanriNo &= "0000000000000"
                     kanriNo &= "0000000000000"
                     kanriNo &= "0000000000000"
-                    kanriNo &= (IIf(該当年月.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(rdr("tb1_G0A025") >= 0, "0" & Math.Abs(Decimal.Parse(rdr("tb1_G0A025"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdr("tb1_G0A025"))).ToString("000000000000").ToString)))
-                    kanriNo &= (IIf(該当年月.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(rdr("tb1_G0A026") >= 0, "0" & Math.Abs(Decimal.Parse(rdr("tb1_G0A026"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdr("tb1_G0A026"))).ToString("000000000000").ToString)))
-                    kanriNo &= (IIf(該当年月.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(rdr("tb1_G0A027") >= 0, "0" & Math.Abs(Decimal.Parse(rdr("tb1_G0A027"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdr("tb1_G0A027"))).ToString("000000000000").ToString)))
+                    kanriNo &= (If(該当年月.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(rdr("tb1_G0A025") >= 0, "0" & Math.Abs(Decimal.Parse(rdr("tb1_G0A025"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdr("tb1_G0A025"))).ToString("000000000000").ToString)))
+                    kanriNo &= (If(該当年月.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(rdr("tb1_G0A026") >= 0, "0" & Math.Abs(Decimal.Parse(rdr("tb1_G0A026"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdr("tb1_G0A026"))).ToString("000000000000").ToString)))
+                    kanriNo &= (If(該当年月.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(rdr("tb1_G0A027") >= 0, "0" & Math.Abs(Decimal.Parse(rdr("tb1_G0A027"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdr("tb1_G0A027"))).ToString("000000000000").ToString)))
                     kanriNo &= (IIf(rdr("tb1_G0A028") >= 0, "0" & Math.Abs(Decimal.Parse(rdr("tb1_G0A028"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(rdr("tb1_G0A028"))).ToString("000000000000").ToString))
                     kanriNo &= "0000000000000"
                     kanriNo &= "0000000000000"
