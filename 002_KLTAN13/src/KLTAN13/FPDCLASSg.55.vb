@@ -132,79 +132,79 @@ Partial Public Class FPDCLASSg
 
                     ' Each amount is 13 characters: "0" for zero or positive, "-" for negative,
                     ' then twelve digits of the absolute value (-1234 gives "-000000001234").
-                    ' Months from the cutoff onward get all zeros. IIf evaluates every argument,
-                    ' so Decimal.Parse still runs on those rows.
-                    WW_WK &= IIf(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
+                    ' Months from the cutoff onward get all zeros, and Decimal.Parse does not run
+                    ' on those rows.
+                    WW_WK &= If(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
                                    "0000000000000", _
                                    IIf(dr("tb1_G0C121") >= 0, _
                                        "0" & Abs(Decimal.Parse(dr("tb1_G0C121"))).ToString("000000000000").ToString, _
                                        "-" & Abs(Decimal.Parse(dr("tb1_G0C121"))).ToString("000000000000").ToString))
-                    WW_WK &= IIf(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
+                    WW_WK &= If(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
                                    "0000000000000", _
                                    IIf(dr("tb1_G0C122") >= 0, _
                                        "0" & Abs(Decimal.Parse(dr("tb1_G0C122"))).ToString("000000000000").ToString, _
                                        "-" & Abs(Decimal.Parse(dr("tb1_G0C122"))).ToString("000000000000").ToString))
-                    WW_WK &= IIf(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
+                    WW_WK &= If(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
                                    "0000000000000", _
                                    IIf(dr("tb1_G0C123") >= 0, _
                                        "0" & Abs(Decimal.Parse(dr("tb1_G0C123"))).ToString("000000000000").ToString, _
                                        "-" & Abs(Decimal.Parse(dr("tb1_G0C123"))).ToString("000000000000").ToString))
-                    WW_WK &= IIf(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
+                    WW_WK &= If(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
                                    "0000000000000", _
                                    IIf(dr("tb1_G0C124") >= 0, _
                                        "0" & Abs(Decimal.Parse(dr("tb1_G0C124"))).ToString("000000000000").ToString, _
                                        "-" & Abs(Decimal.Parse(dr("tb1_G0C124"))).ToString("000000000000").ToString))
-                    WW_WK &= IIf(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
+                    WW_WK &= If(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
                                    "0000000000000", _
                                    IIf(dr("tb1_G0C125") >= 0, _
                                        "0" & Abs(Decimal.Parse(dr("tb1_G0C125"))).ToString("000000000000").ToString, _
                                        "-" & Abs(Decimal.Parse(dr("tb1_G0C125"))).ToString("000000000000").ToString))
-                    WW_WK &= IIf(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
+                    WW_WK &= If(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
                                    "0000000000000", _
                                    IIf(dr("tb1_G0C126") >= 0, _
                                        "0" & Abs(Decimal.Parse(dr("tb1_G0C126"))).ToString("000000000000").ToString, _
                                        "-" & Abs(Decimal.Parse(dr("tb1_G0C126"))).ToString("000000000000").ToString))
-                    WW_WK &= IIf(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
+                    WW_WK &= If(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
                                    "0000000000000", _
                                    IIf(dr("tb1_G0C127") >= 0, _
                                        "0" & Abs(Decimal.Parse(dr("tb1_G0C127"))).ToString("000000000000").ToString, _
                                        "-" & Abs(Decimal.Parse(dr("tb1_G0C127"))).ToString("000000000000").ToString))
-                    WW_WK &= IIf(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
+                    WW_WK &= If(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
                                    "0000000000000", _
                                    IIf(dr("tb1_G0C128") >= 0, _
                                        "0" & Abs(Decimal.Parse(dr("tb1_G0C128"))).ToString("000000000000").ToString, _
                                        "-" & Abs(Decimal.Parse(dr("tb1_G0C128"))).ToString("000000000000").ToString))
-                    WW_WK &= IIf(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
+                    WW_WK &= If(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
                                    "0000000000000", _
                                    IIf(dr("tb1_G0C129") >= 0, _
                                        "0" & Abs(Decimal.Parse(dr("tb1_G0C129"))).ToString("000000000000").ToString, _
                                        "-" & Abs(Decimal.Parse(dr("tb1_G0C129"))).ToString("000000000000").ToString))
-                    WW_WK &= IIf(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
+                    WW_WK &= If(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
                                    "0000000000000", _
                                    IIf(dr("tb1_G0C130") >= 0, _
                                        "0" & Abs(Decimal.Parse(dr("tb1_G0C130"))).ToString("000000000000").ToString, _
                                        "-" & Abs(Decimal.Parse(dr("tb1_G0C130"))).ToString("000000000000").ToString))
-                    WW_WK &= IIf(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
+                    WW_WK &= If(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
                                    "0000000000000", _
                                    IIf(dr("tb1_G0C131") >= 0, _
                                        "0" & Abs(Decimal.Parse(dr("tb1_G0C131"))).ToString("000000000000").ToString, _
                                        "-" & Abs(Decimal.Parse(dr("tb1_G0C131"))).ToString("000000000000").ToString))
-                    WW_WK &= IIf(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
+                    WW_WK &= If(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
                                    "0000000000000", _
                                    IIf(dr("tb1_G0C132") >= 0, _
                                        "0" & Abs(Decimal.Parse(dr("tb1_G0C132"))).ToString("000000000000").ToString, _
                                        "-" & Abs(Decimal.Parse(dr("tb1_G0C132"))).ToString("000000000000").ToString))
-                    WW_WK &= IIf(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
+                    WW_WK &= If(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
                                    "0000000000000", _
                                    IIf(dr("tb1_G0C133") >= 0, _
                                        "0" & Abs(Decimal.Parse(dr("tb1_G0C133"))).ToString("000000000000").ToString, _
                                        "-" & Abs(Decimal.Parse(dr("tb1_G0C133"))).ToString("000000000000").ToString))
-                    WW_WK &= IIf(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
+                    WW_WK &= If(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
                                    "0000000000000", _
                                    IIf(dr("tb1_G0C134") >= 0, _
                                        "0" & Abs(Decimal.Parse(dr("tb1_G0C134"))).ToString("000000000000").ToString, _
                                        "-" & Abs(Decimal.Parse(dr("tb1_G0C134"))).ToString("000000000000").ToString))
-                    WW_WK &= IIf(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
+                    WW_WK &= If(WW_GES.ToString("yyyyMMdd").ToString >= "20021201", _
                                    "0000000000000", _
                                    IIf(dr("tb1_G0C135") >= 0, _
                                        "0" & Abs(Decimal.Parse(dr("tb1_G0C135"))).ToString("000000000000").ToString, _
