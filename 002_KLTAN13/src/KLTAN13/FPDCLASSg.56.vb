@@ -147,27 +147,27 @@ Partial Public Class FPDCLASSg
                     myStr = myStr & Space(8)                                                    '   空白（ 8桁）
                     '-----------------------------------------------------------------------
                     '   総額公費
-                    myStr = myStr & IIf(idate.ToString("yyyyMMdd").ToString >= "20021201" _
+                    myStr = myStr & If(idate.ToString("yyyyMMdd").ToString >= "20021201" _
                                         , "0000000000000" _
                                         , IIf(myData.Item("tb1_G0C136") >= 0 _
                                             , "0" & Abs(Decimal.Parse(myData.Item("tb1_G0C136"))).ToString("000000000000").ToString _
                                             , "-" & Abs(Decimal.Parse(myData.Item("tb1_G0C136"))).ToString("000000000000").ToString))
 
                     '   総額本人
-                    myStr = myStr & IIf(idate.ToString("yyyyMMdd").ToString >= "20021201" _
+                    myStr = myStr & If(idate.ToString("yyyyMMdd").ToString >= "20021201" _
                                         , "0000000000000" _
                                         , IIf(myData.Item("tb1_G0C137") >= 0 _
                                             , "0" & Abs(Decimal.Parse(myData.Item("tb1_G0C137"))).ToString("000000000000").ToString _
                                             , "-" & Abs(Decimal.Parse(myData.Item("tb1_G0C137"))).ToString("000000000000").ToString))
                     '   一部負担
-                    myStr = myStr & IIf(idate.ToString("yyyyMMdd").ToString >= "20021201" _
+                    myStr = myStr & If(idate.ToString("yyyyMMdd").ToString >= "20021201" _
                                            , "0000000000000" _
                                            , IIf(myData.Item("tb1_G0C138") >= 0 _
                                                , "0" & Abs(Decimal.Parse(myData.Item("tb1_G0C138"))).ToString("000000000000").ToString _
                                                , "-" & Abs(Decimal.Parse(myData.Item("tb1_G0C138"))).ToString("000000000000").ToString))
 
                     '   食事負担
-                    myStr = myStr & IIf(idate.ToString("yyyyMMdd").ToString >= "20021201" _
+                    myStr = myStr & If(idate.ToString("yyyyMMdd").ToString >= "20021201" _
                                            , "0000000000000" _
                                            , IIf(myData.Item("tb1_G0C139") >= 0 _
                                                , "0" & Abs(Decimal.Parse(myData.Item("tb1_G0C139"))).ToString("000000000000").ToString _
