@@ -130,7 +130,7 @@ Partial Public Class FPDCLASSg
                     cTXTstr += "        "
                     'NO12見出しＮＯ１２　会計審査年月同月分　計　件数、金額
                     '件数
-                    cTXTstr += IIf(wCYMD1.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(DR("tb1_G0C166") >= 0, "0" & Math.Abs(Decimal.Parse(DR("tb1_G0C166"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(DR("tb1_G0C166"))).ToString("000000000000").ToString))
+                    cTXTstr += If(wCYMD1.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(DR("tb1_G0C166") >= 0, "0" & Math.Abs(Decimal.Parse(DR("tb1_G0C166"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(DR("tb1_G0C166"))).ToString("000000000000").ToString))
                     '金額
                     cTXTstr += IIf(DR("tb1_G0C167") >= 0, "0" & Math.Abs(Decimal.Parse(DR("tb1_G0C167"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(DR("tb1_G0C167"))).ToString("000000000000").ToString)
                     'NO13医療給付事由関連（1～4）
@@ -139,7 +139,7 @@ Partial Public Class FPDCLASSg
                     '件数
                     '2002.12.01支出年月号改正-仕様変更
                     '20100113訂正４
-                    cTXTstr += IIf(wCYMD1.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(DR("tb1_G0C169") >= 0, "0" & Math.Abs(Decimal.Parse(DR("tb1_G0C169"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(DR("tb1_G0C169"))).ToString("000000000000").ToString))
+                    cTXTstr += If(wCYMD1.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(DR("tb1_G0C169") >= 0, "0" & Math.Abs(Decimal.Parse(DR("tb1_G0C169"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(DR("tb1_G0C169"))).ToString("000000000000").ToString))
                     '金額
                     cTXTstr += IIf(DR("tb1_G0C170") >= 0, "0" & Math.Abs(Decimal.Parse(DR("tb1_G0C170"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(DR("tb1_G0C170"))).ToString("000000000000").ToString)
                     'NO15医療給付事由関連（1～4）
@@ -150,7 +150,7 @@ Partial Public Class FPDCLASSg
                     '20100113訂正４
                     cTXTstr += IIf(DR("tb1_G0C172") >= 0, "0" & Math.Abs(Decimal.Parse(DR("tb1_G0C172"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(DR("tb1_G0C172"))).ToString("000000000000").ToString)
                     '金額
-                    cTXTstr += IIf(wCYMD1.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(DR("tb1_G0C173") >= 0, "0" & Math.Abs(Decimal.Parse(DR("tb1_G0C173"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(DR("tb1_G0C173"))).ToString("000000000000").ToString))
+                    cTXTstr += If(wCYMD1.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(DR("tb1_G0C173") >= 0, "0" & Math.Abs(Decimal.Parse(DR("tb1_G0C173"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(DR("tb1_G0C173"))).ToString("000000000000").ToString))
                     'NO17医療給付事由関連（1～4）
                     cTXTstr += IIf(DR("tb1_G0C174") >= 0, "0" & Math.Abs(Decimal.Parse(DR("tb1_G0C174"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(DR("tb1_G0C174"))).ToString("000000000000").ToString)
                     'NO18見出しNo18  支払の年月以降の支出年月分　計　件数、金額
@@ -159,7 +159,7 @@ Partial Public Class FPDCLASSg
 
                     cTXTstr += IIf(DR("tb1_G0C175") >= 0, "0" & Math.Abs(Decimal.Parse(DR("tb1_G0C175"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(DR("tb1_G0C175"))).ToString("000000000000").ToString)
                     '金額
-                    cTXTstr += IIf(wCYMD1.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(DR("tb1_G0C176") >= 0, "0" & Math.Abs(Decimal.Parse(DR("tb1_G0C176"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(DR("tb1_G0C176"))).ToString("000000000000").ToString))
+                    cTXTstr += If(wCYMD1.ToString("yyyyMMdd").ToString >= "20021201", "0000000000000", IIf(DR("tb1_G0C176") >= 0, "0" & Math.Abs(Decimal.Parse(DR("tb1_G0C176"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(DR("tb1_G0C176"))).ToString("000000000000").ToString))
                     'NO19医療給付事由関連（1～4）
                     cTXTstr += IIf(DR("tb1_G0C177") >= 0, "0" & Math.Abs(Decimal.Parse(DR("tb1_G0C177"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(DR("tb1_G0C177"))).ToString("000000000000").ToString)
                     'NO20見出しNo20 計　件数、金額
