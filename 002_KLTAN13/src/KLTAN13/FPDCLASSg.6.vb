@@ -151,9 +151,9 @@ Partial Public Class FPDCLASSg
 
                     ' Months from 2002-10-01 on write thirteen zeros for G0A033 to G0A035. The
                     ' yyyyMMdd strings are fixed width, so text comparison orders them like dates.
-                    LINE += IIf(gTUKI.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(cmd("tb1_G0A033") >= 0, "0" & Math.Abs(Decimal.Parse(cmd("tb1_G0A033"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(cmd("tb1_G0A033"))).ToString("000000000000").ToString))
-                    LINE += IIf(gTUKI.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(cmd("tb1_G0A034") >= 0, "0" & Math.Abs(Decimal.Parse(cmd("tb1_G0A034"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(cmd("tb1_G0A034"))).ToString("000000000000").ToString))
-                    LINE += IIf(gTUKI.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(cmd("tb1_G0A035") >= 0, "0" & Math.Abs(Decimal.Parse(cmd("tb1_G0A035"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(cmd("tb1_G0A035"))).ToString("000000000000").ToString))
+                    LINE += If(gTUKI.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(cmd("tb1_G0A033") >= 0, "0" & Math.Abs(Decimal.Parse(cmd("tb1_G0A033"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(cmd("tb1_G0A033"))).ToString("000000000000").ToString))
+                    LINE += If(gTUKI.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(cmd("tb1_G0A034") >= 0, "0" & Math.Abs(Decimal.Parse(cmd("tb1_G0A034"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(cmd("tb1_G0A034"))).ToString("000000000000").ToString))
+                    LINE += If(gTUKI.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(cmd("tb1_G0A035") >= 0, "0" & Math.Abs(Decimal.Parse(cmd("tb1_G0A035"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(cmd("tb1_G0A035"))).ToString("000000000000").ToString))
 
                     ' Each amount is a sign character ("0" or "-") followed by a 12-digit
                     ' magnitude. For example, -1234 becomes "-000000001234" and 56 becomes
