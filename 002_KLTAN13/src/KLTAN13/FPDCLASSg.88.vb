@@ -123,21 +123,21 @@ Partial Public Class FPDCLASSg
                     ' Each amount is 13 characters: a sign character ("0" or "-") plus a 12-digit
                     ' absolute value. For example, -1234 becomes "-000000001234". From a TUKI of
                     ' 2002-10-01 on (yyyyMMdd strings compare in date order), the field is all
-                    ' zeros. Because IIf evaluates both branches, Decimal.Parse still runs, and an
-                    ' unparsable value fails the row even when the field is zero-filled.
-                    stw = stw & IIf(DATE2.ToString("yyyyMMdd").ToString >= "20021001",
+                    ' zeros, and Decimal.Parse runs only for earlier months, where an unparsable
+                    ' value fails the row.
+                    stw = stw & If(DATE2.ToString("yyyyMMdd").ToString >= "20021001",
                                     "0000000000000",
                                     IIf(rs("tb1_G0E001") >= 0,
                                         "0" & Math.Abs(Decimal.Parse(rs("tb1_G0E001"))).ToString("000000000000").ToString,
                                         "-" & Math.Abs(Decimal.Parse(rs("tb1_G0E001"))).ToString("000000000000").ToString))     '被保険者数　人員
 
-                    stw = stw & IIf(DATE2.ToString("yyyyMMdd").ToString >= "20021001",
+                    stw = stw & If(DATE2.ToString("yyyyMMdd").ToString >= "20021001",
                                     "0000000000000",
                                     IIf(rs("tb1_G0E002") >= 0,
                                         "0" & Math.Abs(Decimal.Parse(rs("tb1_G0E002"))).ToString("000000000000").ToString,
                                         "-" & Math.Abs(Decimal.Parse(rs("tb1_G0E002"))).ToString("000000000000").ToString)) '被保険者延日数　日数
 
-                    stw = stw & IIf(DATE2.ToString("yyyyMMdd").ToString >= "20021001",
+                    stw = stw & If(DATE2.ToString("yyyyMMdd").ToString >= "20021001",
                                     "0000000000000",
                                     IIf(rs("tb1_G0E003") >= 0,
                                         "0" & Math.Abs(Decimal.Parse(rs("tb1_G0E003"))).ToString("000000000000").ToString,
@@ -149,19 +149,19 @@ Partial Public Class FPDCLASSg
                                         "0" & Math.Abs(Decimal.Parse(rs("tb1_G0E004"))).ToString("000000000000").ToString,
                                         "-" & Math.Abs(Decimal.Parse(rs("tb1_G0E004"))).ToString("000000000000").ToString) '請求金額②　金額ⅰ
 
-                    stw = stw & IIf(DATE2.ToString("yyyyMMdd").ToString >= "20021001",
+                    stw = stw & If(DATE2.ToString("yyyyMMdd").ToString >= "20021001",
                                     "0000000000000",
                                     IIf(rs("tb1_G0E005") >= 0,
                                         "0" & Math.Abs(Decimal.Parse(rs("tb1_G0E005"))).ToString("000000000000").ToString,
                                         "-" & Math.Abs(Decimal.Parse(rs("tb1_G0E005"))).ToString("000000000000").ToString)) '再審査決定減点額　金額①
 
-                    stw = stw & IIf(DATE2.ToString("yyyyMMdd").ToString >= "20021001",
+                    stw = stw & If(DATE2.ToString("yyyyMMdd").ToString >= "20021001",
                                     "0000000000000",
                                     IIf(rs("tb1_G0E006") >= 0,
                                         "0" & Math.Abs(Decimal.Parse(rs("tb1_G0E006"))).ToString("000000000000").ToString,
                                         "-" & Math.Abs(Decimal.Parse(rs("tb1_G0E006"))).ToString("000000000000").ToString)) '過誤調整額　金額③
 
-                    stw = stw & IIf(DATE2.ToString("yyyyMMdd").ToString >= "20021001",
+                    stw = stw & If(DATE2.ToString("yyyyMMdd").ToString >= "20021001",
                                     "0000000000000",
                                     IIf(rs("tb1_G0E007") >= 0,
                                         "0" & Math.Abs(Decimal.Parse(rs("tb1_G0E007"))).ToString("000000000000").ToString,
@@ -171,19 +171,19 @@ Partial Public Class FPDCLASSg
                                         "0" & Math.Abs(Decimal.Parse(rs("tb1_G0E008"))).ToString("000000000000").ToString,
                                         "-" & Math.Abs(Decimal.Parse(rs("tb1_G0E008"))).ToString("000000000000").ToString) '不支給額　金額⑤
 
-                    stw = stw & IIf(DATE2.ToString("yyyyMMdd").ToString >= "20021001",
+                    stw = stw & If(DATE2.ToString("yyyyMMdd").ToString >= "20021001",
                                     "0000000000000",
                                     IIf(rs("tb1_G0E009") >= 0,
                                         "0" & Math.Abs(Decimal.Parse(rs("tb1_G0E009"))).ToString("000000000000").ToString,
                                         "-" & Math.Abs(Decimal.Parse(rs("tb1_G0E009"))).ToString("000000000000").ToString)) '総額　金額⑥
 
-                    stw = stw & IIf(DATE2.ToString("yyyyMMdd").ToString >= "20021001",
+                    stw = stw & If(DATE2.ToString("yyyyMMdd").ToString >= "20021001",
                                     "0000000000000",
                                     IIf(rs("tb1_G0E010") >= 0,
                                         "0" & Math.Abs(Decimal.Parse(rs("tb1_G0E010"))).ToString("000000000000").ToString,
                                         "-" & Math.Abs(Decimal.Parse(rs("tb1_G0E010"))).ToString("000000000000").ToString)) '一部負担額 金額⑦
 
-                    stw = stw & IIf(DATE2.ToString("yyyyMMdd").ToString >= "20021001",
+                    stw = stw & If(DATE2.ToString("yyyyMMdd").ToString >= "20021001",
                                     "0000000000000",
                                     IIf(rs("tb1_G0E011") >= 0,
                                         "0" & Math.Abs(Decimal.Parse(rs("tb1_G0E011"))).ToString("000000000000").ToString,
@@ -193,19 +193,19 @@ Partial Public Class FPDCLASSg
                                         "0" & Math.Abs(Decimal.Parse(rs("tb1_G0E012"))).ToString("000000000000").ToString,
                                         "-" & Math.Abs(Decimal.Parse(rs("tb1_G0E012"))).ToString("000000000000").ToString) '食事療養成分
 
-                    stw = stw & IIf(DATE2.ToString("yyyyMMdd").ToString >= "20021001",
+                    stw = stw & If(DATE2.ToString("yyyyMMdd").ToString >= "20021001",
                                     "0000000000000",
                                     IIf(rs("tb1_G0E013") >= 0,
                                         "0" & Math.Abs(Decimal.Parse(rs("tb1_G0E013"))).ToString("000000000000").ToString,
                                         "-" & Math.Abs(Decimal.Parse(rs("tb1_G0E013"))).ToString("000000000000").ToString)) '請求決定額　金額⑨  
 
-                    stw = stw & IIf(DATE2.ToString("yyyyMMdd").ToString >= "20021001",
+                    stw = stw & If(DATE2.ToString("yyyyMMdd").ToString >= "20021001",
                                     "0000000000000",
                                     IIf(rs("tb1_G0E014") >= 0,
                                         "0" & Math.Abs(Decimal.Parse(rs("tb1_G0E014"))).ToString("000000000000").ToString,
                                         "-" & Math.Abs(Decimal.Parse(rs("tb1_G0E014"))).ToString("000000000000").ToString))   '患者負担額　金額⑩
 
-                    stw = stw & IIf(DATE2.ToString("yyyyMMdd").ToString >= "20021001",
+                    stw = stw & If(DATE2.ToString("yyyyMMdd").ToString >= "20021001",
                                     "0000000000000",
                                     IIf(rs("tb1_G0E015") >= 0,
                                         "0" & Math.Abs(Decimal.Parse(rs("tb1_G0E015"))).ToString("000000000000").ToString,
