@@ -130,50 +130,50 @@ Partial Public Class FPDCLASSg
                 tField1 &= IIf(dbReader("tb1_G0E016") >= 0, "0" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E016"))).ToString("000000000000").ToString(), "-" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E016"))).ToString("000000000000").ToString)
                 '決算・精算額　２－１ 療養の給付
 
-                tField1 &= IIf(tmpNENDO.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(dbReader("tb1_G0E017") >= 0, "0" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E017"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E017"))).ToString("000000000000").ToString))
+                tField1 &= If(tmpNENDO.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(dbReader("tb1_G0E017") >= 0, "0" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E017"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E017"))).ToString("000000000000").ToString))
 
                 '決算・精算額　２－２ 入院時食事療養費
 
-                tField1 &= IIf(tmpNENDO.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(dbReader("tb1_G0E018") >= 0, "0" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E018"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E018"))).ToString("000000000000").ToString))
+                tField1 &= If(tmpNENDO.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(dbReader("tb1_G0E018") >= 0, "0" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E018"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E018"))).ToString("000000000000").ToString))
 
                 '決算・精算額　２－３ 訪問看護療養費
 
-                tField1 &= IIf(tmpNENDO.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(dbReader("tb1_G0E019") >= 0, "0" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E019"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E019"))).ToString("000000000000").ToString))
+                tField1 &= If(tmpNENDO.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(dbReader("tb1_G0E019") >= 0, "0" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E019"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E019"))).ToString("000000000000").ToString))
 
                 '決算・精算額　３　現金給付
                 tField1 &= IIf(dbReader("tb1_G0E020") >= 0, "0" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E020"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E020"))).ToString("000000000000").ToString)
 
                 '決算・精算額　３－１ 法第54条第1項に規定する療養費
 
-                tField1 &= IIf(tmpNENDO.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(dbReader("tb1_G0E021") >= 0, "0" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E021"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E021"))).ToString("000000000000").ToString))
+                tField1 &= If(tmpNENDO.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(dbReader("tb1_G0E021") >= 0, "0" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E021"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E021"))).ToString("000000000000").ToString))
 
                 '決算・精算額　３－２ 高額療養費
 
-                tField1 &= IIf(tmpNENDO.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(dbReader("tb1_G0E022") >= 0, "0" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E022"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E022"))).ToString("000000000000").ToString))
+                tField1 &= If(tmpNENDO.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(dbReader("tb1_G0E022") >= 0, "0" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E022"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E022"))).ToString("000000000000").ToString))
 
                 '決算・精算額　３－２－１ 現金給付
 
-                tField1 &= IIf(tmpNENDO.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(dbReader("tb1_G0E023") >= 0, "0" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E023"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E023"))).ToString("000000000000").ToString))
+                tField1 &= If(tmpNENDO.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(dbReader("tb1_G0E023") >= 0, "0" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E023"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E023"))).ToString("000000000000").ToString))
 
                 '決算・精算額　３－２－２ 附加給付
 
-                tField1 &= IIf(tmpNENDO.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(dbReader("tb1_G0E024") >= 0, "0" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E024"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E024"))).ToString("000000000000").ToString))
+                tField1 &= If(tmpNENDO.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(dbReader("tb1_G0E024") >= 0, "0" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E024"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E024"))).ToString("000000000000").ToString))
 
                 '決算・精算額　４　移送費
 
-                tField1 &= IIf(tmpNENDO.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(dbReader("tb1_G0E025") >= 0, "0" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E025"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E025"))).ToString("000000000000").ToString))
+                tField1 &= If(tmpNENDO.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(dbReader("tb1_G0E025") >= 0, "0" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E025"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E025"))).ToString("000000000000").ToString))
 
                 '決算・精算額　５　付加金
 
-                tField1 &= IIf(tmpNENDO.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(dbReader("tb1_G0E026") >= 0, "0" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E026"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E026"))).ToString("000000000000").ToString))
+                tField1 &= If(tmpNENDO.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(dbReader("tb1_G0E026") >= 0, "0" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E026"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E026"))).ToString("000000000000").ToString))
 
                 '決算・精算額　６　その他 (被保険者班島・救出活動関係)
 
-                tField1 &= IIf(tmpNENDO2.ToString("yyyyMMdd") >= "20180101", "0000000000000", IIf(dbReader("tb1_G0E027") >= 0, "0" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E027"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E027"))).ToString("000000000000").ToString))
+                tField1 &= If(tmpNENDO2.ToString("yyyyMMdd") >= "20180101", "0000000000000", IIf(dbReader("tb1_G0E027") >= 0, "0" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E027"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E027"))).ToString("000000000000").ToString))
 
                 '決算・精算額　６　 (輸血関係)
 
-                tField1 &= IIf(tmpNENDO2.ToString("yyyyMMdd") >= "20180101", "0000000000000", IIf(dbReader("tb1_G0E028") >= 0, "0" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E028"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E028"))).ToString("000000000000").ToString))
+                tField1 &= If(tmpNENDO2.ToString("yyyyMMdd") >= "20180101", "0000000000000", IIf(dbReader("tb1_G0E028") >= 0, "0" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E028"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dbReader("tb1_G0E028"))).ToString("000000000000").ToString))
 
                 '決算・精算額　　
 
