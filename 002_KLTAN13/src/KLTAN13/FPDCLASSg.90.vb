@@ -139,33 +139,33 @@ Partial Public Class FPDCLASSg
                     '出来高 療養の給付
                     str出力データ = str出力データ & IIf(Reader("tb1_G0E016") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E016"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E016"))).ToString("000000000000").ToString)
                     '出来高 家族療養費
-                    str出力データ = str出力データ & IIf(nen.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(Reader("tb1_G0E017") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E017"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E017"))).ToString("000000000000").ToString))
+                    str出力データ = str出力データ & If(nen.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(Reader("tb1_G0E017") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E017"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E017"))).ToString("000000000000").ToString))
                     '出来高 入院時食事療養・生活療養
-                    str出力データ = str出力データ & IIf(nen.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(Reader("tb1_G0E018") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E018"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E018"))).ToString("000000000000").ToString))
+                    str出力データ = str出力データ & If(nen.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(Reader("tb1_G0E018") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E018"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E018"))).ToString("000000000000").ToString))
                     '出来高 保険外併用療費
-                    str出力データ = str出力データ & IIf(nen.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(Reader("tb1_G0E019") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E019"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E019"))).ToString("000000000000").ToString))
+                    str出力データ = str出力データ & If(nen.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(Reader("tb1_G0E019") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E019"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E019"))).ToString("000000000000").ToString))
                     '出来高 療養費
                     str出力データ = str出力データ & IIf(Reader("tb1_G0E020") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E020"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E020"))).ToString("000000000000").ToString)
                     '出来高 移送費
-                    str出力データ = str出力データ & IIf(nen.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(Reader("tb1_G0E021") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E021"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E021"))).ToString("000000000000").ToString))
+                    str出力データ = str出力データ & If(nen.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(Reader("tb1_G0E021") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E021"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E021"))).ToString("000000000000").ToString))
                     '出来高 高額療養費
-                    str出力データ = str出力データ & IIf(nen.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(Reader("tb1_G0E022") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E022"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E022"))).ToString("000000000000").ToString))
+                    str出力データ = str出力データ & If(nen.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(Reader("tb1_G0E022") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E022"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E022"))).ToString("000000000000").ToString))
                     '出来高 高額介護合算療養費
-                    str出力データ = str出力データ & IIf(nen.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(Reader("tb1_G0E023") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E023"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E023"))).ToString("000000000000").ToString))
+                    str出力データ = str出力データ & If(nen.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(Reader("tb1_G0E023") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E023"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E023"))).ToString("000000000000").ToString))
                     '出来高 出産育児一時金
-                    str出力データ = str出力データ & IIf(nen.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(Reader("tb1_G0E024") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E024"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E024"))).ToString("000000000000").ToString))
+                    str出力データ = str出力データ & If(nen.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(Reader("tb1_G0E024") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E024"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E024"))).ToString("000000000000").ToString))
                     '出来高 出産費
-                    str出力データ = str出力データ & IIf(nen.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(Reader("tb1_G0E025") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E025"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E025"))).ToString("000000000000").ToString))
+                    str出力データ = str出力データ & If(nen.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(Reader("tb1_G0E025") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E025"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E025"))).ToString("000000000000").ToString))
                     '出来高 埋葬費
-                    str出力データ = str出力データ & IIf(nen.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(Reader("tb1_G0E026") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E026"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E026"))).ToString("000000000000").ToString))
+                    str出力データ = str出力データ & If(nen.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000", IIf(Reader("tb1_G0E026") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E026"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E026"))).ToString("000000000000").ToString))
                     '出来高 埋葬料等
-                    str出力データ = str出力データ & IIf(nendo.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(Reader("tb1_G0E027") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E027"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E027"))).ToString("000000000000").ToString))
+                    str出力データ = str出力データ & If(nendo.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(Reader("tb1_G0E027") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E027"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E027"))).ToString("000000000000").ToString))
                     '出来高 葬祭費等
-                    str出力データ = str出力データ & IIf(nendo.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(Reader("tb1_G0E028") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E028"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E028"))).ToString("000000000000").ToString))
+                    str出力データ = str出力データ & If(nendo.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(Reader("tb1_G0E028") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E028"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E028"))).ToString("000000000000").ToString))
                     '出来高 療養費（海外療養費）
-                    str出力データ = str出力データ & IIf(nendo.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(Reader("tb1_G0E029") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E029"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E029"))).ToString("000000000000").ToString))
+                    str出力データ = str出力データ & If(nendo.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(Reader("tb1_G0E029") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E029"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E029"))).ToString("000000000000").ToString))
                     '出来高 療養費（現金給付）
-                    str出力データ = str出力データ & IIf(nendo.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(Reader("tb1_G0E030") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E030"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E030"))).ToString("000000000000").ToString))
+                    str出力データ = str出力データ & If(nendo.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(Reader("tb1_G0E030") >= 0, "0" & Math.Abs(Decimal.Parse(Reader("tb1_G0E030"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(Reader("tb1_G0E030"))).ToString("000000000000").ToString))
 
 
                     If IsDBNull(nen) Then
