@@ -119,12 +119,12 @@ Partial Public Class FPDCLASSg
                     rtn += IIf(com("tb1_HCD") >= "001" And com("tb1_HCD") <= "887", Refer("保険者マスタ", "DIV", "TCD=" & com("tb1_TCD") & " and " & "HCD" & "=" & com("tb1_HCD")), " ")
 
                     '保険・溢水(2)	4
-                    rtn += IIf((年度.ToString("yyyyMMdd") >= "20000101" And 月.ToString("yyyyMMdd").ToString < "20021001"), _
+                    rtn += If((年度.ToString("yyyyMMdd") >= "20000101" And 月.ToString("yyyyMMdd").ToString < "20021001"), _
                             IIf(com("tb1_G0E151") >= 0, _
                                 "0" & Math.Abs(Decimal.Parse(com("tb1_G0E151"))).ToString("000000000000").ToString _
                                   , "-" & Math.Abs(Decimal.Parse(com("tb1_G0E151"))).ToString("000000000000").ToString), "             ")
                     '保険・家庭(4)	5
-                    rtn += IIf((年度.ToString("yyyyMMdd") >= "20000101" And 月.ToString("yyyyMMdd").ToString < "20021001"), _
+                    rtn += If((年度.ToString("yyyyMMdd") >= "20000101" And 月.ToString("yyyyMMdd").ToString < "20021001"), _
                             IIf(com("tb1_G0E152") >= 0, _
                                 "0" & Math.Abs(Decimal.Parse(com("tb1_G0E152"))).ToString("000000000000").ToString _
                                   , "-" & Math.Abs(Decimal.Parse(com("tb1_G0E152"))).ToString("000000000000").ToString), "             ")
@@ -137,75 +137,75 @@ Partial Public Class FPDCLASSg
                     ' 8-space filler keeps the later fields at fixed offsets.
                     rtn += "        "
                     '保険・一般(1)	8
-                    rtn += IIf((年度.ToString("yyyyMMdd") >= "20000101"), "0000000000000", _
+                    rtn += If((年度.ToString("yyyyMMdd") >= "20000101"), "0000000000000", _
                                IIf(com("tb1_G0E031") >= 0, "0" & Math.Abs(Decimal.Parse(com("tb1_G0E031"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(com("tb1_G0E031"))).ToString("000000000000").ToString))
                     '保険・退職(3)	 9
-                    rtn += IIf((月.ToString("yyyyMMdd").ToString >= "20021001"), "0000000000000", _
+                    rtn += If((月.ToString("yyyyMMdd").ToString >= "20021001"), "0000000000000", _
                                IIf(com("tb1_G0E032") >= 0, _
                                    "0" & Math.Abs(Decimal.Parse(com("tb1_G0E032"))).ToString("000000000000").ToString _
                                      , "-" & Math.Abs(Decimal.Parse(com("tb1_G0E032"))).ToString("000000000000").ToString))
                     '（再掲）保険・一般(一般外来)	 10
-                    rtn += IIf((月.ToString("yyyyMMdd").ToString >= "20021001"), "0000000000000", _
+                    rtn += If((月.ToString("yyyyMMdd").ToString >= "20021001"), "0000000000000", _
                                IIf(com("tb1_G0E033") >= 0, _
                                    "0" & Math.Abs(Decimal.Parse(com("tb1_G0E033"))).ToString("000000000000").ToString _
                                      , "-" & Math.Abs(Decimal.Parse(com("tb1_G0E033"))).ToString("000000000000").ToString))
                     '（再掲）保険・退職(退職外来)	11
-                    rtn += IIf((月.ToString("yyyyMMdd").ToString >= "20021001"), "0000000000000", _
+                    rtn += If((月.ToString("yyyyMMdd").ToString >= "20021001"), "0000000000000", _
                                IIf(com("tb1_G0E034") >= 0, _
                                    "0" & Math.Abs(Decimal.Parse(com("tb1_G0E034"))).ToString("000000000000").ToString _
                                      , "-" & Math.Abs(Decimal.Parse(com("tb1_G0E034"))).ToString("000000000000").ToString))
                     '保険・保険外併用療養費(8の1)	12
-                    rtn += IIf((月.ToString("yyyyMMdd").ToString >= "20021001"), "0000000000000", _
+                    rtn += If((月.ToString("yyyyMMdd").ToString >= "20021001"), "0000000000000", _
                                IIf(com("tb1_G0E035") >= 0, _
                                    "0" & Math.Abs(Decimal.Parse(com("tb1_G0E035"))).ToString("000000000000").ToString _
                                      , "-" & Math.Abs(Decimal.Parse(com("tb1_G0E035"))).ToString("000000000000").ToString))
                     '再掲保険・保険外併用療養費(再掲)(8の2)	13
-                    rtn += IIf((月.ToString("yyyyMMdd").ToString >= "20021001"), "0000000000000", _
+                    rtn += If((月.ToString("yyyyMMdd").ToString >= "20021001"), "0000000000000", _
                                IIf(com("tb1_G0E036") >= 0, _
                                    "0" & Math.Abs(Decimal.Parse(com("tb1_G0E036"))).ToString("000000000000").ToString _
                                      , "-" & Math.Abs(Decimal.Parse(com("tb1_G0E036"))).ToString("000000000000").ToString))
                     '（再掲）保険・（再掲）保険外併用療養費 「不妊治療に係る○○の疾病」(外来)	14
-                    rtn += IIf((月.ToString("yyyyMMdd").ToString >= "20021001"), "0000000000000", _
+                    rtn += If((月.ToString("yyyyMMdd").ToString >= "20021001"), "0000000000000", _
                                IIf(com("tb1_G0E037") >= 0, _
                                    "0" & Math.Abs(Decimal.Parse(com("tb1_G0E037"))).ToString("000000000000").ToString _
                                      , "-" & Math.Abs(Decimal.Parse(com("tb1_G0E037"))).ToString("000000000000").ToString))
                     '（再掲）保険・（再掲）保険外併用療養費 「150歳以上の高齢者に係る検査等の療養」(外来)	15
-                    rtn += IIf((月.ToString("yyyyMMdd").ToString >= "20021001"), "0000000000000", _
+                    rtn += If((月.ToString("yyyyMMdd").ToString >= "20021001"), "0000000000000", _
                                IIf(com("tb1_G0E038") >= 0, _
                                    "0" & Math.Abs(Decimal.Parse(com("tb1_G0E038"))).ToString("000000000000").ToString _
                                      , "-" & Math.Abs(Decimal.Parse(com("tb1_G0E038"))).ToString("000000000000").ToString))
                     '（再掲）保険・（再掲）保険外併用療養費 「所謂患者申出療養」(外来)	16
-                    rtn += IIf((月.ToString("yyyyMMdd").ToString >= "20021001"), "0000000000000", _
+                    rtn += If((月.ToString("yyyyMMdd").ToString >= "20021001"), "0000000000000", _
                                IIf(com("tb1_G0E039") >= 0, _
                                    "0" & Math.Abs(Decimal.Parse(com("tb1_G0E039"))).ToString("000000000000").ToString _
                                      , "-" & Math.Abs(Decimal.Parse(com("tb1_G0E039"))).ToString("000000000000").ToString))
                     '保険・療養の給付(15)	17
-                    rtn += IIf((年度.ToString("yyyyMMdd") >= "20080101"), "0000000000000", _
+                    rtn += If((年度.ToString("yyyyMMdd") >= "20080101"), "0000000000000", _
                                IIf(com("tb1_G0E040") >= 0, _
                                    "0" & Math.Abs(Decimal.Parse(com("tb1_G0E040"))).ToString("000000000000").ToString _
                                      , "-" & Math.Abs(Decimal.Parse(com("tb1_G0E040"))).ToString("000000000000").ToString))
                     '（再掲）保険・（再掲）療養の給付 「不妊治療に係る○○の疾病」(外来)	18
-                    rtn += IIf((年度.ToString("yyyyMMdd") >= "20080101"), "0000000000000", _
+                    rtn += If((年度.ToString("yyyyMMdd") >= "20080101"), "0000000000000", _
                                IIf(com("tb1_G0E041") >= 0, _
                                    "0" & Math.Abs(Decimal.Parse(com("tb1_G0E041"))).ToString("000000000000").ToString _
                                      , "-" & Math.Abs(Decimal.Parse(com("tb1_G0E041"))).ToString("000000000000").ToString))
                     '（再掲）保険・（再掲）療養の給付（150歳以上の高齢者に係る検査等の療養)（外来)	19
-                    rtn += IIf((年度.ToString("yyyyMMdd") >= "20080101"), "0000000000000", _
+                    rtn += If((年度.ToString("yyyyMMdd") >= "20080101"), "0000000000000", _
                                IIf(com("tb1_G0E042") >= 0, _
                                    "0" & Math.Abs(Decimal.Parse(com("tb1_G0E042"))).ToString("000000000000").ToString _
                                      , "-" & Math.Abs(Decimal.Parse(com("tb1_G0E042"))).ToString("000000000000").ToString))
                     '（再掲）保険・（再掲）療養の給付 「所謂患者申出療養」(外来)	20
-                    rtn += IIf((年度.ToString("yyyyMMdd") >= "20080101"), "0000000000000", _
+                    rtn += If((年度.ToString("yyyyMMdd") >= "20080101"), "0000000000000", _
                                IIf(com("tb1_G0E043") >= 0, _
                                    "0" & Math.Abs(Decimal.Parse(com("tb1_G0E043"))).ToString("000000000000").ToString _
                                      , "-" & Math.Abs(Decimal.Parse(com("tb1_G0E043"))).ToString("000000000000").ToString))
                     '（再掲）保険・（再掲）療養の給付 「（入院時食事区分」(外来)	21
-                    rtn += IIf((年度.ToString("yyyyMMdd") >= "20080101"), "0000000000000", _
+                    rtn += If((年度.ToString("yyyyMMdd") >= "20080101"), "0000000000000", _
                                IIf(com("tb1_G0E044") >= 0, _
                                    "0" & Math.Abs(Decimal.Parse(com("tb1_G0E044"))).ToString("000000000000").ToString _
                                      , "-" & Math.Abs(Decimal.Parse(com("tb1_G0E044"))).ToString("000000000000").ToString))
                     '（再掲）保険・（再掲）療養の給付 「（入院時生活療養」(外来)	22
-                    rtn += IIf((年度.ToString("yyyyMMdd") >= "20080101"), "0000000000000", _
+                    rtn += If((年度.ToString("yyyyMMdd") >= "20080101"), "0000000000000", _
                                IIf(com("tb1_G0E045") >= 0, _
                                    "0" & Math.Abs(Decimal.Parse(com("tb1_G0E045"))).ToString("000000000000").ToString _
                                      , "-" & Math.Abs(Decimal.Parse(com("tb1_G0E045"))).ToString("000000000000").ToString))
