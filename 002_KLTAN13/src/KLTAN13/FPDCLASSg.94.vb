@@ -126,7 +126,7 @@ Partial Public Class FPDCLASSg
                     iFilename = iFilename & IIf(shiharaidr("tb1_HCD") >= "001" And shiharaidr("tb1_HCD") <= "887", Refer("保険者マスタ", "DIV", "TCD=" & shiharaidr("tb1_TCD") & " and " & "HCD" & "=" & shiharaidr("tb1_HCD")), " ")
 
                     '----申請金額
-                    iFilename = iFilename & IIf(NAME1.ToString("yyyyMMdd") >= "20000101" And NAME2.ToString("yyyyMMdd").ToString < "20021001", IIf(shiharaidr("tb1_G0E153") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E153"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E153"))).ToString("000000000000").ToString), "             ")
+                    iFilename = iFilename & If(NAME1.ToString("yyyyMMdd") >= "20000101" And NAME2.ToString("yyyyMMdd").ToString < "20021001", IIf(shiharaidr("tb1_G0E153") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E153"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E153"))).ToString("000000000000").ToString), "             ")
                     '----新総件数
                     iFilename = iFilename & "             "
                     '----新単価性
@@ -134,36 +134,36 @@ Partial Public Class FPDCLASSg
                     '----合計_件数合計
 
                     '----件数（点検）,
-                    iFilename = iFilename & IIf(NAME1.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(shiharaidr("tb1_G0E046") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E046"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E046"))).ToString("000000000000").ToString))
+                    iFilename = iFilename & If(NAME1.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(shiharaidr("tb1_G0E046") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E046"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E046"))).ToString("000000000000").ToString))
                     '----件数（総件数同意別），
 
-                    iFilename = iFilename & IIf(NAME1.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(shiharaidr("tb1_G0E047") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E047"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E047"))).ToString("000000000000").ToString))
+                    iFilename = iFilename & If(NAME1.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(shiharaidr("tb1_G0E047") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E047"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E047"))).ToString("000000000000").ToString))
                     '----件数（単価性点検），
-                    iFilename = iFilename & IIf(NAME1.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(shiharaidr("tb1_G0E048") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E048"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E048"))).ToString("000000000000").ToString))
+                    iFilename = iFilename & If(NAME1.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(shiharaidr("tb1_G0E048") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E048"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E048"))).ToString("000000000000").ToString))
                     '----件数（単価性総件数同意別），
-                    iFilename = iFilename & IIf(NAME1.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(shiharaidr("tb1_G0E049") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E049"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E049"))).ToString("000000000000").ToString))
+                    iFilename = iFilename & If(NAME1.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(shiharaidr("tb1_G0E049") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E049"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E049"))).ToString("000000000000").ToString))
                     '----原審査査定減点報数，
-                    iFilename = iFilename & IIf(NAME1.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(shiharaidr("tb1_G0E050") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E050"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E050"))).ToString("000000000000").ToString))
+                    iFilename = iFilename & If(NAME1.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(shiharaidr("tb1_G0E050") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E050"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E050"))).ToString("000000000000").ToString))
                     '----原単価性減点件数，
-                    iFilename = iFilename & IIf(NAME1.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(shiharaidr("tb1_G0E051") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E051"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E051"))).ToString("000000000000").ToString))
+                    iFilename = iFilename & If(NAME1.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(shiharaidr("tb1_G0E051") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E051"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E051"))).ToString("000000000000").ToString))
                     '----軽減減点件数，
-                    iFilename = iFilename & IIf(NAME1.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(shiharaidr("tb1_G0E052") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E052"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E052"))).ToString("000000000000").ToString))
+                    iFilename = iFilename & If(NAME1.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(shiharaidr("tb1_G0E052") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E052"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E052"))).ToString("000000000000").ToString))
                     '----点検件数増減報数，
                     iFilename = iFilename & "0000000000000"
                     '----単価性査定減点報数，
-                    iFilename = iFilename & IIf(NAME1.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(shiharaidr("tb1_G0E054") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E054"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E054"))).ToString("000000000000").ToString))
+                    iFilename = iFilename & If(NAME1.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(shiharaidr("tb1_G0E054") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E054"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E054"))).ToString("000000000000").ToString))
                     '----単価性原件数増減報数，
-                    iFilename = iFilename & IIf(NAME1.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(shiharaidr("tb1_G0E055") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E055"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E055"))).ToString("000000000000").ToString))
+                    iFilename = iFilename & If(NAME1.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(shiharaidr("tb1_G0E055") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E055"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E055"))).ToString("000000000000").ToString))
                     '----単価性軽減減点件数，
-                    iFilename = iFilename & IIf(NAME1.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(shiharaidr("tb1_G0E056") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E056"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E056"))).ToString("000000000000").ToString))
+                    iFilename = iFilename & If(NAME1.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(shiharaidr("tb1_G0E056") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E056"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E056"))).ToString("000000000000").ToString))
                     '----単価性点検件数増減報数，
-                    iFilename = iFilename & IIf(NAME1.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(shiharaidr("tb1_G0E057") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E057"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E057"))).ToString("000000000000").ToString))
+                    iFilename = iFilename & If(NAME1.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(shiharaidr("tb1_G0E057") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E057"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E057"))).ToString("000000000000").ToString))
                     '----件数（単価性内容疑），
-                    iFilename = iFilename & IIf(NAME1.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(shiharaidr("tb1_G0E058") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E058"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E058"))).ToString("000000000000").ToString))
+                    iFilename = iFilename & If(NAME1.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(shiharaidr("tb1_G0E058") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E058"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E058"))).ToString("000000000000").ToString))
                     '----内容疑件数，
                     iFilename = iFilename & "0000000000000"
                     '----単価性点検請求勘定, 
-                    iFilename = iFilename & IIf(NAME1.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(shiharaidr("tb1_G0E060") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E060"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E060"))).ToString("000000000000").ToString))
+                    iFilename = iFilename & If(NAME1.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(shiharaidr("tb1_G0E060") >= 0, "0" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E060"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(shiharaidr("tb1_G0E060"))).ToString("000000000000").ToString))
                     If IsDBNull(NAME2) = True Then
                         keys1(DCNT) = NAME1.ToString("yyyy")
                     Else
