@@ -133,9 +133,9 @@ Partial Public Class FPDCLASSg
                     'E-9 被保険者数
                     SUMSTR = SUMSTR & IIf(reader("tb1_HCD") >= "001" And reader("tb1_HCD") <= "887", Refer("保険者マスタ", "DIV", "TCD=" & reader("tb1_TCD") & " and " & "HCD" & "=" & reader("tb1_HCD")), " ")
                     'E-10 療養費計(一般)（金額）
-                    SUMSTR = SUMSTR & IIf(Wymd.ToString("yyyyMMdd") >= "20000101" And D16.ToString("yyyyMMdd").ToString < "20021001", IIf(reader("tb1_G0E154") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_G0E154"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(reader("tb1_G0E154"))).ToString("000000000000").ToString), "             ")
+                    SUMSTR = SUMSTR & If(Wymd.ToString("yyyyMMdd") >= "20000101" And D16.ToString("yyyyMMdd").ToString < "20021001", IIf(reader("tb1_G0E154") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_G0E154"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(reader("tb1_G0E154"))).ToString("000000000000").ToString), "             ")
                     'E-11 療養費計(一部負担分)（金額）
-                    SUMSTR = SUMSTR & IIf(Wymd.ToString("yyyyMMdd") >= "20000101" And D16.ToString("yyyyMMdd").ToString < "20021001", IIf(reader("tb1_G0E155") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_G0E155"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(reader("tb1_G0E155"))).ToString("000000000000").ToString), "             ")
+                    SUMSTR = SUMSTR & If(Wymd.ToString("yyyyMMdd") >= "20000101" And D16.ToString("yyyyMMdd").ToString < "20021001", IIf(reader("tb1_G0E155") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_G0E155"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(reader("tb1_G0E155"))).ToString("000000000000").ToString), "             ")
                     'E-12 被保険者数（療養の給付）
                     SUMSTR = SUMSTR & "        "
                     'E-13 療養の給付（金額）
