@@ -119,11 +119,11 @@ Partial Public Class FPDCLASSg
                                         " ")
 
                     '高額　DN　（集計対象）
-                    wares = wares & IIf(s_nendo.ToString("yyyyMMdd") >= "20000101",
+                    wares = wares & If(s_nendo.ToString("yyyyMMdd") >= "20000101",
                                         IIf((dr.Item("tb1_G0E148") >= 0), "0" & Abs(Decimal.Parse(dr.Item("tb1_G0E148"))).ToString("000000000000").ToString, "-" & Abs(Decimal.Parse(dr.Item("tb1_G0E148"))).ToString("000000000000").ToString),
                                         "             ")
 
-                    wares = wares & IIf(s_nendo.ToString("yyyyMMdd") >= "20000101",
+                    wares = wares & If(s_nendo.ToString("yyyyMMdd") >= "20000101",
                     IIf((dr.Item("tb1_G0E149") >= 0), "0" & Abs(Decimal.Parse(dr.Item("tb1_G0E149"))).ToString("000000000000").ToString, "-" & Abs(Decimal.Parse(dr.Item("tb1_G0E149"))).ToString("000000000000").ToString),
                     "             ")
 
@@ -172,7 +172,7 @@ Partial Public Class FPDCLASSg
                     wares = wares & "0000000000000"
 
                     '生活療養に要した費用額　DN(集計対象外)
-                    wares = wares & IIf(s_tuki.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000",
+                    wares = wares & If(s_tuki.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000",
                      IIf(dr.Item("tb1_G0E135") >= 0, "0" & Abs(Decimal.Parse(dr.Item("tb1_G0E135"))).ToString("000000000000").ToString, "-" & Abs(Decimal.Parse(dr.Item("tb1_G0E135"))).ToString("000000000000").ToString))
 
                     'ソートキー　MO
