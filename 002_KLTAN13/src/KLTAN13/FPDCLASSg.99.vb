@@ -112,11 +112,11 @@ Namespace KLTAN13
                         gyymm &= IIf(rd("tb1_HCD") >= "001" And rd("tb1_HCD") <= "887", Refer("保険者マスタ", "DIV", "TCD=" & rd("tb1_TCD") & " and " & "HCD" & "=" & rd("tb1_HCD")), " ") '保険者種別コード 2010/06/07
 
 
-                        gyymm &= IIf(ptsnendo.ToString("yyyyMMdd") >= "20080101", "0000000000000" _
-                                , IIf(ptsnendo.ToString("yyyyMMdd") >= "20000101", IIf(rd("tb1_G0E148") >= 0, "0" & Math.Abs(Decimal.Parse(rd("tb1_G0E148"))).ToString("000000000000").ToString _
+                        gyymm &= If(ptsnendo.ToString("yyyyMMdd") >= "20080101", "0000000000000" _
+                                , If(ptsnendo.ToString("yyyyMMdd") >= "20000101", IIf(rd("tb1_G0E148") >= 0, "0" & Math.Abs(Decimal.Parse(rd("tb1_G0E148"))).ToString("000000000000").ToString _
                                                                                                            , "-" & Math.Abs(Decimal.Parse(rd("tb1_G0E148"))).ToString("000000000000").ToString), "             ")) '前期高額療養費 2010/06/07
-                        gyymm &= IIf(ptsnendo.ToString("yyyyMMdd") >= "20080101", "0000000000000" _
-                                , IIf(ptsnendo.ToString("yyyyMMdd") >= "20000101", IIf(rd("tb1_G0E149") >= 0, "0" & Math.Abs(Decimal.Parse(rd("tb1_G0E149"))).ToString("000000000000").ToString _
+                        gyymm &= If(ptsnendo.ToString("yyyyMMdd") >= "20080101", "0000000000000" _
+                                , If(ptsnendo.ToString("yyyyMMdd") >= "20000101", IIf(rd("tb1_G0E149") >= 0, "0" & Math.Abs(Decimal.Parse(rd("tb1_G0E149"))).ToString("000000000000").ToString _
                                                                                                            , "-" & Math.Abs(Decimal.Parse(rd("tb1_G0E149"))).ToString("000000000000").ToString), "             ")) '当期高額療養費 2010/06/07
 
                         gyymm += "        "        'レセプト件数               '固定:8ケタ(99999999) 
@@ -136,7 +136,7 @@ Namespace KLTAN13
                         gyymm += "0000000000000"   'ｎ．ⅩⅢ食事療養標準負担（公費対象分）             13 固定:13ケタ(9999999999999) ※
                         gyymm += "0000000000000"   'ｏ．ⅩⅣ食事医療費（公費対象分）                13 固定:13ケタ(9999999999999) ※
 
-                        gyymm &= IIf(ptsduki.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000" _
+                        gyymm &= If(ptsduki.ToString("yyyyMMdd").ToString >= "20021001", "0000000000000" _
                                 , IIf(rd("tb1_G0E135") >= 0, "0" & Math.Abs(Decimal.Parse(rd("tb1_G0E135"))).ToString("000000000000").ToString _
                                                            , "-" & Math.Abs(Decimal.Parse(rd("tb1_G0E135"))).ToString("000000000000").ToString)) '2010/06/07
                         'ｐ．ⅩⅤ前期高額療養費（都道府県）                       13 固定:13ケタ
