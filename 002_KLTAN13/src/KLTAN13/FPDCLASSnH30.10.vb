@@ -109,49 +109,49 @@ Partial Public Class FPDCLASSnH30
                     str &= "        "
                     '行番号101(1byte) 01施設介護サービス給付費計 符号 (本体とする)
                     '行番号102から113(12byte)　01施設介護サービス給付費計
-                    str &= IIf(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A151") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A151"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A151"))).ToString("000000000000")), "0000000000000")
+                    str &= If(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A151") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A151"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A151"))).ToString("000000000000")), "0000000000000")
                     '行番号114(1byte) 02施設介護サービス給付費うち国定 符号 (本体とする)
                     '行番号115から126(12byte)　02施設介護サービス給付費うち国定
-                    str &= IIf(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A152") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A152"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A152"))).ToString("000000000000")), "0000000000000")
+                    str &= If(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A152") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A152"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A152"))).ToString("000000000000")), "0000000000000")
                     '行番号127(1byte) 04その他確定 符号 (本体とする)
                     '行番号128から139(12byte)　04その他確定
-                    str &= IIf(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A153") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A153"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A153"))).ToString("000000000000")), "0000000000000")
+                    str &= If(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A153") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A153"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A153"))).ToString("000000000000")), "0000000000000")
                     '行番号140(1byte) 06特定入所者介護サービス費 符号 (本体とする)
                     '行番号141から152(12byte)　06特定入所者介護サービス費
-                    str &= IIf(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A154") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A154"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A154"))).ToString("000000000000")), "0000000000000")
+                    str &= If(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A154") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A154"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A154"))).ToString("000000000000")), "0000000000000")
                     '行番号153(1byte) 07基本食事サービス費 符号 (本体とする)
                     '行番号154から165(12byte)　07基本食事サービス費
-                    str &= IIf(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A155") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A155"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A155"))).ToString("000000000000")), "0000000000000")
+                    str &= If(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A155") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A155"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A155"))).ToString("000000000000")), "0000000000000")
                     '行番号166(1byte) 08利用者負担額 符号 (本体とする)
                     '行番号167から178(12byte)　08利用者負担額
-                    str &= IIf(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A156") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A156"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A156"))).ToString("000000000000")), "0000000000000")
+                    str &= If(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A156") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A156"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A156"))).ToString("000000000000")), "0000000000000")
                     '行番号179(1byte) 09利用者負担額うち国定 符号 (本体とする)
                     '行番号180から191(12byte)　09利用者負担額うち国定
-                    str &= IIf(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A157") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A157"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A157"))).ToString("000000000000")), "0000000000000")
+                    str &= If(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A157") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A157"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A157"))).ToString("000000000000")), "0000000000000")
                     '行番号192(1byte) 17給付費（10月）
                     '行番号193から204(12byte)　17給付費（10月）
-                    str &= IIf(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A158") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A158"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A158"))).ToString("000000000000")), "0000000000000")
+                    str &= If(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A158") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A158"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A158"))).ToString("000000000000")), "0000000000000")
                     '行番号205(1byte) 18給付費（11月）
                     '行番号206から217(12byte)　18給付費（11月）
-                    str &= IIf(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A159") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A159"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A159"))).ToString("000000000000")), "0000000000000")
+                    str &= If(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A159") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A159"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A159"))).ToString("000000000000")), "0000000000000")
                     '行番号218(1byte) 19給付費（12月）
                     '行番号219から230(12byte)　19給付費（12月）
-                    str &= IIf(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A160") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A160"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A160"))).ToString("000000000000")), "0000000000000")
+                    str &= If(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A160") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A160"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A160"))).ToString("000000000000")), "0000000000000")
                     '行番号231(1byte) 20給付費（1月）
                     '行番号232から243(12byte)　20給付費（1月）
-                    str &= IIf(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A161") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A161"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A161"))).ToString("000000000000")), "0000000000000")
+                    str &= If(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A161") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A161"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A161"))).ToString("000000000000")), "0000000000000")
                     '行番号244(1byte) 21給付費（2月）
                     '行番号245から256(12byte)　21給付費（2月）
-                    str &= IIf(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A162") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A162"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A162"))).ToString("000000000000")), "0000000000000")
+                    str &= If(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A162") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A162"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A162"))).ToString("000000000000")), "0000000000000")
                     '行番号257(1byte) 22給付費（3月）
                     '行番号258から269(12byte)　22給付費（3月）
-                    str &= IIf(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A163") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A163"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A163"))).ToString("000000000000")), "0000000000000")
+                    str &= If(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A163") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A163"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A163"))).ToString("000000000000")), "0000000000000")
                     '行番号270(1byte) 23給付費（4月）
                     '行番号271から282(12byte)　23給付費（4月）
-                    str &= IIf(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A164") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A164"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A164"))).ToString("000000000000")), "0000000000000")
+                    str &= If(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A164") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A164"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A164"))).ToString("000000000000")), "0000000000000")
                     '行番号283(1byte) 24給付費（5月）
                     '行番号284から295(12byte)　24給付費（5月）
-                    str &= IIf(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A165") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A165"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A165"))).ToString("000000000000")), "0000000000000")
+                    str &= If(sNENDO.ToString("yyyyMMdd") >= "20080101", IIf(r.Item("tb1_N0A165") >= 0, "0" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A165"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r.Item("tb1_N0A165"))).ToString("000000000000")), "0000000000000")
                     ' A default DateTime means TUKI was null, so the fiscal year from NENDO
                     ' becomes the year sort key.
                     If (sTUKI = #1/1/0001#) Then
