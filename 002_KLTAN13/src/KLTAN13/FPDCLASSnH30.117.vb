@@ -138,10 +138,10 @@ Partial Public Class FPDCLASSnH30
                     ' The two columns N0E153 and N0E158 are output only for fiscal years dated on
                     ' or before 2001-01-01, by a yyyyMMdd string comparison. Later years get
                     ' thirteen zeros so the field positions stay fixed.
-                    wKEY1 = wKEY1 & IIf(W_NENDO.ToString("yyyyMMdd") <= "20010101", _
+                    wKEY1 = wKEY1 & If(W_NENDO.ToString("yyyyMMdd") <= "20010101", _
                                     IIf(oraReader("tb1_N0E153") >= 0, "0" & Math.Abs(Decimal.Parse(oraReader("tb1_N0E153"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(oraReader("tb1_N0E153"))).ToString("000000000000")), _
                                     "0000000000000")
-                    wKEY1 = wKEY1 & IIf(W_NENDO.ToString("yyyyMMdd") <= "20010101", _
+                    wKEY1 = wKEY1 & If(W_NENDO.ToString("yyyyMMdd") <= "20010101", _
                                     IIf(oraReader("tb1_N0E158") >= 0, "0" & Math.Abs(Decimal.Parse(oraReader("tb1_N0E158"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(oraReader("tb1_N0E158"))).ToString("000000000000")), _
                                     "0000000000000")
 
