@@ -179,8 +179,8 @@ Partial Public Class FPDCLASSnH30
 
                     '一般分
                     '一般／療養の給付　決定点数（国保連）
-                    strprs &= IIf(nendopre.ToString("yyyyMMdd") <= "20010101", IIf(tb0("tb1_N0E154") >= 0, "0" + Math.Abs(Decimal.Parse(tb0("tb1_N0E154"))).ToString("000000000000"), "-" + Math.Abs(Decimal.Parse(tb0("tb1_N0E154"))).ToString("000000000000")), "0000000000000")               ' 一般／療養の給付　決定点数（国保連）
-                    strprs &= IIf(nendopre.ToString("yyyyMMdd") <= "20010101", IIf(tb0("tb1_N0E155") >= 0, "0" + Math.Abs(Decimal.Parse(tb0("tb1_N0E155"))).ToString("000000000000"), "-" + Math.Abs(Decimal.Parse(tb0("tb1_N0E155"))).ToString("000000000000")), "0000000000000")               ' 一般／療養の給付　決定点数（後期）
+                    strprs &= If(nendopre.ToString("yyyyMMdd") <= "20010101", IIf(tb0("tb1_N0E154") >= 0, "0" + Math.Abs(Decimal.Parse(tb0("tb1_N0E154"))).ToString("000000000000"), "-" + Math.Abs(Decimal.Parse(tb0("tb1_N0E154"))).ToString("000000000000")), "0000000000000")               ' 一般／療養の給付　決定点数（国保連）
+                    strprs &= If(nendopre.ToString("yyyyMMdd") <= "20010101", IIf(tb0("tb1_N0E155") >= 0, "0" + Math.Abs(Decimal.Parse(tb0("tb1_N0E155"))).ToString("000000000000"), "-" + Math.Abs(Decimal.Parse(tb0("tb1_N0E155"))).ToString("000000000000")), "0000000000000")               ' 一般／療養の給付　決定点数（後期）
 
                     '保険等査定（支出）
                     strprs += "        "
