@@ -119,8 +119,8 @@ Partial Public Class FPDCLASSnH30
                     ' ("0" for zero or positive, "-" for negative) plus the absolute value padded
                     ' to 12 digits. For example, 1234 becomes "0000000001234" and -1234 becomes
                     ' "-000000001234".
-                    w_str1 = w_str1 & IIf((ka年月.ToString("yyyyMMdd") <= "20010101"), IIf(dr("tb1_N0E156") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0E156"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0E156"))).ToString("000000000000")), "0000000000000")
-                    w_str1 = w_str1 & IIf((ka年月.ToString("yyyyMMdd") <= "20010101"), IIf(dr("tb1_N0E157") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0E157"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0E157"))).ToString("000000000000")), "0000000000000")
+                    w_str1 = w_str1 & If((ka年月.ToString("yyyyMMdd") <= "20010101"), IIf(dr("tb1_N0E156") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0E156"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0E156"))).ToString("000000000000")), "0000000000000")
+                    w_str1 = w_str1 & If((ka年月.ToString("yyyyMMdd") <= "20010101"), IIf(dr("tb1_N0E157") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0E157"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0E157"))).ToString("000000000000")), "0000000000000")
 
                     w_str1 = w_str1 & "        "
 
