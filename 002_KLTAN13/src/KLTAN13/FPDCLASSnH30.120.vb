@@ -163,13 +163,13 @@ Partial Public Class FPDCLASSnH30
                     End If
 
                     '高額療養費貸付金
-                    OutData += IIf(w_NENDO.ToString("yyyyMMdd") <= "20010101", IIf(0 <= rd("tb1_N0E102"), "0" & Math.Abs(Decimal.Parse(rd("tb1_N0E102"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rd("tb1_N0E102"))).ToString("000000000000")), "0000000000000")
+                    OutData += If(w_NENDO.ToString("yyyyMMdd") <= "20010101", IIf(0 <= rd("tb1_N0E102"), "0" & Math.Abs(Decimal.Parse(rd("tb1_N0E102"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rd("tb1_N0E102"))).ToString("000000000000")), "0000000000000")
                     '亡養費
-                    OutData += IIf(w_NENDO.ToString("yyyyMMdd") <= "20010101", IIf(0 <= rd("tb1_N0E103"), "0" & Math.Abs(Decimal.Parse(rd("tb1_N0E103"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rd("tb1_N0E103"))).ToString("000000000000")), "0000000000000")
+                    OutData += If(w_NENDO.ToString("yyyyMMdd") <= "20010101", IIf(0 <= rd("tb1_N0E103"), "0" & Math.Abs(Decimal.Parse(rd("tb1_N0E103"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rd("tb1_N0E103"))).ToString("000000000000")), "0000000000000")
                     '家族葬祭費
-                    OutData += IIf(w_NENDO.ToString("yyyyMMdd") <= "20010101", IIf(0 <= rd("tb1_N0E104"), "0" & Math.Abs(Decimal.Parse(rd("tb1_N0E104"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rd("tb1_N0E104"))).ToString("000000000000")), "0000000000000")
+                    OutData += If(w_NENDO.ToString("yyyyMMdd") <= "20010101", IIf(0 <= rd("tb1_N0E104"), "0" & Math.Abs(Decimal.Parse(rd("tb1_N0E104"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rd("tb1_N0E104"))).ToString("000000000000")), "0000000000000")
                     '家族移送費
-                    OutData += IIf(w_NENDO.ToString("yyyyMMdd") <= "20010101", IIf(0 <= rd("tb1_N0E105"), "0" & Math.Abs(Decimal.Parse(rd("tb1_N0E105"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rd("tb1_N0E105"))).ToString("000000000000")), "0000000000000")
+                    OutData += If(w_NENDO.ToString("yyyyMMdd") <= "20010101", IIf(0 <= rd("tb1_N0E105"), "0" & Math.Abs(Decimal.Parse(rd("tb1_N0E105"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rd("tb1_N0E105"))).ToString("000000000000")), "0000000000000")
 
 
                     If w_TUKI = Nothing Then
