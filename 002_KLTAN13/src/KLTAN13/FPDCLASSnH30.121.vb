@@ -145,80 +145,80 @@ Namespace KLTAN13
                         ' test compares fixed-width yyyyMMdd strings, so text order matches date
                         ' order. A date after 20010101 writes all zeros. vbtuki is set from each
                         ' row, so each row takes its own branch.
-                        strwork += IIf(vbtuki.ToString("yyyyMMdd") <= "20010101", _
+                        strwork += If(vbtuki.ToString("yyyyMMdd") <= "20010101", _
                           IIf(objReader("tb1_N0E106") >= 0, _
                           "0" & Math.Abs(Decimal.Parse(objReader("tb1_N0E106"))).ToString("000000000000"), _
                           "-" & Math.Abs(Decimal.Parse(objReader("tb1_N0E106"))).ToString("000000000000")), _
                           "0000000000000")
-                        strwork += IIf(vbtuki.ToString("yyyyMMdd") <= "20010101", _
+                        strwork += If(vbtuki.ToString("yyyyMMdd") <= "20010101", _
                           IIf(objReader("tb1_N0E107") >= 0, _
                           "0" & Math.Abs(Decimal.Parse(objReader("tb1_N0E107"))).ToString("000000000000"), _
                           "-" & Math.Abs(Decimal.Parse(objReader("tb1_N0E107"))).ToString("000000000000")), _
                           "0000000000000")
-                        strwork += IIf(vbtuki.ToString("yyyyMMdd") <= "20010101", _
+                        strwork += If(vbtuki.ToString("yyyyMMdd") <= "20010101", _
                           IIf(objReader("tb1_N0E108") >= 0, _
                           "0" & Math.Abs(Decimal.Parse(objReader("tb1_N0E108"))).ToString("000000000000"), _
                           "-" & Math.Abs(Decimal.Parse(objReader("tb1_N0E108"))).ToString("000000000000")), _
                           "0000000000000")
 
-                        strwork += IIf(vbtuki.ToString("yyyyMMdd") <= "20010101", _
+                        strwork += If(vbtuki.ToString("yyyyMMdd") <= "20010101", _
                           IIf(objReader("tb1_N0E109") >= 0, _
                           "0" & Math.Abs(Decimal.Parse(objReader("tb1_N0E109"))).ToString("000000000000"), _
                           "-" & Math.Abs(Decimal.Parse(objReader("tb1_N0E109"))).ToString("000000000000")), _
                           "0000000000000")
-                        strwork += IIf(vbtuki.ToString("yyyyMMdd") <= "20010101", _
+                        strwork += If(vbtuki.ToString("yyyyMMdd") <= "20010101", _
                           IIf(objReader("tb1_N0E110") >= 0, _
                           "0" & Math.Abs(Decimal.Parse(objReader("tb1_N0E110"))).ToString("000000000000"), _
                           "-" & Math.Abs(Decimal.Parse(objReader("tb1_N0E110"))).ToString("000000000000")), _
                           "0000000000000")
-                        strwork += IIf(vbtuki.ToString("yyyyMMdd") <= "20010101", _
+                        strwork += If(vbtuki.ToString("yyyyMMdd") <= "20010101", _
                           IIf(objReader("tb1_N0E111") >= 0, _
                           "0" & Math.Abs(Decimal.Parse(objReader("tb1_N0E111"))).ToString("000000000000"), _
                           "-" & Math.Abs(Decimal.Parse(objReader("tb1_N0E111"))).ToString("000000000000")), _
                           "0000000000000")
-                        strwork += IIf(vbtuki.ToString("yyyyMMdd") <= "20010101", _
+                        strwork += If(vbtuki.ToString("yyyyMMdd") <= "20010101", _
                           IIf(objReader("tb1_N0E112") >= 0, _
                           "0" & Math.Abs(Decimal.Parse(objReader("tb1_N0E112"))).ToString("000000000000"), _
                           "-" & Math.Abs(Decimal.Parse(objReader("tb1_N0E112"))).ToString("000000000000")), _
                           "0000000000000")
                         ' N0E113 to N0E116 are multiplied by 100 before formatting. For example,
                         ' 12.5 becomes 1250, which is written as "0000000001250".
-                        strwork += IIf(vbtuki.ToString("yyyyMMdd") <= "20010101", _
+                        strwork += If(vbtuki.ToString("yyyyMMdd") <= "20010101", _
                           IIf(objReader("tb1_N0E113") >= 0, _
                           "0" & Math.Abs(Decimal.Parse(objReader("tb1_N0E113") * 100)).ToString("000000000000"), _
                           "-" & Math.Abs(Decimal.Parse(objReader("tb1_N0E113") * 100)).ToString("000000000000")), _
                           "0000000000000")
-                        strwork += IIf(vbtuki.ToString("yyyyMMdd") <= "20010101", _
+                        strwork += If(vbtuki.ToString("yyyyMMdd") <= "20010101", _
                           IIf(objReader("tb1_N0E114") >= 0, _
                           "0" & Math.Abs(Decimal.Parse(objReader("tb1_N0E114") * 100)).ToString("000000000000"), _
                           "-" & Math.Abs(Decimal.Parse(objReader("tb1_N0E114") * 100)).ToString("000000000000")), _
                           "0000000000000")
-                        strwork += IIf(vbtuki.ToString("yyyyMMdd") <= "20010101", _
+                        strwork += If(vbtuki.ToString("yyyyMMdd") <= "20010101", _
                         IIf(objReader("tb1_N0E115") >= 0, _
                         "0" & Math.Abs(Decimal.Parse(objReader("tb1_N0E115") * 100)).ToString("000000000000"), _
                         "-" & Math.Abs(Decimal.Parse(objReader("tb1_N0E115") * 100)).ToString("000000000000")), _
                         "0000000000000")
-                        strwork += IIf(vbtuki.ToString("yyyyMMdd") <= "20010101", _
+                        strwork += If(vbtuki.ToString("yyyyMMdd") <= "20010101", _
                          IIf(objReader("tb1_N0E116") >= 0, _
                          "0" & Math.Abs(Decimal.Parse(objReader("tb1_N0E116") * 100)).ToString("000000000000"), _
                          "-" & Math.Abs(Decimal.Parse(objReader("tb1_N0E116") * 100)).ToString("000000000000")), _
                          "0000000000000")
-                        strwork += IIf(vbtuki.ToString("yyyyMMdd") <= "20010101", _
+                        strwork += If(vbtuki.ToString("yyyyMMdd") <= "20010101", _
                          IIf(objReader("tb1_N0E117") >= 0, _
                          "0" & Math.Abs(Decimal.Parse(objReader("tb1_N0E117"))).ToString("000000000000"), _
                          "-" & Math.Abs(Decimal.Parse(objReader("tb1_N0E117"))).ToString("000000000000")), _
                          "0000000000000")
-                        strwork += IIf(vbtuki.ToString("yyyyMMdd") <= "20010101", _
+                        strwork += If(vbtuki.ToString("yyyyMMdd") <= "20010101", _
                         IIf(objReader("tb1_N0E118") >= 0, _
                         "0" & Math.Abs(Decimal.Parse(objReader("tb1_N0E118"))).ToString("000000000000"), _
                         "-" & Math.Abs(Decimal.Parse(objReader("tb1_N0E118"))).ToString("000000000000")), _
                         "0000000000000")
-                        strwork += IIf(vbtuki.ToString("yyyyMMdd") <= "20010101", _
+                        strwork += If(vbtuki.ToString("yyyyMMdd") <= "20010101", _
                         IIf(objReader("tb1_N0E119") >= 0, _
                         "0" & Math.Abs(Decimal.Parse(objReader("tb1_N0E119"))).ToString("000000000000"), _
                         "-" & Math.Abs(Decimal.Parse(objReader("tb1_N0E119"))).ToString("000000000000")), _
                         "0000000000000")
-                        strwork += IIf(vbtuki.ToString("yyyyMMdd") <= "20010101", _
+                        strwork += If(vbtuki.ToString("yyyyMMdd") <= "20010101", _
                        IIf(objReader("tb1_N0E120") >= 0, _
                        "0" & Math.Abs(Decimal.Parse(objReader("tb1_N0E120"))).ToString("000000000000"), _
                        "-" & Math.Abs(Decimal.Parse(objReader("tb1_N0E120"))).ToString("000000000000")), _
