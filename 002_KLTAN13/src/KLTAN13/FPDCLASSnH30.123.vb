@@ -130,7 +130,7 @@ Partial Public Class FPDCLASSnH30
                     ' N0E150 is written only when the fiscal-year date is on or before 20010101;
                     ' otherwise the field is all zeros. The yyyyMMdd strings have fixed width, so
                     ' comparing them as text orders them by date.
-                    WK &= IIf(LevelAR.ToString("yyyyMMdd") <= "20010101", IIf(Ｒ("tb1_N0E150") >= 0, "0" & Math.Abs(Decimal.Parse(Ｒ("tb1_N0E150"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(Ｒ("tb1_N0E150"))).ToString("000000000000")), "0000000000000") '13
+                    WK &= If(LevelAR.ToString("yyyyMMdd") <= "20010101", IIf(Ｒ("tb1_N0E150") >= 0, "0" & Math.Abs(Decimal.Parse(Ｒ("tb1_N0E150"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(Ｒ("tb1_N0E150"))).ToString("000000000000")), "0000000000000") '13
 
                     ' A null TUKI leaves LevelBR at the default DateTime, so the year key falls
                     ' back to the NENDO year.
