@@ -125,7 +125,7 @@ Partial Public Class FPDCLASSnH30
                     ' gives "0000000001234" and -56 gives "-000000000056". Z_NENDO is taken from
                     ' each row, so each row takes its own branch, and the yyyyMMdd strings compare
                     ' correctly as text.
-                    strdata += IIf(Z_NENDO.ToString("yyyyMMdd") >= "20020101",
+                    strdata += If(Z_NENDO.ToString("yyyyMMdd") >= "20020101",
                             IIf(drSyu.Item("tb1_N0E156") >= 0, "0" & Math.Abs(Decimal.Parse(drSyu.Item("tb1_N0E156"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(drSyu.Item("tb1_N0E156"))).ToString("000000000000")),
                             "0000000000000")
 
