@@ -124,12 +124,12 @@ Partial Public Class FPDCLASSnH30
                     rec &= "        " ' 生年月日
 
                     'No142　入院外支払額を出すようにする
-                    rec &= IIf(nno_nendo.ToString("yyyyMMdd") < "20080101", "0000000000000", IIf(dr("tb1_N0E181") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0E181"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0E181"))).ToString("000000000000")))
+                    rec &= If(nno_nendo.ToString("yyyyMMdd") < "20080101", "0000000000000", IIf(dr("tb1_N0E181") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0E181"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0E181"))).ToString("000000000000")))
 
                     ' 入院時食事療養費                           62-74  入院時食事療養費額(被保険者負担)
 
                     'No142　入院外支払額を出すようにする
-                    rec &= IIf(nno_nendo.ToString("yyyyMMdd") < "20080101", "0000000000000", IIf(dr("tb1_N0E182") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0E182"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0E182"))).ToString("000000000000")))
+                    rec &= If(nno_nendo.ToString("yyyyMMdd") < "20080101", "0000000000000", IIf(dr("tb1_N0E182") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0E182"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0E182"))).ToString("000000000000")))
 
                     ' 入院外自己負担額                           75-86  入院外自己負担額
 
@@ -293,7 +293,7 @@ Partial Public Class FPDCLASSnH30
                     rec &= "0000000000000"
 
                     'No143　入院外食事療養費を出すようにする
-                    rec &= IIf(nno_nendo.ToString("yyyyMMdd") >= "20180101", IIf(dr("tb1_N0E210") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0E210"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0E210"))).ToString("000000000000")), "0000000000000")
+                    rec &= If(nno_nendo.ToString("yyyyMMdd") >= "20180101", IIf(dr("tb1_N0E210") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0E210"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0E210"))).ToString("000000000000")), "0000000000000")
 
 
                     If CDate(nno_tuki) = CDate(Nothing) Then
