@@ -81,7 +81,7 @@ Partial Public Class FPDCLASSnH30
                     ' The cutoff compares fixed-width yyyyMMdd strings, so text order equals date
                     ' order; a sign character plus 12 digits makes 13 characters, e.g. -1234 gives
                     ' "-000000001234".
-                    buf &= IIf(dbNENDO.ToString("yyyyMMdd") >= "20180101", IIf(reader("tb1_N0E211") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0E211"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0E211"))).ToString("000000000000")), "0000000000000")
+                    buf &= If(dbNENDO.ToString("yyyyMMdd") >= "20180101", IIf(reader("tb1_N0E211") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0E211"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0E211"))).ToString("000000000000")), "0000000000000")
 
 
                     ' These 14 zero fields plus the amount give 15 amount fields, the same width
