@@ -159,9 +159,9 @@ Partial Public Class FPDCLASSnH30
                         , "-" & Math.Abs(Decimal.Parse(r("tb1_N0F088"))).ToString("000000000000"))          '2-13
                     ' Column 2-14 is filled only for fiscal years up to 2001-01-01. The
                     ' fixed-width yyyyMMdd strings compare in date order. Later years get thirteen
-                    ' zeros so the field keeps its width. IIf evaluates both arms, so N0F089 must
-                    ' still be a valid number.
-                    ss1 += IIf(ADATE.ToString("yyyyMMdd") <= "20010101",
+                    ' zeros so the field keeps its width, and N0F089 is then not read, so it must
+                    ' be a valid number only for the earlier years.
+                    ss1 += If(ADATE.ToString("yyyyMMdd") <= "20010101",
                                IIf(r("tb1_N0F089") >= 0, "0" & Math.Abs(Decimal.Parse(r("tb1_N0F089"))).ToString("000000000000") _
                         , "-" & Math.Abs(Decimal.Parse(r("tb1_N0F089"))).ToString("000000000000")), "0000000000000") '2-14（H13年度まで）
                     ss1 += IIf(r("tb1_N0F090") >= 0, "0" & Math.Abs(Decimal.Parse(r("tb1_N0F090"))).ToString("000000000000") _
