@@ -175,7 +175,7 @@ Partial Public Class FPDCLASSnH30
                                         "-" & Math.Abs(Decimal.Parse(tReader("tb1_N0F131"))).ToString("000000000000"))
 
                     '7－6 収納済額保険者分【家族】
-                    g出力データ &= IIf(wNENDO.ToString("yyyyMMdd") <= "20010101",
+                    g出力データ &= If(wNENDO.ToString("yyyyMMdd") <= "20010101",
                                         IIf(tReader("tb1_N0F132") >= 0, "0" & Math.Abs(Decimal.Parse(tReader("tb1_N0F132"))).ToString("000000000000"),
                                                "-" & Math.Abs(Decimal.Parse(tReader("tb1_N0F132"))).ToString("000000000000")),
                                         "0000000000000")
@@ -184,19 +184,19 @@ Partial Public Class FPDCLASSnH30
                     ' fiscal years on or before 2001-01-01, and as thirteen zeros after that. The
                     ' yyyyMMdd strings compare correctly as text because both are eight digits
                     ' wide.
-                    g出力データ &= IIf(wNENDO.ToString("yyyyMMdd") <= "20010101",
+                    g出力データ &= If(wNENDO.ToString("yyyyMMdd") <= "20010101",
                                         IIf(tReader("tb1_N0F133") >= 0, "0" & Math.Abs(Decimal.Parse(tReader("tb1_N0F133"))).ToString("000000000000"),
                                                "-" & Math.Abs(Decimal.Parse(tReader("tb1_N0F133"))).ToString("000000000000")),
                                         "0000000000000")
 
 
-                    g出力データ &= IIf(wNENDO.ToString("yyyyMMdd") <= "20010101",
+                    g出力データ &= If(wNENDO.ToString("yyyyMMdd") <= "20010101",
                                         IIf(tReader("tb1_N0F134") >= 0, "0" & Math.Abs(Decimal.Parse(tReader("tb1_N0F134"))).ToString("000000000000"),
                                                "-" & Math.Abs(Decimal.Parse(tReader("tb1_N0F134"))).ToString("000000000000")),
                                         "0000000000000")
 
 
-                    g出力データ &= IIf(wNENDO.ToString("yyyyMMdd") <= "20010101",
+                    g出力データ &= If(wNENDO.ToString("yyyyMMdd") <= "20010101",
                                         IIf(tReader("tb1_N0F135") >= 0, "0" & Math.Abs(Decimal.Parse(tReader("tb1_N0F135"))).ToString("000000000000"),
                                                "-" & Math.Abs(Decimal.Parse(tReader("tb1_N0F135"))).ToString("000000000000")),
                                         "0000000000000")
