@@ -115,22 +115,22 @@ Partial Public Class FPDCLASSnH30   '総括表作成用クラス
                     ss += "             "       ''配列にそろえる
                     ss += "        "
                     'Ⅰ(表彰患者等を除く患者に係る件数) (58)'12/12
-                    ss += IIf(ws年度.ToString("yyyyMMdd") <= "20010101",
+                    ss += If(ws年度.ToString("yyyyMMdd") <= "20010101",
                               IIf(dbc("tb1_N0F166") >= 0, "0" + Abs(Decimal.Parse(dbc("tb1_N0F166"))).ToString("000000000000"), "-" + Abs(Decimal.Parse(dbc("tb1_N0F166"))).ToString("000000000000")),
                                 "0000000000000")                 'tb1_N0F166
-                    ss += IIf(ws年度.ToString("yyyyMMdd") <= "20010101",
+                    ss += If(ws年度.ToString("yyyyMMdd") <= "20010101",
                               IIf(dbc("tb1_N0F167") >= 0, "0" + Abs(Decimal.Parse(dbc("tb1_N0F167"))).ToString("000000000000"), "-" + Abs(Decimal.Parse(dbc("tb1_N0F167"))).ToString("000000000000")),
                                 "0000000000000")
-                    ss += IIf(ws年度.ToString("yyyyMMdd") <= "20010101",
+                    ss += If(ws年度.ToString("yyyyMMdd") <= "20010101",
                               IIf(dbc("tb1_N0F168") >= 0, "0" + Abs(Decimal.Parse(dbc("tb1_N0F168"))).ToString("000000000000"), "-" + Abs(Decimal.Parse(dbc("tb1_N0F168"))).ToString("000000000000")),
                                 "0000000000000")
-                    ss += IIf(ws年度.ToString("yyyyMMdd") <= "20010101",
+                    ss += If(ws年度.ToString("yyyyMMdd") <= "20010101",
                               IIf(dbc("tb1_N0F169") >= 0, "0" + Abs(Decimal.Parse(dbc("tb1_N0F169"))).ToString("000000000000"), "-" + Abs(Decimal.Parse(dbc("tb1_N0F169"))).ToString("000000000000")),
                                 "0000000000000")
-                    ss += IIf(ws年度.ToString("yyyyMMdd") <= "20010101",
+                    ss += If(ws年度.ToString("yyyyMMdd") <= "20010101",
                               IIf(dbc("tb1_N0F170") >= 0, "0" + Abs(Decimal.Parse(dbc("tb1_N0F170"))).ToString("000000000000"), "-" + Abs(Decimal.Parse(dbc("tb1_N0F170"))).ToString("000000000000")),
                                 "0000000000000")
-                    ss += IIf(ws年度.ToString("yyyyMMdd") <= "20010101",
+                    ss += If(ws年度.ToString("yyyyMMdd") <= "20010101",
                               IIf(dbc("tb1_N0F171") >= 0, "0" + Abs(Decimal.Parse(dbc("tb1_N0F171"))).ToString("000000000000"), "-" + Abs(Decimal.Parse(dbc("tb1_N0F171"))).ToString("000000000000")),
                                 "0000000000000")
                     ss += IIf(dbc("tb1_N0F172") >= 0, "0" + Abs(Decimal.Parse(dbc("tb1_N0F172"))).ToString("000000000000"), "-" + Abs(Decimal.Parse(dbc("tb1_N0F172"))).ToString("000000000000"))
