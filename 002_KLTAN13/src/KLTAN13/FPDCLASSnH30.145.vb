@@ -138,22 +138,22 @@ Partial Public Class FPDCLASSnH30
                     DENBUF += IIf(dr("tb1_N0F182") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F182"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F182"))).ToString("000000000000"))
 
                     ''０Ｆ１８３
-                    DENBUF += IIf(tNendo.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F183") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F183"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F183"))).ToString("000000000000")), "0000000000000")
+                    DENBUF += If(tNendo.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F183") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F183"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F183"))).ToString("000000000000")), "0000000000000")
 
                     ''０Ｆ１８４
-                    DENBUF += IIf(tNendo.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F184") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F184"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F184"))).ToString("000000000000")), "0000000000000")
+                    DENBUF += If(tNendo.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F184") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F184"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F184"))).ToString("000000000000")), "0000000000000")
 
                     ''０Ｆ１８５
-                    DENBUF += IIf(tNendo.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F185") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F185"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F185"))).ToString("000000000000")), "0000000000000")
+                    DENBUF += If(tNendo.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F185") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F185"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F185"))).ToString("000000000000")), "0000000000000")
 
                     ''０Ｆ１８６
-                    DENBUF += IIf(tNendo.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F186") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F186"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F186"))).ToString("000000000000")), "0000000000000")
+                    DENBUF += If(tNendo.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F186") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F186"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F186"))).ToString("000000000000")), "0000000000000")
 
                     ''０Ｆ１８７
-                    DENBUF += IIf(tNendo.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F187") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F187"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F187"))).ToString("000000000000")), "0000000000000")
+                    DENBUF += If(tNendo.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F187") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F187"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F187"))).ToString("000000000000")), "0000000000000")
 
                     ''０Ｆ１８８
-                    DENBUF += IIf(tNendo.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F188") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F188"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F188"))).ToString("000000000000")), "0000000000000")
+                    DENBUF += If(tNendo.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F188") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F188"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F188"))).ToString("000000000000")), "0000000000000")
 
                     ''０Ｆ１８９
                     DENBUF += IIf(dr("tb1_N0F189") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F189"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F189"))).ToString("000000000000"))
@@ -162,7 +162,7 @@ Partial Public Class FPDCLASSnH30
                     DENBUF += IIf(dr("tb1_N0F190") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F190"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F190"))).ToString("000000000000"))
 
                     ''０Ｆ１９１
-                    DENBUF += IIf(tNendo.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F191") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F191"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F191"))).ToString("000000000000")), "0000000000000")
+                    DENBUF += If(tNendo.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F191") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F191"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F191"))).ToString("000000000000")), "0000000000000")
 
                     ''０Ｆ１９２
                     DENBUF += IIf(dr("tb1_N0F192") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F192"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F192"))).ToString("000000000000"))
@@ -171,7 +171,7 @@ Partial Public Class FPDCLASSnH30
                     DENBUF += IIf(dr("tb1_N0F193") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F193"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F193"))).ToString("000000000000"))
 
                     ''０Ｆ１９４
-                    DENBUF += IIf(tNendo.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F194") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F194"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F194"))).ToString("000000000000")), "0000000000000")
+                    DENBUF += If(tNendo.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F194") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F194"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F194"))).ToString("000000000000")), "0000000000000")
 
                     ''０Ｆ１９５
                     DENBUF += IIf(dr("tb1_N0F195") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F195"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F195"))).ToString("000000000000"))
