@@ -204,107 +204,107 @@ Partial Public Class FPDCLASSnH30
                     ' Amounts are written only when endTuki is on or after 2002-01-01. The
                     ' yyyyMMdd strings compare correctly as text because both are eight digits.
                     ' Each field is a sign character plus 12 digits: 1234 gives "0000000001234"
-                    ' and -1234 gives "-000000001234". IIf evaluates every argument, so the amount
-                    ' is parsed even when the all-zero field is chosen.
-                    strValue &= IIf(
+                    ' and -1234 gives "-000000001234". The amount is parsed only when the date
+                    ' test passes, not when the all-zero field is chosen.
+                    strValue &= If(
                                 endTuki.ToString("yyyyMMdd") >= "20020101", _
                                 IIf(myReader("tb1_N0F211") >= 0, _
                                     "0" & Math.Abs(Decimal.Parse(myReader("tb1_N0F211"))).ToString("000000000000"), _
                                      "-" & Math.Abs(Decimal.Parse(myReader("tb1_N0F211"))).ToString("000000000000")), _
                                 "0000000000000")
 
-                    strValue &= IIf(
+                    strValue &= If(
                                 endTuki.ToString("yyyyMMdd") >= "20020101", _
                                 IIf(myReader("tb1_N0F212") >= 0, _
                                     "0" & Math.Abs(Decimal.Parse(myReader("tb1_N0F212"))).ToString("000000000000"), _
                                      "-" & Math.Abs(Decimal.Parse(myReader("tb1_N0F212"))).ToString("000000000000")), _
                                 "0000000000000")
 
-                    strValue &= IIf(
+                    strValue &= If(
                                 endTuki.ToString("yyyyMMdd") >= "20020101", _
                                 IIf(myReader("tb1_N0F213") >= 0, _
                                     "0" & Math.Abs(Decimal.Parse(myReader("tb1_N0F213"))).ToString("000000000000"), _
                                      "-" & Math.Abs(Decimal.Parse(myReader("tb1_N0F213"))).ToString("000000000000")), _
                                 "0000000000000")
 
-                    strValue &= IIf(
+                    strValue &= If(
                                 endTuki.ToString("yyyyMMdd") >= "20020101", _
                                 IIf(myReader("tb1_N0F214") >= 0, _
                                     "0" & Math.Abs(Decimal.Parse(myReader("tb1_N0F214"))).ToString("000000000000"), _
                                      "-" & Math.Abs(Decimal.Parse(myReader("tb1_N0F214"))).ToString("000000000000")), _
                                 "0000000000000")
 
-                    strValue &= IIf(
+                    strValue &= If(
                                 endTuki.ToString("yyyyMMdd") >= "20020101", _
                                 IIf(myReader("tb1_N0F215") >= 0, _
                                     "0" & Math.Abs(Decimal.Parse(myReader("tb1_N0F215"))).ToString("000000000000"), _
                                      "-" & Math.Abs(Decimal.Parse(myReader("tb1_N0F215"))).ToString("000000000000")), _
                                 "0000000000000")
 
-                    strValue &= IIf(
+                    strValue &= If(
                                 endTuki.ToString("yyyyMMdd") >= "20020101", _
                                 IIf(myReader("tb1_N0F216") >= 0, _
                                     "0" & Math.Abs(Decimal.Parse(myReader("tb1_N0F216"))).ToString("000000000000"), _
                                      "-" & Math.Abs(Decimal.Parse(myReader("tb1_N0F216"))).ToString("000000000000")), _
                                 "0000000000000")
 
-                    strValue &= IIf(
+                    strValue &= If(
                                 endTuki.ToString("yyyyMMdd") >= "20020101", _
                                 IIf(myReader("tb2_N0F217") >= 0, _
                                     "0" & Math.Abs(Decimal.Parse(myReader("tb2_N0F217"))).ToString("000000000000"), _
                                      "-" & Math.Abs(Decimal.Parse(myReader("tb2_N0F217"))).ToString("000000000000")), _
                                 "0000000000000")
 
-                    strValue &= IIf(
+                    strValue &= If(
                                 endTuki.ToString("yyyyMMdd") >= "20020101", _
                                 IIf(myReader("tb2_N0F218") >= 0, _
                                     "0" & Math.Abs(Decimal.Parse(myReader("tb2_N0F218"))).ToString("000000000000"), _
                                      "-" & Math.Abs(Decimal.Parse(myReader("tb2_N0F218"))).ToString("000000000000")), _
                                 "0000000000000")
 
-                    strValue &= IIf(
+                    strValue &= If(
                                 endTuki.ToString("yyyyMMdd") >= "20020101", _
                                 IIf(myReader("tb2_N0F219") >= 0, _
                                     "0" & Math.Abs(Decimal.Parse(myReader("tb2_N0F219"))).ToString("000000000000"), _
                                      "-" & Math.Abs(Decimal.Parse(myReader("tb2_N0F219"))).ToString("000000000000")), _
                                 "0000000000000")
 
-                    strValue &= IIf(
+                    strValue &= If(
                                 endTuki.ToString("yyyyMMdd") >= "20020101", _
                                 IIf(myReader("tb2_N0F220") >= 0, _
                                     "0" & Math.Abs(Decimal.Parse(myReader("tb2_N0F220"))).ToString("000000000000"), _
                                      "-" & Math.Abs(Decimal.Parse(myReader("tb2_N0F220"))).ToString("000000000000")), _
                                 "0000000000000")
 
-                    strValue &= IIf(
+                    strValue &= If(
                                 endTuki.ToString("yyyyMMdd") >= "20020101", _
                                 IIf(myReader("tb2_N0F221") >= 0, _
                                     "0" & Math.Abs(Decimal.Parse(myReader("tb2_N0F221"))).ToString("000000000000"), _
                                      "-" & Math.Abs(Decimal.Parse(myReader("tb2_N0F221"))).ToString("000000000000")), _
                                 "0000000000000")
 
-                    strValue &= IIf(
+                    strValue &= If(
                                 endTuki.ToString("yyyyMMdd") >= "20020101", _
                                 IIf(myReader("tb2_N0F222") >= 0, _
                                     "0" & Math.Abs(Decimal.Parse(myReader("tb2_N0F222"))).ToString("000000000000"), _
                                      "-" & Math.Abs(Decimal.Parse(myReader("tb2_N0F222"))).ToString("000000000000")), _
                                 "0000000000000")
 
-                    strValue &= IIf(
+                    strValue &= If(
                                 endTuki.ToString("yyyyMMdd") >= "20020101", _
                                 IIf(myReader("tb2_N0F223") >= 0, _
                                     "0" & Math.Abs(Decimal.Parse(myReader("tb2_N0F223"))).ToString("000000000000"), _
                                      "-" & Math.Abs(Decimal.Parse(myReader("tb2_N0F223"))).ToString("000000000000")), _
                                 "0000000000000")
 
-                    strValue &= IIf(
+                    strValue &= If(
                                 endTuki.ToString("yyyyMMdd") >= "20020101", _
                                 IIf(myReader("tb2_N0F224") >= 0, _
                                     "0" & Math.Abs(Decimal.Parse(myReader("tb2_N0F224"))).ToString("000000000000"), _
                                      "-" & Math.Abs(Decimal.Parse(myReader("tb2_N0F224"))).ToString("000000000000")), _
                                 "0000000000000")
 
-                    strValue &= IIf(
+                    strValue &= If(
                                 endTuki.ToString("yyyyMMdd") >= "20020101", _
                                 IIf(myReader("tb2_N0F225") >= 0, _
                                     "0" & Math.Abs(Decimal.Parse(myReader("tb2_N0F225"))).ToString("000000000000"), _
