@@ -130,13 +130,13 @@ Partial Public Class FPDCLASSnH30
                     'Ｄ－４視力（女）（ｋ－１）
                     str = str & CStr(IIf(rs("tb1_N0Q055") >= 0, "0" & Math.Abs(Decimal.Parse(rs("tb1_N0Q055"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rs("tb1_N0Q055"))).ToString("000000000000")))
                     'Ｄ－５身体活動（男）（ｋ－１）
-                    str = str & CStr(IIf(d_nendo.ToString("yyyyMMdd") >= "20020101", CStr(IIf(rs("tb1_N0Q056") >= 0, "0" & Math.Abs(Decimal.Parse(rs("tb1_N0Q056"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rs("tb1_N0Q056"))).ToString("000000000000"))), "0000000000000"))
+                    str = str & CStr(If(d_nendo.ToString("yyyyMMdd") >= "20020101", CStr(IIf(rs("tb1_N0Q056") >= 0, "0" & Math.Abs(Decimal.Parse(rs("tb1_N0Q056"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rs("tb1_N0Q056"))).ToString("000000000000"))), "0000000000000"))
                     'Ｄ－６身体活動（女）（ｋ－１）
-                    str = str & CStr(IIf(d_nendo.ToString("yyyyMMdd") >= "20020101", CStr(IIf(rs("tb1_N0Q057") >= 0, "0" & Math.Abs(Decimal.Parse(rs("tb1_N0Q057"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rs("tb1_N0Q057"))).ToString("000000000000"))), "0000000000000"))
+                    str = str & CStr(If(d_nendo.ToString("yyyyMMdd") >= "20020101", CStr(IIf(rs("tb1_N0Q057") >= 0, "0" & Math.Abs(Decimal.Parse(rs("tb1_N0Q057"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rs("tb1_N0Q057"))).ToString("000000000000"))), "0000000000000"))
                     'Ｄ－７食事（男）（ｋ－１）
-                    str = str & CStr(IIf(d_nendo.ToString("yyyyMMdd") >= "20220101", CStr(IIf(rs("tb1_N0Q058") >= 0, "0" & Math.Abs(Decimal.Parse(rs("tb1_N0Q058"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rs("tb1_N0Q058"))).ToString("000000000000"))), "0000000000000"))
+                    str = str & CStr(If(d_nendo.ToString("yyyyMMdd") >= "20220101", CStr(IIf(rs("tb1_N0Q058") >= 0, "0" & Math.Abs(Decimal.Parse(rs("tb1_N0Q058"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rs("tb1_N0Q058"))).ToString("000000000000"))), "0000000000000"))
                     'Ｄ－８食事（女）（ｋ－１）
-                    str = str & CStr(IIf(d_nendo.ToString("yyyyMMdd") >= "20220101", CStr(IIf(rs("tb1_N0Q059") >= 0, "0" & Math.Abs(Decimal.Parse(rs("tb1_N0Q059"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rs("tb1_N0Q059"))).ToString("000000000000"))), "0000000000000"))
+                    str = str & CStr(If(d_nendo.ToString("yyyyMMdd") >= "20220101", CStr(IIf(rs("tb1_N0Q059") >= 0, "0" & Math.Abs(Decimal.Parse(rs("tb1_N0Q059"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rs("tb1_N0Q059"))).ToString("000000000000"))), "0000000000000"))
 
                     ' Each value field is 13 characters: "0" or "-", then the absolute value
                     ' rounded to 12 digits. For example, 12.6 gives "0000000000013" and -5 gives
