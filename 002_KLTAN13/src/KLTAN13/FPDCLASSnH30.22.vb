@@ -137,14 +137,14 @@ Partial Public Class FPDCLASSnH30
                            "-" & Math.Abs(Decimal.Parse(reader("tb1_N0Q056"))).ToString("000000000000")) '㉔訪問看護療養費（平成20年3月診療分より）
                     JBUF += IIf(reader("tb1_N0Q057") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0Q057"))).ToString("000000000000"),
                            "-" & Math.Abs(Decimal.Parse(reader("tb1_N0Q057"))).ToString("000000000000")) '㉗柔整	（総医療費等　包括）
-                    ' IIf always evaluates both branches, so N0Q058 is read and parsed even for
-                    ' years before the cutoff, and a null or non-numeric value throws there too.
+                    ' N0Q058 is read and parsed only for years from the cutoff, where a null or
+                    ' non-numeric value throws.
                     ' The cutoff compares yyyyMMdd strings, which sort like the dates because
                     ' every part has a fixed width. Before the cutoff the field is thirteen zeros.
-                    JBUF += IIf(wDataNendo.ToString("yyyyMMdd") >= "20220101",
+                    JBUF += If(wDataNendo.ToString("yyyyMMdd") >= "20220101",
                            IIf(reader("tb1_N0Q058") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0Q058"))).ToString("000000000000"),
                            "-" & Math.Abs(Decimal.Parse(reader("tb1_N0Q058"))).ToString("000000000000")), "0000000000000") '㉙療養費（あはき）（令和4年1月診療分より）	【総医療費等　包括】
-                    JBUF += IIf(wDataNendo.ToString("yyyyMMdd") >= "20220101",
+                    JBUF += If(wDataNendo.ToString("yyyyMMdd") >= "20220101",
                            IIf(reader("tb1_N0Q059") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0Q059"))).ToString("000000000000"),
                            "-" & Math.Abs(Decimal.Parse(reader("tb1_N0Q059"))).ToString("000000000000")), "0000000000000") '㉚	療養費（ｱん摩・はり・きゅう）（令和4年1月診療分より）	【総医療費等　出来高】
                     JBUF += "0000000000000"   '㉛高額療養費(国保のみ)
