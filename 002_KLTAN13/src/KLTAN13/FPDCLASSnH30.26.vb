@@ -123,77 +123,77 @@ Partial Public Class FPDCLASSnH30
                     data &= "        "
 
                     'N0B001
-                    data &= IIf(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B001"),
+                    data &= If(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B001"),
                                  "0" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B001"))).ToString("000000000000"),
                                  "-" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B001"))).ToString("000000000000")), "0000000000000")
 
                     'N0B002
-                    data &= IIf(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B002"),
+                    data &= If(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B002"),
                                  "0" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B002"))).ToString("000000000000"),
                                  "-" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B002"))).ToString("000000000000")), "0000000000000")
 
                     'N0B003
-                    data &= IIf(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B003"),
+                    data &= If(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B003"),
                                  "0" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B003"))).ToString("000000000000"),
                                  "-" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B003"))).ToString("000000000000")), "0000000000000")
 
                     'N0B004
-                    data &= IIf(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B004"),
+                    data &= If(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B004"),
                                  "0" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B004"))).ToString("000000000000"),
                                  "-" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B004"))).ToString("000000000000")), "0000000000000")
 
                     'N0B005
-                    data &= IIf(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B005"),
+                    data &= If(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B005"),
                                  "0" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B005"))).ToString("000000000000"),
                                  "-" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B005"))).ToString("000000000000")), "0000000000000")
 
                     'N0B006
-                    data &= IIf(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B006"),
+                    data &= If(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B006"),
                                  "0" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B006"))).ToString("000000000000"),
                                  "-" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B006"))).ToString("000000000000")), "0000000000000")
 
                     'N0B007
-                    data &= IIf(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B007"),
+                    data &= If(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B007"),
                                  "0" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B007"))).ToString("000000000000"),
                                  "-" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B007"))).ToString("000000000000")), "0000000000000")
 
                     'N0B008
-                    data &= IIf(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B008"),
+                    data &= If(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B008"),
                                  "0" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B008"))).ToString("000000000000"),
                                  "-" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B008"))).ToString("000000000000")), "0000000000000")
 
                     'N0B009
-                    data &= IIf(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B009"),
+                    data &= If(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B009"),
                                  "0" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B009"))).ToString("000000000000"),
                                  "-" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B009"))).ToString("000000000000")), "0000000000000")
 
                     'N0B010
-                    data &= IIf(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B010"),
+                    data &= If(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B010"),
                                  "0" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B010"))).ToString("000000000000"),
                                  "-" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B010"))).ToString("000000000000")), "0000000000000")
 
                     'N0B011
-                    data &= IIf(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B011"),
+                    data &= If(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B011"),
                                  "0" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B011"))).ToString("000000000000"),
                                  "-" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B011"))).ToString("000000000000")), "0000000000000")
 
                     'N0B012
-                    data &= IIf(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B012"),
+                    data &= If(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B012"),
                                  "0" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B012"))).ToString("000000000000"),
                                  "-" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B012"))).ToString("000000000000")), "0000000000000")
 
                     'N0B013
-                    data &= IIf(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B013"),
+                    data &= If(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B013"),
                                  "0" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B013"))).ToString("000000000000"),
                                  "-" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B013"))).ToString("000000000000")), "0000000000000")
 
                     'N0B014
-                    data &= IIf(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B014"),
+                    data &= If(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B014"),
                                  "0" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B014"))).ToString("000000000000"),
                                  "-" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B014"))).ToString("000000000000")), "0000000000000")
 
                     'N0B015
-                    data &= IIf(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B015"),
+                    data &= If(年度開始.ToString("yyyyMMdd") <= "20010101", IIf(00 <= r1.Item("tb1_N0B015"),
                                  "0" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B015"))).ToString("000000000000"),
                                  "-" & Math.Abs(Decimal.Parse(r1.Item("tb1_N0B015"))).ToString("000000000000")), "0000000000000")
 
