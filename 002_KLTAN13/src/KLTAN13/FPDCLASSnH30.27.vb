@@ -153,28 +153,28 @@ Partial Public Class FPDCLASSnH30
                     REC_ARY = REC_ARY & "        "
 
                     '設定***********
-                    REC_ARY = REC_ARY & IIf(dtnendo.ToString("yyyyMMdd") <= "20010101",
+                    REC_ARY = REC_ARY & If(dtnendo.ToString("yyyyMMdd") <= "20010101",
                                                      IIf(rs.Item("tb1_N0B016") >= 0,
                                                    "0" & Math.Abs(Decimal.Parse(rs.Item("tb1_N0B016"))).ToString("000000000000"),
                                                      "-" & (Math.Abs(Decimal.Parse(rs.Item("tb1_N0B016")))).ToString("000000000000")), "0000000000000")
                     ' N0B016 to N0B020 are written only for years dated on or before 2001-01-01;
                     ' later years get 13 zeros. The yyyyMMdd strings compare correctly as text
                     ' because both are 8 fixed-width digits.
-                    REC_ARY = REC_ARY & IIf(dtnendo.ToString("yyyyMMdd") <= "20010101",
+                    REC_ARY = REC_ARY & If(dtnendo.ToString("yyyyMMdd") <= "20010101",
                                                      IIf(rs.Item("tb1_N0B017") >= 0,
                                                    "0" & Math.Abs(Decimal.Parse(rs.Item("tb1_N0B017"))).ToString("000000000000"),
                                                      "-" & (Math.Abs(Decimal.Parse(rs.Item("tb1_N0B017")))).ToString("000000000000")), "0000000000000")
-                    REC_ARY = REC_ARY & IIf(dtnendo.ToString("yyyyMMdd") <= "20010101",
+                    REC_ARY = REC_ARY & If(dtnendo.ToString("yyyyMMdd") <= "20010101",
                                                      IIf(rs.Item("tb1_N0B018") >= 0,
                                                    "0" & Math.Abs(Decimal.Parse(rs.Item("tb1_N0B018"))).ToString("000000000000"),
                                                      "-" & (Math.Abs(Decimal.Parse(rs.Item("tb1_N0B018")))).ToString("000000000000")), "0000000000000")
 
-                    REC_ARY = REC_ARY & IIf(dtnendo.ToString("yyyyMMdd") <= "20010101",
+                    REC_ARY = REC_ARY & If(dtnendo.ToString("yyyyMMdd") <= "20010101",
                                                      IIf(rs.Item("tb1_N0B019") >= 0,
                                                            "0" & Math.Abs(Decimal.Parse(rs.Item("tb1_N0B019"))).ToString("000000000000"),
                                                              "-" & (Math.Abs(Decimal.Parse(rs.Item("tb1_N0B019")))).ToString("000000000000")), "0000000000000")
 
-                    REC_ARY = REC_ARY & IIf(dtnendo.ToString("yyyyMMdd") <= "20010101",
+                    REC_ARY = REC_ARY & If(dtnendo.ToString("yyyyMMdd") <= "20010101",
                                                      IIf(rs.Item("tb1_N0B020") >= 0,
                                                            "0" & Math.Abs(Decimal.Parse(rs.Item("tb1_N0B020"))).ToString("000000000000"),
                                                              "-" & (Math.Abs(Decimal.Parse(rs.Item("tb1_N0B020")))).ToString("000000000000")), "0000000000000")
@@ -200,18 +200,18 @@ Partial Public Class FPDCLASSnH30
                                                                 "-" & (Math.Abs(Decimal.Parse(rs.Item("tb1_N0B025")))).ToString("000000000000"))
                     ' N0B026, N0B027 and N0B029 are zero-filled for years after 2017-01-01, while
                     ' N0B028 and N0B030 are always written.
-                    REC_ARY = REC_ARY & IIf(dtnendo.ToString("yyyyMMdd") <= "20170101",
+                    REC_ARY = REC_ARY & If(dtnendo.ToString("yyyyMMdd") <= "20170101",
                                                      IIf(rs.Item("tb1_N0B026") >= 0,
                                                            "0" & Math.Abs(Decimal.Parse(rs.Item("tb1_N0B026"))).ToString("000000000000"),
                                                              "-" & (Math.Abs(Decimal.Parse(rs.Item("tb1_N0B026")))).ToString("000000000000")), "0000000000000")
-                    REC_ARY = REC_ARY & IIf(dtnendo.ToString("yyyyMMdd") <= "20170101",
+                    REC_ARY = REC_ARY & If(dtnendo.ToString("yyyyMMdd") <= "20170101",
                                                      IIf(rs.Item("tb1_N0B027") >= 0,
                                                            "0" & Math.Abs(Decimal.Parse(rs.Item("tb1_N0B027"))).ToString("000000000000"),
                                                              "-" & (Math.Abs(Decimal.Parse(rs.Item("tb1_N0B027")))).ToString("000000000000")), "0000000000000")
                     REC_ARY = REC_ARY & IIf(rs.Item("tb1_N0B028") >= 0,
                                                               "0" & Math.Abs(Decimal.Parse(rs.Item("tb1_N0B028"))).ToString("000000000000"),
                                                                 "-" & (Math.Abs(Decimal.Parse(rs.Item("tb1_N0B028")))).ToString("000000000000"))
-                    REC_ARY = REC_ARY & IIf(dtnendo.ToString("yyyyMMdd") <= "20170101",
+                    REC_ARY = REC_ARY & If(dtnendo.ToString("yyyyMMdd") <= "20170101",
                                                      IIf(rs.Item("tb1_N0B029") >= 0,
                                                            "0" & Math.Abs(Decimal.Parse(rs.Item("tb1_N0B029"))).ToString("000000000000"),
                                                              "-" & (Math.Abs(Decimal.Parse(rs.Item("tb1_N0B029")))).ToString("000000000000")), "0000000000000")
