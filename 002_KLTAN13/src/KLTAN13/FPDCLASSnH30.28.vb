@@ -148,7 +148,7 @@ Partial Public Class FPDCLASSnH30
                     WK_STR &= IIf(WKHCD = True, WK0KEY, WK1KEY.ToString("0").ToString())
 
                     '返戻療養費等件数（集団返戻を除く）
-                    WK_STR &= IIf(prmNENDO.ToString("yyyyMMdd") <= "20010101",
+                    WK_STR &= If(prmNENDO.ToString("yyyyMMdd") <= "20010101",
                                     IIf(dr("tb1_NYB4_1") >= 0,
                                         "0" & Math.Abs(Decimal.Parse(dr("tb1_NYB4_1"))).ToString("000000000000"),
                                         "-" & Math.Abs(Decimal.Parse(dr("tb1_NYB4_1"))).ToString("000000000000")),
@@ -162,25 +162,25 @@ Partial Public Class FPDCLASSnH30
                     ' "-000000001234".
                     WK_STR &= "        "
                     '４月提出分
-                    WK_STR &= IIf(prmNENDO.ToString("yyyyMMdd") <= "20010101",
+                    WK_STR &= If(prmNENDO.ToString("yyyyMMdd") <= "20010101",
                                     IIf(dr("tb1_N0B046") >= 0,
                                     "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B046"))).ToString("000000000000"),
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B046"))).ToString("000000000000")),
                                     "0000000000000")
                     '５月提出分
-                    WK_STR &= IIf(prmNENDO.ToString("yyyyMMdd") <= "20010101",
+                    WK_STR &= If(prmNENDO.ToString("yyyyMMdd") <= "20010101",
                                     IIf(dr("tb1_N0B047") >= 0,
                                     "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B047"))).ToString("000000000000"),
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B047"))).ToString("000000000000")),
                                     "0000000000000")
                     '６月提出分
-                    WK_STR &= IIf(prmNENDO.ToString("yyyyMMdd") <= "20010101",
+                    WK_STR &= If(prmNENDO.ToString("yyyyMMdd") <= "20010101",
                                     IIf(dr("tb1_N0B048") >= 0,
                                     "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B048"))).ToString("000000000000"),
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B048"))).ToString("000000000000")),
                                     "0000000000000")
                     '７月提出分
-                    WK_STR &= IIf(prmNENDO.ToString("yyyyMMdd") <= "20010101",
+                    WK_STR &= If(prmNENDO.ToString("yyyyMMdd") <= "20010101",
                                     IIf(dr("tb1_N0B049") >= 0,
                                     "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B049"))).ToString("000000000000"),
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B049"))).ToString("000000000000")),
@@ -190,61 +190,61 @@ Partial Public Class FPDCLASSnH30
                     ' later field.
                     WK_STR &= "0000000000000"
                     '８月提出分
-                    WK_STR &= IIf(prmNENDO.ToString("yyyyMMdd") <= "20010101",
+                    WK_STR &= If(prmNENDO.ToString("yyyyMMdd") <= "20010101",
                                     IIf(dr("tb1_N0B051") >= 0,
                                     "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B051"))).ToString("000000000000"),
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B051"))).ToString("000000000000")),
                                     "0000000000000")
                     '９月提出分
-                    WK_STR &= IIf(prmNENDO.ToString("yyyyMMdd") <= "20010101",
+                    WK_STR &= If(prmNENDO.ToString("yyyyMMdd") <= "20010101",
                                     IIf(dr("tb1_N0B052") >= 0,
                                     "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B052"))).ToString("000000000000"),
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B052"))).ToString("000000000000")),
                                     "0000000000000")
                     '１０月提出分
-                    WK_STR &= IIf(prmNENDO.ToString("yyyyMMdd") <= "20010101",
+                    WK_STR &= If(prmNENDO.ToString("yyyyMMdd") <= "20010101",
                                     IIf(dr("tb1_N0B053") >= 0,
                                     "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B053"))).ToString("000000000000"),
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B053"))).ToString("000000000000")),
                                     "0000000000000")
                     '１１月提出分
-                    WK_STR &= IIf(prmNENDO.ToString("yyyyMMdd") <= "20010101",
+                    WK_STR &= If(prmNENDO.ToString("yyyyMMdd") <= "20010101",
                                     IIf(dr("tb1_N0B054") >= 0,
                                     "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B054"))).ToString("000000000000"),
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B054"))).ToString("000000000000")),
                                     "0000000000000")
                     '１２月提出分
-                    WK_STR &= IIf(prmNENDO.ToString("yyyyMMdd") <= "20010101",
+                    WK_STR &= If(prmNENDO.ToString("yyyyMMdd") <= "20010101",
                                     IIf(dr("tb1_N0B055") >= 0,
                                     "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B055"))).ToString("000000000000"),
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B055"))).ToString("000000000000")),
                                     "0000000000000")
                     '１月提出分
-                    WK_STR &= IIf(prmNENDO.ToString("yyyyMMdd") <= "20010101",
+                    WK_STR &= If(prmNENDO.ToString("yyyyMMdd") <= "20010101",
                                     IIf(dr("tb1_N0B056") >= 0,
                                     "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B056"))).ToString("000000000000"),
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B056"))).ToString("000000000000")),
                                     "0000000000000")
                     '２月提出分
-                    WK_STR &= IIf(prmNENDO.ToString("yyyyMMdd") <= "20010101",
+                    WK_STR &= If(prmNENDO.ToString("yyyyMMdd") <= "20010101",
                                     IIf(dr("tb1_N0B057") >= 0,
                                     "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B057"))).ToString("000000000000"),
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B057"))).ToString("000000000000")),
                                     "0000000000000")
                     '３月提出分
-                    WK_STR &= IIf(prmNENDO.ToString("yyyyMMdd") <= "20010101",
+                    WK_STR &= If(prmNENDO.ToString("yyyyMMdd") <= "20010101",
                                     IIf(dr("tb1_N0B058") >= 0,
                                     "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B058"))).ToString("000000000000"),
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B058"))).ToString("000000000000")),
                                     "0000000000000")
                     '４月～３月提出分を除く提出分
-                    WK_STR &= IIf(prmNENDO.ToString("yyyyMMdd") <= "20010101",
+                    WK_STR &= If(prmNENDO.ToString("yyyyMMdd") <= "20010101",
                                     IIf(dr("tb1_N0B059") >= 0,
                                     "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B059"))).ToString("000000000000"),
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B059"))).ToString("000000000000")),
                                     "0000000000000")
                     '提出時期が特定できない提出分
-                    WK_STR &= IIf(prmNENDO.ToString("yyyyMMdd") <= "20010101",
+                    WK_STR &= If(prmNENDO.ToString("yyyyMMdd") <= "20010101",
                                     IIf(dr("tb1_N0B060") >= 0,
                                     "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B060"))).ToString("000000000000"),
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B060"))).ToString("000000000000")),
