@@ -110,7 +110,7 @@ Partial Public Class FPDCLASSnH30
                     ' gives "-000000001234". After 2001-01-01 this field is 13 blanks, which keeps
                     ' the width. The yyyyMMdd strings compare correctly because they have a fixed
                     ' length.
-                    w &= (IIf(dnen.ToString("yyyyMMdd") <= "20010101", (IIf(dr("tb1_NYB6_1") >= 0, ("0" & Math.Abs(Decimal.Parse(dr("tb1_NYB6_1"))).ToString("000000000000")), "-" & Math.Abs(Decimal.Parse(dr("tb1_NYB6_1"))).ToString("000000000000"))), "             "))
+                    w &= (If(dnen.ToString("yyyyMMdd") <= "20010101", (IIf(dr("tb1_NYB6_1") >= 0, ("0" & Math.Abs(Decimal.Parse(dr("tb1_NYB6_1"))).ToString("000000000000")), "-" & Math.Abs(Decimal.Parse(dr("tb1_NYB6_1"))).ToString("000000000000"))), "             "))
                     w &= (IIf(dr("tb1_NYB6_2") >= 0, ("0" & Math.Abs(Decimal.Parse(dr("tb1_NYB6_2"))).ToString("000000000000")), "-" & Math.Abs(Decimal.Parse(dr("tb1_NYB6_2"))).ToString("000000000000")))
                     w &= "        "
                     w &= "0000000000000"
@@ -127,10 +127,10 @@ Partial Public Class FPDCLASSnH30
                     w &= (IIf(dr("tb1_N0B085") >= 0, ("0" & Math.Abs(Decimal.Parse(dr("tb1_N0B085"))).ToString("000000000000")), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B085"))).ToString("000000000000")))
 
                     ' N0B086 to N0B088 are written as zeros for years after 2017-01-01.
-                    w &= (IIf(dnen.ToString("yyyyMMdd") <= "20170101", (IIf(dr("tb1_N0B086") >= 0, ("0" & Math.Abs(Decimal.Parse(dr("tb1_N0B086"))).ToString("000000000000")), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B086"))).ToString("000000000000"))), "0000000000000"))
+                    w &= (If(dnen.ToString("yyyyMMdd") <= "20170101", (IIf(dr("tb1_N0B086") >= 0, ("0" & Math.Abs(Decimal.Parse(dr("tb1_N0B086"))).ToString("000000000000")), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B086"))).ToString("000000000000"))), "0000000000000"))
 
-                    w &= (IIf(dnen.ToString("yyyyMMdd") <= "20170101", (IIf(dr("tb1_N0B087") >= 0, ("0" & Math.Abs(Decimal.Parse(dr("tb1_N0B087"))).ToString("000000000000")), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B087"))).ToString("000000000000"))), "0000000000000"))
-                    w &= (IIf(dnen.ToString("yyyyMMdd") <= "20170101", (IIf(dr("tb1_N0B088") >= 0, ("0" & Math.Abs(Decimal.Parse(dr("tb1_N0B088"))).ToString("000000000000")), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B088"))).ToString("000000000000"))), "0000000000000"))
+                    w &= (If(dnen.ToString("yyyyMMdd") <= "20170101", (IIf(dr("tb1_N0B087") >= 0, ("0" & Math.Abs(Decimal.Parse(dr("tb1_N0B087"))).ToString("000000000000")), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B087"))).ToString("000000000000"))), "0000000000000"))
+                    w &= (If(dnen.ToString("yyyyMMdd") <= "20170101", (IIf(dr("tb1_N0B088") >= 0, ("0" & Math.Abs(Decimal.Parse(dr("tb1_N0B088"))).ToString("000000000000")), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B088"))).ToString("000000000000"))), "0000000000000"))
                     w &= (IIf(dr("tb1_N0B089") >= 0, ("0" & Math.Abs(Decimal.Parse(dr("tb1_N0B089"))).ToString("000000000000")), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B089"))).ToString("000000000000")))
                     w &= (IIf(dr("tb1_N0B090") >= 0, ("0" & Math.Abs(Decimal.Parse(dr("tb1_N0B090"))).ToString("000000000000")), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B090"))).ToString("000000000000")))
 
