@@ -132,7 +132,7 @@ Partial Public Class FPDCLASSnH30
                     ' Columns N0B151, 153, 155, 157 and 158 carry their value only when the year
                     ' sorts on or before 20010101 as a yyyyMMdd string; later years get thirteen
                     ' zeros in the same width, so the record length stays fixed.
-                    WNG += IIf(W_NENNDO.ToString("yyyyMMdd") <= "20010101",
+                    WNG += If(W_NENNDO.ToString("yyyyMMdd") <= "20010101",
                                IIf(DR("tb1_N0B151") >= 0, "0" + Math.Abs(Decimal.Parse(DR("tb1_N0B151"))).ToString("000000000000"), "-" + Math.Abs(Decimal.Parse(DR("tb1_N0B151"))).ToString("000000000000")), "0000000000000")
 
                     ' Every amount is 13 characters: a sign ("0" or "-") and the absolute value in
@@ -140,20 +140,20 @@ Partial Public Class FPDCLASSnH30
                     ' widen the field.
                     WNG += IIf(DR("tb1_N0B152") >= 0, "0" + Math.Abs(Decimal.Parse(DR("tb1_N0B152"))).ToString("000000000000"), "-" + Math.Abs(Decimal.Parse(DR("tb1_N0B152"))).ToString("000000000000"))
 
-                    WNG += IIf(W_NENNDO.ToString("yyyyMMdd") <= "20010101",
+                    WNG += If(W_NENNDO.ToString("yyyyMMdd") <= "20010101",
                                 IIf(DR("tb1_N0B153") >= 0, "0" + Math.Abs(Decimal.Parse(DR("tb1_N0B153"))).ToString("000000000000"), "-" + Math.Abs(Decimal.Parse(DR("tb1_N0B153"))).ToString("000000000000")), "0000000000000")
 
                     WNG += IIf(DR("tb1_N0B154") >= 0, "0" + Math.Abs(Decimal.Parse(DR("tb1_N0B154"))).ToString("000000000000"), "-" + Math.Abs(Decimal.Parse(DR("tb1_N0B154"))).ToString("000000000000"))
 
-                    WNG += IIf(W_NENNDO.ToString("yyyyMMdd") <= "20010101",
+                    WNG += If(W_NENNDO.ToString("yyyyMMdd") <= "20010101",
                                IIf(DR("tb1_N0B155") >= 0, "0" + Math.Abs(Decimal.Parse(DR("tb1_N0B155"))).ToString("000000000000"), "-" + Math.Abs(Decimal.Parse(DR("tb1_N0B155"))).ToString("000000000000")), "0000000000000")
 
                     WNG += IIf(DR("tb1_N0B156") >= 0, "0" + Math.Abs(Decimal.Parse(DR("tb1_N0B156"))).ToString("000000000000"), "-" + Math.Abs(Decimal.Parse(DR("tb1_N0B156"))).ToString("000000000000"))
 
-                    WNG += IIf(W_NENNDO.ToString("yyyyMMdd") <= "20010101",
+                    WNG += If(W_NENNDO.ToString("yyyyMMdd") <= "20010101",
                                IIf(DR("tb1_N0B157") >= 0, "0" + Math.Abs(Decimal.Parse(DR("tb1_N0B157"))).ToString("000000000000"), "-" + Math.Abs(Decimal.Parse(DR("tb1_N0B157"))).ToString("000000000000")), "0000000000000")
 
-                    WNG += IIf(W_NENNDO.ToString("yyyyMMdd") <= "20010101",
+                    WNG += If(W_NENNDO.ToString("yyyyMMdd") <= "20010101",
                                IIf(DR("tb1_N0B158") >= 0, "0" + Math.Abs(Decimal.Parse(DR("tb1_N0B158"))).ToString("000000000000"), "-" + Math.Abs(Decimal.Parse(DR("tb1_N0B158"))).ToString("000000000000")), "0000000000000")
 
                     WNG += IIf(DR("tb1_N0B159") >= 0, "0" + Math.Abs(Decimal.Parse(DR("tb1_N0B159"))).ToString("000000000000"), "-" + Math.Abs(Decimal.Parse(DR("tb1_N0B159"))).ToString("000000000000"))
