@@ -151,25 +151,25 @@ Partial Public Class FPDCLASSnH30
 
                     '荷重平均現金給付費(億円単位)（傷病手当金）_総数（１～３）_一般，退職
                     '２０２０年４月 記録要
-                    strLine &= IIf(dNENDO.ToString("yyyyMMdd") >= "20030101", IIf(dr("tb1_N0B211") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B211"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B211"))).ToString("000000000000")), "0000000000000")
+                    strLine &= If(dNENDO.ToString("yyyyMMdd") >= "20030101", IIf(dr("tb1_N0B211") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B211"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B211"))).ToString("000000000000")), "0000000000000")
                     '荷重平均現金給付費(億円単位)（傷病手当金）_１歳～５歳_一般，退職
                     '２０２０年４月 記録要
-                    strLine &= IIf(dNENDO.ToString("yyyyMMdd") <= "20170101", IIf(dr("tb1_N0B212") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B212"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B212"))).ToString("000000000000")), "0000000000000")
+                    strLine &= If(dNENDO.ToString("yyyyMMdd") <= "20170101", IIf(dr("tb1_N0B212") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B212"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B212"))).ToString("000000000000")), "0000000000000")
                     '荷重平均現金給付費(億円単位)（傷病手当金）_入院_一般，退職
                     '２０２０年４月 記録要
-                    strLine &= IIf(dNENDO.ToString("yyyyMMdd") <= "20170101", IIf(dr("tb1_N0B213") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B213"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B213"))).ToString("000000000000")), "0000000000000")
+                    strLine &= If(dNENDO.ToString("yyyyMMdd") <= "20170101", IIf(dr("tb1_N0B213") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B213"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B213"))).ToString("000000000000")), "0000000000000")
                     '荷重平均現金給付費(億円単位)（傷病手当金）_入院以外_一般，退職
-                    strLine &= IIf(dNENDO.ToString("yyyyMMdd") <= "20170101", IIf(dr("tb1_N0B214") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B214"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B214"))).ToString("000000000000")), "0000000000000")
+                    strLine &= If(dNENDO.ToString("yyyyMMdd") <= "20170101", IIf(dr("tb1_N0B214") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B214"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B214"))).ToString("000000000000")), "0000000000000")
                     '高額療養費等の支給実績(千円単位)　総数(1－3)
-                    strLine &= IIf(dNENDO.ToString("yyyyMMdd") >= "20060101", IIf(dr("tb1_N0B215") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B215"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B215"))).ToString("000000000000")), "0000000000000")
+                    strLine &= If(dNENDO.ToString("yyyyMMdd") >= "20060101", IIf(dr("tb1_N0B215") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B215"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B215"))).ToString("000000000000")), "0000000000000")
                     '療養費の支給実績(千円単位)　1歳以上6歳未満
-                    strLine &= IIf(dNENDO.ToString("yyyyMMdd") <= "20170101", IIf(dr("tb1_N0B216") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B216"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B216"))).ToString("000000000000")), "0000000000000")
+                    strLine &= If(dNENDO.ToString("yyyyMMdd") <= "20170101", IIf(dr("tb1_N0B216") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B216"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B216"))).ToString("000000000000")), "0000000000000")
                     '療養費の支給実績(千円単位)　6歳以上70歳未満
-                    strLine &= IIf(dNENDO.ToString("yyyyMMdd") >= "20060101", IIf(dr("tb1_N0B217") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B217"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B217"))).ToString("000000000000")), "0000000000000")
+                    strLine &= If(dNENDO.ToString("yyyyMMdd") >= "20060101", IIf(dr("tb1_N0B217") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B217"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B217"))).ToString("000000000000")), "0000000000000")
                     '療養費の支給実績(千円単位)　70歳以上74歳未満
-                    strLine &= IIf(dNENDO.ToString("yyyyMMdd") <= "20170101", IIf(dr("tb1_N0B218") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B218"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B218"))).ToString("000000000000")), "0000000000000")
+                    strLine &= If(dNENDO.ToString("yyyyMMdd") <= "20170101", IIf(dr("tb1_N0B218") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B218"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B218"))).ToString("000000000000")), "0000000000000")
                     '療養費の支給実績(千円単位)　75歳以上
-                    strLine &= IIf(dNENDO.ToString("yyyyMMdd") <= "20170101", IIf(dr("tb1_N0B219") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B219"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B219"))).ToString("000000000000")), "0000000000000")
+                    strLine &= If(dNENDO.ToString("yyyyMMdd") <= "20170101", IIf(dr("tb1_N0B219") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B219"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B219"))).ToString("000000000000")), "0000000000000")
                     '受診件数
                     strLine &= IIf(dNENDO.ToString("yyyyMMdd") >= "20080101", IIf(d受診件数 >= 0, "0" & System.Math.Abs(Decimal.Parse(d受診件数)).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(d受診件数)).ToString("000000000000")), "0000000000000")
                     '健診者数
