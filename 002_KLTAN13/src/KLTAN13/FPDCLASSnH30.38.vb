@@ -201,27 +201,27 @@ Partial Public Class FPDCLASSnH30
                     work += "        "
 
                     '帯k給計　１　入院（３１日以上・訪問含む）　金額
-                    work &= IIf(NENDO.ToString("yyyyMMdd") >= "20080101", _
+                    work &= If(NENDO.ToString("yyyyMMdd") >= "20080101", _
                                 IIf(dr("tb1_N0B241") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B241"))).ToString("000000000000"), _
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B241"))).ToString("000000000000")), _
                                  "0000000000000")
 
                     '帯k給計　１　療養数量（３１日以上・訪問含む）　　日数
-                    work &= IIf(NENDO.ToString("yyyyMMdd") <= "20170101", _
+                    work &= If(NENDO.ToString("yyyyMMdd") <= "20170101", _
                                 IIf(dr("tb1_N0B242") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B242"))).ToString("000000000000"), _
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B242"))).ToString("000000000000")), _
                                  "0000000000000")
 
 
                     '帯k給計　２　入院外（３１日以上・訪問含む）　金額
-                    work &= IIf(NENDO.ToString("yyyyMMdd") >= "20080101", _
+                    work &= If(NENDO.ToString("yyyyMMdd") >= "20080101", _
                                 IIf(dr("tb1_N0B243") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B243"))).ToString("000000000000"), _
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B243"))).ToString("000000000000")), _
                                  "0000000000000")
 
 
                     '帯k給計　２　療養数量（３１日以上・訪問含む）　　日数
-                    work &= IIf(NENDO.ToString("yyyyMMdd") >= "20080101", _
+                    work &= If(NENDO.ToString("yyyyMMdd") >= "20080101", _
                                 IIf(dr("tb1_N0B244") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B244"))).ToString("000000000000"), _
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B244"))).ToString("000000000000")), _
                                  "0000000000000")
@@ -229,39 +229,39 @@ Partial Public Class FPDCLASSnH30
 
                     '帯被保険者数　　１　入院（３１日以上）　人数
 
-                    work &= IIf(NENDO.ToString("yyyyMMdd") >= "20080101", _
+                    work &= If(NENDO.ToString("yyyyMMdd") >= "20080101", _
                                 IIf(dr("tb1_N0B245") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B245"))).ToString("000000000000"), _
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B245"))).ToString("000000000000")), _
                                  "0000000000000")
 
                     '帯被保険者数　　２　入院外（３１日以上）　人数
 
-                    work &= IIf(NENDO.ToString("yyyyMMdd") >= "20080101", _
+                    work &= If(NENDO.ToString("yyyyMMdd") >= "20080101", _
                                 IIf(dr("tb1_N0B246") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B246"))).ToString("000000000000"), _
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B246"))).ToString("000000000000")), _
                                  "0000000000000")
 
                     '帯高額分_　１　入院　金額
-                    work &= IIf(NENDO.ToString("yyyyMMdd") >= "20080101", _
+                    work &= If(NENDO.ToString("yyyyMMdd") >= "20080101", _
                                 IIf(dr("tb1_N0B247") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B247"))).ToString("000000000000"), _
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B247"))).ToString("000000000000")), _
                                  "0000000000000")
                     '帯高額分_　２　入院外　金額
 
-                    work &= IIf(NENDO.ToString("yyyyMMdd") >= "20080101", _
+                    work &= If(NENDO.ToString("yyyyMMdd") >= "20080101", _
                                 IIf(dr("tb1_N0B248") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B248"))).ToString("000000000000"), _
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B248"))).ToString("000000000000")), _
                                  "0000000000000")
 
 
                     '帯高額分_　１　入院　金額
-                    work &= IIf(NENDO.ToString("yyyyMMdd") >= "20080101", _
+                    work &= If(NENDO.ToString("yyyyMMdd") >= "20080101", _
                                 IIf(dr("tb1_N0B249") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B249"))).ToString("000000000000"), _
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B249"))).ToString("000000000000")), _
                                  "0000000000000")
                     '帯高額分_　２　入院外　金額
 
-                    work &= IIf(NENDO.ToString("yyyyMMdd") >= "20080101", _
+                    work &= If(NENDO.ToString("yyyyMMdd") >= "20080101", _
                                 IIf(dr("tb1_N0B250") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B250"))).ToString("000000000000"), _
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B250"))).ToString("000000000000")), _
                                  "0000000000000")
@@ -269,34 +269,34 @@ Partial Public Class FPDCLASSnH30
                     '１、２は国保のみ
                     '帯他法負担額_　１　入院 金額
 
-                    work &= IIf(NENDO.ToString("yyyyMMdd") >= "20080101", _
+                    work &= If(NENDO.ToString("yyyyMMdd") >= "20080101", _
                                 IIf(dr("tb1_N0B251") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B251"))).ToString("000000000000"), _
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B251"))).ToString("000000000000")), _
                                  "0000000000000")
 
                     '帯他法負担額_　２　入院外 金額
 
-                    work &= IIf(NENDO.ToString("yyyyMMdd") >= "20080101", _
+                    work &= If(NENDO.ToString("yyyyMMdd") >= "20080101", _
                                 IIf(dr("tb1_N0B252") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B252"))).ToString("000000000000"), _
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B252"))).ToString("000000000000")), _
                                  "0000000000000")
 
                     '帯他法件数_　１　入院
 
-                    work &= IIf(NENDO.ToString("yyyyMMdd") >= "20080101", _
+                    work &= If(NENDO.ToString("yyyyMMdd") >= "20080101", _
                                 IIf(dr("tb1_N0B253") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B253"))).ToString("000000000000"), _
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B253"))).ToString("000000000000")), _
                                  "0000000000000")
 
                     '帯他法件数_　２　入院外
 
-                    work &= IIf(NENDO.ToString("yyyyMMdd") >= "20080101", _
+                    work &= If(NENDO.ToString("yyyyMMdd") >= "20080101", _
                                 IIf(dr("tb1_N0B254") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B254"))).ToString("000000000000"), _
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B254"))).ToString("000000000000")), _
                                  "0000000000000")
 
                     '再審査件数  N0B255
-                    work &= IIf(NENDO.ToString("yyyyMMdd") >= "20080101", _
+                    work &= If(NENDO.ToString("yyyyMMdd") >= "20080101", _
                                 IIf(dr("tb1_N0B255") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B255"))).ToString("000000000000"), _
                                     "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B255"))).ToString("000000000000")), _
                                  "0000000000000")
