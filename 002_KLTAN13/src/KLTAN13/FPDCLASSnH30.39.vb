@@ -160,51 +160,51 @@ Partial Public Class FPDCLASSnH30
                     ' -1234 becomes "-000000001234". Larger values widen the field. When WYMDd
                     ' falls before 20080101, thirteen zeros are written. The yyyyMMdd text
                     ' compares in the same order as the dates.
-                    wdata = wdata & IIf(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B256") >= 0, Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B256"))).ToString("0000000000000").ToString,
+                    wdata = wdata & If(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B256") >= 0, Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B256"))).ToString("0000000000000").ToString,
                                         wm & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B256"))).ToString("000000000000")), "0000000000000")
 
                     ' The remaining amounts follow the same 13-character rule, in column order
                     ' N0B257 to N0B270.
-                    wdata = wdata & IIf(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B257") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B257"))).ToString("000000000000"),
+                    wdata = wdata & If(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B257") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B257"))).ToString("000000000000"),
                                         wm & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B257"))).ToString("000000000000")), "0000000000000")
 
-                    wdata = wdata & IIf(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B258") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B258"))).ToString("000000000000"),
+                    wdata = wdata & If(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B258") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B258"))).ToString("000000000000"),
                                         wm & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B258"))).ToString("000000000000")), "0000000000000")
 
-                    wdata = wdata & IIf(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B259") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B259"))).ToString("000000000000"),
+                    wdata = wdata & If(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B259") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B259"))).ToString("000000000000"),
                                         wm & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B259"))).ToString("000000000000")), "0000000000000")
 
-                    wdata = wdata & IIf(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B260") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B260"))).ToString("000000000000"),
+                    wdata = wdata & If(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B260") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B260"))).ToString("000000000000"),
                                     wm & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B260"))).ToString("000000000000")), "0000000000000")
 
-                    wdata = wdata & IIf(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B261") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B261"))).ToString("000000000000"),
+                    wdata = wdata & If(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B261") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B261"))).ToString("000000000000"),
                                         wm & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B261"))).ToString("000000000000")), "0000000000000")
 
-                    wdata = wdata & IIf(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B262") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B262"))).ToString("000000000000"),
+                    wdata = wdata & If(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B262") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B262"))).ToString("000000000000"),
                                         wm & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B262"))).ToString("000000000000")), "0000000000000")
 
-                    wdata = wdata & IIf(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B263") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B263"))).ToString("000000000000"),
+                    wdata = wdata & If(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B263") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B263"))).ToString("000000000000"),
                                         wm & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B263"))).ToString("000000000000")), "0000000000000")
 
-                    wdata = wdata & IIf(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B264") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B264"))).ToString("000000000000"),
+                    wdata = wdata & If(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B264") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B264"))).ToString("000000000000"),
                                         wm & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B264"))).ToString("000000000000")), "0000000000000")
 
-                    wdata = wdata & IIf(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B265") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B265"))).ToString("000000000000"),
+                    wdata = wdata & If(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B265") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B265"))).ToString("000000000000"),
                                                 wm & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B265"))).ToString("000000000000")), "0000000000000")
 
-                    wdata = wdata & IIf(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B266") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B266"))).ToString("000000000000"),
+                    wdata = wdata & If(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B266") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B266"))).ToString("000000000000"),
                                         wm & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B266"))).ToString("000000000000")), "0000000000000")
 
-                    wdata = wdata & IIf(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B267") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B267"))).ToString("000000000000"),
+                    wdata = wdata & If(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B267") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B267"))).ToString("000000000000"),
                                         wm & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B267"))).ToString("000000000000")), "0000000000000")
 
-                    wdata = wdata & IIf(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B268") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B268"))).ToString("000000000000"),
+                    wdata = wdata & If(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B268") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B268"))).ToString("000000000000"),
                                         wm & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B268"))).ToString("000000000000")), "0000000000000")
 
-                    wdata = wdata & IIf(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B269") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B269"))).ToString("000000000000"),
+                    wdata = wdata & If(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B269") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B269"))).ToString("000000000000"),
                                         wm & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B269"))).ToString("000000000000")), "0000000000000")
 
-                    wdata = wdata & IIf(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B270") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B270"))).ToString("000000000000"),
+                    wdata = wdata & If(WYMDd.ToString("yyyyMMdd") >= "20080101", IIf(READERS.Item("tb1_N0B270") >= 0, "0" & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B270"))).ToString("000000000000"),
                                          wm & Math.Abs(Decimal.Parse(READERS.Item("tb1_N0B270"))).ToString("000000000000")), "0000000000000")
 
                     ' The sort year comes from TUKI when it was not null, and from NENDO
