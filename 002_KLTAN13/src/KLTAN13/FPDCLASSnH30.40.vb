@@ -180,91 +180,91 @@ Partial Public Class FPDCLASSnH30
                     ' over 12 digits widens its field and shifts every later column. When FSTnF0
                     ' is before 2008-01-01, all fifteen fields are written as zeros. The yyyyMMdd
                     ' strings compare correctly as text because both have fixed width.
-                    TxtData &= IIf(FSTnF0.ToString("yyyyMMdd") >= "20080101",
+                    TxtData &= If(FSTnF0.ToString("yyyyMMdd") >= "20080101",
                         IIf(rs("tb1_N0B271") >= 0,
                             "0" & Math.Abs(Decimal.Parse(rs("tb1_N0B271"))).ToString("000000000000"),
                             "-" & Math.Abs(Decimal.Parse(rs("tb1_N0B271"))).ToString("000000000000")),
                             "0000000000000")
 
-                    TxtData &= IIf(FSTnF0.ToString("yyyyMMdd") >= "20080101",
+                    TxtData &= If(FSTnF0.ToString("yyyyMMdd") >= "20080101",
                         IIf(rs("tb1_N0B272") >= 0,
                             "0" & Math.Abs(Decimal.Parse(rs("tb1_N0B272"))).ToString("000000000000"),
                             "-" & Math.Abs(Decimal.Parse(rs("tb1_N0B272"))).ToString("000000000000")),
                             "0000000000000")
 
-                    TxtData &= IIf(FSTnF0.ToString("yyyyMMdd") >= "20080101",
+                    TxtData &= If(FSTnF0.ToString("yyyyMMdd") >= "20080101",
                         IIf(rs("tb1_N0B273") >= 0,
                             "0" & Math.Abs(Decimal.Parse(rs("tb1_N0B273"))).ToString("000000000000"),
                             "-" & Math.Abs(Decimal.Parse(rs("tb1_N0B273"))).ToString("000000000000")),
                             "0000000000000")
 
-                    TxtData &= IIf(FSTnF0.ToString("yyyyMMdd") >= "20080101",
+                    TxtData &= If(FSTnF0.ToString("yyyyMMdd") >= "20080101",
                         IIf(rs("tb1_N0B274") >= 0,
                             "0" & Math.Abs(Decimal.Parse(rs("tb1_N0B274"))).ToString("000000000000"),
                             "-" & Math.Abs(Decimal.Parse(rs("tb1_N0B274"))).ToString("000000000000")),
                             "0000000000000")
 
-                    TxtData &= IIf(FSTnF0.ToString("yyyyMMdd") >= "20080101",
+                    TxtData &= If(FSTnF0.ToString("yyyyMMdd") >= "20080101",
                         IIf(rs("tb1_N0B275") >= 0,
                             "0" & Math.Abs(Decimal.Parse(rs("tb1_N0B275"))).ToString("000000000000"),
                             "-" & Math.Abs(Decimal.Parse(rs("tb1_N0B275"))).ToString("000000000000")),
                             "0000000000000")
 
-                    TxtData &= IIf(FSTnF0.ToString("yyyyMMdd") >= "20080101",
+                    TxtData &= If(FSTnF0.ToString("yyyyMMdd") >= "20080101",
                         IIf(rs("tb1_N0B276") >= 0,
                             "0" & Math.Abs(Decimal.Parse(rs("tb1_N0B276"))).ToString("000000000000"),
                             "-" & Math.Abs(Decimal.Parse(rs("tb1_N0B276"))).ToString("000000000000")),
                             "0000000000000")
 
-                    TxtData &= IIf(FSTnF0.ToString("yyyyMMdd") >= "20080101",
+                    TxtData &= If(FSTnF0.ToString("yyyyMMdd") >= "20080101",
                         IIf(rs("tb1_N0B277") >= 0,
                             "0" & Math.Abs(Decimal.Parse(rs("tb1_N0B277"))).ToString("000000000000"),
                             "-" & Math.Abs(Decimal.Parse(rs("tb1_N0B277"))).ToString("000000000000")),
                             "0000000000000")
 
-                    TxtData &= IIf(FSTnF0.ToString("yyyyMMdd") >= "20080101",
+                    TxtData &= If(FSTnF0.ToString("yyyyMMdd") >= "20080101",
                         IIf(rs("tb1_N0B278") >= 0,
                             "0" & Math.Abs(Decimal.Parse(rs("tb1_N0B278"))).ToString("000000000000"),
                             "-" & Math.Abs(Decimal.Parse(rs("tb1_N0B278"))).ToString("000000000000")),
                             "0000000000000")
 
-                    TxtData &= IIf(FSTnF0.ToString("yyyyMMdd") >= "20080101",
+                    TxtData &= If(FSTnF0.ToString("yyyyMMdd") >= "20080101",
                         IIf(rs("tb1_N0B279") >= 0,
                             "0" & Math.Abs(Decimal.Parse(rs("tb1_N0B279"))).ToString("000000000000"),
                             "-" & Math.Abs(Decimal.Parse(rs("tb1_N0B279"))).ToString("000000000000")),
                             "0000000000000")
 
-                    TxtData &= IIf(FSTnF0.ToString("yyyyMMdd") >= "20080101",
+                    TxtData &= If(FSTnF0.ToString("yyyyMMdd") >= "20080101",
                         IIf(rs("tb1_N0B280") >= 0,
                             "0" & Math.Abs(Decimal.Parse(rs("tb1_N0B280"))).ToString("000000000000"),
                             "-" & Math.Abs(Decimal.Parse(rs("tb1_N0B280"))).ToString("000000000000")),
                             "0000000000000")
 
-                    TxtData &= IIf(FSTnF0.ToString("yyyyMMdd") >= "20080101",
+                    TxtData &= If(FSTnF0.ToString("yyyyMMdd") >= "20080101",
                         IIf(rs("tb1_N0B281") >= 0,
                             "0" & Math.Abs(Decimal.Parse(rs("tb1_N0B281"))).ToString("000000000000"),
                             "-" & Math.Abs(Decimal.Parse(rs("tb1_N0B281"))).ToString("000000000000")),
                             "0000000000000")
 
-                    TxtData &= IIf(FSTnF0.ToString("yyyyMMdd") >= "20080101",
+                    TxtData &= If(FSTnF0.ToString("yyyyMMdd") >= "20080101",
                         IIf(rs("tb1_N0B282") >= 0,
                             "0" & Math.Abs(Decimal.Parse(rs("tb1_N0B282"))).ToString("000000000000"),
                             "-" & Math.Abs(Decimal.Parse(rs("tb1_N0B282"))).ToString("000000000000")),
                             "0000000000000")
 
-                    TxtData &= IIf(FSTnF0.ToString("yyyyMMdd") >= "20080101",
+                    TxtData &= If(FSTnF0.ToString("yyyyMMdd") >= "20080101",
                         IIf(rs("tb1_N0B283") >= 0,
                             "0" & Math.Abs(Decimal.Parse(rs("tb1_N0B283"))).ToString("000000000000"),
                             "-" & Math.Abs(Decimal.Parse(rs("tb1_N0B283"))).ToString("000000000000")),
                             "0000000000000")
 
-                    TxtData &= IIf(FSTnF0.ToString("yyyyMMdd") >= "20080101",
+                    TxtData &= If(FSTnF0.ToString("yyyyMMdd") >= "20080101",
                         IIf(rs("tb1_N0B284") >= 0,
                             "0" & Math.Abs(Decimal.Parse(rs("tb1_N0B284"))).ToString("000000000000"),
                             "-" & Math.Abs(Decimal.Parse(rs("tb1_N0B284"))).ToString("000000000000")),
                             "0000000000000")
 
-                    TxtData &= IIf(FSTnF0.ToString("yyyyMMdd") >= "20080101",
+                    TxtData &= If(FSTnF0.ToString("yyyyMMdd") >= "20080101",
                         IIf(rs("tb1_N0B285") >= 0,
                             "0" & Math.Abs(Decimal.Parse(rs("tb1_N0B285"))).ToString("000000000000"),
                             "-" & Math.Abs(Decimal.Parse(rs("tb1_N0B285"))).ToString("000000000000")),
