@@ -150,11 +150,11 @@ Partial Public Class FPDCLASSnH30
                     strSQLNEW &= "        " '予備
 
                     'N0B286:療養費支給状況（物療・組合・一般）
-                    strSQLNEW &= IIf(wDate.ToString("yyyyMMdd") >= "20080101", IIf(dr("tb1_N0B286") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B286"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B286"))).ToString("000000000000")), "0000000000000")
+                    strSQLNEW &= If(wDate.ToString("yyyyMMdd") >= "20080101", IIf(dr("tb1_N0B286") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B286"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B286"))).ToString("000000000000")), "0000000000000")
                     'N0B287:療養費支給状況（物療・組合・退職）
-                    strSQLNEW &= IIf(wDate.ToString("yyyyMMdd") >= "20080101", IIf(dr("tb1_N0B287") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B287"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B287"))).ToString("000000000000")), "0000000000000")
+                    strSQLNEW &= If(wDate.ToString("yyyyMMdd") >= "20080101", IIf(dr("tb1_N0B287") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B287"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B287"))).ToString("000000000000")), "0000000000000")
                     'N0B288:療養費支給状況（物療・共済）
-                    strSQLNEW &= IIf(wDate.ToString("yyyyMMdd") >= "20080101", IIf(dr("tb1_N0B288") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B288"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B288"))).ToString("000000000000")), "0000000000000")
+                    strSQLNEW &= If(wDate.ToString("yyyyMMdd") >= "20080101", IIf(dr("tb1_N0B288") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B288"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B288"))).ToString("000000000000")), "0000000000000")
                     'N0B289:療養費支給状況（物療・管掌・一般）
                     strSQLNEW &= IIf(dr("tb1_N0B289") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B289"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B289"))).ToString("000000000000"))
                     'N0B290:療養費支給状況（養外・組合・一般）
@@ -166,21 +166,21 @@ Partial Public Class FPDCLASSnH30
 
                     '2018/02/01 新規項目追加
                     'N0B293:療養費支給状況（歯科・組合・一般）
-                    strSQLNEW &= IIf(wDate.ToString("yyyyMMdd") >= "20180101", IIf(dr("tb1_N0B293") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B293"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B293"))).ToString("000000000000")), "0000000000000")
+                    strSQLNEW &= If(wDate.ToString("yyyyMMdd") >= "20180101", IIf(dr("tb1_N0B293") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B293"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B293"))).ToString("000000000000")), "0000000000000")
                     'N0B294:療養費支給状況（歯科・組合・退職）
-                    strSQLNEW &= IIf(wDate.ToString("yyyyMMdd") >= "20180101", IIf(dr("tb1_N0B294") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B294"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B294"))).ToString("000000000000")), "0000000000000")
+                    strSQLNEW &= If(wDate.ToString("yyyyMMdd") >= "20180101", IIf(dr("tb1_N0B294") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B294"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B294"))).ToString("000000000000")), "0000000000000")
                     'N0B295:療養費支給状況（歯科・共済）
-                    strSQLNEW &= IIf(wDate.ToString("yyyyMMdd") >= "20180101", IIf(dr("tb1_N0B295") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B295"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B295"))).ToString("000000000000")), "0000000000000")
+                    strSQLNEW &= If(wDate.ToString("yyyyMMdd") >= "20180101", IIf(dr("tb1_N0B295") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B295"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B295"))).ToString("000000000000")), "0000000000000")
                     'N0B296:療養費支給状況（歯科・管掌・一般）
-                    strSQLNEW &= IIf(wDate.ToString("yyyyMMdd") >= "20180101", IIf(dr("tb1_N0B296") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B296"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B296"))).ToString("000000000000")), "0000000000000")
+                    strSQLNEW &= If(wDate.ToString("yyyyMMdd") >= "20180101", IIf(dr("tb1_N0B296") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B296"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B296"))).ToString("000000000000")), "0000000000000")
                     'N0B297:療養費支給状況（歯科・組合・一般）
-                    strSQLNEW &= IIf(wDate.ToString("yyyyMMdd") >= "20180101", IIf(dr("tb1_N0B297") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B297"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B297"))).ToString("000000000000")), "0000000000000")
+                    strSQLNEW &= If(wDate.ToString("yyyyMMdd") >= "20180101", IIf(dr("tb1_N0B297") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B297"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B297"))).ToString("000000000000")), "0000000000000")
                     'N0B298:療養費支給状況（歯科・組合・退職）
-                    strSQLNEW &= IIf(wDate.ToString("yyyyMMdd") >= "20180101", IIf(dr("tb1_N0B298") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B298"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B298"))).ToString("000000000000")), "0000000000000")
+                    strSQLNEW &= If(wDate.ToString("yyyyMMdd") >= "20180101", IIf(dr("tb1_N0B298") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B298"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B298"))).ToString("000000000000")), "0000000000000")
                     'N0B299:療養費支給状況（歯科・共済）
-                    strSQLNEW &= IIf(wDate.ToString("yyyyMMdd") >= "20180101", IIf(dr("tb1_N0B299") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B299"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B299"))).ToString("000000000000")), "0000000000000")
+                    strSQLNEW &= If(wDate.ToString("yyyyMMdd") >= "20180101", IIf(dr("tb1_N0B299") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B299"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B299"))).ToString("000000000000")), "0000000000000")
                     'N0B300:療養費支給状況（歯科・管掌・一般）
-                    strSQLNEW &= IIf(wDate.ToString("yyyyMMdd") >= "20180101", IIf(dr("tb1_N0B300") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B300"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B300"))).ToString("000000000000")), "0000000000000")
+                    strSQLNEW &= If(wDate.ToString("yyyyMMdd") >= "20180101", IIf(dr("tb1_N0B300") >= 0, "0" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B300"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(dr("tb1_N0B300"))).ToString("000000000000")), "0000000000000")
 
                     ' Comparing a DateTime with Nothing tests for its default value. The sort year
                     ' therefore comes from TUKI when it was set, and from NENDO otherwise.
