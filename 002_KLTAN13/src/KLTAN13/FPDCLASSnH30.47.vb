@@ -260,8 +260,8 @@ OKEND:
                     ' N0B474 and N0B475 are output only when NENDO is on or after 2022-01-01;
                     ' otherwise the field is zeros. Fixed-width yyyyMMdd strings compare in the
                     ' same order as the dates.
-                    OutString &= IIf(dtmNENDO.ToString("yyyyMMdd") >= "20220101", IIf(daR("tb1_N0B474") >= 0, "0" + System.Math.Abs(Decimal.Parse(daR("tb1_N0B474"))).ToString("000000000000"), "-" + System.Math.Abs(Decimal.Parse(daR("tb1_N0B474"))).ToString("000000000000")), "0000000000000")   '高額療養費_計算基礎対象額（13)
-                    OutString &= IIf(dtmNENDO.ToString("yyyyMMdd") >= "20220101", IIf(daR("tb1_N0B475") >= 0, "0" + System.Math.Abs(Decimal.Parse(daR("tb1_N0B475"))).ToString("000000000000"), "-" + System.Math.Abs(Decimal.Parse(daR("tb1_N0B475"))).ToString("000000000000")), "0000000000000")   '高額療養費_現年度開始年度均等割分（世帯分)決定金額（13)
+                    OutString &= If(dtmNENDO.ToString("yyyyMMdd") >= "20220101", IIf(daR("tb1_N0B474") >= 0, "0" + System.Math.Abs(Decimal.Parse(daR("tb1_N0B474"))).ToString("000000000000"), "-" + System.Math.Abs(Decimal.Parse(daR("tb1_N0B474"))).ToString("000000000000")), "0000000000000")   '高額療養費_計算基礎対象額（13)
+                    OutString &= If(dtmNENDO.ToString("yyyyMMdd") >= "20220101", IIf(daR("tb1_N0B475") >= 0, "0" + System.Math.Abs(Decimal.Parse(daR("tb1_N0B475"))).ToString("000000000000"), "-" + System.Math.Abs(Decimal.Parse(daR("tb1_N0B475"))).ToString("000000000000")), "0000000000000")   '高額療養費_現年度開始年度均等割分（世帯分)決定金額（13)
                     OutString += "0000000000000"                                                        '高額療養費_現年度開始年度均等割分（個人分）決定金額（13)
                     OutString += "0000000000000"                                                        '高額医療合算_実施数（13)
                     OutString += "0000000000000"                                                        '高額医療合算_計算基礎対象額（13)
