@@ -156,15 +156,15 @@ Partial Public Class FPDCLASSnH30
                     ' Each amount below is 13 characters: "0" for zero or more, "-" for negative,
                     ' then the absolute value in 12 digits (-1234 gives "-000000001234").
                     ' N0A005–007 and N0A013–015 are filled only when NENDO is on or before
-                    ' 2001-01-01; otherwise 13 zeros go in. N0A008 is always filled. Both IIf
-                    ' branches run, so a null amount throws for any year.
+                    ' 2001-01-01; otherwise 13 zeros go in. N0A008 is always filled. A null amount
+                    ' throws only where the amount is filled.
                     OCD += "0000000000000"
                     'N0A005
-                    OCD &= IIf(conNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr.Item("tb1_N0A005") >= 0, "0" + Math.Abs(Decimal.Parse(CStr(dr.Item("tb1_N0A005")))).ToString("000000000000"), "-" + Math.Abs(Decimal.Parse(CStr(dr.Item("tb1_N0A005")))).ToString("000000000000")), "0000000000000")
+                    OCD &= If(conNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr.Item("tb1_N0A005") >= 0, "0" + Math.Abs(Decimal.Parse(CStr(dr.Item("tb1_N0A005")))).ToString("000000000000"), "-" + Math.Abs(Decimal.Parse(CStr(dr.Item("tb1_N0A005")))).ToString("000000000000")), "0000000000000")
                     'N0A006
-                    OCD &= IIf(conNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr.Item("tb1_N0A006") >= 0, "0" + Math.Abs(Decimal.Parse(CStr(dr.Item("tb1_N0A006")))).ToString("000000000000"), "-" + Math.Abs(Decimal.Parse(CStr(dr.Item("tb1_N0A006")))).ToString("000000000000")), "0000000000000")
+                    OCD &= If(conNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr.Item("tb1_N0A006") >= 0, "0" + Math.Abs(Decimal.Parse(CStr(dr.Item("tb1_N0A006")))).ToString("000000000000"), "-" + Math.Abs(Decimal.Parse(CStr(dr.Item("tb1_N0A006")))).ToString("000000000000")), "0000000000000")
                     'N0A007
-                    OCD &= IIf(conNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr.Item("tb1_N0A007") >= 0, "0" + Math.Abs(Decimal.Parse(CStr(dr.Item("tb1_N0A007")))).ToString("000000000000"), "-" + Math.Abs(Decimal.Parse(CStr(dr.Item("tb1_N0A007")))).ToString("000000000000")), "0000000000000")
+                    OCD &= If(conNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr.Item("tb1_N0A007") >= 0, "0" + Math.Abs(Decimal.Parse(CStr(dr.Item("tb1_N0A007")))).ToString("000000000000"), "-" + Math.Abs(Decimal.Parse(CStr(dr.Item("tb1_N0A007")))).ToString("000000000000")), "0000000000000")
                     'N0A008
                     OCD &= IIf(dr.Item("tb1_N0A008") >= 0, "0" + Math.Abs(Decimal.Parse(CStr(dr.Item("tb1_N0A008")))).ToString("000000000000"), "-" + Math.Abs(Decimal.Parse(CStr(dr.Item("tb1_N0A008")))).ToString("000000000000"))
                     OCD += "0000000000000"
@@ -173,11 +173,11 @@ Partial Public Class FPDCLASSnH30
                     OCD += "0000000000000"
                     OCD += "0000000000000"
                     'N0A013
-                    OCD &= IIf(conNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr.Item("tb1_N0A013") >= 0, "0" + Math.Abs(Decimal.Parse(CStr(dr.Item("tb1_N0A013")))).ToString("000000000000"), "-" + Math.Abs(Decimal.Parse(CStr(dr.Item("tb1_N0A013")))).ToString("000000000000")), "0000000000000")
+                    OCD &= If(conNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr.Item("tb1_N0A013") >= 0, "0" + Math.Abs(Decimal.Parse(CStr(dr.Item("tb1_N0A013")))).ToString("000000000000"), "-" + Math.Abs(Decimal.Parse(CStr(dr.Item("tb1_N0A013")))).ToString("000000000000")), "0000000000000")
                     'N0A014
-                    OCD &= IIf(conNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr.Item("tb1_N0A014") >= 0, "0" + Math.Abs(Decimal.Parse(CStr(dr.Item("tb1_N0A014")))).ToString("000000000000"), "-" + Math.Abs(Decimal.Parse(CStr(dr.Item("tb1_N0A014")))).ToString("000000000000")), "0000000000000")
+                    OCD &= If(conNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr.Item("tb1_N0A014") >= 0, "0" + Math.Abs(Decimal.Parse(CStr(dr.Item("tb1_N0A014")))).ToString("000000000000"), "-" + Math.Abs(Decimal.Parse(CStr(dr.Item("tb1_N0A014")))).ToString("000000000000")), "0000000000000")
                     'N0A015
-                    OCD &= IIf(conNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr.Item("tb1_N0A015") >= 0, "0" + Math.Abs(Decimal.Parse(CStr(dr.Item("tb1_N0A015")))).ToString("000000000000"), "-" + Math.Abs(Decimal.Parse(CStr(dr.Item("tb1_N0A015")))).ToString("000000000000")), "0000000000000")
+                    OCD &= If(conNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr.Item("tb1_N0A015") >= 0, "0" + Math.Abs(Decimal.Parse(CStr(dr.Item("tb1_N0A015")))).ToString("000000000000"), "-" + Math.Abs(Decimal.Parse(CStr(dr.Item("tb1_N0A015")))).ToString("000000000000")), "0000000000000")
 
                     If (conTUKI = New DateTime(0)) Then
                         keys1(DCNT) = conNENDO.ToString("yyyy")
