@@ -116,11 +116,11 @@ Partial Public Class FPDCLASSnH30
                     '----------1. 給付費分／一部負担金等 総数（金額）
                     fpd_data = fpd_data & IIf(w_read("tb1_N0A016") >= 0, "0" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A016"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A016"))).ToString("000000000000"))
                     '----------2. 給付費分／一部負担金等 総数（回数）・２００１年４月１日以降の情報については 指定文字（0000000）を設定
-                    fpd_data = fpd_data & IIf(DT.ToString("yyyyMMdd") <= "20010101", IIf(w_read("tb1_N0A017") >= 0, "0" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A017"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A017"))).ToString("000000000000")), "0000000000000")
+                    fpd_data = fpd_data & If(DT.ToString("yyyyMMdd") <= "20010101", IIf(w_read("tb1_N0A017") >= 0, "0" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A017"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A017"))).ToString("000000000000")), "0000000000000")
                     '----------3. 給付費分／食事療養費 総数（金額）
-                    fpd_data = fpd_data & IIf(DT.ToString("yyyyMMdd") <= "20010101", IIf(w_read("tb1_N0A018") >= 0, "0" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A018"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A018"))).ToString("000000000000")), "0000000000000")
+                    fpd_data = fpd_data & If(DT.ToString("yyyyMMdd") <= "20010101", IIf(w_read("tb1_N0A018") >= 0, "0" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A018"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A018"))).ToString("000000000000")), "0000000000000")
                     '----------4. 給付費分／食事療養費 総数（件数）
-                    fpd_data = fpd_data & IIf(DT.ToString("yyyyMMdd") <= "20010101", IIf(w_read("tb1_N0A019") >= 0, "0" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A019"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A019"))).ToString("000000000000")), "0000000000000")
+                    fpd_data = fpd_data & If(DT.ToString("yyyyMMdd") <= "20010101", IIf(w_read("tb1_N0A019") >= 0, "0" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A019"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A019"))).ToString("000000000000")), "0000000000000")
                     '----------5. 給付費／計（金額）
                     fpd_data = fpd_data & IIf(w_read("tb1_N0A020") >= 0, "0" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A020"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A020"))).ToString("000000000000"))
 
@@ -134,11 +134,11 @@ Partial Public Class FPDCLASSnH30
                     fpd_data = fpd_data & "0000000000000"
 
                     '9. 給付費分／外来療養日数（指定患者除く） 
-                    fpd_data = fpd_data & IIf(DT.ToString("yyyyMMdd") <= "20010101", IIf(w_read("tb1_N0A025") >= 0, "0" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A025"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A025"))).ToString("000000000000")), "0000000000000")
+                    fpd_data = fpd_data & If(DT.ToString("yyyyMMdd") <= "20010101", IIf(w_read("tb1_N0A025") >= 0, "0" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A025"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A025"))).ToString("000000000000")), "0000000000000")
                     '----------10. 給付費分／入院療養日数（指定患者除く） 総数（金額）
-                    fpd_data = fpd_data & IIf(DT.ToString("yyyyMMdd") <= "20010101", IIf(w_read("tb1_N0A026") >= 0, "0" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A026"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A026"))).ToString("000000000000")), "0000000000000")
+                    fpd_data = fpd_data & If(DT.ToString("yyyyMMdd") <= "20010101", IIf(w_read("tb1_N0A026") >= 0, "0" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A026"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A026"))).ToString("000000000000")), "0000000000000")
                     '----------11. 給付費分／入院療養日数（指定患者除く） 総数（件数）
-                    fpd_data = fpd_data & IIf(DT.ToString("yyyyMMdd") <= "20010101", IIf(w_read("tb1_N0A027") >= 0, "0" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A027"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A027"))).ToString("000000000000")), "0000000000000")
+                    fpd_data = fpd_data & If(DT.ToString("yyyyMMdd") <= "20010101", IIf(w_read("tb1_N0A027") >= 0, "0" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A027"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A027"))).ToString("000000000000")), "0000000000000")
 
                     '----------12. 給付費分／入院療養日数（指定患者） 対象者の件数(2002.5.11 追加)
                     fpd_data = fpd_data & IIf(w_read("tb1_N0A028") >= 0, "0" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A028"))).ToString("000000000000"), "-" & System.Math.Abs(Decimal.Parse(w_read("tb1_N0A028"))).ToString("000000000000"))
