@@ -124,19 +124,19 @@ Partial Public Class FPDCLASSnH30
                     '　標準報酬月額_保険者により上限の取り扱いが異なる場合（ア）
                     strL2 &= IIf(objcmd!tb1_N0A048 >= 0, "0" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A048)).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A048)).ToString("000000000000"))
                     'イ 厚生年金保険料－月額（被保険者）
-                    strL2 &= IIf(frYY.ToString("yyyyMMdd") <= "20010101", IIf(objcmd!tb1_N0A049 >= 0, "0" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A049)).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A049)).ToString("000000000000")), "0000000000000")
+                    strL2 &= If(frYY.ToString("yyyyMMdd") <= "20010101", IIf(objcmd!tb1_N0A049 >= 0, "0" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A049)).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A049)).ToString("000000000000")), "0000000000000")
                     '　（自己負担分）		
-                    strL2 &= IIf(frYY.ToString("yyyyMMdd") <= "20010101", IIf(objcmd!tb1_N0A050 >= 0, "0" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A050)).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A050)).ToString("000000000000")), "0000000000000")
+                    strL2 &= If(frYY.ToString("yyyyMMdd") <= "20010101", IIf(objcmd!tb1_N0A050 >= 0, "0" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A050)).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A050)).ToString("000000000000")), "0000000000000")
                     'ウ 都道府県単位保険料率を算定するために用いた被保険者数－月額
-                    strL2 &= IIf(frYY.ToString("yyyyMMdd") <= "20010101", IIf(objcmd!tb1_N0A051 >= 0, "0" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A051)).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A051)).ToString("000000000000")), "0000000000000")
+                    strL2 &= If(frYY.ToString("yyyyMMdd") <= "20010101", IIf(objcmd!tb1_N0A051 >= 0, "0" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A051)).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A051)).ToString("000000000000")), "0000000000000")
                     'エ 保険料率等を算定するために用いた被保険者の総報酬額の見込額－月額
-                    strL2 &= IIf(frYY.ToString("yyyyMMdd") <= "20010101", IIf(objcmd!tb1_N0A052 >= 0, "0" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A052)).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A052)).ToString("000000000000")), "0000000000000")
+                    strL2 &= If(frYY.ToString("yyyyMMdd") <= "20010101", IIf(objcmd!tb1_N0A052 >= 0, "0" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A052)).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A052)).ToString("000000000000")), "0000000000000")
                     'オ 国民年金保険料－被保険者
-                    strL2 &= IIf(frYY.ToString("yyyyMMdd") <= "20010101", IIf(objcmd!tb1_N0A053 >= 0, "0" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A053)).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A053)).ToString("000000000000")), "0000000000000")
+                    strL2 &= If(frYY.ToString("yyyyMMdd") <= "20010101", IIf(objcmd!tb1_N0A053 >= 0, "0" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A053)).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A053)).ToString("000000000000")), "0000000000000")
                     '　（自己負担分）	
-                    strL2 &= IIf(frYY.ToString("yyyyMMdd") <= "20010101", IIf(objcmd!tb1_N0A054 >= 0, "0" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A054)).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A054)).ToString("000000000000")), "0000000000000")
+                    strL2 &= If(frYY.ToString("yyyyMMdd") <= "20010101", IIf(objcmd!tb1_N0A054 >= 0, "0" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A054)).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A054)).ToString("000000000000")), "0000000000000")
                     '　国民年金保険料－事業主から徴収する金額
-                    strL2 &= IIf(frYY.ToString("yyyyMMdd") <= "20010101", IIf(objcmd!tb1_N0A055 >= 0, "0" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A055)).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A055)).ToString("000000000000")), "0000000000000")
+                    strL2 &= If(frYY.ToString("yyyyMMdd") <= "20010101", IIf(objcmd!tb1_N0A055 >= 0, "0" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A055)).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A055)).ToString("000000000000")), "0000000000000")
                     'カ 雇用保険料－労働者負担額
                     strL2 &= IIf(objcmd!tb1_N0A056 >= 0, "0" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A056)).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(objcmd!tb1_N0A056)).ToString("000000000000"))
                     '　年齢到達年金・失業等給付分
