@@ -135,17 +135,17 @@ Partial Public Class FPDCLASSnH30
                     ' -1234 -> "-000000001234". Values of 10^12 or more widen the field and shift
                     ' every later column. When BUF's yyyyMMdd sorts after "20010101", this field
                     ' is written as 13 zeros instead.
-                    ITEM += IIf(BUF.ToString("yyyyMMdd") <= "20010101", IIf(reader("tb1_N0C151") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0C151"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0C151"))).ToString("000000000000")), _
+                    ITEM += If(BUF.ToString("yyyyMMdd") <= "20010101", IIf(reader("tb1_N0C151") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0C151"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0C151"))).ToString("000000000000")), _
                                  "0000000000000")
-                    ITEM += IIf(BUF.ToString("yyyyMMdd") <= "20010101", IIf(reader("tb1_N0C152") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0C152"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0C152"))).ToString("000000000000")), _
+                    ITEM += If(BUF.ToString("yyyyMMdd") <= "20010101", IIf(reader("tb1_N0C152") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0C152"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0C152"))).ToString("000000000000")), _
                                  "0000000000000")
-                    ITEM += IIf(BUF.ToString("yyyyMMdd") <= "20010101", IIf(reader("tb1_N0C153") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0C153"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0C153"))).ToString("000000000000")), _
+                    ITEM += If(BUF.ToString("yyyyMMdd") <= "20010101", IIf(reader("tb1_N0C153") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0C153"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0C153"))).ToString("000000000000")), _
                                  "0000000000000")
-                    ITEM += IIf(BUF.ToString("yyyyMMdd") <= "20010101", IIf(reader("tb1_N0C154") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0C154"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0C154"))).ToString("000000000000")), _
+                    ITEM += If(BUF.ToString("yyyyMMdd") <= "20010101", IIf(reader("tb1_N0C154") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0C154"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0C154"))).ToString("000000000000")), _
                                  "0000000000000")
-                    ITEM += IIf(BUF.ToString("yyyyMMdd") <= "20010101", IIf(reader("tb1_N0C155") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0C155"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0C155"))).ToString("000000000000")), _
+                    ITEM += If(BUF.ToString("yyyyMMdd") <= "20010101", IIf(reader("tb1_N0C155") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0C155"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0C155"))).ToString("000000000000")), _
                                  "0000000000000")
-                    ITEM += IIf(BUF.ToString("yyyyMMdd") <= "20010101", IIf(reader("tb1_N0C156") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0C156"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0C156"))).ToString("000000000000")), _
+                    ITEM += If(BUF.ToString("yyyyMMdd") <= "20010101", IIf(reader("tb1_N0C156") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0C156"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0C156"))).ToString("000000000000")), _
                                  "0000000000000")
 
                     ' Fields 157, 158, 160, 161, 163, 164 and 165 are always written from data and
@@ -153,11 +153,11 @@ Partial Public Class FPDCLASSnH30
                     ITEM += IIf(reader("tb1_N0C157") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0C157"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0C157"))).ToString("000000000000"))
                     ITEM += IIf(reader("tb1_N0C158") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0C158"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0C158"))).ToString("000000000000"))
 
-                    ITEM += IIf(BUF.ToString("yyyyMMdd") <= "20010101", IIf(reader("tb1_N0C159") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0C159"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0C159"))).ToString("000000000000")), _
+                    ITEM += If(BUF.ToString("yyyyMMdd") <= "20010101", IIf(reader("tb1_N0C159") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0C159"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0C159"))).ToString("000000000000")), _
                                  "0000000000000")
                     ITEM += IIf(reader("tb1_N0C160") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0C160"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0C160"))).ToString("000000000000"))
                     ITEM += IIf(reader("tb1_N0C161") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0C161"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0C161"))).ToString("000000000000"))
-                    ITEM += IIf(BUF.ToString("yyyyMMdd") <= "20010101", IIf(reader("tb1_N0C162") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0C162"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0C162"))).ToString("000000000000")), _
+                    ITEM += If(BUF.ToString("yyyyMMdd") <= "20010101", IIf(reader("tb1_N0C162") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0C162"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0C162"))).ToString("000000000000")), _
                                  "0000000000000")
                     ITEM += IIf(reader("tb1_N0C163") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0C163"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0C163"))).ToString("000000000000"))
                     ITEM += IIf(reader("tb1_N0C164") >= 0, "0" & Math.Abs(Decimal.Parse(reader("tb1_N0C164"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(reader("tb1_N0C164"))).ToString("000000000000"))
