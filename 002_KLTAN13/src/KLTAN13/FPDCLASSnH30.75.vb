@@ -117,21 +117,21 @@ Partial Public Class FPDCLASSnH30
                     ' The name and reserve areas are blank-filled with 13, 13 and 8 characters.
                     ' Each count field after them is 13 characters: "0" or "-" followed by the
                     ' absolute value padded to 12 digits. For example, 45 becomes "0000000000045"
-                    ' and -3 becomes "-000000000003". IIf evaluates both branches, so a count that
-                    ' is not numeric throws even where zeros are written.
+                    ' and -3 becomes "-000000000003". A count that is not numeric throws only where
+                    ' it is written, not where zeros are written.
                     USQL1 &= "             "       '-- 保険者名（1/2)
                     USQL1 &= "             "       '-- 保険者名（2/2)
                     USQL1 &= "        "            '-- 予備
 
                     '個人の体重測定実施者数
-                    USQL1 &= IIf(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(drTbl("tb1_N0C166") >= 0, "0" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C166"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C166"))).ToString("000000000000")), "0000000000000")
+                    USQL1 &= If(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(drTbl("tb1_N0C166") >= 0, "0" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C166"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C166"))).ToString("000000000000")), "0000000000000")
                     '個人のうち、腹囲測定実施者数
                     USQL1 &= IIf(drTbl("tb1_N0C167") >= 0, "0" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C167"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C167"))).ToString("000000000000"))
                     '個人のうち、ＢＭＩ測定実施者数
                     USQL1 &= IIf(drTbl("tb1_N0C168") >= 0, "0" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C168"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C168"))).ToString("000000000000"))
 
                     'メタボリックシンドローム該当
-                    USQL1 &= IIf(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(drTbl("tb1_N0C169") >= 0, "0" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C169"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C169"))).ToString("000000000000")), "0000000000000")
+                    USQL1 &= If(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(drTbl("tb1_N0C169") >= 0, "0" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C169"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C169"))).ToString("000000000000")), "0000000000000")
                     'メタボリックシンドローム予備群該当
                     USQL1 &= IIf(drTbl("tb1_N0C170") >= 0, "0" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C170"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C170"))).ToString("000000000000"))
                     'メタボ該当者数（腹囲２cm・体重２kg減少）
@@ -139,13 +139,13 @@ Partial Public Class FPDCLASSnH30
                     'メタボ予備群該当者数（腹囲２cm・体重２kg減少）
                     USQL1 &= IIf(drTbl("tb1_N0C172") >= 0, "0" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C172"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C172"))).ToString("000000000000"))
                     'メタボ該当者数（腹囲２cmから１～３cm減少のもの）
-                    USQL1 &= IIf(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(drTbl("tb1_N0C173") >= 0, "0" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C173"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C173"))).ToString("000000000000")), "0000000000000")
+                    USQL1 &= If(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(drTbl("tb1_N0C173") >= 0, "0" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C173"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C173"))).ToString("000000000000")), "0000000000000")
                     'メタボ予備群該当者数（腹囲２cmから１～３cm減少のもの）
                     USQL1 &= IIf(drTbl("tb1_N0C174") >= 0, "0" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C174"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C174"))).ToString("000000000000"))
                     'メタボ該当者数（体重２kg減少したもの）
                     USQL1 &= IIf(drTbl("tb1_N0C175") >= 0, "0" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C175"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C175"))).ToString("000000000000"))
                     'メタボ予備群該当者数（体重２kg減少したもの）
-                    USQL1 &= IIf(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(drTbl("tb1_N0C176") >= 0, "0" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C176"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C176"))).ToString("000000000000")), "0000000000000")
+                    USQL1 &= If(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(drTbl("tb1_N0C176") >= 0, "0" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C176"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C176"))).ToString("000000000000")), "0000000000000")
                     'メタボ・メタボ予備群からの改善者数
                     USQL1 &= IIf(drTbl("tb1_N0C177") >= 0, "0" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C177"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(drTbl("tb1_N0C177"))).ToString("000000000000"))
                     '休業者数
