@@ -125,11 +125,11 @@ Partial Public Class FPDCLASSnH30
                     '生活保護費(国庫負担対象)
                     fld &= "0000000000000"
                     '構成項目番号：07  作成済み
-                    fld &= IIf(taisyo_dt.ToString("yyyyMMdd") <= "20010101", IIf(rs("tb1_N0A110") >= 0, "0" & Math.Abs(Decimal.Parse(rs("tb1_N0A110"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rs("tb1_N0A110"))).ToString("000000000000")), "0000000000000")
+                    fld &= If(taisyo_dt.ToString("yyyyMMdd") <= "20010101", IIf(rs("tb1_N0A110") >= 0, "0" & Math.Abs(Decimal.Parse(rs("tb1_N0A110"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rs("tb1_N0A110"))).ToString("000000000000")), "0000000000000")
                     '構成項目番号：08   作成済み
-                    fld &= IIf(taisyo_dt.ToString("yyyyMMdd") <= "20010101", IIf(rs("tb1_N0A111") >= 0, "0" & Math.Abs(Decimal.Parse(rs("tb1_N0A111"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rs("tb1_N0A111"))).ToString("000000000000")), "0000000000000")
+                    fld &= If(taisyo_dt.ToString("yyyyMMdd") <= "20010101", IIf(rs("tb1_N0A111") >= 0, "0" & Math.Abs(Decimal.Parse(rs("tb1_N0A111"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rs("tb1_N0A111"))).ToString("000000000000")), "0000000000000")
                     '構成項目番号：09  作成済み
-                    fld &= IIf(taisyo_dt.ToString("yyyyMMdd") <= "20010101", IIf(rs("tb1_N0A112") >= 0, "0" & Math.Abs(Decimal.Parse(rs("tb1_N0A112"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rs("tb1_N0A112"))).ToString("000000000000")), "0000000000000")
+                    fld &= If(taisyo_dt.ToString("yyyyMMdd") <= "20010101", IIf(rs("tb1_N0A112") >= 0, "0" & Math.Abs(Decimal.Parse(rs("tb1_N0A112"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rs("tb1_N0A112"))).ToString("000000000000")), "0000000000000")
                     '構成項目番号：10  作成済み
                     fld &= IIf(rs("tb1_N0A113") >= 0, "0" & Math.Abs(Decimal.Parse(rs("tb1_N0A113"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rs("tb1_N0A113"))).ToString("000000000000"))
                     '構成項目番号：11   作成済み
@@ -144,7 +144,7 @@ Partial Public Class FPDCLASSnH30
                     fld &= "0000000000000"
                     fld &= "0000000000000"
                     '構成項目番号：16 作成済み
-                    fld &= IIf(taisyo_dt.ToString("yyyyMMdd") >= "20020101", IIf(rs("tb1_N0A120") >= 0, "0" & Math.Abs(Decimal.Parse(rs("tb1_N0A120"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rs("tb1_N0A120"))).ToString("000000000000")), "0000000000000")
+                    fld &= If(taisyo_dt.ToString("yyyyMMdd") >= "20020101", IIf(rs("tb1_N0A120") >= 0, "0" & Math.Abs(Decimal.Parse(rs("tb1_N0A120"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(rs("tb1_N0A120"))).ToString("000000000000")), "0000000000000")
                     'タイムスタンプ用キーナンバー 1
                     If td = Nothing Then
                         ' td stays at the default date when TUKI is null, so the key year then
