@@ -161,24 +161,24 @@ Partial Public Class FPDCLASSg
                     str &= "0000000000000"
 
                     '給付計一般_給付費（診療費）
-                    str &= IIf(date0.ToString("yyyyMMdd").ToString >= "20021001", IIf(dr.Item("tb1_G0E156") >= 0, "0" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E156"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E156"))).ToString("000000000000").ToString), "0000000000000")
+                    str &= If(date0.ToString("yyyyMMdd").ToString >= "20021001", IIf(dr.Item("tb1_G0E156") >= 0, "0" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E156"))).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E156"))).ToString("000000000000").ToString), "0000000000000")
                     ' The preceding amount is zero-filled when TUKI is before 2002-10-01.
                     str &= "0000000000000"
                     str &= "0000000000000"
                     ' For the next amounts except family benefit and refunds, zeros are written
-                    ' when NENDO is on or after 2008-01-01. IIf still parses the value, so a
-                    ' non-numeric amount fails the call even then.
+                    ' when NENDO is on or after 2008-01-01. The value is parsed only for earlier
+                    ' years, where a non-numeric amount fails the call.
                     str &= "0000000000000"
                     '給付計一般_給付費（食事療養費）
-                    str &= IIf(date22.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(dr.Item("tb1_G0E160") + 0 >= 0, "0" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E160") + 0)).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E160") + 0)).ToString("000000000000").ToString))
+                    str &= If(date22.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(dr.Item("tb1_G0E160") + 0 >= 0, "0" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E160") + 0)).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E160") + 0)).ToString("000000000000").ToString))
                     '給付計一般_給付費（生活療養費) 
-                    str &= IIf(date22.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(dr.Item("tb1_G0E161") + 0 >= 0, "0" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E161") + 0)).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E161") + 0)).ToString("000000000000").ToString))
+                    str &= If(date22.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(dr.Item("tb1_G0E161") + 0 >= 0, "0" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E161") + 0)).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E161") + 0)).ToString("000000000000").ToString))
                     '給付計一般_給付費(家族給付費) 
                     str &= IIf(dr.Item("tb1_G0E162") + 0 >= 0, "0" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E162") + 0)).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E162") + 0)).ToString("000000000000").ToString)
                     '給付計一般_給付費(保険外併用療養費等_入院時食事生活)
-                    str &= IIf(date22.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(dr.Item("tb1_G0E163") + 0 >= 0, "0" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E163") + 0)).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E163") + 0)).ToString("000000000000").ToString))
+                    str &= If(date22.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(dr.Item("tb1_G0E163") + 0 >= 0, "0" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E163") + 0)).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E163") + 0)).ToString("000000000000").ToString))
                     '給付計一般_給付費(保険外併用療養費等_食事生活以外)
-                    str &= IIf(date22.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(dr.Item("tb1_G0E164") + 0 >= 0, "0" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E164") + 0)).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E164") + 0)).ToString("000000000000").ToString))
+                    str &= If(date22.ToString("yyyyMMdd") >= "20080101", "0000000000000", IIf(dr.Item("tb1_G0E164") + 0 >= 0, "0" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E164") + 0)).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E164") + 0)).ToString("000000000000").ToString))
                     '給付計一般_返還金 
                     str &= IIf(dr.Item("tb1_G0E165") + 0 >= 0, "0" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E165") + 0)).ToString("000000000000").ToString, "-" & Math.Abs(Decimal.Parse(dr.Item("tb1_G0E165") + 0)).ToString("000000000000").ToString)
 
