@@ -145,32 +145,32 @@ Partial Public Class FPDCLASSg
                     '	13	「DH3」（提供データ管理DB）.予算対応分：法62 の1 支払金額（計）(2000年01月01日～2002年09月30日)
 
                     '016～028   011～021	高額医療費（省令第 66 条第 2 項の国庫補助額）（1E1）	1E1	 	2000年01月01日～2002年09月30日	13	10	強制記録	1 ０埋め	※ 1
-                    strmsg &= IIf(out出産年度.ToString("yyyyMMdd") >= "20000101" And out出産月.ToString("yyyyMMdd").ToString() < "20021001",
+                    strmsg &= If(out出産年度.ToString("yyyyMMdd") >= "20000101" And out出産月.ToString("yyyyMMdd").ToString() < "20021001",
                                                IIf(MyDr("tb1_G0E154") >= 0, ("0" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E154"))).ToString("000000000000").ToString), ("-" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E154"))).ToString("000000000000").ToString)), _
                                                "             ")
                     '029～041  022～032	高額医療費（省令第 66 条第 2 項の保険者負担額）（1E1）	1E2	 	2000年01月01日～2002年09月30日	13	10	強制記録	1 ０埋め	※ 1
-                    strmsg &= IIf(out出産年度.ToString("yyyyMMdd") >= "20000101" And out出産月.ToString("yyyyMMdd").ToString() < "20021001",
+                    strmsg &= If(out出産年度.ToString("yyyyMMdd") >= "20000101" And out出産月.ToString("yyyyMMdd").ToString() < "20021001",
                         IIf(MyDr("tb1_G0E155") >= 0, ("0" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E155"))).ToString("000000000000").ToString), ("-" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E155"))).ToString("000000000000").ToString)), _
                            "             ")
                     '042～054  033～040	高額医療費（省令第 66 条第 2 項の国庫補助額）（1E2）	2E1	 	2002 年 10 月 01 日以降	13	10	強制記録	1 ０埋め	※ 1
                     strmsg &= "        "
                     '042～054  033～045	高額医療費（省令第 66 条第 2 項の国庫補助額）（1E2）	2002年10月01日以降	13	10	強制記録	1 ０埋め	※ 1
-                    strmsg &= IIf(out出産年度.ToString("yyyyMMdd") >= "20080101",
+                    strmsg &= If(out出産年度.ToString("yyyyMMdd") >= "20080101",
                            "0000000000000",
                            IIf(MyDr("tb1_G0E061") >= 0, ("0" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E061"))).ToString("000000000000").ToString), ("-" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E061"))).ToString("000000000000").ToString)))
                     '042～054  046～058	高額医療費（省令第 66 条第 2 項の国庫補助額）（1E2）	2002年10月01日以降	13	10	強制記録	1 ０埋め	※ 1
-                    strmsg &= IIf(out出産年度.ToString("yyyyMMdd") >= "20080101",
+                    strmsg &= If(out出産年度.ToString("yyyyMMdd") >= "20080101",
                            "0000000000000",
                            IIf(MyDr("tb1_G0E062") >= 0, ("0" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E062"))).ToString("000000000000").ToString), ("-" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E062"))).ToString("000000000000").ToString)))
                     '　055～067	
                     '一部負担金相当額	「DH3」（提供データ管理DB）.高額１の算定額
-                    strmsg &= IIf(out出産年度.ToString("yyyyMMdd") >= "20080101",
+                    strmsg &= If(out出産年度.ToString("yyyyMMdd") >= "20080101",
                                           "0000000000000",
                                           IIf(MyDr("tb1_G0E063") >= 0, ("0" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E063"))).ToString("000000000000").ToString), ("-" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E063"))).ToString("000000000000").ToString)))
 
                     '055～067	
                     '一部負担金相当額（再掲）	「DH3」（提供データ管理DB）.出産：印１の算定額
-                    strmsg &= IIf(out出産年度.ToString("yyyyMMdd") >= "20080101",
+                    strmsg &= If(out出産年度.ToString("yyyyMMdd") >= "20080101",
                            "0000000000000",
                            IIf(MyDr("tb1_G0E064") >= 0, ("0" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E064"))).ToString("000000000000").ToString), ("-" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E064"))).ToString("000000000000").ToString)))
 
@@ -180,48 +180,48 @@ Partial Public Class FPDCLASSg
 
                     '130～142	医療給付費（その１）
                     '2002年10月01日より	13	10	強制記録	1 ０埋め	※ 5
-                    strmsg &= IIf(out出産年度.ToString("yyyyMMdd") >= "20080101",
+                    strmsg &= If(out出産年度.ToString("yyyyMMdd") >= "20080101",
                           "0000000000000",
                           IIf(MyDr("tb1_G0E066") >= 0, ("0" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E066"))).ToString("000000000000").ToString), ("-" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E066"))).ToString("000000000000").ToString)))
                     '143～155	医療給付費（その１）
                     '2002年10月01日より	13	10	強制記録	1 ０埋め	※ 5
-                    strmsg &= IIf(out出産年度.ToString("yyyyMMdd") >= "20080101",
+                    strmsg &= If(out出産年度.ToString("yyyyMMdd") >= "20080101",
                         "0000000000000",
                         IIf(MyDr("tb1_G0E067") >= 0, ("0" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E067"))).ToString("000000000000").ToString), ("-" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E067"))).ToString("000000000000").ToString)))
                     '156～168	医療給付費（その１）
-                    strmsg &= IIf(out出産年度.ToString("yyyyMMdd") >= "20080101",
+                    strmsg &= If(out出産年度.ToString("yyyyMMdd") >= "20080101",
                         "0000000000000",
                         IIf(MyDr("tb1_G0E068") >= 0, ("0" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E068"))).ToString("000000000000").ToString), ("-" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E068"))).ToString("000000000000").ToString)))
 
                     ' From a NENDO of 2008-01-01 onwards, each amount is thirteen zeros. Otherwise
                     ' it is a sign and 12 digits: 1234 gives "0000000001234" and -1234 gives
-                    ' "-000000001234". IIf evaluates both branches, so the amount is parsed even
-                    ' when zeros are written, and a NULL amount throws either way.
-                    strmsg &= IIf(out出産年度.ToString("yyyyMMdd") >= "20080101",
+                    ' "-000000001234". The amount is parsed only when it is written, so a NULL
+                    ' amount throws only for years before 2008.
+                    strmsg &= If(out出産年度.ToString("yyyyMMdd") >= "20080101",
                        "0000000000000",
                        IIf(MyDr("tb1_G0E069") >= 0, ("0" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E069"))).ToString("000000000000").ToString), ("-" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E069"))).ToString("000000000000").ToString)))
 
-                    strmsg &= IIf(out出産年度.ToString("yyyyMMdd") >= "20080101",
+                    strmsg &= If(out出産年度.ToString("yyyyMMdd") >= "20080101",
                         "0000000000000",
                         IIf(MyDr("tb1_G0E070") >= 0, ("0" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E070"))).ToString("000000000000").ToString), ("-" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E070"))).ToString("000000000000").ToString)))
 
-                    strmsg &= IIf(out出産年度.ToString("yyyyMMdd") >= "20080101",
+                    strmsg &= If(out出産年度.ToString("yyyyMMdd") >= "20080101",
                         "0000000000000",
                         IIf(MyDr("tb1_G0E071") >= 0, ("0" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E071"))).ToString("000000000000").ToString), ("-" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E071"))).ToString("000000000000").ToString)))
 
-                    strmsg &= IIf(out出産年度.ToString("yyyyMMdd") >= "20080101",
+                    strmsg &= If(out出産年度.ToString("yyyyMMdd") >= "20080101",
                                           "0000000000000",
                                          IIf(MyDr("tb1_G0E072") >= 0, ("0" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E072"))).ToString("000000000000").ToString), ("-" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E072"))).ToString("000000000000").ToString)))
 
-                    strmsg &= IIf(out出産年度.ToString("yyyyMMdd") >= "20080101",
+                    strmsg &= If(out出産年度.ToString("yyyyMMdd") >= "20080101",
                                          "0000000000000",
                                          IIf(MyDr("tb1_G0E073") >= 0, ("0" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E073"))).ToString("000000000000").ToString), ("-" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E073"))).ToString("000000000000").ToString)))
 
-                    strmsg &= IIf(out出産年度.ToString("yyyyMMdd") >= "20080101",
+                    strmsg &= If(out出産年度.ToString("yyyyMMdd") >= "20080101",
                                 "0000000000000",
                                 IIf(MyDr("tb1_G0E074") >= 0, ("0" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E074"))).ToString("000000000000").ToString), ("-" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E074"))).ToString("000000000000").ToString)))
 
-                    strmsg &= IIf(out出産年度.ToString("yyyyMMdd") >= "20080101",
+                    strmsg &= If(out出産年度.ToString("yyyyMMdd") >= "20080101",
                                 "0000000000000",
                                 IIf(MyDr("tb1_G0E075") >= 0, ("0" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E075"))).ToString("000000000000").ToString), ("-" & Math.Abs(Decimal.Parse(MyDr("tb1_G0E075"))).ToString("000000000000").ToString)))
 
