@@ -113,13 +113,13 @@ Partial Public Class FPDCLASSg
                     ' 2000-01-01 and the month is before 2002-10-01. Otherwise 13 spaces keep the
                     ' width. Fixed-width yyyyMMdd strings compare in the same order as dates.
                     wHEADER &=
-                    IIf(wNENDO.ToString("yyyyMMdd") >= "20000101" And
+                    If(wNENDO.ToString("yyyyMMdd") >= "20000101" And
                     wTUKI.ToString("yyyyMMdd").ToString < "20021001",
                     IIf(pReader("tb1_G0E156") >= 0, "0" & Math.Abs(Decimal.Parse(pReader("tb1_G0E156"))).ToString("000000000000").ToString _
                                                   , "-" & Math.Abs(Decimal.Parse(pReader("tb1_G0E156"))).ToString("000000000000").ToString), _
                     "             ")
                     wHEADER &=
-                    IIf(wNENDO.ToString("yyyyMMdd") >= "20000101" And
+                    If(wNENDO.ToString("yyyyMMdd") >= "20000101" And
                     wTUKI.ToString("yyyyMMdd").ToString < "20021001",
                     IIf(pReader("tb1_G0E157") >= 0, "0" & Math.Abs(Decimal.Parse(pReader("tb1_G0E157"))).ToString("000000000000").ToString _
                                                   , "-" & Math.Abs(Decimal.Parse(pReader("tb1_G0E157"))).ToString("000000000000").ToString), _
