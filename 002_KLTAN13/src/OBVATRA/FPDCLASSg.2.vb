@@ -137,25 +137,25 @@ Partial Public Class FPDCLASSg
                     '//182
                     '//調整額
                     str &=
-                        IIf(wsTUKI.ToString("yyyyMMdd").ToString >= "20000401" And wsTUKI.ToString("yyyyMMdd").ToString < "20021001",
+                        If(wsTUKI.ToString("yyyyMMdd").ToString >= "20000401" And wsTUKI.ToString("yyyyMMdd").ToString < "20021001",
                         IIf(dr("tb1_G0A110") >= 0,
                         "0" & Math.Abs(Decimal.Parse(dr("tb1_G0A110"))).ToString("000000000000").ToString,
                         "-" & Math.Abs(Decimal.Parse(dr("tb1_G0A110"))).ToString("000000000000").ToString),
                        "0000000000000")
 
                     ' G0A110–G0A112 are written only for months from 2000-04 through 2002-09, and
-                    ' G0A113 from 2000-04 on; other months get zeros. Because IIf evaluates all
-                    ' arguments, the amount is parsed even when zeros are written. Comparing
+                    ' G0A113 from 2000-04 on; other months get zeros, and the amount is then not
+                    ' parsed. Comparing
                     ' yyyyMMdd strings orders dates correctly because the width is fixed.
                     str &=
-                       IIf(wsTUKI.ToString("yyyyMMdd").ToString >= "20000401" And wsTUKI.ToString("yyyyMMdd").ToString < "20021001",
+                       If(wsTUKI.ToString("yyyyMMdd").ToString >= "20000401" And wsTUKI.ToString("yyyyMMdd").ToString < "20021001",
                         IIf(dr("tb1_G0A111") >= 0,
                         "0" & Math.Abs(Decimal.Parse(dr("tb1_G0A111"))).ToString("000000000000").ToString,
                         "-" & Math.Abs(Decimal.Parse(dr("tb1_G0A111"))).ToString("000000000000").ToString),
                        "0000000000000")
 
                     str &=
-                           IIf(wsTUKI.ToString("yyyyMMdd").ToString >= "20000401" And wsTUKI.ToString("yyyyMMdd").ToString < "20021001",
+                           If(wsTUKI.ToString("yyyyMMdd").ToString >= "20000401" And wsTUKI.ToString("yyyyMMdd").ToString < "20021001",
                             IIf(dr("tb1_G0A112") >= 0,
                             "0" & Math.Abs(Decimal.Parse(dr("tb1_G0A112"))).ToString("000000000000").ToString,
                             "-" & Math.Abs(Decimal.Parse(dr("tb1_G0A112"))).ToString("000000000000").ToString),
@@ -163,7 +163,7 @@ Partial Public Class FPDCLASSg
 
                     '//再審査等調整（減点再審査）
                     str &=
-                           IIf(wsTUKI.ToString("yyyyMMdd").ToString >= "20000401",
+                           If(wsTUKI.ToString("yyyyMMdd").ToString >= "20000401",
                                 IIf(dr("tb1_G0A113") >= 0,
                                 "0" & Math.Abs(Decimal.Parse(dr("tb1_G0A113"))).ToString("000000000000").ToString,
                                 "-" & Math.Abs(Decimal.Parse(dr("tb1_G0A113"))).ToString("000000000000").ToString),
