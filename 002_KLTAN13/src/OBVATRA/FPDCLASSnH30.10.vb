@@ -135,12 +135,12 @@ Partial Public Class FPDCLASSnH30
                     ' N0P056 and N0P057 are written only when NENDO is 2002 or later. Otherwise 13
                     ' zeros hold the column width. The string compare works because yyyyMMdd
                     ' always has fixed width.
-                    rec &= IIf(NENDO.ToString("yyyyMMdd") >= "20020101", IIf(r("tb1_N0P056") >= 0, "0" & Math.Abs(Decimal.Parse(r("tb1_N0P056"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r("tb1_N0P056"))).ToString("000000000000")), "0000000000000")
-                    rec &= IIf(NENDO.ToString("yyyyMMdd") >= "20020101", IIf(r("tb1_N0P057") >= 0, "0" & Math.Abs(Decimal.Parse(r("tb1_N0P057"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r("tb1_N0P057"))).ToString("000000000000")), "0000000000000")
+                    rec &= If(NENDO.ToString("yyyyMMdd") >= "20020101", IIf(r("tb1_N0P056") >= 0, "0" & Math.Abs(Decimal.Parse(r("tb1_N0P056"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r("tb1_N0P056"))).ToString("000000000000")), "0000000000000")
+                    rec &= If(NENDO.ToString("yyyyMMdd") >= "20020101", IIf(r("tb1_N0P057") >= 0, "0" & Math.Abs(Decimal.Parse(r("tb1_N0P057"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r("tb1_N0P057"))).ToString("000000000000")), "0000000000000")
                     ' N0P058 and N0P059 apply only from 2022. Earlier years get the same zero
                     ' filler.
-                    rec &= IIf(NENDO.ToString("yyyyMMdd") >= "20220101", IIf(r("tb1_N0P058") >= 0, "0" & Math.Abs(Decimal.Parse(r("tb1_N0P058"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r("tb1_N0P058"))).ToString("000000000000")), "0000000000000")
-                    rec &= IIf(NENDO.ToString("yyyyMMdd") >= "20220101", IIf(r("tb1_N0P059") >= 0, "0" & Math.Abs(Decimal.Parse(r("tb1_N0P059"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r("tb1_N0P059"))).ToString("000000000000")), "0000000000000")
+                    rec &= If(NENDO.ToString("yyyyMMdd") >= "20220101", IIf(r("tb1_N0P058") >= 0, "0" & Math.Abs(Decimal.Parse(r("tb1_N0P058"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r("tb1_N0P058"))).ToString("000000000000")), "0000000000000")
+                    rec &= If(NENDO.ToString("yyyyMMdd") >= "20220101", IIf(r("tb1_N0P059") >= 0, "0" & Math.Abs(Decimal.Parse(r("tb1_N0P059"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(r("tb1_N0P059"))).ToString("000000000000")), "0000000000000")
                     rec += "0000000000000"
 
 
