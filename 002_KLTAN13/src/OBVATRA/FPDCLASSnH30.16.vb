@@ -171,16 +171,16 @@ Partial Public Class FPDCLASSnH30
                     sAllData &= IIf(bb = True, bbs, iwDBL.ToString("0").ToString)
 
                     '一般会計繰入金　収入済額(一般分)(半角12)
-                    sAllData &= IIf(iwNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_NYB3_1") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_NYB3_1"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_NYB3_1"))).ToString("000000000000")), "             ")
+                    sAllData &= If(iwNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_NYB3_1") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_NYB3_1"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_NYB3_1"))).ToString("000000000000")), "             ")
 
                     '一般会計繰入金　収入済額　(子ども医療分)(半角12)
-                    sAllData &= IIf(iwNENDO.ToString("yyyyMMdd") <= "20170101", IIf(dr("tb1_NYB3_2") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_NYB3_2"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_NYB3_2"))).ToString("000000000000")), "             ")
+                    sAllData &= If(iwNENDO.ToString("yyyyMMdd") <= "20170101", IIf(dr("tb1_NYB3_2") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_NYB3_2"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_NYB3_2"))).ToString("000000000000")), "             ")
 
                     '空白(半角8)
                     sAllData &= "        "
 
                     '繰越金(半角13)
-                    sAllData &= IIf(iwNENDO.ToString("yyyyMMdd") <= "20170101", IIf(dr("tb1_N0B031") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B031"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B031"))).ToString("000000000000")), "0000000000000")
+                    sAllData &= If(iwNENDO.ToString("yyyyMMdd") <= "20170101", IIf(dr("tb1_N0B031") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B031"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B031"))).ToString("000000000000")), "0000000000000")
 
                     '諸収入(半角12)
                     sAllData &= IIf(dr("tb1_N0B032") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B032"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B032"))).ToString("000000000000"))
@@ -222,7 +222,7 @@ Partial Public Class FPDCLASSnH30
                     sAllData &= "0000000000000"
 
                     '保険料等交付金(半角13)
-                    sAllData &= IIf(iwNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0B045") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B045"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B045"))).ToString("000000000000")), "0000000000000")
+                    sAllData &= If(iwNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0B045") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B045"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B045"))).ToString("000000000000")), "0000000000000")
 
                     ' A DateTime of zero ticks marks a null TUKI. In that case the sort year comes
                     ' from NENDO.
