@@ -124,10 +124,10 @@ Partial Public Class FPDCLASSnH30
                     ' absolute value. For example, 1234 becomes "0000000001234" and -1234 becomes
                     ' "-000000001234". The yyyyMMdd strings compare correctly as text because
                     ' their width is fixed. Years after 2001-01-01 get 13 zeros in this field.
-                    strWk &= IIf(wNendo.ToString("yyyyMMdd") <= "20010101", IIf(DR.Item("tb1_N0B170") >= 0, "0" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B170"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B170"))).ToString("000000000000")), "0000000000000")
-                    strWk &= IIf(wNendo.ToString("yyyyMMdd") <= "20010101", IIf(DR.Item("tb1_N0B171") >= 0, "0" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B171"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B171"))).ToString("000000000000")), "0000000000000")
-                    strWk &= IIf(wNendo.ToString("yyyyMMdd") <= "20010101", IIf(DR.Item("tb1_N0B172") >= 0, "0" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B172"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B172"))).ToString("000000000000")), "0000000000000")
-                    strWk &= IIf(wNendo.ToString("yyyyMMdd") <= "20010101", IIf(DR.Item("tb1_N0B173") >= 0, "0" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B173"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B173"))).ToString("000000000000")), "0000000000000")
+                    strWk &= If(wNendo.ToString("yyyyMMdd") <= "20010101", IIf(DR.Item("tb1_N0B170") >= 0, "0" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B170"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B170"))).ToString("000000000000")), "0000000000000")
+                    strWk &= If(wNendo.ToString("yyyyMMdd") <= "20010101", IIf(DR.Item("tb1_N0B171") >= 0, "0" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B171"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B171"))).ToString("000000000000")), "0000000000000")
+                    strWk &= If(wNendo.ToString("yyyyMMdd") <= "20010101", IIf(DR.Item("tb1_N0B172") >= 0, "0" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B172"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B172"))).ToString("000000000000")), "0000000000000")
+                    strWk &= If(wNendo.ToString("yyyyMMdd") <= "20010101", IIf(DR.Item("tb1_N0B173") >= 0, "0" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B173"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B173"))).ToString("000000000000")), "0000000000000")
 
                     ' Fields 174 to 177 are always output, whatever the year.
                     strWk &= IIf(DR.Item("tb1_N0B174") >= 0, "0" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B174"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B174"))).ToString("000000000000"))
@@ -135,7 +135,7 @@ Partial Public Class FPDCLASSnH30
                     strWk &= IIf(DR.Item("tb1_N0B176") >= 0, "0" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B176"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B176"))).ToString("000000000000"))
                     strWk &= IIf(DR.Item("tb1_N0B177") >= 0, "0" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B177"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B177"))).ToString("000000000000"))
 
-                    strWk &= IIf(wNendo.ToString("yyyyMMdd") <= "20010101", IIf(DR.Item("tb1_N0B178") >= 0, "0" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B178"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B178"))).ToString("000000000000")), "0000000000000")
+                    strWk &= If(wNendo.ToString("yyyyMMdd") <= "20010101", IIf(DR.Item("tb1_N0B178") >= 0, "0" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B178"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B178"))).ToString("000000000000")), "0000000000000")
                     strWk &= IIf(DR.Item("tb1_N0B179") >= 0, "0" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B179"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B179"))).ToString("000000000000"))
                     strWk &= IIf(DR.Item("tb1_N0B180") >= 0, "0" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B180"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(DR.Item("tb1_N0B180"))).ToString("000000000000"))
 
