@@ -146,54 +146,54 @@ Partial Public Class FPDCLASSnH30
                     'アンケート項目
 
                     'J
-                    X &= IIf(T1s.ToString("yyyyMMdd") >= "20020101", IIf(dr("tb1_N0B185") >= 0,
+                    X &= If(T1s.ToString("yyyyMMdd") >= "20020101", IIf(dr("tb1_N0B185") >= 0,
                                              "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B185"))).ToString("000000000000"),
                                              "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B185"))).ToString("000000000000")), "0000000000000")
                     'K
-                    X &= IIf(T1s.ToString("yyyyMMdd") >= "20020101", IIf(dr("tb1_N0B186") >= 0,
+                    X &= If(T1s.ToString("yyyyMMdd") >= "20020101", IIf(dr("tb1_N0B186") >= 0,
                                              "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B186"))).ToString("000000000000"),
                                              "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B186"))).ToString("000000000000")), "0000000000000")
                     'L
-                    X &= IIf(T1s.ToString("yyyyMMdd") >= "20020101", IIf(dr("tb1_N0B187") >= 0,
+                    X &= If(T1s.ToString("yyyyMMdd") >= "20020101", IIf(dr("tb1_N0B187") >= 0,
                                              "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B187"))).ToString("000000000000"),
                                              "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B187"))).ToString("000000000000")), "0000000000000")
                     'M
-                    X &= IIf(T1s.ToString("yyyyMMdd") >= "20020101", IIf(dr("tb1_N0B188") >= 0,
+                    X &= If(T1s.ToString("yyyyMMdd") >= "20020101", IIf(dr("tb1_N0B188") >= 0,
                                              "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B188"))).ToString("000000000000"),
                                              "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B188"))).ToString("000000000000")), "0000000000000")
                     'N
-                    X &= IIf(T1s.ToString("yyyyMMdd") >= "20020101", IIf(dr("tb1_N0B189") >= 0,
+                    X &= If(T1s.ToString("yyyyMMdd") >= "20020101", IIf(dr("tb1_N0B189") >= 0,
                                              "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B189"))).ToString("000000000000"),
                                              "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B189"))).ToString("000000000000")), "0000000000000")
 
                     'O
-                    X &= IIf(T1s.ToString("yyyyMMdd") >= "20020101", IIf(dr("tb1_N0B190") >= 0,
+                    X &= If(T1s.ToString("yyyyMMdd") >= "20020101", IIf(dr("tb1_N0B190") >= 0,
                                              "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B190"))).ToString("000000000000"),
                                              "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B190"))).ToString("000000000000")), "0000000000000")
 
                     'P
-                    X &= IIf(T1s.ToString("yyyyMMdd") >= "20020101", IIf(dr("tb1_N0B191") >= 0,
+                    X &= If(T1s.ToString("yyyyMMdd") >= "20020101", IIf(dr("tb1_N0B191") >= 0,
                                              "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B191"))).ToString("000000000000"),
                                              "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B191"))).ToString("000000000000")), "0000000000000")
 
                     'Q
-                    X &= IIf(T1s.ToString("yyyyMMdd") >= "20020101", IIf(dr("tb1_N0B192") >= 0,
+                    X &= If(T1s.ToString("yyyyMMdd") >= "20020101", IIf(dr("tb1_N0B192") >= 0,
                                              "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B192"))).ToString("000000000000"),
                                              "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B192"))).ToString("000000000000")), "0000000000000")
 
                     'R
-                    X &= IIf(T1s.ToString("yyyyMMdd") >= "20020101", IIf(dr("tb1_N0B193") >= 0,
+                    X &= If(T1s.ToString("yyyyMMdd") >= "20020101", IIf(dr("tb1_N0B193") >= 0,
                                              "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B193"))).ToString("000000000000"),
                                              "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B193"))).ToString("000000000000")), "0000000000000")
 
                     'S
-                    X &= IIf(T1s.ToString("yyyyMMdd") >= "20020101", IIf(dr("tb1_N0B194") >= 0,
+                    X &= If(T1s.ToString("yyyyMMdd") >= "20020101", IIf(dr("tb1_N0B194") >= 0,
                                              "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B194"))).ToString("000000000000"),
                                              "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B194"))).ToString("000000000000")), "0000000000000")
 
 
                     'T
-                    X &= IIf(T1s.ToString("yyyyMMdd") >= "20020101", IIf(dr("tb1_N0B195") >= 0,
+                    X &= If(T1s.ToString("yyyyMMdd") >= "20020101", IIf(dr("tb1_N0B195") >= 0,
                                              "0" & Math.Abs(Decimal.Parse(dr("tb1_N0B195"))).ToString("000000000000"),
                                              "-" & Math.Abs(Decimal.Parse(dr("tb1_N0B195"))).ToString("000000000000")), "0000000000000")
 
