@@ -195,56 +195,56 @@ Partial Public Class FPDCLASSnH30
                                 ("-" & Math.Abs(Decimal.Parse(dr("tb1_N0C112"))).ToString("000000000000")))
                     '' 項目113
                     sql &= _
-                            IIf(WKKENNEN.ToString("yyyyMMdd") <= "20010101", _
+                            If(WKKENNEN.ToString("yyyyMMdd") <= "20010101", _
                                 IIf(dr("tb1_N0C113") >= 0, _
                                         ("0" & Math.Abs(Decimal.Parse(dr("tb1_N0C113"))).ToString("000000000000")), _
                                         ("-" & Math.Abs(Decimal.Parse(dr("tb1_N0C113"))).ToString("000000000000"))), _
                                 "0000000000000")
                     '' 項目114
                     sql &= _
-                            IIf(WKKENNEN.ToString("yyyyMMdd") <= "20010101", _
+                            If(WKKENNEN.ToString("yyyyMMdd") <= "20010101", _
                                 IIf(dr("tb1_N0C114") >= 0, _
                                         ("0" & Math.Abs(Decimal.Parse(dr("tb1_N0C114"))).ToString("000000000000")), _
                                         ("-" & Math.Abs(Decimal.Parse(dr("tb1_N0C114"))).ToString("000000000000"))), _
                                 "0000000000000")
                     '' 項目115
                     sql &= _
-                            IIf(WKKENNEN.ToString("yyyyMMdd") <= "20010101", _
+                            If(WKKENNEN.ToString("yyyyMMdd") <= "20010101", _
                                 IIf(dr("tb1_N0C115") >= 0, _
                                         ("0" & Math.Abs(Decimal.Parse(dr("tb1_N0C115"))).ToString("000000000000")), _
                                         ("-" & Math.Abs(Decimal.Parse(dr("tb1_N0C115"))).ToString("000000000000"))), _
                                 "0000000000000")
                     '' 項目116
                     sql &= _
-                            IIf(WKKENNEN.ToString("yyyyMMdd") <= "20010101", _
+                            If(WKKENNEN.ToString("yyyyMMdd") <= "20010101", _
                                 IIf(dr("tb1_N0C116") >= 0, _
                                         ("0" & Math.Abs(Decimal.Parse(dr("tb1_N0C116"))).ToString("000000000000")), _
                                         ("-" & Math.Abs(Decimal.Parse(dr("tb1_N0C116"))).ToString("000000000000"))), _
                                 "0000000000000")
                     '' 項目117
                     sql &= _
-                            IIf(WKKENNEN.ToString("yyyyMMdd") <= "20010101", _
+                            If(WKKENNEN.ToString("yyyyMMdd") <= "20010101", _
                                 IIf(dr("tb1_N0C117") >= 0, _
                                         ("0" & Math.Abs(Decimal.Parse(dr("tb1_N0C117"))).ToString("000000000000")), _
                                         ("-" & Math.Abs(Decimal.Parse(dr("tb1_N0C117"))).ToString("000000000000"))), _
                                 "0000000000000")
                     '' 項目118
                     sql &= _
-                            IIf(WKKENNEN.ToString("yyyyMMdd") <= "20010101", _
+                            If(WKKENNEN.ToString("yyyyMMdd") <= "20010101", _
                                 IIf(dr("tb1_N0C118") >= 0, _
                                         ("0" & Math.Abs(Decimal.Parse(dr("tb1_N0C118"))).ToString("000000000000")), _
                                         ("-" & Math.Abs(Decimal.Parse(dr("tb1_N0C118"))).ToString("000000000000"))), _
                                 "0000000000000")
                     '' 項目119
                     sql &= _
-                            IIf(WKKENNEN.ToString("yyyyMMdd") <= "20010101", _
+                            If(WKKENNEN.ToString("yyyyMMdd") <= "20010101", _
                                 IIf(dr("tb1_N0C119") >= 0, _
                                         ("0" & Math.Abs(Decimal.Parse(dr("tb1_N0C119"))).ToString("000000000000")), _
                                         ("-" & Math.Abs(Decimal.Parse(dr("tb1_N0C119"))).ToString("000000000000"))), _
                                 "0000000000000")
                     '' 項目120
                     sql &= _
-                            IIf(WKKENNEN.ToString("yyyyMMdd") <= "20010101", _
+                            If(WKKENNEN.ToString("yyyyMMdd") <= "20010101", _
                                 IIf(dr("tb1_N0C120") >= 0, _
                                         ("0" & Math.Abs(Decimal.Parse(dr("tb1_N0C120"))).ToString("000000000000")), _
                                         ("-" & Math.Abs(Decimal.Parse(dr("tb1_N0C120"))).ToString("000000000000"))), _
