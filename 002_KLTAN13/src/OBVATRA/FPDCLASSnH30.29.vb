@@ -136,25 +136,25 @@ Partial Public Class FPDCLASSnH30
                     CSVLine += "        "
 
                     '賦課額_一般会計_経理上繰入額
-                    CSVLine += IIf(nendo.ToString("yyyyMMdd") <= "20010101",
+                    CSVLine += If(nendo.ToString("yyyyMMdd") <= "20010101",
                                    IIf(objrs1("tb1_N0C136") >= 0, "0" & Abs(Decimal.Parse(objrs1("tb1_N0C136"))).ToString("000000000000"),
                                                                    "-" & Abs(Decimal.Parse(objrs1("tb1_N0C136"))).ToString("000000000000")),
                                    "0000000000000")
 
                     '賦課額_一般会計_定率分
-                    CSVLine += IIf(nendo.ToString("yyyyMMdd") <= "20010101",
+                    CSVLine += If(nendo.ToString("yyyyMMdd") <= "20010101",
                                    IIf(objrs1("tb1_N0C137") >= 0, "0" & Abs(Decimal.Parse(objrs1("tb1_N0C137"))).ToString("000000000000"),
                                                                    "-" & Abs(Decimal.Parse(objrs1("tb1_N0C137"))).ToString("000000000000")),
                                    "0000000000000")
 
                     '賦課額_一般会計_調整交付金
-                    CSVLine += IIf(nendo.ToString("yyyyMMdd") <= "20010101",
+                    CSVLine += If(nendo.ToString("yyyyMMdd") <= "20010101",
                                    IIf(objrs1("tb1_N0C138") >= 0, "0" & Abs(Decimal.Parse(objrs1("tb1_N0C138"))).ToString("000000000000"),
                                                                    "-" & Abs(Decimal.Parse(objrs1("tb1_N0C138"))).ToString("000000000000")),
                                    "0000000000000")
 
                     '賦課額_一般会計_その他(収入)
-                    CSVLine += IIf(nendo.ToString("yyyyMMdd") <= "20010101",
+                    CSVLine += If(nendo.ToString("yyyyMMdd") <= "20010101",
                                    IIf(objrs1("tb1_N0C139") >= 0, "0" & Abs(Decimal.Parse(objrs1("tb1_N0C139"))).ToString("000000000000"),
                                                                    "-" & Abs(Decimal.Parse(objrs1("tb1_N0C139"))).ToString("000000000000")),
                                    "0000000000000")
