@@ -135,7 +135,7 @@ Partial Public Class FPDCLASSnH30
                     ' The dates are compared as fixed-length yyyyMMdd strings, so string order
                     ' matches date order. N0A097 is written only up to 20010101; after that the
                     ' field is 13 zeros.
-                    CSV = CSV & IIf(NENDO.ToString("yyyyMMdd") <= "20010101", IIf(dreader("tb1_N0A097") >= 0, "0" & (Math.Abs(Decimal.Parse(dreader("tb1_N0A097")))).ToString("000000000000"), "-" & (Math.Abs(Decimal.Parse(dreader("tb1_N0A097")))).ToString("000000000000")), "0000000000000")
+                    CSV = CSV & If(NENDO.ToString("yyyyMMdd") <= "20010101", IIf(dreader("tb1_N0A097") >= 0, "0" & (Math.Abs(Decimal.Parse(dreader("tb1_N0A097")))).ToString("000000000000"), "-" & (Math.Abs(Decimal.Parse(dreader("tb1_N0A097")))).ToString("000000000000")), "0000000000000")
                     CSV = CSV & IIf(dreader("tb1_N0A098") >= 0, "0" & (Math.Abs(Decimal.Parse(dreader("tb1_N0A098")))).ToString("000000000000"), "-" & (Math.Abs(Decimal.Parse(dreader("tb1_N0A098")))).ToString("000000000000"))
                     CSV = CSV & IIf(dreader("tb1_N0A099") >= 0, "0" & (Math.Abs(Decimal.Parse(dreader("tb1_N0A099")))).ToString("000000000000"), "-" & (Math.Abs(Decimal.Parse(dreader("tb1_N0A099")))).ToString("000000000000"))
                     CSV = CSV & IIf(dreader("tb1_N0A100") >= 0, "0" & (Math.Abs(Decimal.Parse(dreader("tb1_N0A100")))).ToString("000000000000"), "-" & (Math.Abs(Decimal.Parse(dreader("tb1_N0A100")))).ToString("000000000000"))
