@@ -222,14 +222,14 @@ Partial Public Class FPDCLASSnH30
                     WK_DT += "             "
                     WK_DT += "        "
 
-                    ' IIf evaluates both branches, so Decimal.Parse runs for every row; a NULL or
-                    ' non-numeric amount throws even when zeros are written. The yyyyMMdd strings
+                    ' Decimal.Parse runs only for rows from the cutoff; a NULL or non-numeric
+                    ' amount throws there, not where zeros are written. The yyyyMMdd strings
                     ' are fixed width, so comparing them as text keeps date order. Each amount is
                     ' 13 characters: a sign and 12 digits, so -1234 becomes "-000000001234".
-                    WK_DT &= IIf((WK_NENDO.ToString("yyyyMMdd") >= "20220101"),
+                    WK_DT &= If((WK_NENDO.ToString("yyyyMMdd") >= "20220101"),
                                  IIf(WK_DBDATA("tb1_N0E001") >= 0, "0" & Abs(Decimal.Parse(WK_DBDATA("tb1_N0E001"))).ToString("000000000000"), "-" & Abs(Decimal.Parse(WK_DBDATA("tb1_N0E001"))).ToString("000000000000")), "0000000000000")
 
-                    WK_DT &= IIf((WK_NENDO.ToString("yyyyMMdd") >= "20220101"),
+                    WK_DT &= If((WK_NENDO.ToString("yyyyMMdd") >= "20220101"),
                                  IIf(WK_DBDATA("tb1_N0E002") >= 0, "0" & Abs(Decimal.Parse(WK_DBDATA("tb1_N0E002"))).ToString("000000000000"), "-" & Abs(Decimal.Parse(WK_DBDATA("tb1_N0E002"))).ToString("000000000000")), "0000000000000")
 
                     WK_DT += "0000000000000" '_04品名数（検診）
