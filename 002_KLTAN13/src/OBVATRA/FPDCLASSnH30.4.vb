@@ -136,44 +136,44 @@ Partial Public Class FPDCLASSnH30
                     '***************************************
 
                     '（1）人員情報
-                    hed &= IIf(g年度.ToString("yyyyMMdd") >= "20020101", IIf(dttbl("tb1_N0A121") >= 0, "0" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A121"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A121"))).ToString("000000000000")), "0000000000000")
+                    hed &= If(g年度.ToString("yyyyMMdd") >= "20020101", IIf(dttbl("tb1_N0A121") >= 0, "0" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A121"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A121"))).ToString("000000000000")), "0000000000000")
 
                     '年間
-                    hed &= IIf(g年度.ToString("yyyyMMdd") >= "20020101", IIf(dttbl("tb1_N0A122") >= 0, "0" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A122"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A122"))).ToString("000000000000")), "0000000000000")
+                    hed &= If(g年度.ToString("yyyyMMdd") >= "20020101", IIf(dttbl("tb1_N0A122") >= 0, "0" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A122"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A122"))).ToString("000000000000")), "0000000000000")
 
                     '賞与（特別）
-                    hed &= IIf(g年度.ToString("yyyyMMdd") >= "20020101", IIf(dttbl("tb1_N0A123") >= 0, "0" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A123"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A123"))).ToString("000000000000")), "0000000000000")
+                    hed &= If(g年度.ToString("yyyyMMdd") >= "20020101", IIf(dttbl("tb1_N0A123") >= 0, "0" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A123"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A123"))).ToString("000000000000")), "0000000000000")
 
                     '賞与
-                    hed &= IIf(g年度.ToString("yyyyMMdd") >= "20020101", IIf(dttbl("tb1_N0A124") >= 0, "0" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A124"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A124"))).ToString("000000000000")), "0000000000000")
+                    hed &= If(g年度.ToString("yyyyMMdd") >= "20020101", IIf(dttbl("tb1_N0A124") >= 0, "0" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A124"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A124"))).ToString("000000000000")), "0000000000000")
 
                     '計
-                    hed &= IIf(g年度.ToString("yyyyMMdd") >= "20020101", IIf(dttbl("tb1_N0A125") >= 0, "0" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A125"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A125"))).ToString("000000000000")), "0000000000000")
+                    hed &= If(g年度.ToString("yyyyMMdd") >= "20020101", IIf(dttbl("tb1_N0A125") >= 0, "0" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A125"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A125"))).ToString("000000000000")), "0000000000000")
 
                     '（2）点数
 
                     '一般
-                    hed &= IIf(g年度.ToString("yyyyMMdd") >= "20020101", IIf(dttbl("tb1_N0A126") >= 0, "0" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A126"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A126"))).ToString("000000000000")), "0000000000000")
+                    hed &= If(g年度.ToString("yyyyMMdd") >= "20020101", IIf(dttbl("tb1_N0A126") >= 0, "0" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A126"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A126"))).ToString("000000000000")), "0000000000000")
 
                     '食事療養
-                    hed &= IIf(g年度.ToString("yyyyMMdd") >= "20020101", IIf(dttbl("tb1_N0A127") >= 0, "0" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A127"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A127"))).ToString("000000000000")), "0000000000000")
+                    hed &= If(g年度.ToString("yyyyMMdd") >= "20020101", IIf(dttbl("tb1_N0A127") >= 0, "0" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A127"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A127"))).ToString("000000000000")), "0000000000000")
 
                     '後期高齢_一般 一部負担後期高齢者負担額含む
-                    hed &= IIf(g年度.ToString("yyyyMMdd") >= "20020101", IIf(dttbl("tb1_N0A128") >= 0, "0" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A128"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A128"))).ToString("000000000000")), "0000000000000")
+                    hed &= If(g年度.ToString("yyyyMMdd") >= "20020101", IIf(dttbl("tb1_N0A128") >= 0, "0" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A128"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A128"))).ToString("000000000000")), "0000000000000")
 
                     '後期高齢_食事療養
-                    hed &= IIf(g年度.ToString("yyyyMMdd") >= "20020101", IIf(dttbl("tb1_N0A129") >= 0, "0" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A129"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A129"))).ToString("000000000000")), "0000000000000")
+                    hed &= If(g年度.ToString("yyyyMMdd") >= "20020101", IIf(dttbl("tb1_N0A129") >= 0, "0" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A129"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A129"))).ToString("000000000000")), "0000000000000")
 
                     '計
-                    hed &= IIf(g年度.ToString("yyyyMMdd") >= "20020101", IIf(dttbl("tb1_N0A130") >= 0, "0" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A130"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A130"))).ToString("000000000000")), "0000000000000")
+                    hed &= If(g年度.ToString("yyyyMMdd") >= "20020101", IIf(dttbl("tb1_N0A130") >= 0, "0" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A130"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A130"))).ToString("000000000000")), "0000000000000")
 
                     '（3）給付対象人員点数
 
                     '計
-                    hed &= IIf(g年度.ToString("yyyyMMdd") >= "20020101", IIf(dttbl("tb1_N0A131") >= 0, "0" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A131"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A131"))).ToString("000000000000")), "0000000000000")
+                    hed &= If(g年度.ToString("yyyyMMdd") >= "20020101", IIf(dttbl("tb1_N0A131") >= 0, "0" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A131"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A131"))).ToString("000000000000")), "0000000000000")
 
                     '給付額
-                    hed &= IIf(g年度.ToString("yyyyMMdd") >= "20020101", IIf(dttbl("tb1_N0A132") >= 0, "0" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A132"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A132"))).ToString("000000000000")), "0000000000000")
+                    hed &= If(g年度.ToString("yyyyMMdd") >= "20020101", IIf(dttbl("tb1_N0A132") >= 0, "0" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A132"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dttbl("tb1_N0A132"))).ToString("000000000000")), "0000000000000")
 
                     ' Three zero-filled fields of the same 13-character width close the record.
                     hed += "0000000000000"
