@@ -151,49 +151,49 @@ Partial Public Class FPDCLASSnH30
                     sql &= "        "
 
                     '存医療費　現金給付計
-                    sql &= IIf(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F151") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F151"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F151"))).ToString("000000000000")), "0000000000000")
+                    sql &= If(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F151") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F151"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F151"))).ToString("000000000000")), "0000000000000")
 
                     '存医療費　現物給付計
-                    sql &= IIf(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F152") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F152"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F152"))).ToString("000000000000")), "0000000000000")
+                    sql &= If(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F152") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F152"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F152"))).ToString("000000000000")), "0000000000000")
 
                     '存医療費　総合計
-                    sql &= IIf(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F153") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F153"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F153"))).ToString("000000000000")), "0000000000000")
+                    sql &= If(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F153") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F153"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F153"))).ToString("000000000000")), "0000000000000")
 
                     '新医療費　現金給付計
-                    sql &= IIf(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F154") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F154"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F154"))).ToString("000000000000")), "0000000000000")
+                    sql &= If(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F154") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F154"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F154"))).ToString("000000000000")), "0000000000000")
 
                     '新医療費　現物給付計
-                    sql &= IIf(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F155") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F155"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F155"))).ToString("000000000000")), "0000000000000")
+                    sql &= If(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F155") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F155"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F155"))).ToString("000000000000")), "0000000000000")
 
                     '新医療費　総合計
-                    sql &= IIf(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F156") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F156"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F156"))).ToString("000000000000")), "0000000000000")
+                    sql &= If(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F156") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F156"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F156"))).ToString("000000000000")), "0000000000000")
 
                     '入院　現金給付計
-                    sql &= IIf(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F157") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F157"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F157"))).ToString("000000000000")), "0000000000000")
+                    sql &= If(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F157") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F157"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F157"))).ToString("000000000000")), "0000000000000")
 
                     '入院　現物給付計
-                    sql &= IIf(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F158") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F158"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F158"))).ToString("000000000000")), "0000000000000")
+                    sql &= If(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F158") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F158"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F158"))).ToString("000000000000")), "0000000000000")
 
                     '入院　総合計
-                    sql &= IIf(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F159") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F159"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F159"))).ToString("000000000000")), "0000000000000")
+                    sql &= If(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F159") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F159"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F159"))).ToString("000000000000")), "0000000000000")
 
                     '外来　現金給付計
-                    sql &= IIf(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F160") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F160"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F160"))).ToString("000000000000")), "0000000000000")
+                    sql &= If(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F160") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F160"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F160"))).ToString("000000000000")), "0000000000000")
 
                     '外来　現物給付計
-                    sql &= IIf(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F161") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F161"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F161"))).ToString("000000000000")), "0000000000000")
+                    sql &= If(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F161") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F161"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F161"))).ToString("000000000000")), "0000000000000")
 
                     '外来　総合計
-                    sql &= IIf(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F162") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F162"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F162"))).ToString("000000000000")), "0000000000000")
+                    sql &= If(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F162") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F162"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F162"))).ToString("000000000000")), "0000000000000")
 
                     '訪問看護療養費 現金給付計
-                    sql &= IIf(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F163") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F163"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F163"))).ToString("000000000000")), "0000000000000")
+                    sql &= If(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F163") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F163"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F163"))).ToString("000000000000")), "0000000000000")
 
                     '訪問看護療養費 現物給付計
-                    sql &= IIf(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F164") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F164"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F164"))).ToString("000000000000")), "0000000000000")
+                    sql &= If(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F164") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F164"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F164"))).ToString("000000000000")), "0000000000000")
 
                     '訪問看護療養費 総合計
-                    sql &= IIf(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F165") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F165"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F165"))).ToString("000000000000")), "0000000000000")
+                    sql &= If(dtNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr("tb1_N0F165") >= 0, "0" & Math.Abs(Decimal.Parse(dr("tb1_N0F165"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dr("tb1_N0F165"))).ToString("000000000000")), "0000000000000")
                     ' The sort year comes from TUKI when it was set, otherwise from NENDO.
                     If d1 = Date.MinValue Then
                         keys1(DCNT) = dtNENDO.ToString("yyyy")
