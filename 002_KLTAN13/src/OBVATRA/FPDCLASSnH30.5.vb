@@ -206,11 +206,11 @@ Partial Public Class FPDCLASSnH30
                     ' amount is a sign character ("0" or "-") plus 12 digits, e.g. -1234 becomes
                     ' "-000000001234". Amounts over 12 digits would widen the field and shift
                     ' everything after it.
-                    txt = txt & IIf(NENDO.ToString("yyyyMMdd") <= "20010101", IIf(ODR("tb1_N0A147") >= 0, "0" & Math.Abs(Decimal.Parse(ODR("tb1_N0A147"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(ODR("tb1_N0A147"))).ToString("000000000000")), "0000000000000")
+                    txt = txt & If(NENDO.ToString("yyyyMMdd") <= "20010101", IIf(ODR("tb1_N0A147") >= 0, "0" & Math.Abs(Decimal.Parse(ODR("tb1_N0A147"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(ODR("tb1_N0A147"))).ToString("000000000000")), "0000000000000")
                     'ストア34
-                    txt = txt & IIf(NENDO.ToString("yyyyMMdd") <= "20010101", IIf(ODR("tb1_N0A148") >= 0, "0" & Math.Abs(Decimal.Parse(ODR("tb1_N0A148"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(ODR("tb1_N0A148"))).ToString("000000000000")), "0000000000000")
+                    txt = txt & If(NENDO.ToString("yyyyMMdd") <= "20010101", IIf(ODR("tb1_N0A148") >= 0, "0" & Math.Abs(Decimal.Parse(ODR("tb1_N0A148"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(ODR("tb1_N0A148"))).ToString("000000000000")), "0000000000000")
                     'ストア30
-                    txt = txt & IIf(NENDO.ToString("yyyyMMdd") <= "20010101", IIf(ODR("tb1_N0A149") >= 0, "0" & Math.Abs(Decimal.Parse(ODR("tb1_N0A149"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(ODR("tb1_N0A149"))).ToString("000000000000")), "0000000000000")
+                    txt = txt & If(NENDO.ToString("yyyyMMdd") <= "20010101", IIf(ODR("tb1_N0A149") >= 0, "0" & Math.Abs(Decimal.Parse(ODR("tb1_N0A149"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(ODR("tb1_N0A149"))).ToString("000000000000")), "0000000000000")
 
                     ' N0A150 is written for every year, in the same signed 13-character form.
                     txt = txt & IIf(ODR("tb1_N0A150") >= 0, "0" & Math.Abs(Decimal.Parse(ODR("tb1_N0A150"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(ODR("tb1_N0A150"))).ToString("000000000000"))
