@@ -124,35 +124,35 @@ Partial Public Class FPDCLASSnH30
                     strLine = strLine & "             "  '１１．予備
                     strLine = strLine & "        "       '１２．予備
                     ' 029-033 介護給付費分保険料（第１号被保険者の介護保険料収納必要額）（単位：円）
-                    strLine = strLine & IIf(gDTE.ToString("yyyyMMdd") >= "20080101", IIf(dm("tb1_N0A166") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A166"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A166"))).ToString("000000000000")), "0000000000000")
+                    strLine = strLine & If(gDTE.ToString("yyyyMMdd") >= "20080101", IIf(dm("tb1_N0A166") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A166"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A166"))).ToString("000000000000")), "0000000000000")
                     ' 034-038 地域支援事業費分保険料（第１号被保険者の介護保険料収納必要額）（単位：円）
-                    strLine = strLine & IIf(gDTE.ToString("yyyyMMdd") >= "20080101", IIf(dm("tb1_N0A167") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A167"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A167"))).ToString("000000000000")), "0000000000000")
+                    strLine = strLine & If(gDTE.ToString("yyyyMMdd") >= "20080101", IIf(dm("tb1_N0A167") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A167"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A167"))).ToString("000000000000")), "0000000000000")
                     ' 039-043 保険料収納額（第１号被保険者分）（単位：円）
-                    strLine = strLine & IIf(gDTE.ToString("yyyyMMdd") >= "20080101", IIf(dm("tb1_N0A168") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A168"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A168"))).ToString("000000000000")), "0000000000000")
+                    strLine = strLine & If(gDTE.ToString("yyyyMMdd") >= "20080101", IIf(dm("tb1_N0A168") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A168"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A168"))).ToString("000000000000")), "0000000000000")
                     ' 044-048特別徴収対象額(加入者数)（単位：人）
-                    strLine = strLine & IIf(gDTE.ToString("yyyyMMdd") >= "20080101", IIf(dm("tb1_N0A169") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A169"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A169"))).ToString("000000000000")), "0000000000000")
+                    strLine = strLine & If(gDTE.ToString("yyyyMMdd") >= "20080101", IIf(dm("tb1_N0A169") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A169"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A169"))).ToString("000000000000")), "0000000000000")
                     ' 049-053保険料収納額（特別徴収）（単位：円）
-                    strLine = strLine & IIf(gDTE.ToString("yyyyMMdd") >= "20080101", IIf(dm("tb1_N0A170") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A170"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A170"))).ToString("000000000000")), "0000000000000")
+                    strLine = strLine & If(gDTE.ToString("yyyyMMdd") >= "20080101", IIf(dm("tb1_N0A170") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A170"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A170"))).ToString("000000000000")), "0000000000000")
                     ' 054-058普通徴収対象額(加入者数)（単位：人）
-                    strLine = strLine & IIf(gDTE.ToString("yyyyMMdd") >= "20080101", IIf(dm("tb1_N0A171") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A171"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A171"))).ToString("000000000000")), "0000000000000")
+                    strLine = strLine & If(gDTE.ToString("yyyyMMdd") >= "20080101", IIf(dm("tb1_N0A171") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A171"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A171"))).ToString("000000000000")), "0000000000000")
                     ' 059-063保険料収納額（普通徴収）（単位：円）
-                    strLine = strLine & IIf(gDTE.ToString("yyyyMMdd") >= "20180101", IIf(dm("tb1_N0A172") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A172"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A172"))).ToString("000000000000")), "0000000000000")
+                    strLine = strLine & If(gDTE.ToString("yyyyMMdd") >= "20180101", IIf(dm("tb1_N0A172") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A172"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A172"))).ToString("000000000000")), "0000000000000")
                     ' 064-068保険料収納額（特別徴収・本年度分）（単位：円）
-                    strLine = strLine & IIf(gDTE.ToString("yyyyMMdd") >= "20180101", IIf(dm("tb1_N0A173") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A173"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A173"))).ToString("000000000000")), "0000000000000")
+                    strLine = strLine & If(gDTE.ToString("yyyyMMdd") >= "20180101", IIf(dm("tb1_N0A173") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A173"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A173"))).ToString("000000000000")), "0000000000000")
                     ' 069-073保険料収納額（特別徴収・滞納繰越分）（単位：円）
-                    strLine = strLine & IIf(gDTE.ToString("yyyyMMdd") >= "20180101", IIf(dm("tb1_N0A174") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A174"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A174"))).ToString("000000000000")), "0000000000000")
+                    strLine = strLine & If(gDTE.ToString("yyyyMMdd") >= "20180101", IIf(dm("tb1_N0A174") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A174"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A174"))).ToString("000000000000")), "0000000000000")
                     ' 074-078保険料収納額（普通徴収・本年度分）（単位：円）
-                    strLine = strLine & IIf(gDTE.ToString("yyyyMMdd") >= "20180101", IIf(dm("tb1_N0A175") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A175"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A175"))).ToString("000000000000")), "0000000000000")
+                    strLine = strLine & If(gDTE.ToString("yyyyMMdd") >= "20180101", IIf(dm("tb1_N0A175") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A175"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A175"))).ToString("000000000000")), "0000000000000")
                     ' 079-083保険料収納額（普通徴収・滞納繰越分）（単位：円）
-                    strLine = strLine & IIf(gDTE.ToString("yyyyMMdd") >= "20180101", IIf(dm("tb1_N0A176") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A176"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A176"))).ToString("000000000000")), "0000000000000")
+                    strLine = strLine & If(gDTE.ToString("yyyyMMdd") >= "20180101", IIf(dm("tb1_N0A176") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A176"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A176"))).ToString("000000000000")), "0000000000000")
                     ' 084-088特別徴収額（本年度分）（単位：人）
-                    strLine = strLine & IIf(gDTE.ToString("yyyyMMdd") >= "20180101", IIf(dm("tb1_N0A177") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A177"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A177"))).ToString("000000000000")), "0000000000000")
+                    strLine = strLine & If(gDTE.ToString("yyyyMMdd") >= "20180101", IIf(dm("tb1_N0A177") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A177"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A177"))).ToString("000000000000")), "0000000000000")
                     ' 089-093特別徴収額（滞納繰越分）（単位：人）
-                    strLine = strLine & IIf(gDTE.ToString("yyyyMMdd") >= "20180101", IIf(dm("tb1_N0A178") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A178"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A178"))).ToString("000000000000")), "0000000000000")
+                    strLine = strLine & If(gDTE.ToString("yyyyMMdd") >= "20180101", IIf(dm("tb1_N0A178") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A178"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A178"))).ToString("000000000000")), "0000000000000")
                     ' 094-098普通徴収額（本年度分）（単位：人）
-                    strLine = strLine & IIf(gDTE.ToString("yyyyMMdd") >= "20180101", IIf(dm("tb1_N0A179") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A179"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A179"))).ToString("000000000000")), "0000000000000")
+                    strLine = strLine & If(gDTE.ToString("yyyyMMdd") >= "20180101", IIf(dm("tb1_N0A179") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A179"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A179"))).ToString("000000000000")), "0000000000000")
                     ' 099-103普通徴収額（滞納繰越分）（単位：人）
-                    strLine = strLine & IIf(gDTE.ToString("yyyyMMdd") >= "20180101", IIf(dm("tb1_N0A180") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A180"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A180"))).ToString("000000000000")), "0000000000000")
+                    strLine = strLine & If(gDTE.ToString("yyyyMMdd") >= "20180101", IIf(dm("tb1_N0A180") >= 0, "0" & Math.Abs(Decimal.Parse(dm("tb1_N0A180"))).ToString("000000000000"), "-" & Math.Abs(Decimal.Parse(dm("tb1_N0A180"))).ToString("000000000000")), "0000000000000")
 
 
                     ' KEY 1,年度　（データに振興が入っている可能性がある）
