@@ -147,15 +147,15 @@ Partial Public Class FPDCLASSnH30
                     ' Each amount field is 13 characters: a sign ("0" or "-") and 12 digits of the
                     ' absolute value, e.g. -45 gives "-000000000045". Fields 1 to 3 carry data
                     ' only when the fiscal year is on or before 2001-01-01, compared as yyyyMMdd
-                    ' text; otherwise they are all zeros. IIf evaluates both branches, so a null
-                    ' column fails even on the zero branch.
+                    ' text; otherwise they are all zeros and the column is not read, so a null
+                    ' column fails only on the data branch.
                     up += "0000000000000"       '請求額②使用しない
                     '50歳未満	１	被保険者数	
-                    up += IIf(wkNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr!tb1_N0A033 >= 0, "0" + (Math.Abs(Decimal.Parse(dr!tb1_N0A033))).ToString("000000000000"), "-" + (Math.Abs(Decimal.Parse(dr!tb1_N0A033))).ToString("000000000000")), "0000000000000")
+                    up += If(wkNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr!tb1_N0A033 >= 0, "0" + (Math.Abs(Decimal.Parse(dr!tb1_N0A033))).ToString("000000000000"), "-" + (Math.Abs(Decimal.Parse(dr!tb1_N0A033))).ToString("000000000000")), "0000000000000")
                     '50歳未満	２	扶養者数	
-                    up += IIf(wkNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr!tb1_N0A034 >= 0, "0" + (Math.Abs(Decimal.Parse(dr!tb1_N0A034))).ToString("000000000000"), "-" + (Math.Abs(Decimal.Parse(dr!tb1_N0A034))).ToString("000000000000")), "0000000000000")
+                    up += If(wkNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr!tb1_N0A034 >= 0, "0" + (Math.Abs(Decimal.Parse(dr!tb1_N0A034))).ToString("000000000000"), "-" + (Math.Abs(Decimal.Parse(dr!tb1_N0A034))).ToString("000000000000")), "0000000000000")
                     '50歳以上65歳未満	３	被保険者数	
-                    up += IIf(wkNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr!tb1_N0A035 >= 0, "0" + (Math.Abs(Decimal.Parse(dr!tb1_N0A035))).ToString("000000000000"), "-" + (Math.Abs(Decimal.Parse(dr!tb1_N0A035))).ToString("000000000000")), "0000000000000")
+                    up += If(wkNENDO.ToString("yyyyMMdd") <= "20010101", IIf(dr!tb1_N0A035 >= 0, "0" + (Math.Abs(Decimal.Parse(dr!tb1_N0A035))).ToString("000000000000"), "-" + (Math.Abs(Decimal.Parse(dr!tb1_N0A035))).ToString("000000000000")), "0000000000000")
                     '50歳以上65歳未満	４	扶養者数	
                     up += IIf(dr!tb1_N0A036 >= 0, "0" + (Math.Abs(Decimal.Parse(dr!tb1_N0A036))).ToString("000000000000"), "-" + (Math.Abs(Decimal.Parse(dr!tb1_N0A036))).ToString("000000000000"))
                     '65歳以上75歳未満	５	被保険者数	
