@@ -20,6 +20,8 @@ Partial Public Class FPDCLASSnH30
                     Exit For
                 End If
 
+                数値列確認(ix)
+
                 Dim 年度 As Date = CDate(別表VS(ix, 0))
 
                 Dim 表種コード = Integer.Parse(別表VS(ix, 2)).ToString("00")
@@ -29,8 +31,8 @@ Partial Public Class FPDCLASSnH30
                 sql = sql + "UPDATE 別表V年"
                 sql = sql + "   SET "
 
-                sql = sql + "NENDO = " + If(別表VS(ix, 0).Trim = "" Or 別表VS(ix, 0).Trim = "0", "null", "'" + 別表VS(ix, 0) + "'")    '' 年度   "
-                sql = sql + ",TUKI = " + If(別表VS(ix, 1).Trim = "" Or 別表VS(ix, 1).Trim = "0", "null", "'" + 別表VS(ix, 1) + "'")    '' 月     "
+                sql = sql + "NENDO = " + If(別表VS(ix, 0).Trim = "" Or 別表VS(ix, 0).Trim = "0", "null", "'" + 別表VS(ix, 0).Replace("'", "''") + "'")    '' 年度   "
+                sql = sql + ",TUKI = " + If(別表VS(ix, 1).Trim = "" Or 別表VS(ix, 1).Trim = "0", "null", "'" + 別表VS(ix, 1).Replace("'", "''") + "'")    '' 月     "
                 sql = sql + ",TCD = " + 別表VS(ix, 2)       '' 表種コード  "
                 sql = sql + ",HCD = " + 別表VS(ix, 3)       '' 帳票コード  "
                 sql = sql + ",DIV = " + 別表VS(ix, 4)       '' 種類コード  "
@@ -207,7 +209,7 @@ Partial Public Class FPDCLASSnH30
                 sql += ",V_110 = 0"    ''　　８科目計"
                 sql += ",V_900 = 0"    ''   V3 6+22 チェック
 
-                sql = sql + " WHERE NENDO = '" + 別表VS(ix, 0) + "'"      ''  年度   
+                sql = sql + " WHERE NENDO = '" + 別表VS(ix, 0).Replace("'", "''") + "'"      ''  年度   
                 sql = sql + "   AND TCD = " + 別表VS(ix, 2)       ''  表種コード 
                 sql = sql + "   AND HCD = " + 別表VS(ix, 3)       ''  帳票コード 
                 sql = sql + "   AND 区分 = " + 別表VS(ix, 5)       ''  様式区分　　
@@ -379,8 +381,8 @@ Partial Public Class FPDCLASSnH30
                     sql += ",V_110"
                     sql += ",V_900"
                     sql += ") Values  ("
-                    sql += If(別表VS(ix, 0).Trim = "" Or 別表VS(ix, 0).Trim = "0", "null", "'" + 別表VS(ix, 0) + "'")    '' 年度   "
-                    sql += "," + If(別表VS(ix, 1).Trim = "" Or 別表VS(ix, 1).Trim = "0", "null", "'" + 別表VS(ix, 1) + "'")    '' 月     "
+                    sql += If(別表VS(ix, 0).Trim = "" Or 別表VS(ix, 0).Trim = "0", "null", "'" + 別表VS(ix, 0).Replace("'", "''") + "'")    '' 年度   "
+                    sql += "," + If(別表VS(ix, 1).Trim = "" Or 別表VS(ix, 1).Trim = "0", "null", "'" + 別表VS(ix, 1).Replace("'", "''") + "'")    '' 月     "
                     sql += "," + 別表VS(ix, 2)       '' 表種コード  "
                     sql += "," + 別表VS(ix, 3)       '' 帳票コード  "
                     sql += "," + 別表VS(ix, 4)       '' 種類コード  "
@@ -562,6 +564,19 @@ Partial Public Class FPDCLASSnH30
         FDNVIS103 = True
 
     End Function
+
+    Private Sub 数値列確認(ByVal ix As Integer)
+        Dim cols As Integer() = {2, 3, 4, 5, 7, 8, 9, 10, 11, 12, 18, 19, 20, 21, 22, 23, 24,
+            30, 31, 32, 33, 34, 35, 36, 42, 43, 44, 45, 46, 47, 48, 54, 55, 56, 57, 58, 59, 60,
+            66, 67, 68, 69, 70, 71, 77, 78, 79, 80, 81, 82, 88, 89, 90, 91, 92, 93,
+            99, 100, 101, 102, 103, 104, 105,
+            122, 123, 124, 125, 126, 127, 128, 129, 130, 131, 132, 133, 134, 135, 136, 137, 138,
+            139, 140, 141, 142, 143, 144, 145, 146,
+            148, 149, 150, 151, 152, 153, 154, 155, 160}
+        For Each c As Integer In cols
+            CheckNumber(別表VS(ix, c))
+        Next
+    End Sub
 #End Region
 
 End Class
