@@ -79,6 +79,9 @@ Partial Public Class FPDCLASSnH30
                                                 " AND tb1.HCD<>913" &
                                                 " AND tb1.HCD<>914) "
         End If
+        If gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ <> "" Then
+            sSQL += " AND tb1.TCD=" & Val(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
+        End If
 
         ' Any failure is rethrown with the function name prefixed, so a caller that gets a return
         ' value always gets True.
