@@ -527,6 +527,7 @@ Partial Public Class FPDCLASSnH30
                     DNFOS39(g開始年度, g終了年度, gTCD, gHCD)
                     DNFOS40(g開始年度, g終了年度, gTCD, gHCD)
 
+                    DCNT = 0
 
                     DNAOS01(g開始年度, g終了年度, gTCD, gHCD)
                     DNAOS02(g開始年度, g終了年度, gTCD, gHCD)
