@@ -150,9 +150,6 @@ Partial Public Class F_01画面2
 
             ' Updateする 
             Data_Update(cn)
-            戻るボタン.OnClientClick = ""
-            ' An empty OnClientClick tells 戻るボタン_Click that this page was saved, so its row is
-            ' kept on return.
             Dim KS As New ClsKousing(cn)
 
 
@@ -175,6 +172,9 @@ Partial Public Class F_01画面2
             ' transaction has just written.
             Data_Set(cn)
             cn.CommitTransaction()
+            ' An empty OnClientClick tells 戻るボタン_Click that this page was saved, so its row is
+            ' kept on return.
+            戻るボタン.OnClientClick = ""
             'メッセージ表示
             JMsgBox("データ登録", "入力したデータを登録しました。")
             戻るボタン.Focus()
