@@ -255,12 +255,15 @@ Partial Public Class F_02画面2
 
             If cm.Refer2("東単有無表", pgID, "TUKI ='" & gﾈﾝｹﾞﾂ & "'" & " And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & sMode, "") = 0 Then
 
-                cn.Connect("kokuho", "kokuho", "kokuho", -1)
+                Try
+                    cn.Connect("kokuho", "kokuho", "kokuho", -1)
 
-                cn.ExecuteSql5(strSQL, -1)
+                    cn.ExecuteSql5(strSQL, -1)
 
-                cn.Disconnect()
-                cn.Dispose()
+                Finally
+                    cn.Disconnect()
+                    cn.Dispose()
+                End Try
             End If
 
             'データを更新せず終了
