@@ -990,7 +990,6 @@ Public Class 別U画面年
                 ''データベース更新処理
                 ''-------------------------------------------------------------------
                 Data_Update(db)
-                戻るボタン.OnClientClick = ""
                 ' This reload runs on the same connection and inside the open transaction. It
                 ' reads back the stamp written a moment ago, reformats every field from the stored
                 ' values and puts the stamp in gupdchk(1) through Gamen_Set.
@@ -998,6 +997,7 @@ Public Class 別U画面年
 
                 'コミット
                 db.CommitTransaction()
+                戻るボタン.OnClientClick = ""
                 ' The message is only shown after the commit succeeds.
                 JMsgBox("データ登録", "入力したデータを登録しました。")
                 戻るボタン.Focus()
