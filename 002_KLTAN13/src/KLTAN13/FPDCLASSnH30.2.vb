@@ -151,7 +151,7 @@ Partial Public Class FPDCLASSnH30
             pItem.IndexOf("* ") >= 0 Or pItem.IndexOf("/ ") >= 0 Then
             unary = True
             itemnum = True
-            pItem += "As item"
+            pItem += " As item"
         End If
         strwk = "SELECT " & pItem & " FROM " & pTable
         If pCond <> "" Then
@@ -230,7 +230,7 @@ Partial Public Class FPDCLASSnH30
 
         If pItem.IndexOf("+") >= 0 Or pItem.IndexOf("-") >= 0 Or
             pItem.IndexOf("* ") >= 0 Or pItem.IndexOf("/ ") >= 0 Then
-            pItem += "As item"
+            pItem += " As item"
         End If
         strwk = "SELECT " & pItem & " FROM " & pTable
         If pCond <> "" Then
@@ -298,7 +298,7 @@ Partial Public Class FPDCLASSnH30
 
         If pItem.IndexOf("+") >= 0 Or pItem.IndexOf("-") >= 0 Or
             pItem.IndexOf("* ") >= 0 Or pItem.IndexOf("/ ") >= 0 Then
-            pItem += "As item"
+            pItem += " As item"
         End If
         strwk = "SELECT " & pItem & " FROM " & pTable
         If pCond <> "" Then
