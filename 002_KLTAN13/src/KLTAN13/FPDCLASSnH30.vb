@@ -83,7 +83,7 @@ Partial Public Class FPDCLASSnH30
         Dim wDate As String = pDate
         Try
             If pDate = "" Then
-                HIdukeWA = wDate : Exit Function
+                HIdukeWA = Nothing : Exit Function
             End If
             ' An 8-digit value such as "20180401" is rewritten as "2018/04/01" so Date.Parse
             ' accepts it. Other forms go to Date.Parse unchanged.
