@@ -306,7 +306,7 @@ Namespace KLTAN13
                         '     ・データーは千円単位
                         '     ・末尾が ５００ 以上はあげる、４９９以下はさげる
 
-                        Dim v25 As Boolean = (NENDO.ToString("yyyyMMdd") <= "20170101") '平成２９年以降 
+                        Dim v25 As Boolean = (NENDO.ToString("yyyyMMdd") >= "20170101") '平成２９年以降 
                         Dim v26 As Boolean = (DR("tb1_N0B144") >= 0)
                         Dim v27 As String = "0" & CDec(Abs(Decimal.Parse(DR("tb1_N0B144")))).ToString("000000000000")
                         Dim v28 As String = "-" & CDec(Abs(Decimal.Parse(DR("tb1_N0B144")))).ToString("000000000000")
@@ -325,7 +325,7 @@ Namespace KLTAN13
                         '     ・データーは千円単位
                         '     ・末尾が ５００ 以上はあげる、４９９以下はさげる
 
-                        Dim v191 As Boolean = (NENDO.ToString("yyyyMMdd") <= "20170101") '平成２５年以降
+                        Dim v191 As Boolean = (NENDO.ToString("yyyyMMdd") >= "20130101") '平成２５年以降
                         Dim v192 As Boolean = (DR("tb1_N0B145") >= 0)
                         Dim v193 As String = "0" & CDec(Abs(Decimal.Parse(DR("tb1_N0B145")))).ToString("000000000000")
                         Dim v194 As String = "-" & CDec(Abs(Decimal.Parse(DR("tb1_N0B145")))).ToString("000000000000")
@@ -344,7 +344,7 @@ Namespace KLTAN13
                         '     ・データーは千円単位
                         '     ・末尾が ５００ 以上はあげる、４９９以下はさげる
 
-                        Dim v29 As Boolean = (NENDO.ToString("yyyyMMdd") <= "20170101") '平成２０年以降
+                        Dim v29 As Boolean = (NENDO.ToString("yyyyMMdd") >= "20080101") '平成２０年以降
                         Dim v30 As Boolean = (DR("tb1_N0B146") >= 0)
                         Dim v31 As String = "0" & CDec(Abs(Decimal.Parse(DR("tb1_N0B146")))).ToString("000000000000")
                         Dim v32 As String = "-" & CDec(Abs(Decimal.Parse(DR("tb1_N0B146")))).ToString("000000000000")
@@ -362,12 +362,11 @@ Namespace KLTAN13
                         '     ・データーは千円単位
                         '     ・末尾が ５００ 以上はあげる、４９９以下はさげる
 
-                        Dim v33 As Boolean = (NENDO.ToString("yyyyMMdd") <= "20010101") '平成１２年以降
+                        Dim v33 As Boolean = (NENDO.ToString("yyyyMMdd") >= "20000101") '平成１２年以降
                         Dim v34 As Boolean = (DR("tb1_N0B147") >= 0)
                         Dim v35 As String = "0" & CDec(Abs(Decimal.Parse(DR("tb1_N0B147")))).ToString("000000000000")
                         Dim v36 As String = "-" & CDec(Abs(Decimal.Parse(DR("tb1_N0B147")))).ToString("000000000000")
-                        ' Same layout, but the gate compares against a different date from the
-                        ' three fields above.
+                        ' Same year-gated layout: a signed amount or thirteen zeros.
                         IO_STR = IO_STR & IIf(v33, IIf(v34, v35, v36), "0000000000000")
 
                         '２２．令和元年度の新型コロナウイルス感染症に伴う
