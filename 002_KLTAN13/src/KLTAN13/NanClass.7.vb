@@ -127,7 +127,7 @@ Partial Public Class NanClass
         Dim strDate As String = pDate
         Try
             If pDate = "" Then
-                HIdukeWA = CDate(strDate)
+                HIdukeWA = Nothing
                 Return HIdukeWA
             End If
 
