@@ -122,7 +122,7 @@ Partial Public Class LanvotroClass
 
         Try
             If pDate = "" Then
-                HIdukeWA = CDate(sRtn)
+                HIdukeWA = Nothing
                 Exit Function
             End If
             If Len(pDate) = 8 Then
