@@ -136,7 +136,7 @@ Partial Public Class FPDCLASSnH30
     ''' <summary>
     ''' 別表Ｕ年の金額の無い様式 SYU のレコードを行ごとに ary へ足す（FDNUOS08 と同じ形）
     ''' </summary>
-    Private Function FDNUOS_0(ByVal PROC As String, ByVal SYU As String, ByVal g開始年度 As String, ByVal g終了年度 As String, ByVal gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As String) As Boolean
+    Private Function FDNUOS_0(ByVal PROC As String, ByVal SYU As String, ByVal g開始年度 As String, ByVal g終了年度 As String, ByVal gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As String, ByVal gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As String) As Boolean
         Dim SQL As String = ""
         Dim PRM As New List(Of Object) From {g開始年度, g終了年度}
         Dim str As String = ""
@@ -150,6 +150,10 @@ Partial Public Class FPDCLASSnH30
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ <> "" Then
             SQL += " and tb1.HCD = ?"
             PRM.Add(Val(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ))
+        End If
+        If gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ <> "" Then
+            SQL += " and tb1.TCD = ?"
+            PRM.Add(Val(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ))
         End If
         SQL += " and (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' and tb1.HCD<>'905' and tb1.HCD<>'906' and tb1.HCD<>'907' and tb1.HCD<>'908' and tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and tb1.HCD<>'913' and tb1.HCD<>'914')"
 
@@ -196,11 +200,11 @@ Partial Public Class FPDCLASSnH30
     End Function
 
     Function FDNUOS09(g開始年度 As String, g終了年度 As String, gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As String, gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As String) As Boolean
-        Return FDNUOS_0("FDNUOS09", "09", g開始年度, g終了年度, gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ)
+        Return FDNUOS_0("FDNUOS09", "09", g開始年度, g終了年度, gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ, gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ)
     End Function
 
     Function FDNUOS10(g開始年度 As String, g終了年度 As String, gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As String, gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As String) As Boolean
-        Return FDNUOS_0("FDNUOS10", "10", g開始年度, g終了年度, gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ)
+        Return FDNUOS_0("FDNUOS10", "10", g開始年度, g終了年度, gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ, gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ)
     End Function
 
 End Class
