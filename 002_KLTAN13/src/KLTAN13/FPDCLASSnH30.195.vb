@@ -53,6 +53,9 @@ Partial Public Class FPDCLASSnH30
                        & " AND tb1.HCD<>909 AND tb1.HCD<>910 AND tb1.HCD<>911 AND tb1.HCD<>912" _
                        & " AND tb1.HCD<>913 AND tb1.HCD<>914) "
         End If
+        If gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ <> "" Then
+            w_sqlText += " AND tb1.TCD=" & Val(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
+        End If
 
         ' Any error inside the Try is rethrown wrapped, so a caller gets True or an exception,
         ' never False.
@@ -184,6 +187,9 @@ NextStep:
                        & " AND tb1.HCD<>905 AND tb1.HCD<>906 AND tb1.HCD<>907 AND tb1.HCD<>908" _
                        & " AND tb1.HCD<>909 AND tb1.HCD<>910 AND tb1.HCD<>911 AND tb1.HCD<>912" _
                        & " AND tb1.HCD<>913 AND tb1.HCD<>914) "
+        End If
+        If gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ <> "" Then
+            w_sqlText += " AND tb1.TCD=" & Val(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
         End If
 
         FDNWOS052 = False
