@@ -64,6 +64,9 @@ Partial Public Class FPDCLASSnH30
             sql = sql & " where " & " tb1.NENDO between '" & Replace(g開始年度, "'", "''") & "' and '" & Replace(g終了年度, "'", "''") & "' and " & "  EXISTS(SELECT " & " HCD " & " FROM " & " 保険者マスタ " & " WHERE " & " HCD " & " = " & "  tb1.HCD)  " & " and  " & " tb1.HCD=" & Regex.Replace(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString, "[^0-9]", "") & " and " & " (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' and tb1.HCD<>'905' and tb1.HCD<>'906' and tb1.HCD<>'907' and tb1.HCD<>'908' and tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and tb1.HCD<>'913' and tb1.HCD<>'914') "
 
         End If
+        If gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ <> "" Then
+            sql = sql & " and tb1.TCD=" & Val(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
+        End If
 
 
         FDNUOS03 = False
