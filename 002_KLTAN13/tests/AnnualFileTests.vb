@@ -48,6 +48,9 @@ Public Class AnnualFileTests
             Assert.Equal(22007D, CDec(rows1("NENB3")("n0q022")))
             Assert.Equal(181007D, CDec(rows1("NENE3")("n0r181")))
             Assert.Equal(121007D, CDec(rows1("NENB0")("n0b121")))
+            ' Ｂ表１０の後期高齢者支援金分から介護納付金（n0b144～n0b147）は 2018 年度も出て戻る
+            Assert.Equal(144007D, CDec(rows1("NENB0")("n0b144")))
+            Assert.Equal(147007D, CDec(rows1("NENB0")("n0b147")))
 
             ' 取り込んだ表をもう一度出すと同じファイルになり、それを取り込むと（行は更新で）同じ行になる
             Dim file2 As String = Export(dir, "/DATA2")
@@ -72,6 +75,34 @@ Public Class AnnualFileTests
             db.Disconnect()
             Thread.CurrentThread.CurrentCulture = culture
             Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub 年報Ｕ表の出力は選んだ都道府県の保険者だけを出す()
+        Dim db As New OdbcDbIf
+        Dim fd As New FPDCLASSnH30
+        db.Connect("kokuho", "kokuho", "kokuho", -1)
+        fd.db.Connect("kokuho", "kokuho", "kokuho", -1)
+        Try
+            ' 同じ保険者番号 987 が都道府県 99 と 98 にある
+            For Each t As Integer In {TCD, TCD - 1}
+                db.ExecuteSql5("DELETE FROM 別表U年 WHERE TCD = ? AND HCD = ?", New Object() {t, HCD})
+                db.ExecuteSql5("DELETE FROM 保険者マスタ WHERE TCD = ? AND HCD = ?", New Object() {t, HCD})
+                db.ExecuteSql5("INSERT INTO 保険者マスタ (TCD, HCD, OLDHCD, DIV, SEL) VALUES (?, ?, 0, 1, 0)", New Object() {t, HCD})
+                db.ExecuteSql5("INSERT INTO 別表U年 (NENDO, TCD, HCD, DIV, 区分, SEL) VALUES (?, ?, ?, 0, 0, 0)", New Object() {NENDO, t, HCD})
+            Next
+            ' FDNTMENU4 の出力市町村と同じ呼び方（都道府県 "99"、保険者 "987"）
+            Assert.True(fd.FDNUOS01(NENDO, NENDO, TCD.ToString("00"), HCD.ToString("000")))
+            Assert.Equal(1, fd.DCNT)
+            Assert.Equal(TCD.ToString("00"), fd.keys3(1))
+        Finally
+            For Each t As Integer In {TCD, TCD - 1}
+                db.ExecuteSql5("DELETE FROM 別表U年 WHERE TCD = ? AND HCD = ?", New Object() {t, HCD})
+                db.ExecuteSql5("DELETE FROM 保険者マスタ WHERE TCD = ? AND HCD = ?", New Object() {t, HCD})
+            Next
+            fd.db.Disconnect()
+            db.Disconnect()
         End Try
     End Sub
 
