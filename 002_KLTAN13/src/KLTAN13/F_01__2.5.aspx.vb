@@ -291,10 +291,13 @@ Partial Public Class F_01画面2
 
                 ' A separate connection with no transaction, so the delete does not wait on any
                 ' other step.
-                Cn.Connect("kokuho", "kokuho", "<DB_PASSWORD>", -1)
-                Cn.ExecuteSql5(Sqlstr, -1)
-                Cn.Disconnect()
-                Cn.Dispose()
+                Try
+                    Cn.Connect("kokuho", "kokuho", "<DB_PASSWORD>", -1)
+                    Cn.ExecuteSql5(Sqlstr, -1)
+                Finally
+                    Cn.Disconnect()
+                    Cn.Dispose()
+                End Try
             End If
 
             '↓  修正履歴のデータ登録
