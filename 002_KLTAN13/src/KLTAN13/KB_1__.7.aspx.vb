@@ -461,16 +461,18 @@ Partial Public Class KB_1画面
             If cm.Refer2("東単有無表", strKksh, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And " & "TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & intDataDiv, "") = 0 Then
 
                 'データベース接続
-                db_.Connect()
+                Try
+                    db_.Connect()
 
-                'データベースの削除
-                db_.ExecuteSql5(StrSQL, -1)
+                    'データベースの削除
+                    db_.ExecuteSql5(StrSQL, -1)
 
-                '切断
-                db_.Disconnect()
-                ' Disconnect and Dispose happen only on the delete path. They are skipped if the
-                ' delete throws, since there is no Try here.
-                db_.Dispose()
+                Finally
+                    '切断
+                    db_.Disconnect()
+                    ' Disconnect and Dispose happen only on the delete path.
+                    db_.Dispose()
+                End Try
 
             End If
 
