@@ -1076,10 +1076,13 @@ Public Class 別U画面年
             Dim strDelSQL As String = "Delete From 別表U年 Where NENDO ='" & gﾈﾝﾄﾞ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And 区分 = " & gikbn1 & ";"
 
             If cm.Refer2("東単有無表", strChkList, "NENDO ='" & gﾈﾝﾄﾞ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & intDiv, "") = 0 Then
-                db.Connect("kokuho", "kokuho", "DB_PASSWORD", -1)
-                db.ExecuteSql5(strDelSQL, -1)
-                db.Disconnect()
-                db.Dispose()
+                Try
+                    db.Connect("kokuho", "kokuho", "DB_PASSWORD", -1)
+                    db.ExecuteSql5(strDelSQL, -1)
+                Finally
+                    db.Disconnect()
+                    db.Dispose()
+                End Try
             End If
 
             cm.Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, HNM.Text, "地単年報", strTitle + "（キャンセル）", "")
