@@ -1140,10 +1140,13 @@ Partial Public Class N01画面01
             ' This month's rows are deleted only when this screen's flag column in 東単有無表 is 0. The
             ' row there is found through kbnDiv, not through 区分.
             If cm.Refer2("東単有無表", sc, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & kbnDiv, "") = 0 Then
-                Db.Connect("kokuho", "kokuho", "<PASSWORD>", -1)        '接続
-                Db.ExecuteSql5(dsql, -1)
-                Db.Disconnect()
-                Db.Dispose()
+                Try
+                    Db.Connect("kokuho", "kokuho", "<PASSWORD>", -1)        '接続
+                    Db.ExecuteSql5(dsql, -1)
+                Finally
+                    Db.Disconnect()
+                    Db.Dispose()
+                End Try
             End If
             'データのクリア（データベース更新）
             '処理状況ファイルへの書込み処理（制御データ作成）
