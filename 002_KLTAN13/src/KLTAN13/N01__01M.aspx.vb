@@ -1212,10 +1212,13 @@ Public Class N01画面01M
             ' logged.
             If nenedo = 0 Then
 
-                db.Connect("kokuho", "kokuho", "kokuho", -1)
-                db.ExecuteSql5(SQLtext, -1)
-                db.Disconnect()
-                db.Dispose()
+                Try
+                    db.Connect("kokuho", "kokuho", "kokuho", -1)
+                    db.ExecuteSql5(SQLtext, -1)
+                Finally
+                    db.Disconnect()
+                    db.Dispose()
+                End Try
 
             End If
 
