@@ -1105,10 +1105,13 @@ Partial Public Class N02画面01
                         " And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ &
                         " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ &
                         " And DIV = " & wMenu, "") = 0 Then
-                db.Connect("kokuho", "kokuho", "kokuho", -1)
-                db.ExecuteSql5(sSQL_Del_1, -1)
-                db.Disconnect()
-                db.Dispose()
+                Try
+                    db.Connect("kokuho", "kokuho", "kokuho", -1)
+                    db.ExecuteSql5(sSQL_Del_1, -1)
+                Finally
+                    db.Disconnect()
+                    db.Dispose()
+                End Try
             End If
             'ログ情報
             cm.Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, HNM.Text, "地単月報基礎", wMSG & "（キャンセル）", "")
