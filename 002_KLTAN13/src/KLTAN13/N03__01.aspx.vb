@@ -1096,10 +1096,13 @@ Partial Public Class N03画面01
             ' insurer and W_Kbn is 0. For the listed values W_Kbn is 10 plus gikbn1, so gikbn1 3
             ' gives 13.
             If cm.Refer2("東単有無表", W_Flg, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString & " And DIV = " & W_Kbn, "") = 0 Then
-                MyDB.Connect("kokuho", "kokuho", "<password>", -1)
-                Call MyDB.ExecuteSql5(str, -1)
-                Call MyDB.Disconnect()
-                Call MyDB.Dispose()
+                Try
+                    MyDB.Connect("kokuho", "kokuho", "<password>", -1)
+                    Call MyDB.ExecuteSql5(str, -1)
+                Finally
+                    Call MyDB.Disconnect()
+                    Call MyDB.Dispose()
+                End Try
             End If
 
             ' The cancel is logged whether or not the row was deleted.
