@@ -1112,10 +1112,13 @@ Public Class N03画面02
                         " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & _
                         " And DIV = " & sTukikan)
             If kekka = 0 Then
-                db1.Connect("kokuho", "kokuho", "kokuho")
-                db1.ExecuteSql5(sqlstr1)
-                db1.Disconnect()
-                db1.Dispose()
+                Try
+                    db1.Connect("kokuho", "kokuho", "kokuho")
+                    db1.ExecuteSql5(sqlstr1)
+                Finally
+                    db1.Disconnect()
+                    db1.Dispose()
+                End Try
             End If
 
             '作成ログの書込
