@@ -1156,12 +1156,15 @@ Public Class N04画面01
             ' chosen by gdiv, for the DIV chosen by gikbn1, reads 0. Otherwise the rows stay and
             ' only the cancel is logged.
             If cm.Refer2("東単有無表", wFld, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & wNenkan, "") = 0 Then
-                DB.Connect("kokuho", "kokuho", "<db-password>", -1)
-                ' Both DELETE statements go in one batch, on a connection with no transaction
-                ' around them.
-                DB.ExecuteSql5(strsql, -1)
-                DB.Disconnect()
-                DB.Dispose()
+                Try
+                    DB.Connect("kokuho", "kokuho", "<db-password>", -1)
+                    ' Both DELETE statements go in one batch, on a connection with no transaction
+                    ' around them.
+                    DB.ExecuteSql5(strsql, -1)
+                Finally
+                    DB.Disconnect()
+                    DB.Dispose()
+                End Try
             End If
             cm.Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, HNM.Text, "地単月報基礎", wTitle & "（キャンセル）", "")
         End If
