@@ -259,10 +259,13 @@ Partial Public Class V01画面02
             WT_SQLWHF = WT_SQLWHF + "Delete From V01_05 Where TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & gdiv & " And 区分 = " & gikbn1 & ";"
 
             If cm.Refer2("東単有無表", updwaku, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & div, "") = 0 Then
-                objDb.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
-                objDb.ExecuteSql5(WT_SQLWHF, -1)
-                objDb.Disconnect()
-                objDb.Dispose()
+                Try
+                    objDb.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
+                    objDb.ExecuteSql5(WT_SQLWHF, -1)
+                Finally
+                    objDb.Disconnect()
+                    objDb.Dispose()
+                End Try
             End If
 
             'ログ出力
