@@ -303,11 +303,14 @@ Partial Public Class V01画面02M
             sql &= "Delete From V01_05 Where TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & gdiv & " And 区分 = " & gikbn1 & ";"
             'キャンセルの場合末入力とする
             If cm.Refer2("東単有無表", w_flg, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & w_div, "") = 0 Then
-                cn.Connect("kokuho", "kokuho", "kokuho", -1)
-                cn.ExecuteSql5(sql, -1)
-                cn.Disconnect()
+                Try
+                    cn.Connect("kokuho", "kokuho", "kokuho", -1)
+                    cn.ExecuteSql5(sql, -1)
+                Finally
+                    cn.Disconnect()
 
-                cn.Dispose()
+                    cn.Dispose()
+                End Try
             End If
 
             ' 標準のログを出力する
