@@ -316,10 +316,13 @@ Partial Public Class V02画面02
             ' and iDiv is 0. A set flag keeps the row. This delete runs outside any transaction.
             If cm.Refer2("東単有無表", sFlg, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & _
                          " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & iDiv, "") = 0 Then
-                db.Connect("kokuho", "kokuho", "kokuho", -1)
-                db.ExecuteSql5(StrSql, -1)
-                db.Disconnect()
-                db.Dispose()
+                Try
+                    db.Connect("kokuho", "kokuho", "kokuho", -1)
+                    db.ExecuteSql5(StrSql, -1)
+                Finally
+                    db.Disconnect()
+                    db.Dispose()
+                End Try
 
             End If
 
