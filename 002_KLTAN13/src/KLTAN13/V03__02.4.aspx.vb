@@ -315,12 +315,15 @@ Partial Public Class V03画面02
             ' the row in place, and the cancel entry is still logged.
             If Ret = 0 Then
                 'SQL文実行
-                odb.Connect("kokuho", "kokuho", "kokuho", -1)
-                ' This is a single statement on its own connection with no transaction; it is not
-                ' part of any save.
-                odb.ExecuteSql5(sql, -1)
-                odb.Disconnect()
-                odb.Dispose()
+                Try
+                    odb.Connect("kokuho", "kokuho", "kokuho", -1)
+                    ' This is a single statement on its own connection with no transaction; it is not
+                    ' part of any save.
+                    odb.ExecuteSql5(sql, -1)
+                Finally
+                    odb.Disconnect()
+                    odb.Dispose()
+                End Try
             End If
 
             ' The cancel suffix distinguishes a return without saving in the log.
