@@ -288,10 +288,13 @@ Partial Public Class V03画面03
             ' on int_TDiv, while the V03_01 delete uses gdiv and 区分. This delete runs on its own
             ' connection with no transaction.
             If chk = 0 Then
-                objDB.Connect("kokuho", "kokuho", "kokuho", -1)
-                objDB.ExecuteSql5(updstr, -1)
-                objDB.Disconnect()
-                objDB.Dispose()
+                Try
+                    objDB.Connect("kokuho", "kokuho", "kokuho", -1)
+                    objDB.ExecuteSql5(updstr, -1)
+                Finally
+                    objDB.Disconnect()
+                    objDB.Dispose()
+                End Try
             End If
 
             ' The cancel is logged whether or not the rows were deleted.
