@@ -480,10 +480,13 @@ Partial Public Class V04画面02
             ' The rows are deleted only when the lookup returns 0. Otherwise the draft rows are
             ' kept and only the cancel is logged.
             If ID = 0 Then
-                cn.Connect("kokuho", "kokuho", "kokuho", -1)
-                cn.ExecuteSql5(Sql_Delete_Str1, -1)
-                cn.Disconnect()
-                cn.Dispose()
+                Try
+                    cn.Connect("kokuho", "kokuho", "kokuho", -1)
+                    cn.ExecuteSql5(Sql_Delete_Str1, -1)
+                Finally
+                    cn.Disconnect()
+                    cn.Dispose()
+                End Try
             End If
 
             'ログ出力
