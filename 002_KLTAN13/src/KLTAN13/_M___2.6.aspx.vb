@@ -284,10 +284,13 @@ Partial Public Class 別M画面年2
             ' in place.
             If cm.Refer2("東単有無表", codeDIV, "NENDO ='" & gﾈﾝﾄﾞ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & menuNo, "") = 0 Then
 
-                odbc.Connect("kokuho", "kokuho", "kokuho", -1)
-                odbc.ExecuteSql5(sqlcmd, -1)
-                odbc.Disconnect()
-                odbc.Dispose()
+                Try
+                    odbc.Connect("kokuho", "kokuho", "kokuho", -1)
+                    odbc.ExecuteSql5(sqlcmd, -1)
+                Finally
+                    odbc.Disconnect()
+                    odbc.Dispose()
+                End Try
             End If
 
             ' ログファイル出力
