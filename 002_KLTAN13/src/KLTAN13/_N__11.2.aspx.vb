@@ -1296,10 +1296,13 @@ Update_Exit:
             ' The row is deleted only when cm.Refer2 returns 0 for column FLG03 of 東単有無表 for this
             ' month, prefecture, insurer and DIV rstat. The cancel is logged either way.
             If cm.Refer2("東単有無表", cTableName, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & rstat, "") = 0 Then
-                db.Connect("kokuho", "kokuho", "DB_PASSWORD_PLACEHOLDER", -1)
-                db.ExecuteSql5(sql, -1)
-                db.Disconnect()
-                db.Dispose()
+                Try
+                    db.Connect("kokuho", "kokuho", "DB_PASSWORD_PLACEHOLDER", -1)
+                    db.ExecuteSql5(sql, -1)
+                Finally
+                    db.Disconnect()
+                    db.Dispose()
+                End Try
 
             End If
             cm.Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, HNM.Text, "地単月報", strLOGMSG & "（キャンセル）", "")
