@@ -1172,10 +1172,13 @@ Public Class 別N画面12
             ' insurer and gKISAI returns 0. Otherwise the row is kept, but the cancel is still
             ' logged.
             If cm.Refer2("東単有無表", sKBN, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & gKISAI, "") = 0 Then
-                db1.Connect("kokuho", "kokuho", "kokuho", -1)
-                db1.ExecuteSql5(sql, -1)
-                db1.Disconnect()
-                db1.Dispose()
+                Try
+                    db1.Connect("kokuho", "kokuho", "kokuho", -1)
+                    db1.ExecuteSql5(sql, -1)
+                Finally
+                    db1.Disconnect()
+                    db1.Dispose()
+                End Try
             End If
             'ログ出力
             cm.Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, HNM.Text, "地単月報", msg & "（キャンセル）", "")
