@@ -1632,10 +1632,13 @@ Public Class 別N画面22
             ' The DIV = 0 draft row is deleted only when cm.Refer2 returns 0 for FLG03 in 東単有無表.
             ' The lookup uses this month, prefecture and insurer, with DIV set to tNenKbn.
             If cm.Refer2("東単有無表", sFlg, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & tNenKbn, "") = 0 Then
-                db.Connect("kokuho", "kokuho", "kokuho", -1)
-                db.ExecuteSql5(sSQL, -1)
-                db.Disconnect()
-                db.Dispose()
+                Try
+                    db.Connect("kokuho", "kokuho", "kokuho", -1)
+                    db.ExecuteSql5(sSQL, -1)
+                Finally
+                    db.Disconnect()
+                    db.Dispose()
+                End Try
             End If
             cm.Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, HNM.Text, "地単月報", tGyoumu & "（キャンセル）", "")
         End If
