@@ -228,10 +228,13 @@ Partial Public Class 別N画面31
             SQL_Work = "Delete From 別表N Where TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = 0 And 区分 = " & gikbn1 & ";"
 
             If cm.Refer2("東単有無表", sKey, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & lDiv, "") = 0 Then
-                oDb.Connect("kokuho", "kokuho", "<DB_PASSWORD>", -1)
-                oDb.ExecuteSql5(SQL_Work, -1)
-                oDb.Disconnect()
-                oDb.Dispose()
+                Try
+                    oDb.Connect("kokuho", "kokuho", "<DB_PASSWORD>", -1)
+                    oDb.ExecuteSql5(SQL_Work, -1)
+                Finally
+                    oDb.Disconnect()
+                    oDb.Dispose()
+                End Try
             End If
 
             ' データ修正・参照時のログ保存
