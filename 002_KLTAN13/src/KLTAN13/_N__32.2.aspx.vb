@@ -1240,12 +1240,15 @@ Public Class 別N画面32
                                             " And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ &
                                             " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ &
                                             " And DIV = " & iDiv, "") = 0 Then
-                db.Connect("kokuho", "kokuho", "DB_PASSWORD", -1)
-                db.ExecuteSql5(strSQL, -1)
-                'データベース切断
-                db.Disconnect()
-                ' This delete runs outside any transaction and takes effect at once.
-                db.Dispose()
+                Try
+                    db.Connect("kokuho", "kokuho", "DB_PASSWORD", -1)
+                    db.ExecuteSql5(strSQL, -1)
+                Finally
+                    'データベース切断
+                    db.Disconnect()
+                    ' This delete runs outside any transaction and takes effect at once.
+                    db.Dispose()
+                End Try
             End If
 
             'ログ
