@@ -1420,10 +1420,13 @@ Public Class 別N画面年11
             If cm.Refer2("東単有無表", FLG02, "NENDO ='" & gﾈﾝﾄﾞ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & intDiv, "") = 0 Then
                 ' Reached only when the FLG02 value for this DIV is 0; any other value keeps the
                 ' row. The cancel is logged in both cases.
-                db_.Connect("kokuho", "kokuho", "kokuho", -1)
-                db_.ExecuteSql5(strSql, -1)
-                db_.Disconnect()
-                db_.Dispose()
+                Try
+                    db_.Connect("kokuho", "kokuho", "kokuho", -1)
+                    db_.ExecuteSql5(strSql, -1)
+                Finally
+                    db_.Disconnect()
+                    db_.Dispose()
+                End Try
             End If
 
             'ログ出力
