@@ -1579,10 +1579,13 @@ Public Class 別N画面年21
             ' The row is deleted only when the 東単有無表 flag for this year, prefecture, insurer and
             ' DIV is zero. Any other value keeps the row.
             If tougouno = 0 Then
-                DB.Connect("kokuho", "kokuho", "DB_PASSWORD", -1)
-                DB.ExecuteSql5(SQLString, -1)
-                DB.Disconnect()
-                DB.Dispose()
+                Try
+                    DB.Connect("kokuho", "kokuho", "DB_PASSWORD", -1)
+                    DB.ExecuteSql5(SQLString, -1)
+                Finally
+                    DB.Disconnect()
+                    DB.Dispose()
+                End Try
             End If
 
             ' The cancel is logged whether or not the row was deleted.
