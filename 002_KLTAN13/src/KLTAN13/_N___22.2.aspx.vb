@@ -1229,10 +1229,13 @@ Public Class 別N画面年22
             ' prefecture, insurer and DIV. div is 30 plus the category (0 gives 30, 5 gives 35). A
             ' category outside 0 to 5 leaves div at 0.
             If cm.Refer2("東単有無表", fname, "NENDO ='" & gﾈﾝﾄﾞ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & div, "") = 0 Then
-                db_private.Connect("kokuho", "kokuho", "DB_PASSWORD", -1)
-                db_private.ExecuteSql5(strSQL1, -1)
-                db_private.Disconnect()
-                db_private.Dispose()
+                Try
+                    db_private.Connect("kokuho", "kokuho", "DB_PASSWORD", -1)
+                    db_private.ExecuteSql5(strSQL1, -1)
+                Finally
+                    db_private.Disconnect()
+                    db_private.Dispose()
+                End Try
             End If
             ' The cancel log passes gﾈﾝｹﾞﾂ as the second date, while the register log passes gﾈﾝﾄﾞ
             ' twice.
