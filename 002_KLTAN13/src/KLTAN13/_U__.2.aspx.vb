@@ -1107,10 +1107,13 @@ Partial Class 別U画面
             ' FLG04 value for the matching DIV in 東単有無表 is 0.
             Dim sql As String = "Delete From 別表U Where TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = 0 And 区分 = " & gikbn1 & ";"
             If cm.Refer2("東単有無表", wFLG, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & div, "") = 0 Then
-                Call db.Connect("kokuho", "kokuho", "kokuho", -1)
-                Call db.ExecuteSql5(sql, -1)
-                Call db.Disconnect()
-                db.Dispose()
+                Try
+                    Call db.Connect("kokuho", "kokuho", "kokuho", -1)
+                    Call db.ExecuteSql5(sql, -1)
+                Finally
+                    Call db.Disconnect()
+                    db.Dispose()
+                End Try
             End If
 
             'ログ出力
