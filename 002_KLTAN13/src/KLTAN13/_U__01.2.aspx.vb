@@ -1215,10 +1215,13 @@ nextCtl:
                    " And DIV = 0 And 区分 = " & gikbn1 & ";"
             '東単月報の有無を調べる
             If cm.Refer2("東単有無表", skbn, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & ibuf, "") = 0 Then
-                db.Connect("kokuho", "kokuho", "<db-password>", -1)
-                db.ExecuteSql5(sSQL, -1)
-                db.Disconnect()
-                db.Dispose()
+                Try
+                    db.Connect("kokuho", "kokuho", "<db-password>", -1)
+                    db.ExecuteSql5(sSQL, -1)
+                Finally
+                    db.Disconnect()
+                    db.Dispose()
+                End Try
             End If
 
             Call cm.Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, HNM.Text, "地単月報", processMode & "（キャンセル）", "")
