@@ -1251,10 +1251,13 @@ Public Class 別U画面02
             ' The delete runs only when the FLG04 column of 東単有無表 for DIV = WDIV reads 0; any
             ' other value keeps the row.
             If cm.Refer2("東単有無表", pTable, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & WDIV, "") = 0 Then
-                db.Connect("kokuho", "kokuho", "kokuho", -1)
-                db.ExecuteSql5(sSql, -1)                         'DB更新処理
-                db.Disconnect()
-                db.Dispose()
+                Try
+                    db.Connect("kokuho", "kokuho", "kokuho", -1)
+                    db.ExecuteSql5(sSql, -1)                         'DB更新処理
+                Finally
+                    db.Disconnect()
+                    db.Dispose()
+                End Try
             End If
 
             'アクセスログ
