@@ -1207,10 +1207,13 @@ Public Class 別U画面年01
                 & " And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ _
                 & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ _
                 & " And DIV = " & div, "") = 0 Then
-                db.Connect("kokuho", "kokuho", "kokuho", -1)
-                db.ExecuteSql5(strSQL, -1)
-                db.Disconnect()
-                db.Dispose()
+                Try
+                    db.Connect("kokuho", "kokuho", "kokuho", -1)
+                    db.ExecuteSql5(strSQL, -1)
+                Finally
+                    db.Disconnect()
+                    db.Dispose()
+                End Try
             End If
             'log出力
             cm.Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, HNM.Text, "地単年報", Title & "（キャンセル）", "")
