@@ -232,10 +232,13 @@ Partial Public Class 別V画面11
             If cm.Refer2("東単有無表", gmn,
                                          "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & intDiv, "") = 0 Then
                 '別表Ｖ表が、１度も更新せずにキャンセルされた場合、別表Vに他帳票で作成されたデータを削除する予防処理
-                ODBIF.Connect("kokuho", "kokuho", "kokuho", -1)
-                ODBIF.ExecuteSql5(strSQL, -1)
-                ODBIF.Disconnect()
-                ODBIF.Dispose()
+                Try
+                    ODBIF.Connect("kokuho", "kokuho", "kokuho", -1)
+                    ODBIF.ExecuteSql5(strSQL, -1)
+                Finally
+                    ODBIF.Disconnect()
+                    ODBIF.Dispose()
+                End Try
             End If
             cm.Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, HNM.Text, "地単月報", gyoumu & "（キャンセル）", "")
 
