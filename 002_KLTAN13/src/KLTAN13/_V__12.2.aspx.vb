@@ -1270,10 +1270,13 @@ Public Class 別V画面12
             ' The draft row is deleted only when the flag column chosen above reads 0 in 東単有無表 for
             ' this month, prefecture, insurer and DIV.
             If cm.Refer2("東単有無表", CLM, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & DIV, "") = 0 Then
-                db.Connect("kokuho", "kokuho", "<password>", -1)
-                db.ExecuteSql5(sql, -1)
-                db.Disconnect()
-                db.Dispose()
+                Try
+                    db.Connect("kokuho", "kokuho", "<password>", -1)
+                    db.ExecuteSql5(sql, -1)
+                Finally
+                    db.Disconnect()
+                    db.Dispose()
+                End Try
             End If
 
             'ログを残す
