@@ -214,10 +214,13 @@ Partial Public Class 別V画面21
             'レコードがないときはDeleteしない
             'レコードがなかった場合に同じ帳票で保険者が違うケースにて一つ目は空のまま保存でき二つめは保存できない現象が発生する為
             If lCnt = 0 Then
-                cn.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
-                cn.ExecuteSql5(cmd, -1)
-                cn.Disconnect()
-                cn.Dispose()
+                Try
+                    cn.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
+                    cn.ExecuteSql5(cmd, -1)
+                Finally
+                    cn.Disconnect()
+                    cn.Dispose()
+                End Try
             End If
             ' Written whether or not rows were deleted.
             cm.Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, HNM.Text(), "地単月報", strKindAll & "（キャンセル）", "")
