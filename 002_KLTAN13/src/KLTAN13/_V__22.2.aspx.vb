@@ -1298,10 +1298,13 @@ Public Class 別V画面22
             Dim WSet As String = "Delete From 別表V Where NENDO ='" & gﾈﾝﾄﾞ & "' And TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = 0 And 区分 = " & gikbn1 & ";"
 
             If cm.Refer2("東単有無表", strFLG, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & tc, "") = 0 Then
-                cn.Connect("kokuho", "kokuho", "kokuho", -1)
-                cn.ExecuteSql5(WSet, -1)
-                cn.Disconnect()
-                cn.Dispose()
+                Try
+                    cn.Connect("kokuho", "kokuho", "kokuho", -1)
+                    cn.ExecuteSql5(WSet, -1)
+                Finally
+                    cn.Disconnect()
+                    cn.Dispose()
+                End Try
             End If
             cm.Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, HNM.Text, "地単月報", Wmeisai & "（キャンセル）", "")
         End If
