@@ -200,11 +200,14 @@ Partial Public Class 別V画面31
             Dim strDelDecision As String = "Delete From 別表V Where NENDO ='" & gﾈﾝﾄﾞ & "' And TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = 0 And 区分 = " & gikbn1 & ";"
             ''契約等が存在するかチェック(地単)
             If cm.Refer2("東単有無表", wFLG02, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & wDIV, "") = 0 Then
-                cn.Connect("kokuho", "kokuho", "<password>", -1)
-                ''別表Ｖ（区分）の削除
-                cn.ExecuteSql5(strDelDecision, -1)
-                cn.Disconnect()
-                cn.Dispose()
+                Try
+                    cn.Connect("kokuho", "kokuho", "<password>", -1)
+                    ''別表Ｖ（区分）の削除
+                    cn.ExecuteSql5(strDelDecision, -1)
+                Finally
+                    cn.Disconnect()
+                    cn.Dispose()
+                End Try
             End If
 
             'ログイン記録書込
