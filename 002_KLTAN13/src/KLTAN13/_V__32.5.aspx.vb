@@ -226,10 +226,13 @@ Partial Public Class 別V画面32
             ' this month, TCD, HCD and iDIV. Any other result keeps the row.
             If cm.Refer2("東単有無表", sF, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ &
                 " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & iDIV, "") = 0 Then
-                cnUpdate.Connect("kokuho", "kokuho", "<db-password>", -1)
-                cnUpdate.ExecuteSql5(sUpdate, -1)
-                cnUpdate.Disconnect()
-                cnUpdate.Dispose()
+                Try
+                    cnUpdate.Connect("kokuho", "kokuho", "<db-password>", -1)
+                    cnUpdate.ExecuteSql5(sUpdate, -1)
+                Finally
+                    cnUpdate.Disconnect()
+                    cnUpdate.Dispose()
+                End Try
             End If
             cm.Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, HNM.Text, "地単月報", strTraceTitle & "（キャンセル）", "")
         End If
