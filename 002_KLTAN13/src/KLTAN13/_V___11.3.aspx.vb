@@ -250,10 +250,13 @@ Partial Public Class 別V画面年11
             Dim Ret = cm.Refer2("東単有無表", sColumn, "NENDO =" & "'" & gﾈﾝﾄﾞ & "'" & " And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & iramen, "")
             If Ret = 0 Then
 
-                dbAccess.Connect("kokuho", "kokuho", "kokuho", -1)
-                dbAccess.ExecuteSql5(sSQL, -1)
-                dbAccess.Disconnect()
-                dbAccess.Dispose()
+                Try
+                    dbAccess.Connect("kokuho", "kokuho", "kokuho", -1)
+                    dbAccess.ExecuteSql5(sSQL, -1)
+                Finally
+                    dbAccess.Disconnect()
+                    dbAccess.Dispose()
+                End Try
 
             End If
             Call cm.Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, HNM.Text, "地単年報", sTitle & "（キャンセル）", "")
