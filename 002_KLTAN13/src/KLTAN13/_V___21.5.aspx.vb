@@ -175,10 +175,13 @@ Partial Public Class 別V画面年21
             Dim sql As String = "Delete From 別表V年 Where NENDO ='" & gﾈﾝﾄﾞ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And 区分 = " & gikbn1 & ";"
 
             If cm.Refer2("東単有無表", keyFLG, "NENDO ='" & gﾈﾝﾄﾞ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & div, "") = 0 Then
-                objdb.Connect("kokuho", "kokuho", "kokuho", -1)
-                objdb.ExecuteSql5(sql, -1)
-                objdb.Disconnect()
-                objdb.Dispose()
+                Try
+                    objdb.Connect("kokuho", "kokuho", "kokuho", -1)
+                    objdb.ExecuteSql5(sql, -1)
+                Finally
+                    objdb.Disconnect()
+                    objdb.Dispose()
+                End Try
             End If
 
             Call cm.Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, Me.HNM.Text, "地単年報", pmsg & "（キャンセル）", "")
