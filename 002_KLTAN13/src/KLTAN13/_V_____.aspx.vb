@@ -1169,14 +1169,17 @@ Public Class 別V画面年22
                                 & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ _
                                 & " And DIV = " & div, "") = 0 Then
                 'OdbcDBクラスのオブジェクト作成して接続
-                db.Connect("kokuho", "kokuho", "kokuho", -1)
-                'SQL(DDL)実行
-                db.ExecuteSql5(Ddl, -1)
-                'OdbcDB切断
-                db.Disconnect()
+                Try
+                    db.Connect("kokuho", "kokuho", "kokuho", -1)
+                    'SQL(DDL)実行
+                    db.ExecuteSql5(Ddl, -1)
+                Finally
+                    'OdbcDB切断
+                    db.Disconnect()
 
-                'メモリのオブジェクトを破棄
-                db.Dispose()
+                    'メモリのオブジェクトを破棄
+                    db.Dispose()
+                End Try
             End If
 
             'ログ作成
