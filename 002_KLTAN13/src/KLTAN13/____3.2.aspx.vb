@@ -795,12 +795,15 @@ Public Class 入老画面3
             ' Unsaved DIV = 1 rows are deleted on cancel only when the matching flag in 東単有無表 is
             ' 0.
             If cm.Refer2("東単有無表", 入所計Flg, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & CStr(iDiv), "") = 0 Then
-                db.Connect("kokuho", "kokuho", "kokuho", -1)
+                Try
+                    db.Connect("kokuho", "kokuho", "kokuho", -1)
 
-                db.ExecuteSql5(strsql2, -1)
+                    db.ExecuteSql5(strsql2, -1)
 
-                db.Disconnect()
-                db.Dispose()
+                Finally
+                    db.Disconnect()
+                    db.Dispose()
+                End Try
             End If
             cm.Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, HNM.Text, "地単月報", strMsg & "（キャンセル）", "")
         End If
