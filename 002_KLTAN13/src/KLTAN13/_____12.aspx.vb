@@ -1288,10 +1288,13 @@ Public Class 別N画面年12
                                         " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & _
                                         " And DIV = " & div, "") = 0 Then
                 'テーブルのみの中止ならtanのみでOK
-                db.Connect("kokuho", "kokuho", "<db-password>", -1)
-                db.ExecuteSql5(SQLcmd, -1)
-                db.Disconnect()
-                db.Dispose()
+                Try
+                    db.Connect("kokuho", "kokuho", "<db-password>", -1)
+                    db.ExecuteSql5(SQLcmd, -1)
+                Finally
+                    db.Disconnect()
+                    db.Dispose()
+                End Try
             End If
 
             ' The cancel entry is written whether or not the row was deleted.
