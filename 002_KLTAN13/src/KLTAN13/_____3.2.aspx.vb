@@ -858,10 +858,13 @@ Public Class 入老画面年3
                             "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ &
                             " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ &
                             " And DIV = " & wsDIV, "") = 0 Then
-                db.Connect("kokuho", "<db-user>", "<db-password>", -1)
-                db.ExecuteSql5(sqlstr, -1)
-                db.Disconnect()
-                db.Dispose()
+                Try
+                    db.Connect("kokuho", "<db-user>", "<db-password>", -1)
+                    db.ExecuteSql5(sqlstr, -1)
+                Finally
+                    db.Disconnect()
+                    db.Dispose()
+                End Try
             End If
 
             Call cm.Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, HNM.Text, "地単年報", wsMsg + "（キャンセル）", "")
