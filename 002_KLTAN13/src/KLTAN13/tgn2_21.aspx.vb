@@ -1353,10 +1353,13 @@ Public Class 別N画面21
             ' "keep" is expressed.
             If cm.Refer2("東単有無表", gFlgKbn, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & wDiv, "") <> 0 Then
             Else
-                dbObj.Connect("kokuho", "kokuho", "DB_PASSWORD", -1)
-                dbObj.ExecuteSql5(TukiSelect, -1)
-                dbObj.Disconnect()
-                dbObj.Dispose()
+                Try
+                    dbObj.Connect("kokuho", "kokuho", "DB_PASSWORD", -1)
+                    dbObj.ExecuteSql5(TukiSelect, -1)
+                Finally
+                    dbObj.Disconnect()
+                    dbObj.Dispose()
+                End Try
             End If
 
             cm.Log_Put(guserid, gﾈﾝﾄﾞ, gﾈﾝｹﾞﾂ, HNM.Text, "地単月報", logmsg & "（キャンセル）", "")  '２）取り消し時の処理を追加
