@@ -1152,10 +1152,13 @@ Public Class 別V画面年12
             ' deleted. This happens only when the FLG01 value in 東単有無表 for the matching DIV is 0.
             ' A row whose flag is nonzero is kept.
             If (cm.Refer2("東単有無表", chkkey, "NENDO ='" & gﾈﾝﾄﾞ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & div, "") = 0) Then
-                odbc_db.Connect("kokuho", "kokuho", "kokuho", -1)          'DB接続
-                odbc_db.ExecuteSql5(strDel, -1)
-                odbc_db.Disconnect()                            'DB切断
-                odbc_db.Dispose()
+                Try
+                    odbc_db.Connect("kokuho", "kokuho", "kokuho", -1)          'DB接続
+                    odbc_db.ExecuteSql5(strDel, -1)
+                Finally
+                    odbc_db.Disconnect()                            'DB切断
+                    odbc_db.Dispose()
+                End Try
             End If
 
 
