@@ -126,10 +126,6 @@ Partial Public Class F_02画面2
             'データ更新
             Data_Update(cn)
 
-            '前月戻るボタンクリック
-
-            戻るボタン.OnClientClick = ""
-
             'データ取得
             Dim dao As New ClsKousing(cn)
 
@@ -153,6 +149,8 @@ Partial Public Class F_02画面2
             Data_Set(cn)
 
             cn.CommitTransaction()
+            '前月戻るボタンクリック
+            戻るボタン.OnClientClick = ""
 
             JMsgBox("データ登録", "入力したデータを登録しました。")
 
