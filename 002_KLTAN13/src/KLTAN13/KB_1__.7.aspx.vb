@@ -327,9 +327,6 @@ Partial Public Class KB_1画面
             '更新処理
             Call Data_Update(db_)
 
-            '戻るボタンOnClientClick解除（更新処理が走ったら、戻るボタンはキャンセル処理不可）
-            戻るボタン.OnClientClick = ""
-
             ' ClsKousing gets the same db_ and runs after Data_Update and before the commit. Keep
             ' this order: updated figures first, then KB_1更新, then Data_Set reloads the screen
             ' from the updated tables.
@@ -343,6 +340,8 @@ Partial Public Class KB_1画面
 
             '排他制御の終了
             db_.CommitTransaction()
+            '戻るボタンOnClientClick解除（更新処理が走ったら、戻るボタンはキャンセル処理不可）
+            戻るボタン.OnClientClick = ""
 
             ' The confirmation is shown only after the commit has succeeded.
             Call JMsgBox("データ登録", "入力したデータを登録しました。")
