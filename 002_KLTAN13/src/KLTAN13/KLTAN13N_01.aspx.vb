@@ -1037,7 +1037,6 @@ Partial Public Class N01画面01
                 Call Data_Update(Db)
 
                 '入力画面表示内容を更新後のものに更新
-                戻るボタン.OnClientClick = ""         'check
                 Dim ks As New ClsKousin(Db)
                 ks.gﾈﾝﾄﾞ = gﾈﾝﾄﾞ
                 ks.gﾈﾝｹﾞﾂ = gﾈﾝｹﾞﾂ
@@ -1053,6 +1052,7 @@ Partial Public Class N01画面01
                 ' whole save.
                 Data_Set(Db)
                 Db.CommitTransaction()
+                戻るボタン.OnClientClick = ""         'check
                 JMsgBox("データ登録", "入力したデータを登録しました。")
                 戻るボタン.Focus()
 
