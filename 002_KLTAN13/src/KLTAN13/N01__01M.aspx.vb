@@ -1103,9 +1103,6 @@ Public Class N01画面01M
                 ' this sequence; the returned flags are not consulted.
                 bRet = Data_Update(db)
 
-                '戻る機能の解除
-                戻るボタン.OnClientClick = ""
-
                 Dim kokuholist As New ClsKousin(db)
                 kokuholist.gﾈﾝﾄﾞ = gﾈﾝﾄﾞ
                 kokuholist.gﾈﾝｹﾞﾂ = gﾈﾝｹﾞﾂ
@@ -1122,6 +1119,8 @@ Public Class N01画面01M
 
                 'ｺﾐｯﾄ
                 db.CommitTransaction()
+                '戻る機能の解除
+                戻るボタン.OnClientClick = ""
 
                 JMsgBox("データ登録", "入力したデータを登録しました。")
                 戻るボタン.Focus()
