@@ -990,9 +990,6 @@ Partial Public Class N02画面01
                 '更新処理
                 Data_Update(db)
 
-                '<><>2011/10 更新ロジック改定
-                戻るボタン.OnClientClick = ""
-
                 '転送先クラス
                 Dim kscls As New ClsKousin(db)
                 ' The update class receives the same connection plus the sheet keys, so it works
@@ -1011,6 +1008,8 @@ Partial Public Class N02画面01
                 ' Data_Set(db) has just reloaded the screen and reset the session stamp pair to
                 ' the committed UPDCHK, so another save from this page matches the row.
                 db.CommitTransaction()
+                '<><>2011/10 更新ロジック改定
+                戻るボタン.OnClientClick = ""
                 JMsgBox("データ登録", "入力したデータを登録しました。")
                 戻るボタン.Focus()
             Catch ex As Exception
