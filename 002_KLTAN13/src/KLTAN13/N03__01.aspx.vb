@@ -991,10 +991,6 @@ Partial Public Class N03画面01
             'ヘッダの更新
             Call Data_Update(MyDB)
 
-            ' An empty OnClientClick is the saved flag read by 戻るボタン_Click. It lives in ViewState,
-            ' so it lasts through later postbacks of this page. It is cleared before the commit.
-            Me.戻るボタン.OnClientClick = ""
-
             kup = New ClsKousin(MyDB)
             kup.gﾈﾝﾄﾞ = gﾈﾝﾄﾞ
             kup.gﾈﾝｹﾞﾂ = gﾈﾝｹﾞﾂ
@@ -1012,6 +1008,9 @@ Partial Public Class N03画面01
 
             ' Commit only after the reload has succeeded.
             Call MyDB.CommitTransaction()
+            ' An empty OnClientClick is the saved flag read by 戻るボタン_Click. It lives in ViewState,
+            ' so it lasts through later postbacks of this page. It is cleared after the commit.
+            Me.戻るボタン.OnClientClick = ""
 
             Call JMsgBox("データ登録", "入力したデータを登録しました。")
             戻るボタン.Focus()
