@@ -999,11 +999,9 @@ Public Class N03画面02
             ' three succeed.
             db.BeginTransaction()
 
-            ' Once this returns, the back button's confirm is cleared. OnClientClick is kept in
+            ' After the commit, the back button's confirm is cleared. OnClientClick is kept in
             ' view state, and 戻るボタン_Click treats an empty value as "a save ran on this page".
             Data_Update(db)
-
-            戻るボタン.OnClientClick = ""
 
             kokuho = New KLTAN13.ClsKousin(db)
             kokuho.gﾈﾝﾄﾞ = gﾈﾝﾄﾞ
@@ -1022,6 +1020,7 @@ Public Class N03画面02
             Data_Set(db)
 
             db.CommitTransaction()
+            戻るボタン.OnClientClick = ""
 
             JMsgBox("データ登録", "入力したデータを登録しました。")
             戻るボタン.Focus()
