@@ -1048,9 +1048,6 @@ Public Class N04画面01
 
             Data_Update(DB)                                                         'データ更新
 
-            '確認メッセージ
-            戻るボタン.OnClientClick = ""
-
             ' ClsKousin receives the open connection, so its work runs inside this transaction and
             ' is rolled back with the updates.
             With New ClsKousin(DB)
@@ -1067,6 +1064,8 @@ Public Class N04画面01
             Call Data_Set(DB)
             '処理終了宣言
             DB.CommitTransaction()
+            '確認メッセージ
+            戻るボタン.OnClientClick = ""
             JMsgBox("データ登録", "入力したデータを登録しました。")
             戻るボタン.Focus()
 
