@@ -170,7 +170,6 @@ Partial Public Class V01画面02
             'データの更新処理===============================begin
             Call Data_Update(objDb)
 
-            戻るボタン.OnClientClick = ""
             'データの登録更新処理
             Dim objCommU As New ClsKousin(objDb)
             objCommU.gﾈﾝﾄﾞ = gﾈﾝﾄﾞ
@@ -183,6 +182,7 @@ Partial Public Class V01画面02
 
             Call Data_Set(objDb)
             objDb.CommitTransaction()                                          '最後まで処理が成功したら、コミット
+            戻るボタン.OnClientClick = ""
             JMsgBox("データ登録", "入力したデータを登録しました。")
             戻るボタン.Focus()
         Catch ex As Exception
