@@ -172,7 +172,6 @@ Partial Public Class V01画面02M
 
             ' 入力内容をテーブル[V01_11]に更新
             Data_Update(cn)
-            戻るボタン.OnClientClick = ""
 
             ' 2019/09/11 キャ| >00276>
             Dim cK As New ClsKousin(cn)
@@ -194,6 +193,7 @@ Partial Public Class V01画面02M
 
             ' コミット
             cn.CommitTransaction()
+            戻るボタン.OnClientClick = ""
 
             ' Shown only after the commit. Any earlier exception skips it and goes to rollback.
             JMsgBox("データ登録", "入力したデータを登録しました。")
