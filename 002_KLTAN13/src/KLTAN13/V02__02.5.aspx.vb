@@ -184,8 +184,6 @@ Partial Public Class V02画面02
             '---------------------------
             Data_Update(dbsql)
 
-            戻るボタン.OnClientClick = ""
-
             '------------------------------
             'コントロールデータ更新
             '------------------------------
@@ -208,6 +206,7 @@ Partial Public Class V02画面02
 
             ' The completion message is queued only after the commit succeeds.
             dbsql.CommitTransaction()
+            戻るボタン.OnClientClick = ""
 
             '完了メッセージ
             JMsgBox("データ登録", "入力したデータを登録しました。")
