@@ -189,9 +189,6 @@ Partial Public Class V03画面02
             'データ更新処理
             Data_Update(odb)
 
-            'ボタン制御
-            Me.戻るボタン.OnClientClick = ""
-
             'データ表示処理
             Dim koDb As New ClsKousin(odb)
             ' The recalculation must receive the same key as the UPDATE (year, month, prefecture,
@@ -213,6 +210,8 @@ Partial Public Class V03画面02
             ' The commit comes only after the update, the recalculation and the reload have all
             ' succeeded. The confirmation below follows the commit.
             odb.CommitTransaction()
+            'ボタン制御
+            Me.戻るボタン.OnClientClick = ""
 
             Call JMsgBox("データ登録", "入力したデータを登録しました。")
 
