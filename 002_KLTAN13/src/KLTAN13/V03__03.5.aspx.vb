@@ -171,8 +171,6 @@ Partial Public Class V03画面03
 
             Data_Update(objDB)
 
-            戻るボタン.OnClientClick = ""
-
             ' The recalculation gets the same connection, so it runs inside the open transaction.
             ' It also gets the same keys as the update.
             Dim Kousin As New ClsKousin(objDB)
@@ -191,6 +189,7 @@ Partial Public Class V03画面03
             Data_Set(objDB)
 
             objDB.CommitTransaction()
+            戻るボタン.OnClientClick = ""
 
             ' The confirmation is shown only once the commit has succeeded.
             JMsgBox("データ登録", "入力したデータを登録しました。")
