@@ -334,9 +334,6 @@ Partial Public Class V04画面02
             '更新処理
             Data_Update(cn)
 
-            'キャンセルボタンを使用不可にする
-            戻るボタン.OnClientClick = ""
-
             'データテーブルのINSERTとテーブル毎の更新チェック処理
             Dim DA As ClsKousin = New ClsKousin(cn) With {.gﾈﾝﾄﾞ = gﾈﾝﾄﾞ, _
                                                           .gﾈﾝｹﾞﾂ = gﾈﾝｹﾞﾂ, _
@@ -354,6 +351,8 @@ Partial Public Class V04画面02
 
             'トランザクションのコミット
             cn.CommitTransaction()
+            'キャンセルボタンを使用不可にする
+            戻るボタン.OnClientClick = ""
 
             'メッセージを表示する
             JMsgBox("データ登録", "入力したデータを登録しました。")
