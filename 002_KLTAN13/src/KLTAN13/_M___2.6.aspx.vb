@@ -169,13 +169,12 @@ Partial Public Class 別M画面年2
 
             Data_Update(odbc)
 
-            'ポップアップ完了処理(完了フラグ）
-            戻るボタン.OnClientClick = ""
-
             'データの再セット(支部一覧)
             Data_Set(odbc)
             ' メッセージ出力
             odbc.CommitTransaction()
+            'ポップアップ完了処理(完了フラグ）
+            戻るボタン.OnClientClick = ""
             ' The message is shown only after the commit succeeds. A failure in Data_Update or
             ' Data_Set goes to the Catch branch instead.
             JMsgBox("データ登録", "入力したデータを登録しました。")
@@ -260,7 +259,7 @@ Partial Public Class 別M画面年2
         End Select
 
         ' An empty OnClientClick means a save committed on this page, since 登録ボタン_Click clears it
-        ' before committing. Only then is the lock table updated; otherwise the cancel path below
+        ' after committing. Only then is the lock table updated; otherwise the cancel path below
         ' runs.
         If 戻るボタン.OnClientClick = "" Then
             ' ロック対象テーブル更新
