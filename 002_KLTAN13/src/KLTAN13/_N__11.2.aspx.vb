@@ -1224,11 +1224,11 @@ Public Class 別N画面11
             ' reload failure leaves the table unchanged.
             db.BeginTransaction()
             Data_Update(db)
-            戻るボタン.OnClientClick = ""
             ' Reloading on the same connection inside the transaction shows the stored values.
             ' Through Gamen_Set it also puts the new UPDCHK into slot 1 and the session.
             Data_Set(db)
             db.CommitTransaction()
+            戻るボタン.OnClientClick = ""
             JMsgBox("データ登録", "入力したデータを登録しました。")
             戻るボタン.Focus()
         Catch ex As Exception
