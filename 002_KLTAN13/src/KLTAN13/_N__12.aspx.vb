@@ -1089,13 +1089,13 @@ Public Class 別N画面12
             db1.BeginTransaction()          'トランザクション開始
 
             Data_Update(db1)
-            戻るボタン.OnClientClick = ""
             ' This re-reads the row inside the same transaction. The boxes then show the stored
             ' values, and Gamen_Set reloads gupdchk(1) with the stamp just written.
             Data_Set(db1)
             ' Commit happens only after the re-read has succeeded. A failure in either step rolls
             ' back the update as well.
             db1.CommitTransaction()         'トランザクション終了
+            戻るボタン.OnClientClick = ""
 
             JMsgBox("データ登録", "入力したデータを登録しました。")
             'フォーカス設定
