@@ -1454,12 +1454,10 @@ Public Class 別N画面22
             db.BeginTransaction()
 
             ' Data_Update throws on any failure, so its Boolean result is not needed. Right after
-            ' this call, 戻るボタン.OnClientClick is set to "". That value persists in view state, and
+            ' the commit, 戻るボタン.OnClientClick is set to "". That value persists in view state, and
             ' 戻るボタン_Click relies on it: an empty value means the data was saved, so the draft row
             ' is kept.
             Call Data_Update(db)
-
-            戻るボタン.OnClientClick = ""
 
             Dim m As New ClsKousing(db)
             m.gﾈﾝﾄﾞ = gﾈﾝﾄﾞ
@@ -1478,6 +1476,7 @@ Public Class 別N画面22
             ' Commit only after the update, the recalculation and the re-read have all succeeded.
             ' An exception in any of them goes to the rollback below.
             db.CommitTransaction()
+            戻るボタン.OnClientClick = ""
 
             JMsgBox("データ登録", "入力したデータを登録しました。")
             戻るボタン.Focus()
