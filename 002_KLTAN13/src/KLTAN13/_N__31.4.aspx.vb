@@ -147,7 +147,6 @@ Partial Public Class 別N画面31
                 '２）	新規／全体を押した場合
                 '別表Ｎの更新
                 Call Data_Update(oDb)
-                戻るボタン.OnClientClick = ""
 
                 '空レコード作成
                 Dim cKousin = New ClsKousing(oDb)
@@ -160,6 +159,7 @@ Partial Public Class 別N画面31
                 Call Data_Set(oDb)
 
                 oDb.CommitTransaction()
+                戻るボタン.OnClientClick = ""
 
                 JMsgBox("データ登録", "入力したデータを登録しました。")
                 戻るボタン.Focus()
