@@ -1149,8 +1149,6 @@ Public Class 別N画面32
             db.BeginTransaction()
             'データ更新処理
             Data_Update(db)
-            'キャンセルボタン押下にて登録をやり直したときのため無効化
-            戻るボタン.OnClientClick = ""
             'データ更新後、画面表示
             Dim obj As New ClsKousing(db) With {
                 .gﾈﾝﾄﾞ = gﾈﾝﾄﾞ,
@@ -1170,6 +1168,8 @@ Public Class 別N画面32
             ' Commit comes only after every step has succeeded. A failing commit takes the same
             ' restore-and-rollback path.
             db.CommitTransaction()
+            'キャンセルボタン押下にて登録をやり直したときのため無効化
+            戻るボタン.OnClientClick = ""
             Call JMsgBox("データ登録", "入力したデータを登録しました。")
             戻るボタン.Focus()
         Catch ex As Exception
