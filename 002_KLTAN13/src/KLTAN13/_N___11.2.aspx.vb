@@ -1288,7 +1288,7 @@ Public Class 別N画面年11
     End Function
 
     ''' <summary>
-    ''' Save handler. The order is check, snapshot stamps, UPDATE, mark saved, reread, then commit;
+    ''' Save handler. The order is check, snapshot stamps, UPDATE, reread, commit, then mark saved;
     ''' any exception restores the stamps and rolls back.
     ''' </summary>
     Protected Sub 登録ボタン_Click(sender As Object, e As EventArgs) Handles 登録ボタン.Click
@@ -1313,21 +1313,20 @@ Public Class 別N画面年11
                 objDb.Connect("kokuho", "kokuho", "kokuho", -1)
                 ' The UPDATE and the reread both go through objDb between BeginTransaction and
                 ' CommitTransaction, so a failure in either rolls back both. Clearing
-                ' 戻るボタン.OnClientClick in between marks the page as saved. This removes the confirm
+                ' 戻るボタン.OnClientClick after the commit marks the page as saved. This removes the confirm
                 ' prompt and switches the back button to its non-deleting path.
                 objDb.BeginTransaction()
 
                 'データ更新
                 Call Data_Update(objDb)
 
-                ' 戻るボタン押下時のチェック処理（メッセージボックスのYesが押された時のみ有効）
-                戻るボタン.OnClientClick = ""
-
                 'データロードして画面に表示
                 Call Data_Set(objDb)
 
                 'コミット
                 objDb.CommitTransaction()
+                ' 戻るボタン押下時のチェック処理（メッセージボックスのYesが押された時のみ有効）
+                戻るボタン.OnClientClick = ""
 
                 JMsgBox("データ登録", "入力したデータを登録しました。")
                 戻るボタン.Focus()
