@@ -1469,14 +1469,10 @@ Public Class 別N画面年21
                 db.Connect("kokuho", "kokuho", "DB_PASSWORD", -1)
                 db.BeginTransaction()
 
-                ' The steps run in this order: update under the lock, clear the return prompt,
-                ' reload the row on the same connection, then commit. The reload therefore shows
+                ' The steps run in this order: update under the lock, reload the row on the same
+                ' connection, commit, then clear the return prompt. The reload therefore shows
                 ' the saved figures and takes the new UPDCHK before the transaction ends.
                 Call Data_Update(db)
-                ''2016/05/26
-                ''htmlタグの排他処理
-                ''キャンセル時処理
-                戻るボタン.OnClientClick = ""
 
                 'データ取得
                 Call Data_Set(db)
@@ -1484,6 +1480,10 @@ Public Class 別N画面年21
                 ' Only reached when the update matched a row and the reload succeeded. Any
                 ' exception before this point leads to the rollback below.
                 db.CommitTransaction()
+                ''2016/05/26
+                ''htmlタグの排他処理
+                ''キャンセル時処理
+                戻るボタン.OnClientClick = ""
 
                 JMsgBox("データ登録", "入力したデータを登録しました。")
 
