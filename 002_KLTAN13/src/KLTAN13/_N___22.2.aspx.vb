@@ -1154,12 +1154,12 @@ Public Class 別N画面年22
                 ' re-read sees this request's own uncommitted update, including its new stamp.
                 db_private.BeginTransaction()
                 Data_Update(db_private)                'データの更新
-                戻るボタン.OnClientClick = ""        '更新時に戻るボタンチェック関数の呼び出しを無効にする
                 ' The re-read runs after the update, so Gamen_Set stores the newly written UPDCHK
                 ' as the stamp to compare on the next save.
                 Data_Set(db_private)      '再表示
                 ' The commit comes last, so a failure while re-reading also undoes the update.
                 db_private.CommitTransaction()
+                戻るボタン.OnClientClick = ""        '更新時に戻るボタンチェック関数の呼び出しを無効にする
                 JMsgBox("データ登録", "入力したデータを登録しました。")
                 戻るボタン.Focus()
             Catch ex As Exception
