@@ -1024,10 +1024,6 @@ Partial Class 別U画面
             'データ更新
             Call Data_Update(db)
 
-            ' An empty client confirm marks that a save has happened. 戻るボタン_Click reads it after
-            ' the postback, from view state, to decide between the saved and cancelled paths.
-            Me.戻るボタン.OnClientClick = ""
-
             ' Recalculation runs after the screen values are written. An exception from it reaches
             ' the catch below, which rolls back.
             Dim ClsKousing As New ClsKousing(db)
@@ -1041,6 +1037,9 @@ Partial Class 別U画面
             ' what this transaction wrote.
             Call Data_Set(db)
             db.CommitTransaction()
+            ' An empty client confirm marks that a save has happened. 戻るボタン_Click reads it after
+            ' the postback, from view state, to decide between the saved and cancelled paths.
+            Me.戻るボタン.OnClientClick = ""
             '完了メッセージ-----------------------------------------------------------------------------
             Call JMsgBox("データ登録", "入力したデータを登録しました。")
             戻るボタン.Focus()
