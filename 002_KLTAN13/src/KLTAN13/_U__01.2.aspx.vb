@@ -1110,12 +1110,10 @@ nextCtl:
                 db.Connect("kokuho", "kokuho", "<db-password>", -1)
                 db.BeginTransaction()
 
-                ' Data_Update throws when the concurrency match fails. After it returns, the
+                ' Data_Update throws when the concurrency match fails. After the commit, the
                 ' confirm on 戻るボタン is cleared. OnClientClick lives in view state, so that empty
                 ' value is what 戻るボタン_Click later reads as saved.
                 Data_Update(db)                             '更新
-
-                戻るボタン.OnClientClick = ""
 
                 ' The recalculation object is given the same db on which the transaction was
                 ' begun.
@@ -1132,6 +1130,7 @@ nextCtl:
                 Data_Set(db)
 
                 db.CommitTransaction()
+                戻るボタン.OnClientClick = ""
                 JMsgBox("データ登録", "入力したデータを登録しました。")
                 戻るボタン.Focus()
 
