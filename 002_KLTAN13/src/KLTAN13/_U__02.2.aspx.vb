@@ -1158,7 +1158,6 @@ Public Class 別U画面02
             db.BeginTransaction()
 
             Call Data_Update(db)
-            戻るボタン.OnClientClick = ""
 
             '合計処理呼び出し
             Dim kou As New ClsKousing(db)
@@ -1175,6 +1174,7 @@ Public Class 別U画面02
             ' Commit only after the re-read has succeeded; anything thrown before this point is
             ' rolled back.
             db.CommitTransaction()
+            戻るボタン.OnClientClick = ""
             Call JMsgBox("データ登録", "入力したデータを登録しました。")
             戻るボタン.Focus()
         Catch ex As Exception
