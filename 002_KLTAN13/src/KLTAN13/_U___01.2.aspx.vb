@@ -1105,8 +1105,7 @@ Public Class 別U画面年01
         ' matching the row.
         Array.Copy(gupdchk, wkupdchk, 9)
         Try
-            ' The back-button confirm is cleared inside the transaction right after the update,
-            ' marking the page as saved.
+            ' The back-button confirm is cleared right after the commit, marking the page as saved.
             db.Connect("kokuho", "kokuho", "kokuho", -1)
             'トランザクション開始
             db.BeginTransaction()
@@ -1114,13 +1113,12 @@ Public Class 別U画面年01
             'データ更新
             Data_Update(db)
 
-            戻るボタン.OnClientClick = ""
-
             'トランザクション内（更新後データセット）
             Data_Set(db)
 
             'コミット
             db.CommitTransaction()
+            戻るボタン.OnClientClick = ""
 
             JMsgBox("データ登録", "入力したデータを登録しました。")
             戻るボタン.Focus()
