@@ -135,10 +135,6 @@ Partial Public Class 別V画面11
                 'データの更新
                 Data_Update(odb)
 
-                '更新処理ＯＫ後の処理
-                '20140917
-                戻るボタン.OnClientClick = ""
-
                 Dim gClsKousing As New ClsKousing(odb)
                 gClsKousing.gﾈﾝﾄﾞ = gﾈﾝﾄﾞ
                 gClsKousing.gﾈﾝｹﾞﾂ = gﾈﾝｹﾞﾂ
@@ -149,6 +145,9 @@ Partial Public Class 別V画面11
                 Data_Set(odb)
 
                 odb.CommitTransaction()
+                '更新処理ＯＫ後の処理
+                '20140917
+                戻るボタン.OnClientClick = ""
 
                 JMsgBox("データ登録", "入力したデータを登録しました。")
                 戻るボタン.Focus()
