@@ -1157,9 +1157,6 @@ Public Class 別V画面12
             'データのアップデート
             Data_Update(db1)
 
-            'OnClientClickの禁止事項とセミコロンは使えない
-            戻るボタン.OnClientClick = ""
-
             ' The recalculation shares db1 and its open transaction, so the commit or rollback
             ' below covers both the entered figures and the derived totals.
             Dim Kousin As New ClsKousing(db1)
@@ -1176,6 +1173,8 @@ Public Class 別V画面12
 
             'コミット
             db1.CommitTransaction()
+            'OnClientClickの禁止事項とセミコロンは使えない
+            戻るボタン.OnClientClick = ""
 
 
             JMsgBox("データ登録", "入力したデータを登録しました。")
