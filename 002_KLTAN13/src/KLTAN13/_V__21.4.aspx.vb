@@ -126,7 +126,6 @@ Partial Public Class 別V画面21
                 ' The update, the recalculation and the reload all use this one connection and
                 ' transaction. A failure in any of them rolls back all three.
                 Data_Update(cn)
-                戻るボタン.OnClientClick = ""
                 Dim cs6 As New ClsKousing(cn)
                 cs6.gﾈﾝﾄﾞ = gﾈﾝﾄﾞ
                 cs6.gﾈﾝｹﾞﾂ = gﾈﾝｹﾞﾂ
@@ -136,6 +135,7 @@ Partial Public Class 別V画面21
                 ' Reloads the screen inside the transaction so it shows the recalculated figures.
                 Data_Set(cn)
                 cn.CommitTransaction()
+                戻るボタン.OnClientClick = ""
                 JMsgBox("データ登録", "入力したデータを登録しました。")
                 戻るボタン.Focus()
                 ' Leaves here on success so nothing after the Try runs.
