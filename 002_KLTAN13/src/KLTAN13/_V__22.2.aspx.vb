@@ -1197,7 +1197,6 @@ Public Class 別V画面22
             ' arrives as an exception and jumps to the rollback.
             Data_Update(cn)
 
-            戻るボタン.OnClientClick = ""
             Dim obj As New ClsKousing(cn)
             obj.gﾈﾝﾄﾞ = gﾈﾝﾄﾞ
             obj.gﾈﾝｹﾞﾂ = gﾈﾝｹﾞﾂ
@@ -1215,6 +1214,7 @@ Public Class 別V画面22
             ' Commit happens only after the reread. A failure anywhere above leaves the database
             ' untouched.
             cn.CommitTransaction()
+            戻るボタン.OnClientClick = ""
 
             JMsgBox("データ登録", "入力したデータを登録しました。")
             戻るボタン.Focus()
