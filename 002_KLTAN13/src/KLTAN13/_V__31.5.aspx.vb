@@ -128,11 +128,11 @@ Partial Public Class 別V画面31
 
             Data_Update(cn)
 
-            戻るボタン.OnClientClick = "" '101020
             Dim cms As New ClsKousing(cn) With {.gﾈﾝﾄﾞ = gﾈﾝﾄﾞ, .gﾈﾝｹﾞﾂ = gﾈﾝｹﾞﾂ, .gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ, .gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ}
             cms.別V更新31(gikbn1)
             Data_Set(cn) '101020
             cn.CommitTransaction()
+            戻るボタン.OnClientClick = "" '101020
 
             JMsgBox("データ登録", "入力したデータを登録しました。")
 
