@@ -138,7 +138,6 @@ Partial Public Class 別V画面32
 
                 Data_Update(cn)
 
-                戻るボタン.OnClientClick = ""
                 ' ================地単月報更新処理
                 Dim cClass As New ClsKousing(cn) With {.gﾈﾝﾄﾞ = gﾈﾝﾄﾞ, .gﾈﾝｹﾞﾂ = gﾈﾝｹﾞﾂ, .gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ, .gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ}
                 ' Gets the same connection cn after BeginTransaction, and runs between Data_Update
@@ -150,6 +149,7 @@ Partial Public Class 別V画面32
                 ' Commit comes last. Any exception from Data_Update, 別V更新31 or Data_Set lands in
                 ' the catch block and is rolled back.
                 cn.CommitTransaction()
+                戻るボタン.OnClientClick = ""
                 Call JMsgBox("データ登録", "入力したデータを登録しました。")
                 戻るボタン.Focus()
             Catch ex As Exception
