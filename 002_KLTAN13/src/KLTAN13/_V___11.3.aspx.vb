@@ -178,12 +178,11 @@ Partial Public Class 別V画面年11
 
             Data_Update(dbAccess)
 
-            戻るボタン.OnClientClick = "" '再表示後以降戻るボタンを有効に
-
             '入力結果再表示
             Data_Set(dbAccess)
 
             dbAccess.CommitTransaction()
+            戻るボタン.OnClientClick = "" '再表示後以降戻るボタンを有効に
 
             'データを更新しました。
             JMsgBox("データ登録", "入力したデータを登録しました。")
