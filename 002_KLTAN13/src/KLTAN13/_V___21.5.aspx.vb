@@ -112,9 +112,9 @@ Partial Public Class 別V画面年21
                 objdb.Connect("kokuho", "kokuho", "kokuho", -1)
                 objdb.BeginTransaction()
                 Data_Update(objdb)
-                Me.戻るボタン.OnClientClick = ""
                 Data_Set(objdb)
                 objdb.CommitTransaction()
+                Me.戻るボタン.OnClientClick = ""
                 JMsgBox("データ登録", "入力したデータを登録しました。")
                 Me.戻るボタン.Focus()
             Catch ex As Exception
