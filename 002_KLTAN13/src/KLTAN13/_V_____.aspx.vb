@@ -1075,13 +1075,13 @@ Public Class 別V画面年22
                 ' The return value is not used; a conflict or error arrives as an exception.
                 Call Data_Update(db)
 
-                戻るボタン.OnClientClick = ""
                 ' Reloads the saved row inside the same transaction. This refreshes the display,
                 ' sets gupdchk(1) to the stamp just written and sets gupdchk(0) back to empty.
                 Call Data_Set(db)
 
                 'コミット
                 db.CommitTransaction()
+                戻るボタン.OnClientClick = ""
                 JMsgBox("データ登録", "入力したデータを登録しました。")
                 戻るボタン.Focus()
 
