@@ -712,9 +712,6 @@ Public Class 入老画面3
             ' connection, and the re-read. A failure in any step rolls back all of them.
             Call Data_Update(db)
 
-            '戻るボタンの設定
-            戻るボタン.OnClientClick = ""
-
             Dim c As New ClsKousing(db) With {.gﾈﾝﾄﾞ = gﾈﾝﾄﾞ, .gﾈﾝｹﾞﾂ = gﾈﾝｹﾞﾂ, _
                 .gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ, _
                 .gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ}
@@ -726,6 +723,8 @@ Public Class 入老画面3
             Call Data_Set(db)
 
             db.CommitTransaction()
+            '戻るボタンの設定
+            戻るボタン.OnClientClick = ""
             Call JMsgBox("データ登録", "入力したデータを登録しました。")
 
             戻るボタン.Focus()
