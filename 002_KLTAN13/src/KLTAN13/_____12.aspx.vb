@@ -1183,11 +1183,6 @@ Public Class 別N画面年12
                 '送付先データ更新処理
                 Data_Update(db)
 
-                ' An empty OnClientClick is the "saved" marker that 戻るボタン_Click checks.
-                ' Button.OnClientClick is kept in view state, so it carries to later postbacks. It
-                ' is cleared after Data_Update succeeds but before the commit.
-                [戻るボタン].OnClientClick = ""
-
                 'データセット（1レコードのみ）
                 Data_Set(db)
 
@@ -1195,6 +1190,10 @@ Public Class 別N画面年12
                 ' The commit comes after the re-read by Data_Set(db). A failure there still rolls
                 ' back the update, and the re-read refreshes gupdchk(1) from the stored UPDCHK.
                 db.CommitTransaction()
+                ' An empty OnClientClick is the "saved" marker that 戻るボタン_Click checks.
+                ' Button.OnClientClick is kept in view state, so it carries to later postbacks. It
+                ' is cleared only after the commit succeeds.
+                [戻るボタン].OnClientClick = ""
                 JMsgBox("データ登録", "入力したデータを登録しました。")
 
                 [戻るボタン].Focus()
