@@ -765,13 +765,12 @@ Public Class 入老画面年3
             'データ更新
             Data_Update(db)
 
-            戻るボタン.OnClientClick = ""
-
             ' Reloading inside the same transaction reads back, through Gamen_Set, the stamp just
             ' written, so slot 1 and the boxes show the row as it now stands.
             Data_Set(db)
 
             db.CommitTransaction()
+            戻るボタン.OnClientClick = ""
 
             JMsgBox("データ登録", "入力したデータを登録しました。")
             戻るボタン.Focus()
