@@ -1267,10 +1267,6 @@ Public Class 別N画面21
                 db.BeginTransaction()
                 'データ更新
                 Data_Update(db)
-                ' An empty OnClientClick is what 戻るボタン_Click reads as "saved on this screen": the
-                ' confirm prompt disappears and leaving no longer deletes the row. The property is
-                ' kept in view state, so the change lasts for later postbacks.
-                Me.戻るボタン.OnClientClick = ""
 
                 ' The recalculation gets the same connection, so it runs inside the open
                 ' transaction. If it throws, the 別表N update is rolled back with it.
@@ -1285,6 +1281,10 @@ Public Class 別N画面21
                 Data_Set(db)
 
                 db.CommitTransaction()
+                ' An empty OnClientClick is what 戻るボタン_Click reads as "saved on this screen": the
+                ' confirm prompt disappears and leaving no longer deletes the row. The property is
+                ' kept in view state, so the change lasts for later postbacks.
+                Me.戻るボタン.OnClientClick = ""
                 JMsgBox("データ登録", "入力したデータを登録しました。")
                 Me.戻るボタン.Focus()
             Catch ex As Exception
