@@ -1077,7 +1077,6 @@ Public Class 別V画面年12
 
                 db.BeginTransaction()                           'トランザクション開始
                 Data_Update(db)                                 '更新処理
-                戻るボタン.OnClientClick = ""              'チェックを解除
                 ' The row is reread inside the same transaction. This refreshes gupdchk(1) from
                 ' the stored UPDCHK and reformats the boxes from the saved values.
                 Data_Set(db)
@@ -1085,6 +1084,7 @@ Public Class 別V画面年12
 
                 ' The commit comes only after the update and the reread have both succeeded.
                 db.CommitTransaction()                          '正常終了
+                戻るボタン.OnClientClick = ""              'チェックを解除
                 JMsgBox("データ登録", "入力したデータを登録しました。")
                 戻るボタン.Focus()
             Catch ex As Exception
