@@ -94,7 +94,6 @@ Partial Public Class LanvotroClass
                     Call db.ExecuteSql5(SQL, -1)
                 End While
             End If
-            dr.Dispose()
         Catch ex As Exception
             ' Any failure is rethrown with the method name in front and the original exception
             ' kept as inner; False is never returned.
@@ -103,6 +102,9 @@ Partial Public Class LanvotroClass
 
             ' Runs on success and failure alike, so the connection is closed before the exception
             ' reaches the caller.
+            If dr IsNot Nothing Then
+                dr.Dispose()
+            End If
             db.Disconnect()
             db.Dispose()
         End Try
