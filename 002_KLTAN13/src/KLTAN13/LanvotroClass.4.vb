@@ -123,12 +123,12 @@ Partial Public Class LanvotroClass
                     Call Db.ExecuteSql5(sql, -1)
                 End While
             End If
-            ODR.Dispose()
         Catch ex As Exception
             ' The method name is put first so the caller can tell which step failed. The caught
             ' exception is kept as InnerException.
             Throw New Exception("GS削4 " & ex.Message, ex)
         Finally
+            If ODR IsNot Nothing Then ODR.Dispose()
         End Try
         Return True
     End Function
