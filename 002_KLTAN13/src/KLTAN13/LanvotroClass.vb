@@ -592,10 +592,10 @@ Partial Public Class LanvotroClass
                     SqlString += "UPDATE 状況県F"
 
                     SqlString += "   SET 保険者F = "
-                    ' The 状況F condition has no TUKI term, so a 'G' row for this TCD in any month
-                    ' satisfies it. 保険者F becomes 1 only when this first Exist call is true and the
+                    ' The 状況F condition includes TUKI, so only a 'G' row for this TCD in the same
+                    ' month satisfies it. 保険者F becomes 1 only when this first Exist call is true and the
                     ' second is false, and 完了 records that case for the columns after it.
-                    If Exist(1, "状況F", "TUKI", "TCD=" & dr("TCD") & " And DIV='G'") Then
+                    If Exist(1, "状況F", "TUKI", "TUKI = '" & dr("TUKI") & "' And TCD=" & dr("TCD") & " And DIV='G'") Then
                         If Exist(1, "状況WK", "印刷F", "TUKI = '" & dr("TUKI") & "' And TCD=" & dr("TCD") & " AND 印刷F=0") Then
                             SqlString += "0"
                         Else
@@ -608,7 +608,7 @@ Partial Public Class LanvotroClass
 
                     ' 集計F repeats the 保険者F test, so both columns get the same result for the row.
                     SqlString += "      ,集計F = "
-                    If Exist(1, "状況F", "TUKI", "TCD=" & dr("TCD") & " And DIV='G'") Then
+                    If Exist(1, "状況F", "TUKI", "TUKI = '" & dr("TUKI") & "' And TCD=" & dr("TCD") & " And DIV='G'") Then
                         If Exist(1, "状況WK", "印刷F", "TUKI = '" & dr("TUKI") & "' And TCD=" & dr("TCD") & " AND 印刷F=0") Then
                             SqlString += "0"
                         Else
