@@ -341,7 +341,7 @@ Partial Public Class NanClass
                         Else
                             strSQL += ",0"
                         End If
-                        If Exist(1, "NENB0", "HCD", "NENDO = '" & NENDO & "' And TCD = " & r("TCD") & " And HCD = " & r("HCD")) = True Then
+                        If Exist(1, If(gNENDO >= "2018/01/01" And gHCD = 0, "NENB県", "NENB0"), "HCD", "NENDO = '" & NENDO & "' And TCD = " & r("TCD") & " And HCD = " & r("HCD")) = True Then
                             strSQL += ",1"
                             i += 1
                         Else
@@ -365,7 +365,7 @@ Partial Public Class NanClass
                         Else
                             strSQL += ",0"
                         End If
-                        If Exist(1, "NENE0", "HCD", "NENDO = '" & NENDO & "' And TCD = " & r("TCD") & " And HCD = " & r("HCD")) = True Then
+                        If Exist(1, If(gNENDO >= "2018/01/01" And gHCD = 0, "NENE県", "NENE0"), "HCD", "NENDO = '" & NENDO & "' And TCD = " & r("TCD") & " And HCD = " & r("HCD")) = True Then
                             strSQL += ",1"
                             i += 1
                         Else
@@ -455,7 +455,7 @@ Partial Public Class NanClass
                         Else
                             strSQL += ",0"
                         End If
-                        If Exist(1, "NENB02", "HCD", "NENDO = '" & NENDO & "' And TCD = " & r("TCD") & " And HCD = " & r("HCD")) = True Then
+                        If Exist(1, If(gNENDO >= "2018/01/01" And gHCD = 0, "NENB県", "NENB02"), "HCD", "NENDO = '" & NENDO & "' And TCD = " & r("TCD") & " And HCD = " & r("HCD")) = True Then
                             strSQL += ",1"
                             i += 1
                         Else
