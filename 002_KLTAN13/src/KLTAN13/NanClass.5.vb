@@ -280,13 +280,13 @@ Partial Public Class NanClass
                     Db.ExecuteSql5(s, -1)
                 End While
             End If
-            drM.Dispose()
             Exit Try
         Catch ex As Exception
             ' The method name is prefixed so the caller can tell which recount failed. The
             ' original exception is kept as the inner exception.
             Throw New Exception("NS削1 " & ex.Message, ex)
         Finally
+            If drM IsNot Nothing Then drM.Dispose()
         End Try
         Return True
     End Function
