@@ -66,10 +66,10 @@ Partial Public Class NanClass
                     strSQL = strSQL & "UPDATE 月年有無表"
 
                     strSQL = strSQL & "   SET FLG01 = "
-                    ' The condition carries only NENDO and TCD, with HCD given as a separate
-                    ' argument. Rows of the same year and group that differ only in HCD therefore
-                    ' get identical conditions for every table.
-                    If Exist(1, "NENA0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    ' The condition carries NENDO, TCD and HCD, with HCD also given as a separate
+                    ' argument. Rows of the same year and group that differ in HCD therefore get
+                    ' their own conditions for every table.
+                    If Exist(1, "NENA0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -77,7 +77,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG02 = "
-                    If Exist(1, "NENB0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(1, "NENB0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -85,7 +85,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG03 = "
-                    If Exist(1, "NENB2", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(1, "NENB2", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -93,7 +93,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG04 = "
-                    If Exist(1, "NENC0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(1, "NENC0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -101,7 +101,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG05 = "
-                    If Exist(1, "NEND0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(1, "NEND0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -109,7 +109,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG06 = "
-                    If Exist(1, "NENE0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(1, "NENE0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -117,7 +117,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG07 = "
-                    If Exist(1, "NENF0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(1, "NENF0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -125,7 +125,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG08 = "
-                    If Exist(1, "NENG0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(1, "NENG0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -133,7 +133,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG09 = "
-                    If Exist(1, "NENB3", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(1, "NENB3", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -141,7 +141,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG10 = "
-                    If Exist(1, "NENE2", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(1, "NENE2", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -149,7 +149,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG11 = "
-                    If Exist(1, "NENE3", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(1, "NENE3", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -157,7 +157,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG12 = "
-                    If Exist(1, "NENC02", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(1, "NENC02", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -165,7 +165,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG13 = "
-                    If Exist(1, "NENC03", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(1, "NENC03", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -173,7 +173,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG14 = "
-                    If Exist(1, "NENC04", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(1, "NENC04", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -181,7 +181,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG15 = "
-                    If Exist(1, "NENF02", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(1, "NENF02", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -189,7 +189,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG16 = "
-                    If Exist(1, "NENF03", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(1, "NENF03", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -197,7 +197,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG17 = "
-                    If Exist(1, "NENF04", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(1, "NENF04", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -205,7 +205,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG18 = "
-                    If Exist(1, "NENB4", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(1, "NENB4", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -213,7 +213,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG19 = "
-                    If Exist(1, "NENC05", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(1, "NENC05", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -221,7 +221,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG20 = "
-                    If Exist(1, "NENF05", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(1, "NENF05", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -230,7 +230,7 @@ Partial Public Class NanClass
 
 
                     strSQL = strSQL & "   ,FLG21 = "
-                    If Exist(1, "NENB02", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(1, "NENB02", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -329,7 +329,7 @@ Partial Public Class NanClass
                     strSQL = strSQL & "   SET FLG01 = "
                     ' Same check as the other overload, run on the caller's connection Db instead
                     ' of the db field.
-                    If Exist(Db, 1, "NENA0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(Db, 1, "NENA0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -337,7 +337,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG02 = "
-                    If Exist(Db, 1, "NENB0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(Db, 1, "NENB0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -345,7 +345,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG03 = "
-                    If Exist(Db, 1, "NENB2", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(Db, 1, "NENB2", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -353,7 +353,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG04 = "
-                    If Exist(Db, 1, "NENC0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(Db, 1, "NENC0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -361,7 +361,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG05 = "
-                    If Exist(Db, 1, "NEND0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(Db, 1, "NEND0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -369,7 +369,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG06 = "
-                    If Exist(Db, 1, "NENE0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(Db, 1, "NENE0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -377,7 +377,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG07 = "
-                    If Exist(Db, 1, "NENF0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(Db, 1, "NENF0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -385,7 +385,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG08 = "
-                    If Exist(Db, 1, "NENG0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(Db, 1, "NENG0", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -393,7 +393,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG09 = "
-                    If Exist(Db, 1, "NENB3", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(Db, 1, "NENB3", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -401,7 +401,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG10 = "
-                    If Exist(Db, 1, "NENE2", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(Db, 1, "NENE2", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -409,7 +409,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG11 = "
-                    If Exist(Db, 1, "NENE3", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(Db, 1, "NENE3", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -417,7 +417,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG12 = "
-                    If Exist(Db, 1, "NENC02", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(Db, 1, "NENC02", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -425,7 +425,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG13 = "
-                    If Exist(Db, 1, "NENC03", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(Db, 1, "NENC03", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -433,7 +433,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG14 = "
-                    If Exist(Db, 1, "NENC04", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(Db, 1, "NENC04", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -441,7 +441,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG15 = "
-                    If Exist(Db, 1, "NENF02", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(Db, 1, "NENF02", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -449,7 +449,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG16 = "
-                    If Exist(Db, 1, "NENF03", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(Db, 1, "NENF03", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -457,7 +457,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG17 = "
-                    If Exist(Db, 1, "NENF04", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(Db, 1, "NENF04", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -465,7 +465,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG18 = "
-                    If Exist(Db, 1, "NENB4", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(Db, 1, "NENB4", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -473,7 +473,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG19 = "
-                    If Exist(Db, 1, "NENC05", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(Db, 1, "NENC05", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -481,7 +481,7 @@ Partial Public Class NanClass
                     End If
 
                     strSQL = strSQL & "   ,FLG20 = "
-                    If Exist(Db, 1, "NENF05", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(Db, 1, "NENF05", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -490,7 +490,7 @@ Partial Public Class NanClass
 
 
                     strSQL = strSQL & "   ,FLG21 = "
-                    If Exist(Db, 1, "NENB02", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD")) Then
+                    If Exist(Db, 1, "NENB02", "HCD", "NENDO='" & OdrD("NENDO") & "' AND TCD=" & OdrD("TCD") & " AND HCD=" & OdrD("HCD")) Then
                         strSQL = strSQL & "1"
                         CreateFLG = CreateFLG + 1
                     Else
@@ -511,13 +511,13 @@ Partial Public Class NanClass
                 Loop
 
             End If
-            OdrD.Dispose()
 
         Catch ex As Exception
-            ' Errors are wrapped the same way as in the other overload. The empty Finally leaves
-            ' Db open for the caller.
+            ' Errors are wrapped the same way as in the other overload. The Finally closes only
+            ' the reader and leaves Db open for the caller.
             Throw New Exception("NS削4 " + ex.Message, ex)
         Finally
+            If OdrD IsNot Nothing Then OdrD.Dispose()
         End Try
 
         ' As in the other overload, the result is always True, and errors surface only as
