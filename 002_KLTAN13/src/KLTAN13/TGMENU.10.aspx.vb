@@ -265,6 +265,7 @@ Partial Public Class TGMENU
             CSV.Value = filename
             様式名称.Value = rname
             処理.Value = "出力処理"
+            CSVFILE_NAME_SET = True
         Catch ex As Exception
             MSG_STR.Value = ex.Message
             MSG_KBN.Value = "1"
@@ -316,6 +317,8 @@ Partial Public Class TGMENU
                     .SuppressContent = True
                 End With
             Catch ex As Exception
+                HttpContext.Current.Response.ClearHeaders()
+                JMsgBox("エラー", ex.Message)
             End Try
         End If
         If 処理.Value = "出力処理" Then
