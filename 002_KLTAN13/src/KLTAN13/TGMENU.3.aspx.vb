@@ -88,13 +88,13 @@ Partial Public Class TGMENU
                         NenGetsuY.Items.Add(New ListItem(cm.GetWareki("20190501") + " 年", dtNen.ToString))
                     End If
                     NenGetsuY.Items.Add(New ListItem(cm.GetWareki(CStr(dtNen)) + " 年", dtNen.ToString))
-                    ' Registration months from 2018/05/01 on select position i; earlier ones
+                    ' Registration months from 2019/05/01 on select position i; earlier ones
                     ' select i+1 to step over the extra 2019 entry. If the registration year is
                     ' outside 2015 to sNen, nothing is selected here and the list keeps its
                     ' default.
                     If dtNen = dtNenG Then
                         ' 平成30年度が存在しないため、除外。
-                        If gﾈﾝｹﾞﾂ >= CDate("2018/05/01") Then
+                        If gﾈﾝｹﾞﾂ >= CDate("2019/05/01") Then
                             NenGetsuY.SelectedIndex = i
                         Else
                             NenGetsuY.SelectedIndex = i + 1
