@@ -411,10 +411,10 @@ Partial Public Class TGMENU
 
     End Sub
     Protected Sub HCD_TextChanged(sender As Object, e As EventArgs) Handles HCD.TextChanged
-        ' Non-numeric input is replaced by the current number so CInt below does not fail.
-        ' IsNumeric also accepts forms such as "12.5", which CInt rounds to 12. A number outside
-        ' the Integer range passes IsNumeric but makes CInt throw.
-        If IsNumeric(HCD.Text) = False Then
+        ' Non-numeric input, or a number outside the Integer range, is replaced by the current
+        ' number so CInt below does not fail.
+        ' IsNumeric also accepts forms such as "12.5", which CInt rounds to 12.
+        If IsNumeric(HCD.Text) = False OrElse Math.Round(CDbl(HCD.Text)) > Integer.MaxValue OrElse Math.Round(CDbl(HCD.Text)) < Integer.MinValue Then
             HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ
         End If
         gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = CInt(HCD.Text)
