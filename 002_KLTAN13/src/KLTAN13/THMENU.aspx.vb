@@ -336,9 +336,9 @@ Public Class THMENU
                 日付チェック = False
                 Exit Function
             End If
-            ' This compares the entered text, not dates. Text order matches date order only while
-            ' the month is two digits, as in the yyyy/MM value the page fills in.
-            If SYM.Text & "/01" > EYM.Text & "/01" Then
+            ' Both ends are normalised to zero-padded yyyy/MM/dd before comparing, so text order
+            ' matches date order whatever the month's digit count.
+            If 日付文字列(Trim(SYM.Text) & "/01") > 日付文字列(Trim(EYM.Text) & "/01") Then
                 JMsgBox("条件エラー", "処理年月の範囲に誤りがあります。")
                 SYM.Focus()
                 日付チェック = False
