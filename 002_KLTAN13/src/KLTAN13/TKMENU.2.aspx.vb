@@ -87,9 +87,9 @@ Partial Public Class TKMENU
                     NenGetsuY.Items.Add(New System.Web.UI.WebControls.ListItem(cm.GetWareki(CStr(dtNen)) & " 年", dtNen.ToString()))
                     ' Once the extra 2019 entry exists, every item from 2019 down sits at index
                     ' icnt + 1. Index icnt then points at the entry listed just above it. Target
-                    ' months from 2018/05/01 on take icnt; earlier ones take icnt + 1.
+                    ' months from 2019/05/01 on take icnt; earlier ones take icnt + 1.
                     If dtNen = dtNenG Then
-                        If gﾈﾝｹﾞﾂ >= CDate("2018/05/01") Then
+                        If gﾈﾝｹﾞﾂ >= CDate("2019/05/01") Then
                             NenGetsuY.SelectedIndex = icnt
                         Else
                             NenGetsuY.SelectedIndex = icnt + 1
