@@ -163,7 +163,7 @@ Partial Public Class TKMENU
         Finally
         End Try
 
-        Return CSVFILE_NAME_SET
+        Return retBool
     End Function
 
     Private Sub Gengou_Sel()
@@ -215,7 +215,10 @@ Partial Public Class TKMENU
                 res.SuppressContent = True
 
             Catch ex As Exception
-
+                HttpContext.Current.Response.Clear()
+                HttpContext.Current.Response.ClearHeaders()
+                cm.LogWrite(String.Format("USER={0} {1}  {2}:{3}", guserid, MethodBase.GetCurrentMethod().Name, ex.Source, ex.Message))
+                Call JMsgBox("エラー", "ファイルのダウンロードに失敗しました。")
             End Try
         ElseIf (処理.Value = "出力処理") Then
             処理.Value = ""
