@@ -425,6 +425,7 @@ Partial Public Class V01画面02
             '例外情報
             Dim UserHostAddress As String = HttpContext.Current.Request.UserHostAddress
             Dim Browser As String = Request.Browser.Browser & Request.Browser.Version
+            If dr IsNot Nothing Then dr.Dispose()
             cm.LogWrite(String.Format(cm.ErrorLogMessageFormat, UserHostAddress, Browser, guserid, "V01画面02", msg, ex.Source, ex.Message))
             ' After logging, the exception is rethrown so the caller can stop its own work.
             Throw ex
