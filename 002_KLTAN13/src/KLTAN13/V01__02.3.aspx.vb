@@ -4,6 +4,13 @@ Namespace KLTAN13
 Partial Public Class V01画面02
     Inherits System.Web.UI.Page
 
+    ' Used by Gamen_Check in place of the runtime IsNumeric. It accepts exactly the text that
+    ' Decimal.Parse reads with the current culture, so every field that passes can be formatted.
+    Private Shared Function IsNumeric(ByVal value As String) As Boolean
+        Dim d As Decimal
+        Return Decimal.TryParse(value, d)
+    End Function
+
     ''' <summary>
     ''' Normalizes and checks every field on the screen, writing each result back into its TextBox
     ''' as it goes. Checking does not stop at the first failure, so every bad numeric field is
