@@ -127,10 +127,11 @@ Partial Public Class 別M画面年2
         ' 更新チェック用データ
         sql = sql & ",UPDCHK = '" & gupdchk(0) & "'"
 
-        ' The row is matched on prefecture, insurer and year, and also on UPDCHK still equalling
+        ' The row is matched on prefecture, insurer, year and section, and also on UPDCHK still equalling
         ' gupdchk(1). If another session has saved since this page read the row, the stored UPDCHK
         ' differs and this statement changes nothing.
         sql = sql & "  where  " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & " = TCD and  " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString & " = HCD and   '" & gﾈﾝﾄﾞ & "'= NENDO"
+        sql = sql & " AND 区分 = " & gikbn1
         ' The semicolon closes the statement. The value assigned to UPDCHK above is gupdchk(0), so
         ' a successful save replaces the token the next save must match.
         sql = sql & " AND UPDCHK = '" & gupdchk(1) & "';"
