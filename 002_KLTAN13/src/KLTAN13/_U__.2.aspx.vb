@@ -4,6 +4,13 @@ Namespace KLTAN13
 Partial Class 別U画面
     Inherits System.Web.UI.Page
 
+    ' Used by Gamen_Check in place of the runtime IsNumeric. It accepts exactly the text that
+    ' Decimal.Parse reads with the current culture, so every field that passes can be formatted.
+    Private Shared Function IsNumeric(ByVal value As String) As Boolean
+        Dim d As Decimal
+        Return Decimal.TryParse(value, d)
+    End Function
+
     Private guserid As String
     Private gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As Integer
     Private gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As Integer
@@ -993,7 +1000,8 @@ Partial Class 別U画面
                             " and " & _
                             "  " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & " = TCD " & _
                             " and " & _
-                            "  " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString & "= HCD"
+                            "  " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString & "= HCD" & _
+                            " And DIV = " & gdiv
 
         ' gupdchk(1) is the token from the last load or the last successful save in this session.
         strSQL = strSQL & " AND UPDCHK = '" & gupdchk(1) & "';"
