@@ -48,9 +48,9 @@ Partial Public Class NanClass
                     SqlStr &= "UPDATE 状況F"
                     SqlStr &= "   SET NENDO = '" & wdATE & "'"
                     SqlStr &= "      ,TUKI  = Null"
-                    ' Here TCD comes from 保険者マスタ, looked up by HCD. The WHERE clause and the
-                    ' INSERT below use the TCD of the SRTWKDSP row.
-                    SqlStr &= "      ,TCD   = " & com.Refer2("保険者マスタ", "TCD", "HCD=" & CType(Integer.Parse(dbRED("HCD")), Integer).ToString(), "")
+                    ' Here TCD is the TCD of the SRTWKDSP row, as in the WHERE clause and the
+                    ' INSERT below.
+                    SqlStr &= "      ,TCD   = " & Integer.Parse(dbRED("TCD"))
                     SqlStr &= "      ,HCD   = " & dbRED("HCD")
                     SqlStr &= "      ,DIV   = 'N'"
                     SqlStr &= "      ,前処理F = 1"
