@@ -190,9 +190,10 @@ Partial Public Class ClsSumm
         s &= "  where  tb2.TUKI between '" & Replace(g開始月, "'", "''") & "' and '" & Replace(g終了月, "'", "''") & "' and  (to_char(tb2.TUKI,'MM') = '04' or to_char(tb2.TUKI,'MM') = '05')  and  to_char(tb2.NENDO,'YYYY') = to_char(tb2.TUKI,'YYYY')"
         ' g区分 is an Integer, so it is concatenated as a bare number.
         s &= "  and  tb1.区分 =  " & g区分
+        s &= " order by tb1.TCD, tb1.HCD"
 
-        ' These totals are declared outside the loop and never reset. Each row therefore subtracts
-        ' the sum over all joined rows read so far, not only its own detail row. For example, if
+        ' These totals are reset whenever TCD or HCD changes. Each row therefore subtracts the sum
+        ' over that key's joined rows read so far, not only its own detail row. For example, if
         ' two rows have detail V_3 of 10 and 20, the first update subtracts 10 and the second
         ' subtracts 30.
         Dim w_V_3 As Decimal = 0
@@ -260,6 +261,7 @@ Partial Public Class ClsSumm
         Dim w_V_94 As Decimal = 0
         Dim w_V_116A As Decimal = 0
         Dim w_V_100A As Decimal = 0
+        Dim w_前key As String = Nothing
 
 
         Try
@@ -269,6 +271,75 @@ Partial Public Class ClsSumm
             ' success.
             If dr.HasRows Then
                 Do Until dr.Read() = False
+                    Dim w_key As String = dr("tb1_TCD") & "|" & dr("tb1_HCD")
+                    If w_key <> w_前key Then
+                        w_V_3 = 0
+                        w_V_4 = 0
+                        w_V_5 = 0
+                        w_V_111 = 0
+                        w_V_6 = 0
+                        w_V_14 = 0
+                        w_V_15 = 0
+                        w_V_16 = 0
+                        w_V_113 = 0
+                        w_V_17 = 0
+                        w_V_111A = 0
+                        w_V_25 = 0
+                        w_V_26 = 0
+                        w_V_27 = 0
+                        w_V_115 = 0
+                        w_V_28 = 0
+                        w_V_112A = 0
+                        w_V_36 = 0
+                        w_V_37 = 0
+                        w_V_38 = 0
+                        w_V_117 = 0
+                        w_V_39 = 0
+                        w_V_113A = 0
+                        w_V_47 = 0
+                        w_V_48 = 0
+                        w_V_49 = 0
+                        w_V_119 = 0
+                        w_V_50 = 0
+                        w_V_62A = 0
+                        w_V_63A = 0
+                        w_V_64A = 0
+                        w_V_118A = 0
+                        w_V_65A = 0
+                        w_V_114A = 0
+                        w_V_301 = 0
+                        w_V_302 = 0
+                        w_V_303 = 0
+                        w_V_304 = 0
+                        w_V_305 = 0
+                        w_V_115A = 0
+                        w_V_58 = 0
+                        w_V_59 = 0
+                        w_V_60 = 0
+                        w_V_121 = 0
+                        w_V_61 = 0
+                        w_V_69 = 0
+                        w_V_70 = 0
+                        w_V_71 = 0
+                        w_V_123 = 0
+                        w_V_72 = 0
+                        w_V_52A = 0
+                        w_V_53A = 0
+                        w_V_54A = 0
+                        w_V_55A = 0
+                        w_V_57A = 0
+                        w_V_58A = 0
+                        w_V_59A = 0
+                        w_V_60A = 0
+                        w_V_91 = 0
+                        w_V_92 = 0
+                        w_V_93 = 0
+                        w_V_127 = 0
+                        w_V_94 = 0
+                        w_V_116A = 0
+                        w_V_100A = 0
+                        w_前key = w_key
+                    End If
                     '----集計
                     w_V_3 += dr.Item("tb2_V_3")
                     w_V_4 += dr.Item("tb2_V_4")
@@ -506,9 +577,9 @@ Partial Public Class ClsSumm
                     z &= ",V_117A =  " & w_tb1_V_111A + w_tb1_V_112A + w_tb1_V_113A + w_tb1_V_114A + w_tb1_V_115A + w_tb1_V_116A
                     ' V_100A is written as its reduced value alone and is not part of any total.
                     z &= ",V_100A =  " & w_tb1_V_100A
-                    ' The WHERE has no NENDO or TUKI condition, so every 別表集V row with this TCD,
-                    ' HCD and 区分 is overwritten. When one key appears on several joined rows, the
-                    ' last row's values remain.
+                    ' 集V前 writes the 別表集V row with NULL NENDO and TUKI, so it is matched on TCD,
+                    ' HCD and 区分 only. When one key appears on several joined rows, the last row's
+                    ' values remain, and they hold that key's full totals.
                     z += " where TCD = " & dr("tb1_TCD") & " And HCD = " & dr("tb1_HCD") & " And 区分 = " & g区分 & ";"
                     ' The update is sent while the reader is still open, one statement per fetched
                     ' row.
