@@ -204,7 +204,7 @@ JP01:
         If Me.開始年月.Text = Me.終了年月.Text Then
 
             '入力進行状況ﾌﾗｸﾞの取得
-            sValue = cm.Refer("状況F", "ﾌﾛｯﾋﾟｨF", "TUKI='" & tuki & "' AND TCD=" & TCD.Text & " AND HCD=" & HC & " AND DIV='G'", "")
+            sValue = cm.Refer("状況F", "ﾌﾛｯﾋﾟｨF", "TUKI='" & tuki & "' AND TCD=" & TCD.Text & " AND HCD=" & Val(HCD.Text) & " AND DIV='G'", "")
 
             If sValue = "0" Then
 
@@ -214,7 +214,7 @@ JP01:
 
         Else
 
-            sValue = cm.Refer("状況F", "印刷F", "TUKI='" & tuki & "' AND TCD=" & TCD.Text & " AND HCD=" & HC & " AND DIV='G'", "")
+            sValue = cm.Refer("状況F", "印刷F", "TUKI='" & tuki & "' AND TCD=" & TCD.Text & " AND HCD=" & Val(HCD.Text) & " AND DIV='G'", "")
 
             If sValue = "0" Then
 
@@ -224,7 +224,7 @@ JP01:
 
             If 圧縮ファイル.Checked = True Then
 
-                sValue = cm.Refer("月年有無表", "(FLG01+FLG02+FLG03+FLG04+FLG05+FLG06+FLG07+FLG08)", "TUKI='" & tuki & "' AND TCD=" & TCD.Text & " AND HCD=" & HC & " AND DIV=1", "")
+                sValue = cm.Refer("月年有無表", "(FLG01+FLG02+FLG03+FLG04+FLG05+FLG06+FLG07+FLG08)", "TUKI='" & tuki & "' AND TCD=" & TCD.Text & " AND HCD=" & Val(HCD.Text) & " AND DIV=1", "")
 
                 If sValue = "0" Then
 
