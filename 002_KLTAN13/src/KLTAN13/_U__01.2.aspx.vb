@@ -11,6 +11,13 @@ Namespace KLTAN13
 Public Class 別U画面01
     Inherits System.Web.UI.Page
 
+    ' Used by Gamen_Check in place of the runtime IsNumeric. It accepts exactly the text that
+    ' Decimal.Parse reads with the current culture, so every field that passes can be formatted.
+    Private Shared Function IsNumeric(ByVal value As String) As Boolean
+        Dim d As Decimal
+        Return Decimal.TryParse(value, d)
+    End Function
+
     Dim guserid As String
     Dim gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As Integer
     Dim gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As Integer
@@ -1083,7 +1090,8 @@ nextCtl:
         strSQL &= ",UPDCHK = '" & gupdchk(0) & "'"
         strSQL &= "  where  '" & gﾈﾝｹﾞﾂ & "' = TUKI " & _
                   " and   " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString() & " = TCD " & _
-                  " and   " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString() & "= HCD"
+                  " and   " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString() & "= HCD" & _
+                  " And DIV = " & gdiv
         strSQL &= " AND UPDCHK = '" & gupdchk(1) & "';"
 
         Sql_Update_Set_01 = strSQL
