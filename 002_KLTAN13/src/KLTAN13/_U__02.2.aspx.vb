@@ -11,6 +11,13 @@ Namespace KLTAN13
 Public Class 別U画面02
     Inherits System.Web.UI.Page
 
+    ' Used by Gamen_Check in place of the runtime IsNumeric. It accepts exactly the text that
+    ' Decimal.Parse reads with the current culture, so every field that passes can be formatted.
+    Private Shared Function IsNumeric(ByVal value As String) As Boolean
+        Dim d As Decimal
+        Return Decimal.TryParse(value, d)
+    End Function
+
     Dim guserid As String                           'ユーザーＩＤ
     Dim gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As Integer                    '東
     Dim gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As Integer                      '保険者
@@ -1118,7 +1125,7 @@ Public Class 別U画面02
 
         sSql &= "  where  '" & gﾈﾝｹﾞﾂ & "' = TUKI "
         sSql &= " and   " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & " = TCD "
-        sSql &= " and   " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString & "= HCD"
+        sSql &= " and   " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString & "= HCD And DIV = " & gdiv
         ' This is the stale-edit check. The row is updated only while its UPDCHK still equals the
         ' stamp read by Gamen_Set, or the one written by the last save in this session. Any save
         ' by someone else in between changes UPDCHK, and then this UPDATE matches zero rows.
