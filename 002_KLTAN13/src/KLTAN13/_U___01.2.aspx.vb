@@ -8,6 +8,14 @@ Namespace KLTAN13
 ''' </summary>
 Public Class 別U画面年01
     Inherits System.Web.UI.Page
+
+    ' Used by Gamen_Check in place of the runtime IsNumeric. It accepts exactly the text that
+    ' Decimal.Parse reads with the current culture, so every field that passes can be formatted.
+    Private Shared Function IsNumeric(ByVal value As String) As Boolean
+        Dim d As Decimal
+        Return Decimal.TryParse(value, d)
+    End Function
+
     ''' <summary>
     ''' These fields are copied from the session Param on every request, as a new page object is
     ''' built each time.
