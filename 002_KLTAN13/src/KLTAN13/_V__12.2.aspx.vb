@@ -7,6 +7,13 @@ Namespace KLTAN13
 Public Class 別V画面12
     Inherits System.Web.UI.Page
 
+    ' Used by Gamen_Check in place of the runtime IsNumeric. It accepts exactly the text that
+    ' Decimal.Parse reads with the current culture, so every field that passes can be formatted.
+    Private Shared Function IsNumeric(ByVal value As String) As Boolean
+        Dim d As Decimal
+        Return Decimal.TryParse(value, d)
+    End Function
+
     Dim guserid As String                    'ユーザーID
     Dim gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As Integer           '共通変数  都道府県番号
     Dim gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As Integer               '共通変数  保険者番号
@@ -1121,7 +1128,8 @@ Public Class 別V画面12
                 & "' = TUKI " _
                 & " and   '" & gﾈﾝﾄﾞ _
                 & "' = NENDO " _
-                & " and  区分 =  " & gikbn1
+                & " and  区分 =  " & gikbn1 _
+                & " And DIV = " & gdiv
         ' The row is changed only if its UPDCHK still equals the stamp read when the screen
         ' loaded. If another user saved in between, zero rows match, and Data_Update treats that
         ' as a conflict.
