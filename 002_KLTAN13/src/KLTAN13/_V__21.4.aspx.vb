@@ -101,8 +101,8 @@ Partial Public Class 別V画面21
         sqlSt &= ",UPDCHK = '" & gupdchk(0) & "'"
 
         ' The date literals are the Date values' default string form. The row is matched on TCD,
-        ' HCD, TUKI, NENDO and 区分, without DIV.
-        sqlSt &= "  where  " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & " = TCD and  " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString & " = HCD and   '" & gﾈﾝｹﾞﾂ & "' = TUKI  and   '" & gﾈﾝﾄﾞ & "' = NENDO  and  区分 =  " & gikbn1
+        ' HCD, TUKI, NENDO, 区分 and DIV, as in the select.
+        sqlSt &= "  where  " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & " = TCD and  " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString & " = HCD and   '" & gﾈﾝｹﾞﾂ & "' = TUKI  and   '" & gﾈﾝﾄﾞ & "' = NENDO  and  区分 =  " & gikbn1 & " And DIV = " & gdiv
         ' Version check: the row is updated only while its UPDCHK still equals gupdchk(1), and the
         ' SET above writes gupdchk(0). If another save changed UPDCHK in between, no row matches.
         sqlSt &= " AND UPDCHK = '" & gupdchk(1) & "';"
