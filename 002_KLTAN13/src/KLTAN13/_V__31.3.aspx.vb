@@ -261,8 +261,6 @@ Partial Public Class 別V画面31
                 Call Gamen_Set(accdb1)
             End If
 
-            accdb1.Dispose()
-
             blnDataSet = True
 
         Catch ex As Exception
@@ -273,6 +271,10 @@ Partial Public Class 別V画面31
             cm.LogWrite(String.Format(cm.ErrorLogMessageFormat, strIP, strブラウザ情報, guserid, "別V画面31", strMsg, ex.Source, ex.Message))
             Throw ex
 
+        Finally
+            If accdb1 IsNot Nothing Then
+                accdb1.Dispose()
+            End If
         End Try
 
         Return blnDataSet
