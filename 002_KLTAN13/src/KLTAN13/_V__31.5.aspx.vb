@@ -99,7 +99,7 @@ Partial Public Class 別V画面31
         sSQLSET01 = sSQLSET01 & ",V_97A =  " & Decimal.Parse(V_97A.Text).ToString
         sSQLSET01 = sSQLSET01 & ",V_98A =  " & Decimal.Parse(V_98A.Text).ToString
         sSQLSET01 = sSQLSET01 & ",UPDCHK = '" & gupdchk(0) & "'"
-        sSQLSET01 = sSQLSET01 & "  where  " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & " = TCD and  " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString & " = HCD and   '" & gﾈﾝｹﾞﾂ & "' = TUKI  and   '" & gﾈﾝﾄﾞ & "' = NENDO  and  区分 =  " & gikbn1 '101021
+        sSQLSET01 = sSQLSET01 & "  where  " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & " = TCD and  " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString & " = HCD and   '" & gﾈﾝｹﾞﾂ & "' = TUKI  and   '" & gﾈﾝﾄﾞ & "' = NENDO  and  区分 =  " & gikbn1 & " And DIV = " & gdiv '101021
         sSQLSET01 = sSQLSET01 & " AND UPDCHK = '" & gupdchk(1) & "';"
 
         Return sSQLSET01
