@@ -7,7 +7,7 @@ Partial Public Class 別V画面32
     Inherits System.Web.UI.Page
 
     ''' <summary>
-    ''' Builds one UPDATE for the 別表V row keyed by TCD, HCD, TUKI, NENDO and 区分. Every listed box is
+    ''' Builds one UPDATE for the 別表V row keyed by TCD, HCD, TUKI, NENDO, 区分 and DIV. Every listed box is
     ''' written, including read-only ones.
     ''' </summary>
     Private Function Sql_Update_Set_01() As String
@@ -113,7 +113,7 @@ Partial Public Class 別V画面32
         strSql = strSql & "  where  " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & " = TCD and  " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString & " = HCD and  " _
                         & " '" & gﾈﾝｹﾞﾂ & "' = TUKI  and  " _
                         & " '" & gﾈﾝﾄﾞ & "' = NENDO  and  " _
-                        & "区分 =  " & gikbn1
+                        & "区分 =  " & gikbn1 & " And DIV = " & gdiv
         ' The trailing semicolon ends the single statement.
         strSql = strSql & " AND UPDCHK = '" & gupdchk(1) & "';"
 
