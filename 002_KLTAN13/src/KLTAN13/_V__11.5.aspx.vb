@@ -101,7 +101,7 @@ Partial Public Class 別V画面11
         '更新チェックをセット
         sUpdate = sUpdate & ",UPDCHK = '" & gupdchk(0) & "'"
         'WHERE文
-        sUpdate = sUpdate & "  where  " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & " = TCD and  " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString & " = HCD and   '" & gﾈﾝｹﾞﾂ & "' = TUKI  and   '" & gﾈﾝﾄﾞ & "' = NENDO  and  区分 =  " & gikbn1
+        sUpdate = sUpdate & "  where  " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & " = TCD and  " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString & " = HCD and   '" & gﾈﾝｹﾞﾂ & "' = TUKI  and   '" & gﾈﾝﾄﾞ & "' = NENDO  and  区分 =  " & gikbn1 & " And DIV = " & gdiv
         sUpdate = sUpdate & " AND UPDCHK = '" & gupdchk(1) & "';"
         Sql_Update_Set_01 = sUpdate
     End Function
