@@ -5,6 +5,14 @@ Imports System.Web.UI.WebControls
 Namespace KLTAN13
 Partial Public Class 別V画面31
     Inherits System.Web.UI.Page
+
+    ' Used by Gamen_Check in place of the runtime IsNumeric. It accepts exactly the text that
+    ' Decimal.Parse reads with the current culture, so every field that passes can be formatted.
+    Private Shared Function IsNumeric(ByVal value As String) As Boolean
+        Dim d As Decimal
+        Return Decimal.TryParse(value, d)
+    End Function
+
     'データチェック
     Private Function Gamen_Check() As Boolean
         ' Checks and normalizes every amount box in this fixed order and returns True only when
