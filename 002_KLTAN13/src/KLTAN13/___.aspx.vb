@@ -2,6 +2,13 @@ Namespace KLTAN13
 Partial Public Class 別V画面年11
     Inherits System.Web.UI.Page
 
+    ' Used by Gamen_Check in place of the runtime IsNumeric. It accepts exactly the text that
+    ' Decimal.Parse reads with the current culture, so every field that passes can be formatted.
+    Private Shared Function IsNumeric(ByVal value As String) As Boolean
+        Dim d As Decimal
+        Return Decimal.TryParse(value, d)
+    End Function
+
     '------------------------------------------------------------------------------
     '    Function：チェック処理                                                   【在籍データのチェック】
     '------------------------------------------------------------------------------
