@@ -236,8 +236,6 @@ Partial Class 別U画面
                 Call Gamen_Set(dbReader)
             End If
 
-            dbReader.Dispose()
-
             Data_Set = True
         Catch ex As Exception
             Dim userhost As String = System.Web.HttpContext.Current.Request.UserHostAddress
@@ -247,6 +245,10 @@ Partial Class 別U画面
             ' Rethrown so that 登録ボタン_Click reaches its catch and rolls back the whole save.
             Throw ex
 
+        Finally
+            If dbReader IsNot Nothing Then
+                dbReader.Dispose()
+            End If
         End Try
     End Function
 
