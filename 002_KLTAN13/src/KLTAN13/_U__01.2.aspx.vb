@@ -239,7 +239,6 @@ nextCtl:
                 Rd.Read()
                 Gamen_Set(Rd)
             End If
-            Rd.Dispose()
 
             ret = True
         Catch autoEx As Exception
@@ -254,6 +253,10 @@ nextCtl:
                                                     autoEx.Source,
                                                     autoEx.Message}))
             Throw autoEx
+        Finally
+            If Rd IsNot Nothing Then
+                Rd.Dispose()
+            End If
         End Try
 
         Return ret
