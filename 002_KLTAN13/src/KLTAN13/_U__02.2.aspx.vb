@@ -250,9 +250,6 @@ Public Class 別U画面02
                 Call Gamen_Set(rs)
             End If
 
-            'オブジェクト破棄
-            rs.Dispose()
-
             Data_Set = True
 
         Catch ex As System.Exception
@@ -260,6 +257,10 @@ Public Class 別U画面02
             Dim br As String = Request.Browser.Browser & Request.Browser.Version
             cm.LogWrite(String.Format(cm.ErrorLogMessageFormat, ip, br, guserid, "別U画面02", lcl, ex.Source, ex.Message))
             Throw ex
+        Finally
+            If rs IsNot Nothing Then
+                rs.Dispose()                            'オブジェクト破棄
+            End If
         End Try
         Return Data_Set
     End Function
