@@ -253,7 +253,6 @@ Public Class 別U画面年01
                 rd.Read()
                 Call Gamen_Set(rd)
             End If
-            rd.Dispose()
 
             rc = True
         Catch ex As Exception
@@ -262,6 +261,10 @@ Public Class 別U画面年01
             Dim userBrowser As String = Request.Browser.Browser & Request.Browser.Version
             cm.LogWrite(String.Format(cm.ErrorLogMessageFormat, userIp, userBrowser, guserid, "別U画面年01", sMsg, ex.Source, ex.Message))
             Throw ex
+        Finally
+            If rd IsNot Nothing Then
+                rd.Dispose()
+            End If
         End Try
 
         Return rc
