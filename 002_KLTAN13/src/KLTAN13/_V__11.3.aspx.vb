@@ -277,7 +277,6 @@ Partial Public Class 別V画面11
                 dr.Read()
                 Gamen_Set(dr)
             End If
-            dr.Dispose()
             Data_Set = True
 
         Catch ex As Exception
@@ -286,6 +285,10 @@ Partial Public Class 別V画面11
             cm.LogWrite(String.Format(cm.ErrorLogMessageFormat, ipAddress, browserName, guserid, "別V画面11", strFunctionName, ex.Source, ex.Message))
             ' Rethrown so that the caller, which owns db, sees the failure.
             Throw ex
+        Finally
+            If dr IsNot Nothing Then
+                dr.Dispose()
+            End If
         End Try
     End Function
     ''' <summary>
