@@ -303,14 +303,16 @@ Public Class 別V画面12
             End If
 
 
-            Rs.Dispose()
-
             Data_Set = True
         Catch ex As Exception
             Dim ipaddress As String = System.Web.HttpContext.Current.Request.UserHostAddress
             Dim browser As String = Me.Request.Browser.Browser + Me.Request.Browser.Version
             cm.LogWrite(String.Format(cm.ErrorLogMessageFormat, ipaddress, browser, guserid, "別V画面12", method, ex.Source, ex.Message))
             Throw ex
+        Finally
+            If Rs IsNot Nothing Then
+                Rs.Dispose()
+            End If
         End Try
 
 
