@@ -274,7 +274,6 @@ Public Class 別V画面22
                 rs.Read()
                 Gamen_Set(rs)
             End If
-            rs.Dispose()
 
             Return True
         Catch ex As Exception
@@ -283,6 +282,10 @@ Public Class 別V画面22
             cm.LogWrite(String.Format(cm.ErrorLogMessageFormat, ipaddress, appVersion, guserid, "別V画面22", strApname, ex.Source, ex.Message))
 
             Throw ex
+        Finally
+            If rs IsNot Nothing Then
+                rs.Dispose()
+            End If
         End Try
 
     End Function
