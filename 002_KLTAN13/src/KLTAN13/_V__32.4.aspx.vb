@@ -293,7 +293,6 @@ Partial Public Class 別V画面32
                 Gamen_Set(dr)
             End If
 
-            dr.Dispose()
             Data_Set = True
         Catch ex As Exception
             Dim userHostAddress = System.Web.HttpContext.Current.Request.UserHostAddress
@@ -302,6 +301,10 @@ Partial Public Class 別V画面32
             ' Unlike the overload above, errors here are logged and rethrown, so the caller
             ' decides how to recover.
             Throw ex
+        Finally
+            If dr IsNot Nothing Then
+                dr.Dispose()
+            End If
         End Try
     End Function
 
