@@ -231,7 +231,6 @@ Partial Public Class 別V画面年21
                 dr.Read()
                 Gamen_Set(dr)
             End If
-            dr.Dispose()   'データリーダー破棄
 
             rtn = True
 
@@ -247,6 +246,10 @@ Partial Public Class 別V画面年21
                                       ex.Source,
                                       ex.Message))
             Throw ex
+        Finally
+            If dr IsNot Nothing Then
+                dr.Dispose()   'データリーダー破棄
+            End If
         End Try
         Return rtn
     End Function
