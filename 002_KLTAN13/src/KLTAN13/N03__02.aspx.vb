@@ -14,6 +14,13 @@ Namespace KLTAN13
 Public Class N03画面02
     Inherits System.Web.UI.Page
 
+    ' Used by Gamen_Check in place of the runtime IsNumeric. It accepts exactly the text that
+    ' Decimal.Parse reads with the current culture, so every field that passes can be formatted.
+    Private Shared Function IsNumeric(ByVal value As String) As Boolean
+        Dim d As Decimal
+        Return Decimal.TryParse(value, d)
+    End Function
+
     Dim guserid As String                       'ユーザーID
     Private gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As Integer
     Private gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As Integer
