@@ -291,7 +291,7 @@ Partial Public Class V02画面02
         End Select
 
 
-        ' Empty means 登録ボタン_Click got past Data_Update on this page, so the row is kept. This
+        ' Empty means 登録ボタン_Click committed a save on this page, so the row is kept. This
         ' branch is logged as a normal exit, not a cancel.
         If 戻るボタン.OnClientClick = "" Then
 
