@@ -350,6 +350,7 @@ Partial Public Class V04画面02
             blnReturn = True
 
         Catch ex As Exception
+            If Reader IsNot Nothing Then Reader.Dispose()
             ' The log entry records the client address, browser, user, screen, method and the
             ' error's source and message.
             Dim iﾘﾓｰﾄIP As String = System.Web.HttpContext.Current.Request.UserHostAddress
