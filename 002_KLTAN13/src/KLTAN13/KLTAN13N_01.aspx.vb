@@ -253,6 +253,7 @@ Partial Public Class N01画面01
             dr.Dispose()
             flg = True
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Dispose()
             Dim Host As String = System.Web.HttpContext.Current.Request.UserHostAddress() 'ホスト名（ＩＰアドレス）
             Dim Brow As String = Request.Browser.Browser & Request.Browser.Version 'ブラウザの種類とバージョン
             cm.LogWrite(String.Format(cm.ErrorLogMessageFormat, Host, Brow, guserid, "N01画面01",
