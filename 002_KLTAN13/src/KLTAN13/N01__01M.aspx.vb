@@ -276,6 +276,7 @@ Public Class N01画面01M
             res = True
 
         Catch ex As Exception
+            If Rs IsNot Nothing Then Rs.Dispose()
             '下位に例外をスロー
             Dim UserHostAddress As String = System.Web.HttpContext.Current.Request.UserHostAddress
             Dim Browser_Version = Request.Browser.Browser + Request.Browser.Version
