@@ -255,6 +255,7 @@ Partial Public Class N02画面01
             Data_Set = True
             Exit Function
         Catch ex As Exception
+            If rs IsNot Nothing Then rs.Dispose()
             Dim errLNo As String = System.Web.HttpContext.Current.Request.UserHostAddress
             Dim errBID As String = Request.Browser.Browser + Request.Browser.Version
             'ログ書き込み
