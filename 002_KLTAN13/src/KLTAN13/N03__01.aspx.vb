@@ -260,6 +260,7 @@ Partial Public Class N03画面01
 
             blnReturn = True
         Catch ex As Exception
+            If Rd IsNot Nothing Then Call Rd.Dispose()
             Dim client_ip As String = System.Web.HttpContext.Current.Request.UserHostAddress
             Dim Browsor_info As String = Request.Browser.Browser & Request.Browser.Version
             strMsg = String.Format(cm.ErrorLogMessageFormat, client_ip, Browsor_info, guserid, strPGcode, strPgSyoriMsg, ex.Source, ex.Message)
