@@ -244,6 +244,7 @@ Public Class N03画面02
             Rs.Dispose()
             rtn = True
         Catch ex As Exception
+            If Rs IsNot Nothing Then Rs.Dispose()
             Dim IPAddress As String = HttpContext.Current.Request.UserHostAddress
             Dim BrowserInfo As String = Request.Browser.Browser + Request.Browser.Version
             Call cm.LogWrite(String.Format(cm.ErrorLogMessageFormat, IPAddress, BrowserInfo, guserid, "N03画面02", method_name, ex.Source, ex.Message))
