@@ -283,6 +283,7 @@ Public Class N04画面01
             Data_Set = True
 
         Catch exp As Exception
+            If Rs IsNot Nothing Then Rs.Dispose()
             ' The client address and the browser name and version are logged with the error.
             Dim System_err As String = System.Web.HttpContext.Current.Request.UserHostAddress
             Dim UserInfo As String = Request.Browser.Browser & HttpContext.Current.Request.Browser.Version
