@@ -367,6 +367,7 @@ Partial Public Class V01画面02M
             Data_Set = True
 
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Dispose()
             ' ログ出力する
             Dim strIPAddress As String
             Dim strBrowser As String
