@@ -313,6 +313,7 @@ Partial Public Class V02画面02
             Data_Set = True
 
         Catch ex As Exception
+            If dcmd IsNot Nothing Then dcmd.Dispose()
             ' Logs the client address, the browser name and version joined together, the user, the
             ' screen and the method.
             Dim ipaddr As String = Web.HttpContext.Current.Request.UserHostAddress
