@@ -335,6 +335,7 @@ Partial Public Class V03画面02
             flg = True
 
         Catch ex As Exception
+            If dbReader IsNot Nothing Then dbReader.Dispose()
 
             Dim hostaddr As String = System.Web.HttpContext.Current.Request.UserHostAddress
             Dim browser As String = Me.Request.Browser.Browser & Me.Request.Browser.Version
