@@ -339,6 +339,7 @@ Partial Public Class V03画面03
 
             rtnVal = True
         Catch ex As System.Exception
+            If dbReader IsNot Nothing Then dbReader.Dispose()
             ' 例外が発生した時の処理
             Dim callMoto As String = System.Web.HttpContext.Current.Request.UserHostAddress       '呼元
             Dim browser As String = Request.Browser.Browser & Request.Browser.Version             'ブラウザー
