@@ -47,30 +47,30 @@ Partial Public Class LanvotroClass
                             gKSYM = CDate(gKSYM.ToString("yyyy") & "/01/01")
 
                     End Select
-                    ' Each flag is 1 when Exist reports a match in the named table for this TUKI
-                    ' and TCD, and each 1 adds to CNT. TOTAL therefore equals the number of flags
-                    ' set, so seven tables found give TOTAL 7.
+                    ' Each flag is 1 when Exist reports a match in the named table for this TUKI,
+                    ' TCD and HCD, and each 1 adds to CNT. TOTAL therefore equals the number of
+                    ' flags set, so seven tables found give TOTAL 7.
                     sql = ""
                     sql &= "UPDATE 月年有無表"
                     sql &= "   SET FLG01 = "
-                    If Exist(Db, 1, "GETUA0", "HCD", "TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
+                    If Exist(Db, 1, "GETUA0", "HCD", "TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD") & " AND HCD=" & ODR.Item("HCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
                     sql &= "   ,FLG02 = "
-                    If Exist(Db, 1, "GETUB0", "HCD", "NENDO='" & gKSYM & "' AND TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
+                    If Exist(Db, 1, "GETUB0", "HCD", "NENDO='" & gKSYM & "' AND TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD") & " AND HCD=" & ODR.Item("HCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
                     sql &= "   ,FLG03 = "
-                    If Exist(Db, 1, "GETUC0", "HCD", "TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
+                    If Exist(Db, 1, "GETUC0", "HCD", "TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD") & " AND HCD=" & ODR.Item("HCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
                     sql &= "   ,FLG04 = "
-                    If Exist(Db, 1, "GETUD0", "HCD", "TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
+                    If Exist(Db, 1, "GETUD0", "HCD", "TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD") & " AND HCD=" & ODR.Item("HCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
                     sql &= "   ,FLG05 = "
-                    If Exist(Db, 1, "GETUE0", "HCD", "NENDO='" & gKSYM & "' AND TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
+                    If Exist(Db, 1, "GETUE0", "HCD", "NENDO='" & gKSYM & "' AND TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD") & " AND HCD=" & ODR.Item("HCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
                     sql &= "   ,FLG06 = "
-                    If Exist(Db, 1, "GETUF0", "HCD", "TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
+                    If Exist(Db, 1, "GETUF0", "HCD", "TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD") & " AND HCD=" & ODR.Item("HCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
                     ' FLG07, FLG08 and FLG16 look up the NENDO from HIdukeWA(gKSYM, -1, "Y"), and
                     ' only for months 04 and 05. In every other month they are written as 0 and
                     ' add nothing to TOTAL.
                     sql &= "   ,FLG07 = "
                     Select Case TK.ToString("yyyyMMdd").Substring(4, 2)
                         Case "04", "05"
-                            If Exist(Db, 1, "GETUB0", "HCD", "NENDO='" & HIdukeWA(gKSYM, -1, "Y") & "' AND TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
+                            If Exist(Db, 1, "GETUB0", "HCD", "NENDO='" & HIdukeWA(gKSYM, -1, "Y") & "' AND TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD") & " AND HCD=" & ODR.Item("HCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
                         Case Else
                             sql &= "0"
                     End Select
@@ -78,36 +78,36 @@ Partial Public Class LanvotroClass
                     sql &= "   ,FLG08 = "
                     Select Case TK.ToString("yyyyMMdd").Substring(4, 2)
                         Case "04", "05"
-                            If Exist(Db, 1, "GETUE0", "HCD", "NENDO='" & HIdukeWA(gKSYM, -1, "Y") & "' AND TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
+                            If Exist(Db, 1, "GETUE0", "HCD", "NENDO='" & HIdukeWA(gKSYM, -1, "Y") & "' AND TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD") & " AND HCD=" & ODR.Item("HCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
                         Case Else
                             sql &= "0"
                     End Select
 
                     sql &= "   ,FLG09 = "
-                    If Exist(Db, 1, "GETUC02", "HCD", "TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
+                    If Exist(Db, 1, "GETUC02", "HCD", "TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD") & " AND HCD=" & ODR.Item("HCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
                     sql &= "   ,FLG10 = "
-                    If Exist(Db, 1, "GETUC03", "HCD", "TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
+                    If Exist(Db, 1, "GETUC03", "HCD", "TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD") & " AND HCD=" & ODR.Item("HCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
                     sql &= "   ,FLG11 = "
-                    If Exist(Db, 1, "GETUC04", "HCD", "TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
+                    If Exist(Db, 1, "GETUC04", "HCD", "TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD") & " AND HCD=" & ODR.Item("HCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
                     sql &= "   ,FLG12 = "
-                    If Exist(Db, 1, "GETUF02", "HCD", "TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
+                    If Exist(Db, 1, "GETUF02", "HCD", "TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD") & " AND HCD=" & ODR.Item("HCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
                     sql &= "   ,FLG13 = "
-                    If Exist(Db, 1, "GETUF03", "HCD", "TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
+                    If Exist(Db, 1, "GETUF03", "HCD", "TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD") & " AND HCD=" & ODR.Item("HCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
                     sql &= "   ,FLG14 = "
-                    If Exist(Db, 1, "GETUF04", "HCD", "TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
+                    If Exist(Db, 1, "GETUF04", "HCD", "TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD") & " AND HCD=" & ODR.Item("HCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
                     sql &= "   ,FLG15 = "
-                    If Exist(Db, 1, "GETUB02", "HCD", "NENDO='" & gKSYM & "' AND TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
+                    If Exist(Db, 1, "GETUB02", "HCD", "NENDO='" & gKSYM & "' AND TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD") & " AND HCD=" & ODR.Item("HCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
                     sql &= "   ,FLG16 = "
                     Select Case TK.ToString("yyyyMMdd").Substring(4, 2)
                         Case "04", "05"
-                            If Exist(Db, 1, "GETUB02", "HCD", "NENDO='" & HIdukeWA(gKSYM, -1, "Y") & "' AND TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
+                            If Exist(Db, 1, "GETUB02", "HCD", "NENDO='" & HIdukeWA(gKSYM, -1, "Y") & "' AND TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD") & " AND HCD=" & ODR.Item("HCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
                         Case Else
                             sql &= "0"
                     End Select
                     sql &= "   ,FLG17 = "
-                    If Exist(Db, 1, "GETUC05", "HCD", "TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
+                    If Exist(Db, 1, "GETUC05", "HCD", "TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD") & " AND HCD=" & ODR.Item("HCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
                     sql &= "   ,FLG18 = "
-                    If Exist(Db, 1, "GETUF05", "HCD", "TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
+                    If Exist(Db, 1, "GETUF05", "HCD", "TUKI='" & ODR.Item("TUKI") & "' AND TCD=" & ODR.Item("TCD") & " AND HCD=" & ODR.Item("HCD")) = True Then sql &= "1" : CNT += 1 Else sql &= "0"
                     ' FLG19 and FLG20 are always 0 and never counted. 削除後TOTAL is reset to 0 on
                     ' every pass.
                     sql &= "   ,FLG19 = " & "0"
