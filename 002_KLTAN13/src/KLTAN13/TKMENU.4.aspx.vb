@@ -671,8 +671,9 @@ Partial Public Class TKMENU
 
     Protected Sub HCD_TextChanged(sender As Object, e As EventArgs) Handles HCD.TextChanged
 
-        ' Non-numeric input falls back to the current insurer number instead of failing at CInt.
-        If Not IsNumeric(HCD.Text) Then
+        ' Non-numeric input, or a number outside the Integer range, falls back to the current
+        ' insurer number instead of failing at CInt.
+        If Not IsNumeric(HCD.Text) OrElse Math.Round(CDbl(HCD.Text)) > Integer.MaxValue OrElse Math.Round(CDbl(HCD.Text)) < Integer.MinValue Then
             HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ
         End If
         ' The global and the session copy are updated together, so later pages see the same
