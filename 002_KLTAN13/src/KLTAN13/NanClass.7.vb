@@ -178,9 +178,14 @@ Partial Public Class NanClass
                 myNo = CStr(Integer.Parse(pDate.Substring(0, 4)) - Integer.Parse(myNo) + 1)
                 GetWareki = "  " & myGengo & " " & myNo.ToString
             End If
-            dBase2.Disconnect()
-            ds2.Dispose()
         Catch ex As Exception
+            Throw New Exception("GetWareki" & ex.Message, ex)
+        Finally
+            If ds2 IsNot Nothing Then
+                ds2.Dispose()
+            End If
+            dBase2.Disconnect()
+            dBase2.Dispose()
         End Try
     End Function
 
@@ -262,8 +267,8 @@ Public Class OdbcDbIf2
             Dim myError As String = ""
             For i As Integer = 0 To ex.Errors.Count - 1
                 myError = myError & ex.Errors(i).Message() & " "
-                Throw New Exception(myError)
             Next
+            Throw New Exception(myError, ex)
         Catch ex As Exception
             Throw New Exception("Connect Error " & ex.Message, ex)
         End Try
@@ -284,8 +289,8 @@ Public Class OdbcDbIf2
             Dim myError As String = ""
             For i As Integer = 0 To ex.Errors.Count - 1
                 myError = myError & ex.Errors(i).Message() & " "
-                Throw New Exception(myError)
             Next
+            Throw New Exception(myError, ex)
         Catch ex As Exception
             Throw New Exception("Disconnect Error " & ex.Message, ex)
         End Try
@@ -318,8 +323,8 @@ Public Class OdbcDbIf2
             Dim myError As String = ""
             For i As Integer = 0 To ex.Errors.Count - 1
                 myError = myError & ex.Errors(i).Message() & " "
-                Throw New Exception(myError)
             Next
+            Throw New Exception(myError, ex)
         Catch ex As Exception
             Throw New Exception("ExecuteSql Error " & ex.Message, ex)
         End Try
@@ -352,8 +357,8 @@ Public Class OdbcDbIf2
             Dim myError As String = ""
             For i As Integer = 0 To ex.Errors.Count - 1
                 myError = myError & ex.Errors(i).Message() & " "
-                Throw New Exception(myError)
             Next
+            Throw New Exception(myError, ex)
         Catch ex As Exception
             Throw New Exception("ExecuteSql2 Error " & ex.Message, ex)
         End Try
@@ -387,8 +392,8 @@ Public Class OdbcDbIf2
             Dim myError As String = ""
             For i As Integer = 0 To ex.Errors.Count - 1
                 myError = myError & ex.Errors(i).Message() & " "
-                Throw New Exception(myError)
             Next
+            Throw New Exception(myError, ex)
         Catch ex As Exception
             Throw New Exception("ExecuteSql3 Error " & ex.Message, ex)
         End Try
@@ -429,8 +434,8 @@ Public Class OdbcDbIf2
             Dim myError As String = ""
             For i As Integer = 0 To ex.Errors.Count - 1
                 myError = myError & ex.Errors(i).Message() & " "
-                Throw New Exception(myError)
             Next
+            Throw New Exception(myError, ex)
         Catch ex As Exception
             Throw New Exception("ExecuteSql5 Error " & ex.Message, ex)
         End Try
@@ -453,8 +458,8 @@ Public Class OdbcDbIf2
             Dim myError As String = ""
             For i As Integer = 0 To ex.Errors.Count - 1
                 myError = myError & ex.Errors(i).Message() & " "
-                Throw New Exception(myError)
             Next
+            Throw New Exception(myError, ex)
         Catch ex As Exception
             Throw New Exception("BeginTransaction Error " & ex.Message, ex)
         End Try
@@ -477,8 +482,8 @@ Public Class OdbcDbIf2
             Dim myError As String = ""
             For i As Integer = 0 To ex.Errors.Count - 1
                 myError = myError & ex.Errors(i).Message() & " "
-                Throw New Exception(myError)
             Next
+            Throw New Exception(myError, ex)
         Catch ex As Exception
             Throw New Exception("CommitTransaction Error " & ex.Message, ex)
         Finally
@@ -503,8 +508,8 @@ Public Class OdbcDbIf2
             Dim myError As String = ""
             For i As Integer = 0 To ex.Errors.Count - 1
                 myError = myError & ex.Errors(i).Message() & " "
-                Throw New Exception(myError)
             Next
+            Throw New Exception(myError, ex)
         Catch ex As Exception
             Throw New Exception("RollbackTransaction Error " & ex.Message, ex)
         Finally
@@ -539,8 +544,8 @@ Public Class OdbcDbIf2
             Dim myError As String = ""
             For i As Integer = 0 To ex.Errors.Count - 1
                 myError = myError & ex.Errors(i).Message() & " "
-                Throw New Exception(myError)
             Next
+            Throw New Exception(myError, ex)
         Catch ex As Exception
             Throw New Exception("GetSchema Error " & ex.Message, ex)
         End Try
