@@ -190,11 +190,12 @@ Partial Public Class LanvotroClass
 
             db.Disconnect()
 
-            x.Dispose()
-
         Catch ex As Exception
-
+            Throw New Exception("GetWareki" & ex.Message, ex)
         Finally
+            If x IsNot Nothing Then
+                x.Dispose()
+            End If
             db.Dispose()
         End Try
 
