@@ -179,7 +179,7 @@ Partial Public Class 別M画面年2
             TCD.Text = gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString("00")
             TNM.Text = cm.Refer("都道府県ﾏｽﾀ", "TNM", "TCD = " + TCD.Text, "")
             HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
-            HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " + HCD.Text, "")
+            HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " + TCD.Text + " And HCD = " + HCD.Text, "")
 
             Call Data_Set()
 
@@ -348,8 +348,8 @@ Partial Public Class 別M画面年2
 
     End Function
     ''' <summary>
-    ''' Builds the select for the row of 別表M年 matching prefecture, insurer and fiscal year. UPDCHK
-    ''' is read along with the entered figures and the computed totals.
+    ''' Builds the select for the row of 別表M年 matching prefecture, insurer, fiscal year and 区分.
+    ''' UPDCHK is read along with the entered figures and the computed totals.
     ''' </summary>
     Private Function Sql_Select_Set() As String
         Dim Sql As String = ""
@@ -469,7 +469,8 @@ Partial Public Class 別M画面年2
             & " = tb1.HCD" _
             & " and " _
             & "  '" & gﾈﾝﾄﾞ & "'" _
-            & "= tb1.NENDO"
+            & "= tb1.NENDO" _
+            & " and  tb1.区分 = " & gikbn1
 
         Sql += ";"
 
