@@ -4,6 +4,13 @@ Namespace KLTAN13
 Partial Class 別M画面年2
     Inherits System.Web.UI.Page
 
+    ' Used by Gamen_Check in place of the runtime IsNumeric. It accepts exactly the text that
+    ' Decimal.Parse reads with the current culture, so every field that passes can be formatted.
+    Private Shared Function IsNumeric(ByVal value As String) As Boolean
+        Dim d As Decimal
+        Return Decimal.TryParse(value, d)
+    End Function
+
 #Region "フォーカス移動"
     'サーバーで精度の高いデータチェックをするため
     Private Function Gamen_Check() As Boolean
