@@ -8,6 +8,14 @@ Namespace KLTAN13
 ''' </summary>
 Public Class 別N画面11
     Inherits System.Web.UI.Page
+
+    ' Used by Gamen_Check in place of the runtime IsNumeric. It accepts exactly the text that
+    ' Decimal.Parse reads with the current culture, so every field that passes can be formatted.
+    Private Shared Function IsNumeric(ByVal value As String) As Boolean
+        Dim d As Decimal
+        Return Decimal.TryParse(value, d)
+    End Function
+
     '
     '変数定義
     '
@@ -168,7 +176,7 @@ Public Class 別N画面11
             TCD.Text = gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString("00")
             TNM.Text = cm.Refer("都道府県ﾏｽﾀ", "TNM", "TCD = " & TCD.Text, "")
             HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
-            HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " & HCD.Text, "")
+            HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " & TCD.Text & " And HCD = " & HCD.Text, "")
             Data_Set()
             '
             '先頭ﾌｫｰｶｽ設定
@@ -1194,7 +1202,7 @@ Public Class 別N画面11
         ' The row receives the new token while the WHERE below demands the old one; this pair is
         ' the whole conflict check.
         strSQL += ",UPDCHK = '" & gupdchk(0) & "'"
-        strSQL += "  where  " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & " = TCD and  " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString & " = HCD and   '" & gﾈﾝｹﾞﾂ & "' = TUKI  and  区分 =  " & gikbn1
+        strSQL += "  where  " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & " = TCD and  " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString & " = HCD and   '" & gﾈﾝｹﾞﾂ & "' = TUKI  and  区分 =  " & gikbn1 & " And DIV = " & gdiv
         strSQL += " AND UPDCHK = '" & gupdchk(1) & "';"
         Sql_Update_Set_01 = strSQL
     End Function
