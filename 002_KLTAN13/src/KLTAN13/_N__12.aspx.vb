@@ -2,6 +2,13 @@ Namespace KLTAN13
 Public Class 別N画面12
     Inherits System.Web.UI.Page
 
+    ' Used by Gamen_Check in place of the runtime IsNumeric. It accepts exactly the text that
+    ' Decimal.Parse reads with the current culture, so every field that passes can be formatted.
+    Private Shared Function IsNumeric(ByVal value As String) As Boolean
+        Dim d As Decimal
+        Return Decimal.TryParse(value, d)
+    End Function
+
     Dim guserid As String               'ユーザーID
     Dim gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As Integer      '都道府県コード
     Dim gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As Integer          '保険者コード
@@ -147,7 +154,7 @@ Public Class 別N画面12
             ' leading zero does not matter.
             TNM.Text = cm.Refer("都道府県ﾏｽﾀ", "TNM", "TCD = " + TCD.Text, "")
             HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
-            HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " + HCD.Text, "")
+            HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " + TCD.Text + " And HCD = " + HCD.Text, "")
 
             'データセット（画面にデータを表示させる処理）
             Data_Set()
@@ -1058,7 +1065,7 @@ Public Class 別N画面12
         wSql = wSql & ",N_902 = '" & cm.SanitizeSQL(N_902.Text) & "'"
         wSql = wSql & ",N_903 = '" & cm.SanitizeSQL(N_903.Text) & "'"
         wSql = wSql & ",UPDCHK = '" & gupdchk(0) & "'"
-        wSql = wSql & "  where  " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString() & " = TCD and  " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString() & " = HCD and   '" & gﾈﾝｹﾞﾂ & "' = TUKI  and  区分 =  " & gikbn1
+        wSql = wSql & "  where  " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString() & " = TCD and  " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString() & " = HCD and   '" & gﾈﾝｹﾞﾂ & "' = TUKI  and  区分 =  " & gikbn1 & " And DIV = " & gdiv
         ' Matching on the stamp last read is the concurrency check. Together with setting UPDCHK
         ' to the new stamp above, a second writer holding the old stamp updates zero rows.
         wSql = wSql & " AND UPDCHK = '" & gupdchk(1) & "';"
