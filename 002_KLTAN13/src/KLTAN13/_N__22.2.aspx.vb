@@ -9,6 +9,13 @@ Namespace KLTAN13
 Public Class 別N画面22
     Inherits System.Web.UI.Page
 
+    ' Used by Gamen_Check in place of the runtime IsNumeric. It accepts exactly the text that
+    ' Decimal.Parse reads with the current culture, so every field that passes can be formatted.
+    Private Shared Function IsNumeric(ByVal value As String) As Boolean
+        Dim d As Decimal
+        Return Decimal.TryParse(value, d)
+    End Function
+
     '### 22/12/09 MOD START
     Dim guserid As String '///SQL INJECTION DAIOU
     '### 22/12/09 MOD END
@@ -198,7 +205,7 @@ Public Class 別N画面22
             '/// 保険者
             HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
 
-            HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " & HCD.Text, "")
+            HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " & TCD.Text & " And HCD = " & HCD.Text, "")
 
             ' Data_Set must run before ReadOnlySet. If no row matches, the boxes keep their markup
             ' values and gupdchk(1) is not refreshed from the database.
@@ -1416,9 +1423,9 @@ Public Class 別N画面22
         ' stamp will then fail its own update.
         strSQL = strSQL & ",UPDCHK = '" & gupdchk(0) & "'"
 
-        ' Rows are matched on TCD, HCD, TUKI and 区分. TUKI is compared against gﾈﾝｹﾞﾂ converted to
-        ' text by the server's date-to-string conversion.
-        strSQL = strSQL & "  where " & " " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & " = TCD" & " and " & " " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString & " = HCD" & " and  " & " '" & gﾈﾝｹﾞﾂ & "' = TUKI " & " and  区分 = " & " " & gikbn1
+        ' Rows are matched on TCD, HCD, TUKI, 区分 and DIV. TUKI is compared against gﾈﾝｹﾞﾂ
+        ' converted to text by the server's date-to-string conversion.
+        strSQL = strSQL & "  where " & " " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & " = TCD" & " and " & " " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString & " = HCD" & " and  " & " '" & gﾈﾝｹﾞﾂ & "' = TUKI " & " and  区分 = " & " " & gikbn1 & " And DIV = " & gdiv
         ' This is the concurrent-edit check. The row is only written if its stored UPDCHK still
         ' equals the stamp read when the page loaded (gupdchk(1)). If another session saved in
         ' between, UPDCHK will have changed, so this statement matches no rows.
