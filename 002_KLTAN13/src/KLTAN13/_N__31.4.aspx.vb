@@ -124,7 +124,7 @@ Partial Public Class 別N画面31
         sql &= ",N_902 = '" & cm.SanitizeSQL(N_902.Text) & "'"
         sql &= ",N_903 = '" & cm.SanitizeSQL(N_903.Text) & "'"
         sql &= ",UPDCHK = '" & gupdchk(0) & "'"
-        sql &= "  where  " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & " = TCD and " & " " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString & " = HCD and   " & "'" & gﾈﾝｹﾞﾂ & "'" & " = TUKI  and " & " 区分 =  " & gikbn1
+        sql &= "  where  " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & " = TCD and " & " " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString & " = HCD and   " & "'" & gﾈﾝｹﾞﾂ & "'" & " = TUKI  and " & " 区分 =  " & gikbn1 & " And DIV = " & gdiv
         ' ↓↓2016/12/7 排他処理追加↓↓
         sql &= " AND UPDCHK = '" & gupdchk(1) & "';"
         ' ↑↑2016/12/7 排他処理追加↑↑
