@@ -8,6 +8,13 @@ Namespace KLTAN13
 Partial Public Class 別N画面31
     Inherits System.Web.UI.Page
 
+    ' Used by Gamen_Check in place of the runtime IsNumeric. It accepts exactly the text that
+    ' Decimal.Parse reads with the current culture, so every field that passes can be formatted.
+    Private Shared Function IsNumeric(ByVal value As String) As Boolean
+        Dim d As Decimal
+        Return Decimal.TryParse(value, d)
+    End Function
+
     ''' <summary>
     ''' Normalises and checks every amount field on the page, then trims the three note fields. It
     ''' returns True only when every amount was numeric. Every field is rewritten even when the
