@@ -10,6 +10,13 @@ Namespace KLTAN13
 Public Class 別N画面年11
     Inherits System.Web.UI.Page
 
+    ' Used by Gamen_Check in place of the runtime IsNumeric. It accepts exactly the text that
+    ' Decimal.Parse reads with the current culture, so every field that passes can be formatted.
+    Private Shared Function IsNumeric(ByVal value As String) As Boolean
+        Dim d As Decimal
+        Return Decimal.TryParse(value, d)
+    End Function
+
     Private guserid As String
     Private gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As Integer
     Private gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As Integer
@@ -166,9 +173,9 @@ Public Class 別N画面年11
             TCD.Text = gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString("00")
             TNM.Text = cm.Refer("都道府県ﾏｽﾀ", "TNM", "TCD = " & TCD.Text, "")
             HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
-            ' This lookup filters by HCD alone. Gamen_Set repeats it with TCD as well, so that
-            ' narrower result replaces this one whenever a row is loaded.
-            HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " & HCD.Text, "")
+            ' This lookup filters by TCD and HCD, and Gamen_Set repeats it whenever a row is
+            ' loaded.
+            HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " & TCD.Text & " And HCD = " & HCD.Text, "")
 
             'データセット
             Call Data_Set()
