@@ -8,6 +8,13 @@ Namespace KLTAN13
 Public Class 別N画面年22
     Inherits System.Web.UI.Page
 
+    ' Used by Gamen_Check in place of the runtime IsNumeric. It accepts exactly the text that
+    ' Decimal.Parse reads with the current culture, so every field that passes can be formatted.
+    Private Shared Function IsNumeric(ByVal value As String) As Boolean
+        Dim d As Decimal
+        Return Decimal.TryParse(value, d)
+    End Function
+
     Dim guserid As String
     Dim gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As Integer
     Dim gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As Integer
@@ -150,7 +157,7 @@ Public Class 別N画面年22
             TCD.Text = gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString("00")
             TNM.Text = cm.Refer("都道府県ﾏｽﾀ", "TNM", "TCD = " & TCD.Text, "")
             HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
-            HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " & HCD.Text, "")
+            HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " & TCD.Text & " And HCD = " & HCD.Text, "")
 
             Data_Set()
 
@@ -423,8 +430,8 @@ Public Class 別N画面年22
         N_902.Text = CStr(IIf(Not IsDBNull(Rd("tb1_N_902")), Rd("tb1_N_902"), ""))                  'N_902
         N_903.Text = CStr(IIf(Not IsDBNull(Rd("tb1_N_903")), Rd("tb1_N_903"), ""))                  'N_903
 
-        ' This refreshes the names. The insurer name here is looked up by TCD and HCD together,
-        ' while Page_Load looks it up by HCD alone.
+        ' This refreshes the names. The insurer name is looked up by TCD and HCD together, as in
+        ' Page_Load.
         TNM.Text = cm.Refer("都道府県ﾏｽﾀ", "TNM", "TCD=" & TCD.Text, "")
         HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD=" & TCD.Text & " And HCD=" & HCD.Text, "")
 
