@@ -6,6 +6,14 @@ Imports System.Web.UI.WebControls
 Namespace KLTAN13
 Public Class 入老画面3
     Inherits System.Web.UI.Page
+
+    ' Used by Gamen_Check in place of the runtime IsNumeric. It accepts exactly the text that
+    ' Decimal.Parse reads with the current culture, so every field that passes can be formatted.
+    Private Shared Function IsNumeric(ByVal value As String) As Boolean
+        Dim d As Decimal
+        Return Decimal.TryParse(value, d)
+    End Function
+
     Private guserid As String                'ログインUSER
     Private gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As Integer
     Private gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As Integer
@@ -115,7 +123,7 @@ Public Class 入老画面3
             ' screen.
             TNM.Text = cm.Refer("都道府県ﾏｽﾀ", "TNM", "TCD = " & TCD.Text, "")
             HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
-            HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " & HCD.Text, "")
+            HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " & TCD.Text & " And HCD = " & HCD.Text, "")
 
             Data_Set()
 
