@@ -11,6 +11,13 @@ Namespace KLTAN13
 Public Class 入老画面年3
     Inherits System.Web.UI.Page
 
+    ' Used by Gamen_Check in place of the runtime IsNumeric. It accepts exactly the text that
+    ' Decimal.Parse reads with the current culture, so every field that passes can be formatted.
+    Private Shared Function IsNumeric(ByVal value As String) As Boolean
+        Dim d As Decimal
+        Return Decimal.TryParse(value, d)
+    End Function
+
     '共通クラスのインスタンス作成
     Private cm As New ClsCommon()
     '引き渡しパラメタ構造体の作成
@@ -132,7 +139,7 @@ Public Class 入老画面年3
 
             '保険者名）
             HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
-            HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " + HCD.Text, "")
+            HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " + TCD.Text + " And HCD = " + HCD.Text, "")
 
             'データセット
             Call Data_Set()
