@@ -10,6 +10,14 @@ Namespace KLTAN13
 ''' </summary>
 Public Class 別N画面21
     Inherits System.Web.UI.Page
+
+    ' Used by Gamen_Check in place of the runtime IsNumeric. It accepts exactly the text that
+    ' Decimal.Parse reads with the current culture, so every field that passes can be formatted.
+    Private Shared Function IsNumeric(ByVal value As String) As Boolean
+        Dim d As Decimal
+        Return Decimal.TryParse(value, d)
+    End Function
+
     Dim guserid As String
     Dim gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As Integer
     Dim gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As Integer
@@ -189,7 +197,7 @@ Public Class 別N画面21
             TCD.Text = gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString("00")
             TNM.Text = cm.Refer("都道府県ﾏｽﾀ", "TNM", "TCD = " & TCD.Text, "")
             HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
-            HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " & HCD.Text, "")
+            HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " & TCD.Text & " And HCD = " & HCD.Text, "")
 
             'データセット
             Call Data_Set()
@@ -415,8 +423,8 @@ Public Class 別N画面21
 
         Sql_Select_Set = Sql_Select_Set & " from 別表N as tb1"
         ' gﾈﾝｹﾞﾂ is joined in as a Date, so TUKI is compared with its default text in the current
-        ' culture. This select also filters on DIV = gdiv. The update matches TCD, HCD, TUKI, 区分
-        ' and UPDCHK only, and the cancel delete uses DIV = 0.
+        ' culture. This select and the update filter on DIV = gdiv, and the cancel delete uses
+        ' DIV = 0.
         Sql_Select_Set = Sql_Select_Set & "  where " & _
                                               " " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & " = tb1.TCD" & _
                                               " and " & _
@@ -1238,7 +1246,8 @@ Public Class 別N画面21
                                                 " and  " & _
                                                 " '" & gﾈﾝｹﾞﾂ & "' = TUKI " & _
                                                 " and " & _
-                                                " 区分 =  " & gikbn1
+                                                " 区分 =  " & gikbn1 & _
+                                                " And DIV = " & gdiv
         ' The update writes the new stamp from slot 0 but matches only a row whose UPDCHK still
         ' equals slot 1, the stamp read when the screen was loaded. If another session saved in
         ' between, no row matches.
