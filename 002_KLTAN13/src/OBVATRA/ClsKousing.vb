@@ -243,14 +243,18 @@ Partial Public Class ClsKousing
             dr_01 = db.ExecuteSql2(sql)
 
             ' With no matching rows, no snapshot is taken and nothing is updated, yet the function
-            ' still returns True. The snapshot call is made once, before the loop, so it records
-            ' values from before any UPDATE below changes them.
+            ' still returns True. The snapshot call is made once, on the first row read and before
+            ' its UPDATE, so it records values from before any UPDATE below changes them.
             If dr_01.HasRows Then
-                'TANA保存（前）
-                Call TAN前_調("FC_01", dr_01("tb1_NENDO"), dr_01("tb1_TUKI"), dr_01("tb1_TCD"), dr_01("tb1_HCD"), gdiv, 0, 0, 1, 299)
+                Dim first As Boolean = True
                 ' Rows arrive in whatever order the database returns them, because the query has
                 ' no ORDER BY. Each row's written totals depend on the rows read before it.
                 While dr_01.Read
+                    If first Then
+                        'TANA保存（前）
+                        Call TAN前_調("FC_01", dr_01("tb1_NENDO"), dr_01("tb1_TUKI"), dr_01("tb1_TCD"), dr_01("tb1_HCD"), gdiv, 0, 0, 1, 299)
+                        first = False
+                    End If
                     ' VB keeps the value of a local declared inside a loop without an initializer
                     ' from one pass to the next. The kata_ values are therefore running totals
                     ' over all rows read so far, not per-row values. Adding "= 0" to these
