@@ -193,8 +193,8 @@ Partial Public Class FDNTMENU4
 
         '１．読込・写し込みなし
         If MES用1 = "1" And 入出1.Checked = True Then
-            If 開始年度.Text = 終了年度.Text And 保険者1.Checked = True And Val(HCD.Text) >= 0001 And Val(HCD.Text) <= 0299 And CNT = 6 _
-            Or Val(HCD.Text) >= 0300 And Val(HCD.Text) <= 0887 And CNT = 4 Then
+            If 開始年度.Text = 終了年度.Text And 保険者1.Checked = True And ((Val(HCD.Text) >= 0001 And Val(HCD.Text) <= 0299 And CNT = 6) _
+            Or (Val(HCD.Text) >= 0300 And Val(HCD.Text) <= 0887 And CNT = 4)) Then
                 MES用2 = "都道府県への提出データを作成します。"
             Else
                 MES用2 = "指定された条件でデータを作成します。"
