@@ -96,7 +96,7 @@ Partial Public Class FPDCLASSg
                     strOLDHCD = Refer(
                         "保険者マスタ",
                         "OLDHCD",
-                        "HCD=" & dr("tb1_HCD"))
+                        "TCD=" & dr("tb1_TCD") & " and HCD=" & dr("tb1_HCD"))
                     ' An old code of "0" counts as no old code, so the current code is used.
                     If strOLDHCD = "0" Then
                         strOLDHCD = ""
