@@ -88,7 +88,7 @@ Partial Public Class FPDCLASSg
           Dim OLDHCD As String = Refer(
               "保険者マスタ",
               "OLDHCD",
-              "HCD=" & rs("tb1_HCD"))
+              "TCD=" & rs("tb1_TCD") & " and HCD=" & rs("tb1_HCD"))
           ' An OLDHCD of "0" means there is no former code.
           If OLDHCD = "0" Then
             OLDHCD = ""
