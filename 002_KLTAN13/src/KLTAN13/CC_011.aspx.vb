@@ -8,6 +8,13 @@ Namespace KLTAN13
 Partial Public Class C_01画面2
     Inherits System.Web.UI.Page
 
+    ' Used by Gamen_Check in place of the runtime IsNumeric. It accepts exactly the text that
+    ' Decimal.Parse reads with the current culture, so every field that passes can be formatted.
+    Private Shared Function IsNumeric(ByVal value As String) As Boolean
+        Dim d As Decimal
+        Return Decimal.TryParse(value, d)
+    End Function
+
     ''' <summary>
     ''' Converts and checks every numeric field in the nine shelf blocks, and returns True only when
     ''' all of them held numbers. It never stops early: every field is converted and reformatted
