@@ -5,6 +5,13 @@ Namespace KLTAN13
 Partial Public Class F_02画面2
     Inherits System.Web.UI.Page
 
+    ' Used by Gamen_Check in place of the runtime IsNumeric. It accepts exactly the text that
+    ' Decimal.Parse reads with the current culture, so every field that passes can be formatted.
+    Private Shared Function IsNumeric(ByVal value As String) As Boolean
+        Dim d As Decimal
+        Return Decimal.TryParse(value, d)
+    End Function
+
     '*******************************************************************************
     '　機能：画面エラーチェック処理
     '　戻り値：正常：true　異常：false
