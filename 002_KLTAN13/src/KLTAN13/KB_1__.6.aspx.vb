@@ -7,6 +7,13 @@ Namespace KLTAN13
 Partial Public Class KB_1画面
     Inherits System.Web.UI.Page
 
+    ' Used by Gamen_Check in place of the runtime IsNumeric. It accepts exactly the text that
+    ' Decimal.Parse reads with the current culture, so every field that passes can be formatted.
+    Private Shared Function IsNumeric(ByVal value As String) As Boolean
+        Dim d As Decimal
+        Return Decimal.TryParse(value, d)
+    End Function
+
     ''' <summary>
     ''' 入力エラーチェック用
     ''' </summary>
