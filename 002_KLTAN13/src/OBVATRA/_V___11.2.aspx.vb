@@ -72,6 +72,7 @@ Partial Public Class 別V画面年11
             dr.Dispose()
             Return True
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Dispose()
             'ログ出力
             Dim errorPage As String = HttpContext.Current.Request.UserHostAddress
             Dim errorBrowser As String = Request.Browser.Browser + Request.Browser.Version
