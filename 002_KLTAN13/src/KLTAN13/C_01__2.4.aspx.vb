@@ -181,7 +181,7 @@ Partial Public Class C_01画面2
             ' prefecture 5 gives "TCD = 05" and insurer 12 gives "HCD = 012".
             TNM.Text = cm.Refer("都道府県ﾏｽﾀ", "TNM", "TCD = " + TCD.Text, "")
             HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
-            HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " + HCD.Text, "")
+            HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " + TCD.Text + " And HCD = " + HCD.Text, "")
 
             ' Data_Set runs only on the first request. On postbacks the boxes keep the posted or
             ' view-state values.
@@ -270,6 +270,7 @@ Partial Public Class C_01画面2
             dr.Dispose()
             Data_Set = True
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Dispose()
             'エラーはLOGに出力
             Dim str As String = Web.HttpContext.Current.Request.UserHostAddress
             Dim str2 As String = Request.Browser.Browser + Request.Browser.Version
