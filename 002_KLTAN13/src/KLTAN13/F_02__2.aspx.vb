@@ -262,7 +262,7 @@ Partial Public Class F_02画面2
             TCD.Text = gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString("00")
             TNM.Text = cm.Refer("都道府県ﾏｽﾀ", "TNM", "TCD = " & TCD.Text, "")
             HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
-            HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " & HCD.Text, "")
+            HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " & TCD.Text & " And HCD = " & HCD.Text, "")
 
             ' The Boolean result is not checked. After a load error the message is shown and the
             ' rest of the setup still runs, with the boxes left empty.
@@ -349,6 +349,7 @@ Partial Public Class F_02画面2
             Return True
 
         Catch ex As Exception
+            If dbDataReader IsNot Nothing Then dbDataReader.Dispose()
 
             ' The client address and browser are recorded only in the error log.
             Dim ipaddress As String = System.Web.HttpContext.Current.Request.UserHostAddress
