@@ -489,7 +489,7 @@ Partial Public Class KB_1画面
             TCD.Text = gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString("00")
             TNM.Text = cm.Refer("都道府県ﾏｽﾀ", "TNM", "TCD = " & TCD.Text, "")
             HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
-            HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " & HCD.Text, "")
+            HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " & TCD.Text & " And HCD = " & HCD.Text, "")
 
             ' This runs after the header fields are set. If it fails it shows its own message and
             ' the page still renders.
@@ -591,6 +591,7 @@ Partial Public Class KB_1画面
             retValue = True
 
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Dispose()
 
             ' The log line records client address, browser, user, screen and method so a failure
             ' can be traced to one session.
