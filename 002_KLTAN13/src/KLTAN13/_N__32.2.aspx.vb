@@ -1,6 +1,14 @@
 Namespace KLTAN13
 Public Class 別N画面32
     Inherits System.Web.UI.Page
+
+    ' Used by Gamen_Check in place of the runtime IsNumeric. It accepts exactly the text that
+    ' Decimal.Parse reads with the current culture, so every field that passes can be formatted.
+    Private Shared Function IsNumeric(ByVal value As String) As Boolean
+        Dim d As Decimal
+        Return Decimal.TryParse(value, d)
+    End Function
+
 #Region " 変数宣言 "
     '
     '   変数設定
@@ -159,7 +167,7 @@ Public Class 別N画面32
             TCD.Text = gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString("00")
             TNM.Text = cm.Refer("都道府県ﾏｽﾀ", "TNM", "TCD = " & TCD.Text, "")
             HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
-            HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " & HCD.Text, "")
+            HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " & TCD.Text & " And HCD = " & HCD.Text, "")
             ' Data_Set must come before ReadOnlySet, and ReadOnlySet before the focus search, so
             ' that locked boxes are not picked.
             Data_Set()
@@ -248,6 +256,7 @@ Public Class 別N画面32
             Rd.Dispose()
             Data_Set = True
         Catch oExcept As Exception
+            If Rd IsNot Nothing Then Rd.Dispose()
             'エラーログ出力
             Dim UserHostAddress As String = System.Web.HttpContext.Current.Request.UserHostAddress
             Dim BrowserInfo As String = Request.Browser.Browser & Request.Browser.Version
@@ -1106,7 +1115,8 @@ Public Class 別N画面32
         strSQL &= "  where " & " " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & " = TCD" &
                          " and " & " " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString & " = HCD" &
                          " and  " & " '" & gﾈﾝｹﾞﾂ & "' = TUKI " &
-                         " and  区分 = " & " " & gikbn1
+                         " and  区分 = " & " " & gikbn1 &
+                         " And DIV = " & gdiv
         ' This is the concurrent-edit guard. The row changes only while UPDCHK still holds the
         ' stamp this session read or last wrote (gupdchk(1)). Any other save in between has
         ' replaced that stamp, so this UPDATE then matches no row.
