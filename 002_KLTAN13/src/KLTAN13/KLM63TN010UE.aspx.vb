@@ -11,6 +11,13 @@ Namespace KLTAN13
 Public Class 別U画面年
     Inherits System.Web.UI.Page
 
+    ' Used by Gamen_Check in place of the runtime IsNumeric. It accepts exactly the text that
+    ' Decimal.Parse reads with the current culture, so every field that passes can be formatted.
+    Private Shared Function IsNumeric(ByVal value As String) As Boolean
+        Dim d As Decimal
+        Return Decimal.TryParse(value, d)
+    End Function
+
     Dim guserid As String
     Dim gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As Integer
     Dim gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As Integer
@@ -136,7 +143,7 @@ Public Class 別U画面年
             TCD.Text = gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString("00")
             TNM.Text = cm.Refer("都道府県ﾏｽﾀ", "TNM", "TCD = " & TCD.Text, "")
             HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
-            HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " & HCD.Text, "")
+            HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " & TCD.Text & " And HCD = " & HCD.Text, "")
 
 
             Data_Set()
@@ -215,6 +222,7 @@ Public Class 別U画面年
             up = True
 
         Catch ex As Exception
+            If objReader IsNot Nothing Then objReader.Dispose()
             Dim USER_IP As String = System.Web.HttpContext.Current.Request.UserHostAddress
             Dim USER_BRO As String = Request.Browser.Browser + Request.Browser.Version
 
