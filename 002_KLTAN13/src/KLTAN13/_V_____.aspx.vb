@@ -8,6 +8,13 @@ Namespace KLTAN13
 Public Class 別V画面年22
     Inherits System.Web.UI.Page
 
+    ' Used by Gamen_Check in place of the runtime IsNumeric. It accepts exactly the text that
+    ' Decimal.Parse reads with the current culture, so every field that passes can be formatted.
+    Private Shared Function IsNumeric(ByVal value As String) As Boolean
+        Dim d As Decimal
+        Return Decimal.TryParse(value, d)
+    End Function
+
     Dim guserid As String
 
     Dim gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As Integer
@@ -207,7 +214,7 @@ Public Class 別V画面年22
             'パラメータ HCD のセット
             HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
             'TCD, HCD から HNM
-            HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " & HCD.Text, "")
+            HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " & TCD.Text & " And HCD = " & HCD.Text, "")
 
             Data_Set()
 
@@ -299,6 +306,7 @@ Public Class 別V画面年22
 
             blnRtn = True
         Catch ex As Exception
+            If Rd IsNot Nothing Then Rd.Dispose()
             Dim ipadr As String = System.Web.HttpContext.Current.Request.UserHostAddress
             Dim info As String = Request.Browser.Browser + Request.Browser.Version
 
