@@ -10,6 +10,13 @@ Namespace KLTAN13
 Public Class 別V画面年12
     Inherits System.Web.UI.Page
 
+    ' Used by Gamen_Check in place of the runtime IsNumeric. It accepts exactly the text that
+    ' Decimal.Parse reads with the current culture, so every field that passes can be formatted.
+    Private Shared Function IsNumeric(ByVal value As String) As Boolean
+        Dim d As Decimal
+        Return Decimal.TryParse(value, d)
+    End Function
+
     Private guserid As String            'ログインＩＤ
     Private gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As Integer     '都道府県番号
     Private gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As Integer      '保険者番号
@@ -186,9 +193,9 @@ Public Class 別V画面年12
             Me.TNM.Text = cm.Refer("都道府県ﾏｽﾀ", "TNM", "TCD = " & TCD.Text, "")
             'パラメータ.保険者番号
             Me.HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
-            ' This lookup uses HCD alone. When a row is found, Gamen_Set looks the name up again
-            ' by TCD and HCD and overwrites it.
-            Me.HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " & HCD.Text, "")
+            ' This lookup uses TCD and HCD. When a row is found, Gamen_Set looks the name up again
+            ' and overwrites it.
+            Me.HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " & TCD.Text & " And HCD = " & HCD.Text, "")
 
             '   *******************************************************************
             '   DBよりデータを取得し画面項目にセットする
@@ -291,6 +298,7 @@ Public Class 別V画面年12
             Return True
 
         Catch ex As Exception
+            If Rs IsNot Nothing Then Rs.Dispose()
 
             Dim ip As String = Web.HttpContext.Current.Request.UserHostAddress
             Dim browse As String = Request.Browser.Browser & Request.Browser.Version
