@@ -251,6 +251,7 @@ Partial Public Class 別N画面31
 
             Data_Set = True
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Dispose()
             ' The log line records the client address, the browser name and version, the user and
             ' the method name.
             Dim IP As String = System.Web.HttpContext.Current.Request.UserHostAddress
