@@ -248,6 +248,7 @@ Partial Public Class F_01画面2
             targetReader.Dispose()
             Return True
         Catch ex As Exception
+            If targetReader IsNot Nothing Then targetReader.Dispose()
             Dim Host = System.Web.HttpContext.Current.Request.UserHostAddress
             Dim browser = Request.Browser.Browser + Request.Browser.Version
             msg = String.Format(cm.ErrorLogMessageFormat, Host, browser, guserid, "F_01画面2", thismethod.Name, ex.Source, ex.Message)
