@@ -271,6 +271,7 @@ Partial Public Class 別M画面年2
             rtn = True
 
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Dispose()
             Dim remoteAddr As String = HttpContext.Current.Request.UserHostAddress
             Dim browserInfo As String = Me.Request.Browser.Browser + Me.Request.Browser.Version
             cm.LogWrite(String.Format(cm.ErrorLogMessageFormat, _
