@@ -254,6 +254,7 @@ Public Class 別N画面11
             rs.Dispose()
             戻り値 = True
         Catch ex As Exception
+            If rs IsNot Nothing Then rs.Dispose()
             ' Client address and browser are logged with the user and page so the failing request
             ' can be traced.
             Dim myHOSTNAME As String = System.Web.HttpContext.Current.Request.UserHostAddress
