@@ -253,6 +253,7 @@ Public Class 別N画面12
             Exit Function
 
         Catch ex As System.Exception
+            If OL_Rd IsNot Nothing Then OL_Rd.Dispose()
             Dim ipaddress = Web.HttpContext.Current.Request.UserHostAddress
             Dim browser = Request.Browser.Browser & Request.Browser.Version
             cm.LogWrite(String.Format(cm.ErrorLogMessageFormat, ipaddress, browser, guserid, "別N画面12", MethodName, ex.Source, ex.Message))
