@@ -312,6 +312,7 @@ Public Class 別N画面22
             Data_Set = True
 
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Dispose()
             '///////////////////////////////2022/11/08 SQLインジェクション対応/////////////////////////////////////
             Dim ip As String = System.Web.HttpContext.Current.Request.UserHostAddress '///ipアドレス取得
             Dim browser As String = Request.Browser.Browser & Request.Browser.Version '///ブラウザ取得
