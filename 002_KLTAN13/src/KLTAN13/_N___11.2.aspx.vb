@@ -270,6 +270,7 @@ Public Class 別N画面年11
             Data_Set = True
 
         Catch ex As Exception
+            If sdr IsNot Nothing Then sdr.Dispose()
             Dim strIP As String = System.Web.HttpContext.Current.Request.UserHostAddress
             Dim strBrowser As String = Request.Browser.Browser + Request.Browser.Version
             cm.LogWrite(String.Format(cm.ErrorLogMessageFormat, strIP, strBrowser, guserid,
