@@ -302,6 +302,7 @@ Public Class 別N画面年21
             strReturnValue = True
 
         Catch ex As Exception
+            If RecData IsNot Nothing Then RecData.Dispose()
             Dim IPAddress As String = System.Web.HttpContext.Current.Request.UserHostAddress
             Dim br As String = Request.Browser.Browser & Request.Browser.Version
             cm.LogWrite(String.Format(cm.ErrorLogMessageFormat, IPAddress, br, guserid, "別N画面年21", ClassName, ex.Source, ex.Message))
