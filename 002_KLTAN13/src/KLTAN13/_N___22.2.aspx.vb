@@ -236,6 +236,7 @@ Public Class 別N画面年22
             myReader.Dispose()
             Data_Set = True
         Catch ex As Exception
+            If myReader IsNot Nothing Then myReader.Dispose()
             Dim clientIP As String = System.Web.HttpContext.Current.Request.UserHostAddress        'IPアドレス
             Dim clientBr As String = Request.Browser.Browser + Request.Browser.Version        'ブラウザ名,バージョン
             cm.LogWrite(String.Format(cm.ErrorLogMessageFormat, clientIP, clientBr, guserid, "別N画面年22", MethodName, ex.Source, ex.Message))
