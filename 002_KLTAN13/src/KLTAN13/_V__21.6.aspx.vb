@@ -248,6 +248,7 @@ Partial Public Class 別V画面21
             Data_Set = True
 
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Dispose()
             Dim ipAddress As String = System.Web.HttpContext.Current.Request.UserHostAddress
             Dim browserName As String = Request.Browser.Browser + Request.Browser.Version
             cm.LogWrite(String.Format(cm.ErrorLogMessageFormat, ipAddress, browserName, guserid, "別V画面21", strFunctionName, ex.Source, ex.Message))
