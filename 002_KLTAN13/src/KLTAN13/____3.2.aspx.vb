@@ -191,6 +191,7 @@ Public Class 入老画面3
             Rd.Dispose()
             Data_Set = True
         Catch ex As Exception
+            If Rd IsNot Nothing Then Rd.Dispose()
             Dim ipaddress As String = Web.HttpContext.Current.Request.UserHostAddress
             Dim hosturl As String = Request.Browser.Browser & Request.Browser.Version
             cm.LogWrite(String.Format(cm.ErrorLogMessageFormat, ipaddress, hosturl, guserid, "入老画面3", strErrmsg, ex.Source, ex.Message))
