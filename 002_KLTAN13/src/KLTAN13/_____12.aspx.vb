@@ -269,6 +269,7 @@ Public Class 別N画面年12
             Data_Set = True
 
         Catch ex As Exception
+            If Rd IsNot Nothing Then Rd.Dispose()
             Dim ipaddr As String = System.Web.HttpContext.Current.Request.UserHostAddress
             Dim browser As String = Me.Request.Browser.Browser + Me.Request.Browser.Version
             cm.LogWrite(String.Format(cm.ErrorLogMessageFormat, ipaddr, browser, guserid, "別N画面年12", msg, ex.Source, ex.Message))
