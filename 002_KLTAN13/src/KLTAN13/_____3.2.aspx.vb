@@ -221,6 +221,7 @@ Public Class 入老画面年3
 
             '例外時の処理
         Catch ex As Exception
+            If myReader IsNot Nothing Then myReader.Dispose()
             Dim IpAdd As String = Web.HttpContext.Current.Request.UserHostAddress
             Dim Brow As String = Request.Browser.Browser & Request.Browser.Version
             cm.LogWrite(String.Format(cm.ErrorLogMessageFormat, IpAdd, Brow, guserid, "入老画面年3", fname, ex.Source, ex.Message))
