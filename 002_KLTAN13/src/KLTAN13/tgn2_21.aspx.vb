@@ -288,6 +288,7 @@ Public Class 別N画面21
             Data_Set = True
 
         Catch ex As Exception
+            If Rd IsNot Nothing Then Rd.Dispose()
             Dim hostAddr As String = HttpContext.Current.Request.UserHostAddress
             Dim brow As String = Request.Browser.Browser & Request.Browser.Version
             cm.LogWrite(String.Format(cm.ErrorLogMessageFormat, hostAddr, brow, guserid, "別N画面21", sFncName, ex.Source, ex.Message))
