@@ -66,6 +66,12 @@ Public Class 別V画面21Tests
                 Assert.NotEqual("2018/07/01 09:00:001", upd)
                 Assert.Equal(upd, CType(s1.Session("UpdChk"), String())(1))
 
+                ' 指数の形（1e3）は数字の欄の誤りとして知らせ、登録しない
+                欄(p1, "V_1").Text = "1e3"
+                PageHarness.Invoke(p1, "登録ボタン_Click", p1, EventArgs.Empty)
+                Assert.Equal(1500D, 値(db, "V_1"))
+                Assert.True(p1.ClientScript.IsClientScriptBlockRegistered(GetType(別V画面21), "Mess1"))
+
                 ' 二人目は開いたときの UPDCHK のまま登録：拒まれ（メッセージを出し、未登録のまま）、行は一人目の登録のまま
                 HttpContext.Current = s2
                 欄(p2, "V_1").Text = "9"
