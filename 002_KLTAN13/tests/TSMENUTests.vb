@@ -5,7 +5,7 @@ Imports KLTAN13
 ''' <summary>
 ''' 集計メニュー TSMENU：集V前（別表集Ｖの行を作る）と集V集計50（別表Ｖの月の行を期間で足して入れる）、
 ''' 集U前と集U集計01・02（別表Ｕを区分ごとに期間で足して別表集Ｕのその区分の行へ）をページのボタンで。
-''' 集V集計61（保険者ごとの明細を引く）、集計の前に TSMENU の集V印刷22 を押して別窓に開く PDF（画面の期間と区分の行）も。
+''' 集V集計51・61（保険者ごとの明細を引く）、集計の前に TSMENU の集V印刷22 を押して別窓に開く PDF（画面の期間と区分の行）も。
 ''' 行は TCD 99・HCD 961（見本データに無い保険者）に作り、終わりに消します。
 ''' </summary>
 Public Class TSMENUTests
@@ -56,7 +56,7 @@ Public Class TSMENUTests
     End Sub
 
     <Fact>
-    Public Sub 集V集計61は保険者ごとに自分の明細だけを引く()
+    Public Sub 集V集計51と61は保険者ごとに自分の明細だけを引く()
         Using db As New OdbcDbIf
             db.Connect("kokuho", "kokuho", "kokuho", -1)
             Try
@@ -76,11 +76,14 @@ Public Class TSMENUTests
                 Dim pg As TSMENU = PageHarness.NewPage(Of TSMENU)()
                 PageHarness.Invoke(pg, "Page_Load", pg, EventArgs.Empty)
                 CType(pg.FindControl("年月1"), TextBox).Text = "2019/04"
-                PageHarness.Invoke(pg, "集計_Click", pg.FindControl("集V集計61"), EventArgs.Empty)
+                For Each b As String In {"集V集計51", "集V集計61"}
+                    db.ExecuteSql5("UPDATE 別表集V SET V_3 = 1000 WHERE TCD = ? AND HCD IN (?, ?)", New Object() {TCD, HCD, HCD + 1})
+                    PageHarness.Invoke(pg, "集計_Click", pg.FindControl(b), EventArgs.Empty)
 
-                Assert.Equal("集V集計61が終了しました。", CType(pg.FindControl("MSG1"), Label).Text)
-                Dim t As DataTable = db.ExecuteSql("SELECT V_3 FROM 別表集V WHERE TCD = ? AND HCD IN (?, ?)", New Object() {TCD, HCD, HCD + 1})
-                Assert.Equal({700D, 700D}, t.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("V_3"))))
+                    Assert.Equal(b & "が終了しました。", CType(pg.FindControl("MSG1"), Label).Text)
+                    Dim t As DataTable = db.ExecuteSql("SELECT V_3 FROM 別表集V WHERE TCD = ? AND HCD IN (?, ?)", New Object() {TCD, HCD, HCD + 1})
+                    Assert.Equal({700D, 700D}, t.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("V_3"))))
+                Next
             Finally
                 HttpContext.Current = Nothing
                 db.ExecuteSql5("DELETE FROM 別表集V WHERE TCD = ? AND HCD IN (?, ?)", New Object() {TCD, HCD, HCD + 1})
