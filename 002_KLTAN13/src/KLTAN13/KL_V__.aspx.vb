@@ -440,7 +440,7 @@ Partial Public Class 別V画面年11
             TNM.Text = cm.Refer("都道府県ﾏｽﾀ", "TNM", "TCD = " & TCD.Text, "")
             ' The insurer code is padded to 3 digits here, the same width used for it in gchkkey.
             HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
-            HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " & HCD.Text, "")
+            HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " & TCD.Text & " And HCD = " & HCD.Text, "")
 
             ' Data_Set runs after the header labels are filled and before the focus search.
             Data_Set()
