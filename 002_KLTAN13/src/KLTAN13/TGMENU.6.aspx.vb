@@ -26,7 +26,7 @@ Partial Public Class TGMENU
         If HCD.Text = "" Then
             HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
             ' Looks up the insurer name with the padded code as the condition.
-            HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " & HCD.Text, "")
+            HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & " And HCD = " & HCD.Text, "")
         End If
 
         ' Visibility depends on the mode. 処理1 to 処理3 show the full set. 処理4 shows only the first
@@ -425,7 +425,7 @@ Partial Public Class TGMENU
         ' Normalises the display, e.g. "7" becomes "007"; a negative entry such as -5 shows as
         ' "-005".
         HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
-        HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " & HCD.Text, "")
+        HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & " And HCD = " & HCD.Text, "")
 
         ' Must run before Prs_ボタンCtrl, whose 処理4 and 処理5 branches read the existence flags for the
         ' new insurer.
