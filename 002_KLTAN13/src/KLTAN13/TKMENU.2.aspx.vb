@@ -119,7 +119,7 @@ Partial Public Class TKMENU
                 TCD.Text = gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString("00")
                 TNM.Text = cm.Refer("都道府県ﾏｽﾀ", "TNM", "TCD = " & TCD.Text, "")
                 HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
-                HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " & HCD.Text, "")
+                HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " & TCD.Text & " And HCD = " & HCD.Text, "")
                 状況1.ReadOnly = True
                 状況2.ReadOnly = True
                 状況3.ReadOnly = True
