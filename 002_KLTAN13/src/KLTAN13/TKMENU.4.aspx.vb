@@ -414,7 +414,7 @@ Partial Public Class TKMENU
         ' together with its name from the master table.
         If HCD.Text = "" Then
             HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
-            HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " & HCD.Text, "")
+            HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & " And HCD = " & HCD.Text, "")
         End If
 
         If 処理1.Checked Or 処理2.Checked Then '一括データ登録
@@ -684,7 +684,7 @@ Partial Public Class TKMENU
         ' Shows the number padded to three digits, e.g. 7 becomes "007". The same padded text is
         ' used in the name lookup.
         HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
-        HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " & HCD.Text, "")
+        HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & " And HCD = " & HCD.Text, "")
 
         ' Reloads the data for the new insurer before Prs_ボタンCtrl, which reads g有無f1 and the
         ' current insurer. Prs_状況Set may also create the status record for this insurer.
