@@ -43,7 +43,7 @@ Public Class TSMENU
                 TCD.Text = gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString("00")
                 TNM.Text = cm.Refer("都道府県ﾏｽﾀ", "TNM", "TCD = " & TCD.Text, "")
                 HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
-                HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " & HCD.Text, "")
+                HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " & TCD.Text & " And HCD = " & HCD.Text, "")
 
                 年月1.Text = gﾈﾝｹﾞﾂ.ToString("yyyy/MM")
                 年月2.Text = gﾈﾝｹﾞﾂ.ToString("yyyy/MM")
