@@ -152,7 +152,7 @@ Partial Class 別U画面
             ' The codes are put in unquoted, so TCD and HCD must stay numeric text.
             TNM.Text = cm.Refer("都道府県ﾏｽﾀ", "TNM", "TCD = " & TCD.Text, "")
             HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
-            HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " & HCD.Text, "")
+            HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " & TCD.Text & " And HCD = " & HCD.Text, "")
 
             ' When no row matches, Gamen_Set is not called, so the text boxes and the lock token
             ' keep whatever they held before.
