@@ -184,7 +184,7 @@ Partial Public Class 別V画面11
             ' Zero-padded to three digits; as with TCD, the displayed text doubles as the lookup
             ' value.
             HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
-            HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " & HCD.Text, "")
+            HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " & TCD.Text & " And HCD = " & HCD.Text, "")
 
             ' Loads the saved figures first, then applies read-only settings, and only then picks
             ' the focus. The focus loop depends on the final ReadOnly state.
