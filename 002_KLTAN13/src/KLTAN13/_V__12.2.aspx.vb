@@ -201,7 +201,7 @@ Public Class 別V画面12
             ' number.
             TNM.Text = cm.Refer("都道府県ﾏｽﾀ", "TNM", "TCD = " & TCD.Text, "")
             HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
-            HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " & HCD.Text, "")
+            HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " & TCD.Text & " And HCD = " & HCD.Text, "")
 
             ' The data must load before ReadOnlySet and the focus loop. If nothing is found, the
             ' boxes keep their markup values and no stamp is read.
