@@ -172,7 +172,7 @@ Partial Public Class 別V画面31
             ' numbers: "01" and "023" match 1 and 23.
             TNM.Text = cm.Refer("都道府県ﾏｽﾀ", "TNM", "TCD = " & TCD.Text, "")
             HCD.Text = gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString("000")
-            HNM.Text = cm.Refer("保険者マスタ", "HNM", "HCD = " & HCD.Text, "")
+            HNM.Text = cm.Refer("保険者マスタ", "HNM", "TCD = " & TCD.Text & " And HCD = " & HCD.Text, "")
 
             ' The saved row is loaded before the per-item lock is applied, and the focus search
             ' runs last, so it sees the final read-only state.
