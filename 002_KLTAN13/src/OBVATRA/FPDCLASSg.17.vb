@@ -41,11 +41,11 @@ Partial Public Class FPDCLASSg
                 '--TUKI As NVARCHAR(2) 
                 WW_SQL += ",TUKI = " + If(GETUES(i, 1).Trim = "" Or GETUES(i, 1).Trim = "0", "null", "'" & GETUES(i, 1) & "'")
                 '--TCD As NVARCHAR(6) 
-                WW_SQL += ",TCD = " + GETUES(i, 2)
+                WW_SQL += ",TCD = '" & GETUES(i, 2) & "'"
                 '--HCD As Integer 
                 WW_SQL += ",HCD = " + GETUES(i, 3)
                 '--DIV As NVARCHAR(1) 
-                WW_SQL += ",DIV = " + GETUES(i, 4)
+                WW_SQL += ",DIV = '" & GETUES(i, 4) & "'"
                 '--CHKKEY As NVARCHAR(13) 
                 WW_SQL += ",CHKKEY =  '" & GETUES(i, 5) & "'"
                 '--SEL As Integer
@@ -473,11 +473,11 @@ Partial Public Class FPDCLASSg
                     '--TUKI As NVARCHAR(2) 
                     WW_SQL += "," & If(GETUES(i, 1).Trim = "" Or GETUES(i, 1).Trim = "0", "null", "'" & GETUES(i, 1) & "'")
                     '--TCD As NVARCHAR(6) 
-                    WW_SQL += "," & GETUES(i, 2)
+                    WW_SQL += ",'" & GETUES(i, 2) & "'"
                     '--HCD As Integer 
                     WW_SQL += "," & GETUES(i, 3)
                     '--DIV As NVARCHAR(1) 
-                    WW_SQL += "," & GETUES(i, 4)
+                    WW_SQL += ",'" & GETUES(i, 4) & "'"
                     '--CHKKEY As NVARCHAR(13) 
                     WW_SQL += ", '" & GETUES(i, 5) & "'"
                     '--SEL As Integer 
