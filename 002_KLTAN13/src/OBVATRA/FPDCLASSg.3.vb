@@ -215,7 +215,7 @@ Partial Public Class FPDCLASSg
                             GETUBS(i, 95) = Long.Parse(SRTWK(j, 14)).ToString("000000000000").ToString
                             GETUBS(i, 96) = Long.Parse(SRTWK(j, 15)).ToString("000000000000").ToString
                             GETUBS(i, 97) = Long.Parse(SRTWK(j, 16)).ToString("000000000000").ToString
-                            GETUBS(i, 98) = Long.Parse(SRTWK(j, 17)).ToString("0000000000000").ToString
+                            GETUBS(i, 98) = Long.Parse(SRTWK(j, 17)).ToString("000000000000").ToString
                             GETUBS(i, 99) = Long.Parse(SRTWK(j, 18)).ToString("000000000000").ToString
                             GETUBS(i, 100) = Long.Parse(SRTWK(j, 19)).ToString("000000000000").ToString
                             GETUBS(i, 101) = Long.Parse(SRTWK(j, 20)).ToString("000000000000").ToString
