@@ -25,10 +25,8 @@ Partial Public Class FPDCLASSg
         Try
             For A As Integer = 0 To inBufCnt1
                 If TANCD = SRTWK(A, 4) AndAlso KBN1TXT = SRTWK(A, 5) AndAlso CBool(DSPFLG(SRTWK, A)) = True Then
-                    ' This compares raw text, not dates, so both sides must share one format and
-                    ' length. With g終了年月 = "2024/03", a row ending "2024/03/31" sorts after it and
-                    ' is skipped.
-                    If SRTWK(A, 30) < g開始年月 Or SRTWK(A, 30) > g終了年月 Then
+                    ' Month-level range check, as in DGCIS01.
+                    If Date.Parse(SRTWK(A, 30)).ToString("yyyyMM").ToString() < Date.Parse(g開始年月).ToString("yyyyMM").ToString() Or Date.Parse(SRTWK(A, 30)).ToString("yyyyMM").ToString() > Date.Parse(g終了年月).ToString("yyyyMM").ToString() Then
                         Continue For
                     End If
 
@@ -193,7 +191,7 @@ Partial Public Class FPDCLASSg
         Try
             For A As Integer = 0 To inBufCnt1
                 If TANCD = SRTWK(A, 4) AndAlso KBN1TXT = SRTWK(A, 5) AndAlso CBool(DSPFLG(SRTWK, A)) = True Then
-                    If SRTWK(A, 30) < g開始年月 Or SRTWK(A, 30) > g終了年月 Then
+                    If Date.Parse(SRTWK(A, 30)).ToString("yyyyMM").ToString() < Date.Parse(g開始年月).ToString("yyyyMM").ToString() Or Date.Parse(SRTWK(A, 30)).ToString("yyyyMM").ToString() > Date.Parse(g終了年月).ToString("yyyyMM").ToString() Then
                         Continue For
                     End If
 
