@@ -405,7 +405,6 @@ Partial Public Class LanvotroClass
                     End If
                 Loop
             End If
-            wDbRead.Dispose()
             Return True
         Catch ex As Exception
             ' The caller sees the method name followed by the original message, with the original
@@ -414,6 +413,7 @@ Partial Public Class LanvotroClass
         Finally
             ' This runs on both success and failure, so the connection opened above is always
             ' closed before returning or rethrowing.
+            If wDbRead IsNot Nothing Then wDbRead.Dispose()
             db.Disconnect()
             db.Dispose()
         End Try
