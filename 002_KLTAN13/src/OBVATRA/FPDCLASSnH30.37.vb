@@ -68,6 +68,7 @@ Partial Public Class FPDCLASSnH30
             If reader.HasRows = True Then
                 Do Until reader.Read = False
 
+                    dtno = Date.MinValue
                     If Not IsDBNull(reader("tb1_TUKI")) = True Then
                         dtno = CDate(reader("tb1_TUKI"))
                     End If
