@@ -84,6 +84,7 @@ Partial Public Class FPDCLASSnH30
 
                 Do While dr.Read
 
+                    申請年月 = DateTime.MinValue
                     If Not IsDBNull(dr.Item("tb1_TUKI")) Then
                         申請年月 = dr.Item("tb1_TUKI")
                     End If
@@ -279,6 +280,7 @@ Partial Public Class FPDCLASSnH30
 
                 Do While dr.Read
 
+                    申請年月 = DateTime.MinValue
                     If Not IsDBNull(dr.Item("tb1_TUKI")) Then
                         申請年月 = dr.Item("tb1_TUKI")
                     End If
@@ -458,6 +460,7 @@ Partial Public Class FPDCLASSnH30
 
                 Do While dr.Read
 
+                    申請年月 = DateTime.MinValue
                     If Not IsDBNull(dr.Item("tb1_TUKI")) Then
                         申請年月 = dr.Item("tb1_TUKI")
                     End If
