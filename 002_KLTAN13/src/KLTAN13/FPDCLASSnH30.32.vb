@@ -53,6 +53,7 @@ Partial Public Class FPDCLASSnH30
                     Dim strNendo As Date
                     Dim cHCD As String
 
+                    tuki = Date.MinValue
                     If IsDBNull(rs("tb1_TUKI")) = False Then
                         tuki = CType(rs("tb1_TUKI"), Date)
                     End If
