@@ -75,7 +75,7 @@ Partial Public Class FPDCLASSnH30
 
             If rsmy.HasRows = True Then
                 Do Until rsmy.Read() = False
-                    Dim dtTUKI As Date
+                    Dim dtTUKI As Date = Nothing
                     If IsDBNull(rsmy("tb1_TUKI")) = False Then
                         dtTUKI = rsmy("tb1_TUKI")
                     End If
