@@ -106,6 +106,29 @@ Public Class AnnualFileTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub 年報の作成年キーは行ごとに集計日付か年度から作る()
+        Dim db As New OdbcDbIf
+        Dim fd As New FPDCLASSnH30
+        db.Connect("kokuho", "kokuho", "kokuho", -1)
+        fd.db.Connect("kokuho", "kokuho", "kokuho", -1)
+        Try
+            Cleanup(db)
+            db.ExecuteSql5("INSERT INTO 保険者マスタ (TCD, HCD, OLDHCD, DIV, SEL) VALUES (?, ?, 0, 1, 0)", New Object() {TCD, HCD})
+            db.ExecuteSql5("INSERT INTO 報告マスタ (TCD, HCD, G_FPD, N_FPD) VALUES (?, ?, 1, 1)", New Object() {TCD, HCD})
+            ' 集計日付のある 2018 年度の行の後に、集計日付の無い 2019 年度の行
+            db.ExecuteSql5("INSERT INTO NENE3 (NENDO, TUKI, TCD, HCD, DIV, CHKKEY, SEL) VALUES ('2018/01/01', '2017/05/01', ?, ?, 0, ?, 0)", New Object() {TCD, HCD, Key()})
+            db.ExecuteSql5("INSERT INTO NENE3 (NENDO, TCD, HCD, DIV, CHKKEY, SEL) VALUES ('2019/01/01', ?, ?, 0, ?, 0)", New Object() {TCD, HCD, Key()})
+            Assert.True(fd.DNE3OS08(NENDO, "2019/01/01", TCD.ToString("00"), HCD.ToString("000")))
+            Assert.Equal(2, fd.DCNT)
+            Assert.Equal({"2017", "2019"}, {fd.keys1(1), fd.keys1(2)}.OrderBy(Function(k) k).ToArray())
+        Finally
+            Cleanup(db)
+            fd.db.Disconnect()
+            db.Disconnect()
+        End Try
+    End Sub
+
     Private Shared Function Key() As String
         Return "2018000000" & TCD.ToString("00") & HCD.ToString("000") & "00"
     End Function
