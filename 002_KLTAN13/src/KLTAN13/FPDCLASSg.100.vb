@@ -41,7 +41,7 @@ Partial Public Class FPDCLASSg
         ' given.
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "" Then
             SQLs &= " where "
-            SQLs &= " tb1.TUKI between " & SqlText_100(g開始年月) & " and " & SqlText_100(g終了年月)
+            SQLs &= " tb1.TUKI between " & DGEOS10SqlText(g開始年月) & " and " & DGEOS10SqlText(g終了年月)
             SQLs &= "   and"
             ' Long.Parse runs before the Try, so an empty or non-numeric code throws a bare
             ' FormatException without the DGEOS10 prefix.
@@ -62,7 +62,7 @@ Partial Public Class FPDCLASSg
             SQLs &= " (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' and tb1.HCD<>'905' and tb1.HCD<>'906' and tb1.HCD<>'907' and tb1.HCD<>'908' and tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and tb1.HCD<>'913' and tb1.HCD<>'914')"
         Else
             SQLs &= " where "
-            SQLs &= " tb1.TUKI between " & SqlText_100(g開始年月) & " and " & SqlText_100(g終了年月)
+            SQLs &= " tb1.TUKI between " & DGEOS10SqlText(g開始年月) & " and " & DGEOS10SqlText(g終了年月)
             SQLs &= "   and"
             SQLs &= "   tb1.TCD=" & Long.Parse(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ).ToString
             SQLs &= "   and"
@@ -280,7 +280,7 @@ Partial Public Class FPDCLASSg
     ''' Makes an SQL string literal, doubling embedded single quotes. Nothing becomes an empty
     ''' literal.
     ''' </summary>
-    Private Shared Function SqlText_100(ByVal s As String) As String
+    Private Shared Function DGEOS10SqlText(ByVal s As String) As String
         Return "'" & If(s, "").Replace("'", "''") & "'"
     End Function
 

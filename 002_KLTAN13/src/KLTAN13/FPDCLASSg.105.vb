@@ -36,8 +36,8 @@ Partial Public Class FPDCLASSg
         g終了年月 = ToSqlText(g終了年月)
         ' ToSqlNumber throws on an empty or non-numeric prefecture number. This happens before the
         ' Try, so the message gets no method-name prefix.
-        gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = ToSqlNumber_105(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
-        If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ <> "" Then gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = ToSqlNumber_105(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ)
+        gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = DGEOS13ToSqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
+        If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ <> "" Then gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = DGEOS13ToSqlNumber(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ)
 
         selectString += " from GETUE0 as tb1 "
         ' A row is kept only if its insurer exists in 保険者マスタ for the same prefecture and its 報告マスタ
@@ -243,8 +243,8 @@ Partial Public Class FPDCLASSg
 
         g開始年月 = ToSqlText(g開始年月)
         g終了年月 = ToSqlText(g終了年月)
-        gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = ToSqlNumber_105(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
-        If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ <> "" Then gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = ToSqlNumber_105(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ)
+        gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = DGEOS13ToSqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
+        If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ <> "" Then gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = DGEOS13ToSqlNumber(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ)
 
         selectString += " from GETUE0 as tb1 "
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "" Then
@@ -414,7 +414,7 @@ Partial Public Class FPDCLASSg
     ''' Long.Parse throws on empty, non-numeric or out-of-range input. Leading zeros are dropped, so
     ''' "013" becomes "13" and is compared as a number.
     ''' </summary>
-    Private Shared Function ToSqlNumber_105(ByVal value As String) As String
+    Private Shared Function DGEOS13ToSqlNumber(ByVal value As String) As String
         Return Long.Parse(value).ToString()
     End Function
 #End Region

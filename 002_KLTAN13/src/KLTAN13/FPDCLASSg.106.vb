@@ -7,9 +7,9 @@ Partial Public Class FPDCLASSg
 
         ' The prefecture is always parsed, so an empty value throws here. This is outside the Try,
         ' so the message gets no method-name prefix.
-        gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = ToSqlNumber_106(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
+        gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = DGEOS14ToSqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
         ' An empty insurer code is kept as the signal to select every insurer in the prefecture.
-        If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ <> "" Then gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = ToSqlNumber_106(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ)
+        If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ <> "" Then gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = DGEOS14ToSqlNumber(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ)
 
         Dim rs As Odbc.OdbcDataReader = Nothing
         Dim SQLSTR As String = ""
@@ -157,8 +157,8 @@ Partial Public Class FPDCLASSg
                               ByVal gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As String,
                               ByVal gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As String) As Boolean
 
-        gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = ToSqlNumber_106(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
-        If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ <> "" Then gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = ToSqlNumber_106(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ)
+        gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = DGEOS14ToSqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
+        If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ <> "" Then gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = DGEOS14ToSqlNumber(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ)
 
         Dim rs As Odbc.OdbcDataReader = Nothing
         Dim SQLSTR As String = ""
@@ -280,7 +280,7 @@ Partial Public Class FPDCLASSg
     ''' drops leading zeros ("013" becomes "13"). Empty or non-numeric input throws FormatException
     ''' before any query runs.
     ''' </summary>
-    Private Shared Function ToSqlNumber_106(ByVal value As String) As String
+    Private Shared Function DGEOS14ToSqlNumber(ByVal value As String) As String
         Return Long.Parse(value, Globalization.NumberStyles.Integer, Globalization.CultureInfo.InvariantCulture).ToString(Globalization.CultureInfo.InvariantCulture)
     End Function
 End Class

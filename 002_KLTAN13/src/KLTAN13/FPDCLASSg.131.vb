@@ -47,15 +47,15 @@ Partial Public Class FPDCLASSg
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "" Then
             SQL &= " where " &
                 " tb1.TUKI between '" & Replace(g開始年月, "'", "''") & "' and '" & Replace(g終了年月, "'", "''") & "'  " &
-                " and   tb1.TCD=" & ToSqlNumber_131(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & " " &
+                " and   tb1.TCD=" & DGFOS21ToSqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & " " &
                 "and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD)  " &
                 "and   (select G_FPD from 報告マスタ where  TCD=tb1.TCD   and   HCD=tb1.HCD)=1 " &
                 "and  (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' and tb1.HCD<>'905' and tb1.HCD<>'906' and tb1.HCD<>'907' and tb1.HCD<>'908' and tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and tb1.HCD<>'913' and tb1.HCD<>'914')"
         Else
             SQL &= " where " &
                 " tb1.TUKI between '" & Replace(g開始年月, "'", "''") & "' and '" & Replace(g終了年月, "'", "''") & "'  " &
-                " and   tb1.TCD=" & ToSqlNumber_131(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & "  " &
-                " and   tb1.HCD=" & ToSqlNumber_131(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & " " &
+                " and   tb1.TCD=" & DGFOS21ToSqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & "  " &
+                " and   tb1.HCD=" & DGFOS21ToSqlNumber(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & " " &
                 "and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD)  " &
                 "and   (select G_FPD from 報告マスタ where  TCD=tb1.TCD   and   HCD=tb1.HCD)=1 " &
                 "and  (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' and tb1.HCD<>'905' and tb1.HCD<>'906' and tb1.HCD<>'907' and tb1.HCD<>'908' and tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and tb1.HCD<>'913' and tb1.HCD<>'914') "
@@ -207,7 +207,7 @@ Partial Public Class FPDCLASSg
     ''' gives "13". Empty, non-numeric or out-of-range text throws, so only a plain integer is
     ''' placed unquoted into the SQL.
     ''' </summary>
-    Private Shared Function ToSqlNumber_131(ByVal value As String) As String
+    Private Shared Function DGFOS21ToSqlNumber(ByVal value As String) As String
         Dim n As Long = Long.Parse(value.Trim(),
                                    Globalization.NumberStyles.AllowLeadingSign,
                                    Globalization.CultureInfo.InvariantCulture)

@@ -52,7 +52,7 @@ Partial Public Class FPDCLASSg
             ' TUKI format.
             SSQL = SSQL & " where " & _
                            " tb1.TUKI between '" & Replace(g開始年月, "'", "''") & "' and '" & Replace(g終了年月, "'", "''") & "' " & _
-                           "  and   tb1.TCD=" & DigitsOnly_140(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString) & _
+                           "  and   tb1.TCD=" & DGFOS32DigitsOnly(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString) & _
                            " and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " & _
                            " and   (select G_FPD from 報告マスタ where  TCD=tb1.TCD   and   HCD=tb1.HCD)=1" & _
                            " and  (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' and tb1.HCD<>'905' and tb1.HCD<>'906' and tb1.HCD<>'907' and tb1.HCD<>'908' and tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and tb1.HCD<>'913' and tb1.HCD<>'914')"
@@ -63,8 +63,8 @@ Partial Public Class FPDCLASSg
             ' keep both branches in step.
             SSQL = SSQL & " where " & _
                            " tb1.TUKI between '" & Replace(g開始年月, "'", "''") & "' and '" & Replace(g終了年月, "'", "''") & "' " & _
-                           "  and   tb1.TCD=" & DigitsOnly_140(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString) & _
-                           "   and   tb1.HCD=" & DigitsOnly_140(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString) & _
+                           "  and   tb1.TCD=" & DGFOS32DigitsOnly(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString) & _
+                           "   and   tb1.HCD=" & DGFOS32DigitsOnly(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString) & _
                            " and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " & _
                            " and   (select G_FPD from 報告マスタ where  TCD=tb1.TCD   and   HCD=tb1.HCD)=1" & _
                            " and  (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' and tb1.HCD<>'905' and tb1.HCD<>'906' and tb1.HCD<>'907' and tb1.HCD<>'908' and tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and tb1.HCD<>'913' and tb1.HCD<>'914') "
@@ -284,7 +284,7 @@ Partial Public Class FPDCLASSg
     ''' any other character throws ArgumentException. This is what lets TCD and HCD be put into the
     ''' SQL without quotes.
     ''' </summary>
-    Private Shared Function DigitsOnly_140(ByVal value As String) As String
+    Private Shared Function DGFOS32DigitsOnly(ByVal value As String) As String
         Dim s As String = value.Trim()
         If s.Length = 0 Then
             Throw New ArgumentException("数値コードが指定されていません。")

@@ -26,7 +26,7 @@ Partial Public Class FPDCLASSg
             ' Rows must fall in the month range, have an insurer in 保険者マスタ, not use codes 901
             ' through 914, and have DIV=1.
             sql &= " where " _
-              & " tb1.TUKI between '" & SqlText_172(g開始年月) & "' and '" & SqlText_172(g終了年月) & "'" _
+              & " tb1.TUKI between '" & FDGWOS09SqlText(g開始年月) & "' and '" & FDGWOS09SqlText(g終了年月) & "'" _
               & " and " _
               & "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD) " _
               & " and " _
@@ -35,11 +35,11 @@ Partial Public Class FPDCLASSg
               & "  tb1.DIV=1"
         Else		'単一メニュー渡す
             sql &= " where " _
-              & " tb1.TUKI between '" & SqlText_172(g開始年月) & "' and '" & SqlText_172(g終了年月) & "'" _
+              & " tb1.TUKI between '" & FDGWOS09SqlText(g開始年月) & "' and '" & FDGWOS09SqlText(g終了年月) & "'" _
               & " and " _
               & "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD)" _
               & "    and " _
-              & "  tb1.HCD=" & SqlNumber_172(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & " and " _
+              & "  tb1.HCD=" & FDGWOS09SqlNumber(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & " and " _
               & " (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' and tb1.HCD<>'905' and tb1.HCD<>'906' and tb1.HCD<>'907' and tb1.HCD<>'908' and tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and tb1.HCD<>'913' and tb1.HCD<>'914')" _
               & "    and " _
               & "  tb1.DIV=1 "
@@ -207,7 +207,7 @@ Partial Public Class FPDCLASSg
 
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "" Then		'複数メニュー渡す
             sql &= " where " _
-              & " tb1.TUKI between '" & SqlText_172(g開始年月) & "' and '" & SqlText_172(g終了年月) & "'" _
+              & " tb1.TUKI between '" & FDGWOS09SqlText(g開始年月) & "' and '" & FDGWOS09SqlText(g終了年月) & "'" _
               & " and " _
               & "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD) " _
               & " and " _
@@ -216,11 +216,11 @@ Partial Public Class FPDCLASSg
               & "  tb1.DIV=1"
         Else		'単一メニュー渡す
             sql &= " where " _
-              & " tb1.TUKI between '" & SqlText_172(g開始年月) & "' and '" & SqlText_172(g終了年月) & "'" _
+              & " tb1.TUKI between '" & FDGWOS09SqlText(g開始年月) & "' and '" & FDGWOS09SqlText(g終了年月) & "'" _
               & " and " _
               & "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD)" _
               & "    and " _
-              & "  tb1.HCD=" & SqlNumber_172(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & " and " _
+              & "  tb1.HCD=" & FDGWOS09SqlNumber(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & " and " _
               & " (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' and tb1.HCD<>'905' and tb1.HCD<>'906' and tb1.HCD<>'907' and tb1.HCD<>'908' and tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and tb1.HCD<>'913' and tb1.HCD<>'914')" _
               & "    and " _
               & "  tb1.DIV=1 "
@@ -349,7 +349,7 @@ Partial Public Class FPDCLASSg
     ''' Doubles single quotes so the month bounds stay inside their quoted literals. Nothing is
     ''' returned unchanged.
     ''' </summary>
-    Private Shared Function SqlText_172(ByVal value As String) As String
+    Private Shared Function FDGWOS09SqlText(ByVal value As String) As String
         If value Is Nothing Then Return value
         Return value.Replace("'", "''")
     End Function
@@ -359,7 +359,7 @@ Partial Public Class FPDCLASSg
     ''' insurer number can be placed unquoted in the SQL. For example, " 123 " becomes "123", and
     ''' "12a" throws.
     ''' </summary>
-    Private Shared Function SqlNumber_172(ByVal value As String) As String
+    Private Shared Function FDGWOS09SqlNumber(ByVal value As String) As String
         Dim trimmed As String = value.Trim()
         If trimmed.Length = 0 Then Throw New ArgumentException("gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ")
         For Each c As Char In trimmed

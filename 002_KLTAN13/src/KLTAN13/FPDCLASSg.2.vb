@@ -83,7 +83,7 @@ Partial Public Class FPDCLASSg
                     StrSql &= ",'" & Replace(SRTWKDSP(I, 4), "'", "''") & "'"
                     StrSql &= ",'" & Replace(SRTWKDSP(I, 5), "'", "''") & "'"
                     StrSql &= ",'" & Replace(SRTWKDSP(I, 6), "'", "''") & "'"
-                    StrSql &= "," & ToSqlNumber_2(SRTWKDSP(I, 7)) & ""
+                    StrSql &= "," & SRTWKDSP_CRTToSqlNumber(SRTWKDSP(I, 7)) & ""
                     StrSql &= ",'" & Replace(SRTWKDSP(I, 8), "'", "''") & "'"
                     StrSql &= ",'" & Replace(SRTWKDSP(I, 9), "'", "''") & "'"
                     StrSql &= ")"
@@ -99,7 +99,7 @@ Partial Public Class FPDCLASSg
         Return True
     End Function
 
-    Private Shared Function ToSqlNumber_2(ByVal pValue As String) As String
+    Private Shared Function SRTWKDSP_CRTToSqlNumber(ByVal pValue As String) As String
         Dim num As Decimal = Decimal.Parse(pValue, NumberStyles.Number Or NumberStyles.AllowExponent, CultureInfo.InvariantCulture)
         Return num.ToString(CultureInfo.InvariantCulture)
     End Function

@@ -47,7 +47,7 @@ Partial Public Class FPDCLASSg
             ' Both branches keep only insurers present in the insurer master with G_FPD = 1,
             ' exclude HCD 901 to 914, and require NENDO on or after 2008/01/01.
             SQL &= " where  tb1.TUKI between '" & Replace(g開始年月, "'", "''") & "' and '" & Replace(g終了年月, "'", "''") & "'" _
-            & "   and   tb1.TCD=" & DigitsOnly_29(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString) _
+            & "   and   tb1.TCD=" & DGBOS15DigitsOnly(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString) _
             & " and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " _
             & " and   (select G_FPD from 報告マスタ where  TCD=tb1.TCD  " _
             & " and   HCD=tb1.HCD)=1" _
@@ -57,8 +57,8 @@ Partial Public Class FPDCLASSg
             & " and tb1.NENDO >= '" & "2008/01/01" & "'"
         Else
             SQL &= " where  tb1.TUKI between '" & Replace(g開始年月, "'", "''") & "' and '" & Replace(g終了年月, "'", "''") & "'" _
-            & "   and   tb1.TCD=" & DigitsOnly_29(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString) _
-            & "   and   tb1.HCD=" & DigitsOnly_29(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString) _
+            & "   and   tb1.TCD=" & DGBOS15DigitsOnly(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString) _
+            & "   and   tb1.HCD=" & DGBOS15DigitsOnly(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString) _
             & " and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " _
             & " and   (select G_FPD from 報告マスタ where  TCD=tb1.TCD  " _
             & " and   HCD=tb1.HCD)=1" _
@@ -174,7 +174,7 @@ Partial Public Class FPDCLASSg
     ''' Rejects a null or blank value and any non-digit character after trimming, so only digits
     ''' reach the SQL.
     ''' </summary>
-    Private Shared Function DigitsOnly_29(ByVal value As String) As String
+    Private Shared Function DGBOS15DigitsOnly(ByVal value As String) As String
         Dim trimmed As String = If(value, "").Trim()
         If trimmed.Length = 0 Then
             Throw New ArgumentException("numeric code expected: " & value)

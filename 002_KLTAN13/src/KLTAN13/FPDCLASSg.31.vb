@@ -7,7 +7,7 @@ Partial Public Class FPDCLASSg
     ''' Doubles each single quote so the value can sit inside a quoted SQL literal. Nothing becomes
     ''' an empty string.
     ''' </summary>
-    Private Shared Function SqlText_31(ByVal s As String) As String
+    Private Shared Function DGBOS17SqlText(ByVal s As String) As String
         Return If(s, "").Replace("'", "''")
     End Function
 
@@ -15,7 +15,7 @@ Partial Public Class FPDCLASSg
     ''' Only checks that the text parses as a Long and throws ArgumentException if it does not. The
     ''' original text is returned unchanged, not the parsed number.
     ''' </summary>
-    Private Shared Function SqlNumber_31(ByVal s As String) As String
+    Private Shared Function DGBOS17SqlNumber(ByVal s As String) As String
         Dim v As Long
         If Not Long.TryParse(s, NumberStyles.Integer, CultureInfo.InvariantCulture, v) Then
             Throw New ArgumentException("数値ではありません: " & s)
@@ -61,8 +61,8 @@ Partial Public Class FPDCLASSg
             ' missing 報告マスタ row gives null there, so the row is dropped. HCD 901 to 914 and NENDO
             ' before 2008/01/01 are always excluded.
             Sq1 &= " where " _
-               & " tb1.TUKI between '" & SqlText_31(g開始年月) & "' and '" & SqlText_31(g終了年月) & "'   and" _
-               & "   tb1.TCD=" & SqlNumber_31(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString) & " and" _
+               & " tb1.TUKI between '" & DGBOS17SqlText(g開始年月) & "' and '" & DGBOS17SqlText(g終了年月) & "'   and" _
+               & "   tb1.TCD=" & DGBOS17SqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString) & " and" _
                & "   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD)  and" _
                & "   (select G_FPD from 報告マスタ where  TCD=tb1.TCD   and" _
                & "   HCD=tb1.HCD)=1 and " _
@@ -72,9 +72,9 @@ Partial Public Class FPDCLASSg
         Else
             ' Same filters as the branch above, narrowed to the one given insurer.
             Sq1 &= " where " _
-               & " tb1.TUKI between '" & SqlText_31(g開始年月) & "' and '" & SqlText_31(g終了年月) & "'   and" _
-               & "   tb1.TCD=" & SqlNumber_31(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString) & "   and" _
-               & "   tb1.HCD=" & SqlNumber_31(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString) & " and" _
+               & " tb1.TUKI between '" & DGBOS17SqlText(g開始年月) & "' and '" & DGBOS17SqlText(g終了年月) & "'   and" _
+               & "   tb1.TCD=" & DGBOS17SqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString) & "   and" _
+               & "   tb1.HCD=" & DGBOS17SqlNumber(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString) & " and" _
                & "   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD)  and" _
                & "   (select G_FPD from 報告マスタ where  TCD=tb1.TCD   and" _
                & "   HCD=tb1.HCD)=1 and " _

@@ -39,9 +39,9 @@ Partial Public Class FPDCLASSg
         ' A blank insurer code selects every insurer of the prefecture except HCD 901 to 914, and
         ' only those with G_FPD = 1 in 報告マスタ.
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "" Then
-            sSql += " where " & "" & " tb1.TUKI between '" & SqlText(g開始年月) & "' and '" & SqlText(g終了年月) & "' " & "  and  " & " tb1.TCD=" & SqlNumber_52(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & "" & " and  " & " EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " & " and  " & " (select G_FPD from 報告マスタ where " & " TCD=tb1.TCD  " & " and  " & " HCD=tb1.HCD)=1" & " and " & " (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' and tb1.HCD<>'905' and tb1.HCD<>'906' and tb1.HCD<>'907' and tb1.HCD<>'908' and tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and tb1.HCD<>'913' and tb1.HCD<>'914')"
+            sSql += " where " & "" & " tb1.TUKI between '" & SqlText(g開始年月) & "' and '" & SqlText(g終了年月) & "' " & "  and  " & " tb1.TCD=" & DGCOS06SqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & "" & " and  " & " EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " & " and  " & " (select G_FPD from 報告マスタ where " & " TCD=tb1.TCD  " & " and  " & " HCD=tb1.HCD)=1" & " and " & " (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' and tb1.HCD<>'905' and tb1.HCD<>'906' and tb1.HCD<>'907' and tb1.HCD<>'908' and tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and tb1.HCD<>'913' and tb1.HCD<>'914')"
         Else
-            sSql += " where " & "" & " tb1.TUKI between '" & SqlText(g開始年月) & "' and '" & SqlText(g終了年月) & "' " & "  and  " & " tb1.TCD=" & SqlNumber_52(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & " " & "  and  " & " tb1.HCD=" & SqlNumber_52(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & "" & " and  " & " EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " & " and  " & " (select G_FPD from 報告マスタ where " & " TCD=tb1.TCD  " & " and  " & " HCD=tb1.HCD)=1" & " and " & " (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' and tb1.HCD<>'905' and tb1.HCD<>'906' and tb1.HCD<>'907' and tb1.HCD<>'908' and tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and tb1.HCD<>'913' and tb1.HCD<>'914') "
+            sSql += " where " & "" & " tb1.TUKI between '" & SqlText(g開始年月) & "' and '" & SqlText(g終了年月) & "' " & "  and  " & " tb1.TCD=" & DGCOS06SqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & " " & "  and  " & " tb1.HCD=" & DGCOS06SqlNumber(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & "" & " and  " & " EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " & " and  " & " (select G_FPD from 報告マスタ where " & " TCD=tb1.TCD  " & " and  " & " HCD=tb1.HCD)=1" & " and " & " (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' and tb1.HCD<>'905' and tb1.HCD<>'906' and tb1.HCD<>'907' and tb1.HCD<>'908' and tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and tb1.HCD<>'913' and tb1.HCD<>'914') "
         End If
         '実行
         Dim retBln As Boolean = False
@@ -158,7 +158,7 @@ Partial Public Class FPDCLASSg
     ''' Accepts only ASCII digits after trimming and keeps leading zeros, e.g. " 013 " becomes
     ''' "013". An empty value or Nothing throws before the query runs.
     ''' </summary>
-    Private Shared Function SqlNumber_52(value As String) As String
+    Private Shared Function DGCOS06SqlNumber(value As String) As String
         Dim s As String = If(value, "").Trim()
         If s.Length = 0 OrElse Not s.All(Function(c) c >= "0"c AndAlso c <= "9"c) Then
             Throw New ArgumentException("DGCOS06 invalid code: " & value)

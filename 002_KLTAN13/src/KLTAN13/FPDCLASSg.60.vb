@@ -52,7 +52,7 @@ Partial Public Class FPDCLASSg
         ' 901–914 are excluded, and only insurers present in 保険者マスタ with G_FPD = 1 are kept. The
         ' G_FPD subquery must match at most one row per TCD/HCD.
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "" Then
-            strSQL = strSQL & " where  tb1.TUKI between " & SqlText_60(g開始年月) & " and " & SqlText_60(g終了年月) & "   and   tb1.TCD=" & SqlNumber_60(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & " and " & _
+            strSQL = strSQL & " where  tb1.TUKI between " & DGCOS15SqlText(g開始年月) & " and " & DGCOS15SqlText(g終了年月) & "   and   tb1.TCD=" & DGCOS15SqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & " and " & _
             "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " & _
             " and " & _
             "  (select G_FPD from 報告マスタ where  TCD=tb1.TCD   and   HCD=tb1.HCD)=1 " & _
@@ -62,7 +62,7 @@ Partial Public Class FPDCLASSg
             "tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and " & _
             "tb1.HCD<>'913' and tb1.HCD<>'914')"
         Else
-            strSQL = strSQL & " where  tb1.TUKI between " & SqlText_60(g開始年月) & " and " & SqlText_60(g終了年月) & "   and   tb1.TCD=" & SqlNumber_60(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & "   and   tb1.HCD=" & SqlNumber_60(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & " and " & _
+            strSQL = strSQL & " where  tb1.TUKI between " & DGCOS15SqlText(g開始年月) & " and " & DGCOS15SqlText(g終了年月) & "   and   tb1.TCD=" & DGCOS15SqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & "   and   tb1.HCD=" & DGCOS15SqlNumber(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & " and " & _
             "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " & _
             " and " & _
             "  (select G_FPD from 報告マスタ where  TCD=tb1.TCD   and   HCD=tb1.HCD)=1 " & _
@@ -188,7 +188,7 @@ Partial Public Class FPDCLASSg
     ''' Nothing becomes an empty quoted literal, and embedded quotes are doubled, so ab'c becomes
     ''' 'ab''c'.
     ''' </summary>
-    Private Function SqlText_60(ByVal value As String) As String
+    Private Function DGCOS15SqlText(ByVal value As String) As String
         If value Is Nothing Then
             value = ""
         End If
@@ -199,7 +199,7 @@ Partial Public Class FPDCLASSg
     ''' Long.Parse throws on empty or non-numeric text, so only a parsed number reaches the SQL. For
     ''' example, "012" becomes 12.
     ''' </summary>
-    Private Function SqlNumber_60(ByVal value As String) As String
+    Private Function DGCOS15SqlNumber(ByVal value As String) As String
         Return Long.Parse(value).ToString()
     End Function
 End Class

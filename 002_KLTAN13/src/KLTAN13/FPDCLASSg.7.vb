@@ -39,7 +39,7 @@ Partial Public Class FPDCLASSg
             SQL_Text = SQL_Text & " where " & _
                 " tb1.TUKI between '" & If(g開始年月, "").Replace("'", "''") & "' and '" & If(g終了年月, "").Replace("'", "''") & "' " & _
                 "  and " & _
-                "  tb1.TCD=" & NumericCode_7(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & " and " & _
+                "  tb1.TCD=" & DGAOS04NumericCode(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & " and " & _
                 "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD)" & _
                 "  and " & _
                 "  (select G_FPD from 報告マスタ where" & _
@@ -51,7 +51,7 @@ Partial Public Class FPDCLASSg
             SQL_Text = SQL_Text & " where " & _
                 " tb1.TUKI between '" & If(g開始年月, "").Replace("'", "''") & "' and '" & If(g終了年月, "").Replace("'", "''") & "' " & _
                 "  and " & _
-                "  tb1.TCD=" & NumericCode_7(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & "   and   tb1.HCD=" & NumericCode_7(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & " and " & _
+                "  tb1.TCD=" & DGAOS04NumericCode(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & "   and   tb1.HCD=" & DGAOS04NumericCode(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & " and " & _
             "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD)" & _
                 "  and " & _
                 "  (select G_FPD from 報告マスタ where" & _
@@ -169,7 +169,7 @@ Partial Public Class FPDCLASSg
     ''' Codes go into the SQL unquoted, so only trimmed, non-empty digit strings pass. Empty,
     ''' Nothing or any non-digit throws ArgumentException.
     ''' </summary>
-    Private Shared Function NumericCode_7(value As String) As String
+    Private Shared Function DGAOS04NumericCode(value As String) As String
         Dim code As String = If(value, "").Trim()
         If code = "" Then
             Throw New ArgumentException("code must be numeric")

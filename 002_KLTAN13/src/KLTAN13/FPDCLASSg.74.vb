@@ -36,8 +36,8 @@ Partial Public Class FPDCLASSg
 
         SQLSTR &= " inner join GETUC03 as tb2 on tb1.TCD =  tb2.TCD and tb1.HCD =  tb2.HCD and tb1.TUKI =  tb2.TUKI"
         ' Quotes are doubled because the months are embedded in SQL string literals.
-        Dim v開始年月 As String = SqlText_74(g開始年月)
-        Dim v終了年月 As String = SqlText_74(g終了年月)
+        Dim v開始年月 As String = DGCOS31SqlText(g開始年月)
+        Dim v終了年月 As String = DGCOS31SqlText(g終了年月)
         ' Parsing lets only integer text into the unquoted SQL and drops leading zeros, so "01"
         ' becomes "1". Non-numeric input throws before any query runs.
         Dim vTCD As String = Integer.Parse(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ).ToString
@@ -171,7 +171,7 @@ Partial Public Class FPDCLASSg
         Return True
     End Function
 
-    Private Shared Function SqlText_74(ByVal value As String) As String
+    Private Shared Function DGCOS31SqlText(ByVal value As String) As String
         ' Nothing becomes an empty string.
         Return If(value, "").Replace("'", "''")
     End Function

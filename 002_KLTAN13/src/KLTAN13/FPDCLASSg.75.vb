@@ -53,7 +53,7 @@ Partial Public Class FPDCLASSg
             ' Only insurers present in 保険者マスタ whose 報告マスタ G_FPD equals 1 are read, and insurer
             ' codes 901 to 914 are always left out.
             sqlstr &= " where  tb1.TUKI between '" & Replace(g開始年月, "'", "''") & "' and '" & Replace(g終了年月, "'", "''") & "' " _
-                   & "  and   tb1.TCD=" & ToNumericLiteral_75(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) _
+                   & "  and   tb1.TCD=" & DGCOS32ToNumericLiteral(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) _
                    & " and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " _
                    & " and   (select G_FPD from 報告マスタ where  TCD=tb1.TCD   and   HCD=tb1.HCD)=1 " _
                    & "and  (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' and tb1.HCD<>'905' and tb1.HCD<>'906' and tb1.HCD<>'907' and tb1.HCD<>'908' and tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and tb1.HCD<>'913' and tb1.HCD<>'914')"
@@ -62,8 +62,8 @@ Partial Public Class FPDCLASSg
         Else
 
             sqlstr &= " where  tb1.TUKI between '" & Replace(g開始年月, "'", "''") & "' and '" & Replace(g終了年月, "'", "''") & "' " _
-                   & "  and   tb1.TCD=" & ToNumericLiteral_75(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) _
-                   & "   and   tb1.HCD=" & ToNumericLiteral_75(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) _
+                   & "  and   tb1.TCD=" & DGCOS32ToNumericLiteral(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) _
+                   & "   and   tb1.HCD=" & DGCOS32ToNumericLiteral(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) _
                    & " and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " _
                    & " and   (select G_FPD from 報告マスタ where  TCD=tb1.TCD   and   HCD=tb1.HCD)=1 " _
                    & "and  (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' and tb1.HCD<>'905' and tb1.HCD<>'906' and tb1.HCD<>'907' and tb1.HCD<>'908' and tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and tb1.HCD<>'913' and tb1.HCD<>'914') "
@@ -226,7 +226,7 @@ Partial Public Class FPDCLASSg
     ''' Accepts only ASCII digits after trimming, and Nothing, empty or blank input throws. Leading
     ''' zeros are kept, so " 013 " returns "013".
     ''' </summary>
-    Private Shared Function ToNumericLiteral_75(ByVal value As String) As String
+    Private Shared Function DGCOS32ToNumericLiteral(ByVal value As String) As String
         Dim v As String = If(value Is Nothing, "", value.Trim())
         If v.Length = 0 Then
             Throw New ArgumentException("数値ではありません: " & value)

@@ -40,7 +40,7 @@ Partial Public Class FPDCLASSg
             sql += " where " _
                       & " tb1.TUKI between '" & SqlText(g開始年月) & "' and '" & SqlText(g終了年月) & "'  " _
                       & " and  " _
-                      & " tb1.TCD=" & SqlNumber_81(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) _
+                      & " tb1.TCD=" & DGCOS41SqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) _
                       & " and " _
                       & "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD)  " _
                       & " and " _
@@ -49,9 +49,9 @@ Partial Public Class FPDCLASSg
             sql += " where " _
                       & " tb1.TUKI between '" & SqlText(g開始年月) & "' and '" & SqlText(g終了年月) & "'  " _
                       & " and  " _
-                      & " tb1.TCD=" & SqlNumber_81(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & "  " _
+                      & " tb1.TCD=" & DGCOS41SqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & "  " _
                       & " and  " _
-                      & " tb1.HCD=" & SqlNumber_81(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) _
+                      & " tb1.HCD=" & DGCOS41SqlNumber(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) _
                       & " and " _
                       & "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD)  " _
                       & " and " _
@@ -163,7 +163,7 @@ endproc:
     ''' trimmed input rather than the parsed value, so leading zeros are kept; for example, " 013"
     ''' gives "013".
     ''' </summary>
-    Private Shared Function SqlNumber_81(ByVal value As String) As String
+    Private Shared Function DGCOS41SqlNumber(ByVal value As String) As String
         Dim n As Long
         If value Is Nothing OrElse Not Long.TryParse(value, Globalization.NumberStyles.Integer, Globalization.CultureInfo.InvariantCulture, n) Then
             Throw New ArgumentException("Not a numeric code: " & value)

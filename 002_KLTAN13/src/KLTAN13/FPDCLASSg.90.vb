@@ -43,7 +43,7 @@ Partial Public Class FPDCLASSg
             sql = sql & " where " _
             & " tb1.TUKI between '" & Replace(g開始年月, "'", "''") & "' and '" & Replace(g終了年月, "'", "''") & "' " _
             & "  and " _
-            & "  tb1.TCD=" & NumericCode_90(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & " and " _
+            & "  tb1.TCD=" & DGEOS02_ANumericCode(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & " and " _
             & "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " _
             & " and   (select G_FPD from 報告マスタ where  TCD=tb1.TCD " _
             & "  and   HCD=tb1.HCD)=1 and " _
@@ -66,8 +66,8 @@ Partial Public Class FPDCLASSg
             sql = sql & " where " _
             & " tb1.TUKI between '" & Replace(g開始年月, "'", "''") & "' and '" & Replace(g終了年月, "'", "''") & "' " _
             & "  and " _
-            & "  tb1.TCD=" & NumericCode_90(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & "   and " _
-            & "  tb1.HCD=" & NumericCode_90(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & " and " _
+            & "  tb1.TCD=" & DGEOS02_ANumericCode(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & "   and " _
+            & "  tb1.HCD=" & DGEOS02_ANumericCode(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & " and " _
             & "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " _
             & " and   (select G_FPD from 報告マスタ where  TCD=tb1.TCD " _
             & "  and   HCD=tb1.HCD)=1 and " _
@@ -206,7 +206,7 @@ Partial Public Class FPDCLASSg
     ''' Rejects null, empty or any non-digit character. The value comes back unchanged and is placed
     ''' into the SQL without quotes, so only digits may ever pass.
     ''' </summary>
-    Private Shared Function NumericCode_90(ByVal value As String) As String
+    Private Shared Function DGEOS02_ANumericCode(ByVal value As String) As String
         If String.IsNullOrEmpty(value) Then
             Throw New ArgumentException("数値コードが指定されていません。")
         End If

@@ -33,7 +33,7 @@ Partial Public Class FPDCLASSnH30
         ' An empty insurer number selects every insurer in the prefecture. Both branches leave out
         ' HCD 901 to 914 and require N_FPD = 1.
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "" Then
-            SQLSTR &= " where  tb1.NENDO between '" & QuoteLiteral_123(g開始年度) & "' and '" & QuoteLiteral_123(g終了年度) & "'" &
+            SQLSTR &= " where  tb1.NENDO between '" & DNEOS10QuoteLiteral(g開始年度) & "' and '" & DNEOS10QuoteLiteral(g終了年度) & "'" &
                         "   and   tb1.TCD=" & Integer.Parse(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ).ToString &
                         " and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " &
                        " and   (select N_FPD from 報告マスタ where TCD=tb1.TCD   and   HCD=tb1.HCD)=1" &
@@ -41,7 +41,7 @@ Partial Public Class FPDCLASSnH30
         Else
             ' Integer.Parse throws on non-numeric input, so only digits reach the SQL text for TCD
             ' and HCD.
-            SQLSTR &= " where  tb1.NENDO between '" & QuoteLiteral_123(g開始年度) & "' and '" & QuoteLiteral_123(g終了年度) & "'" &
+            SQLSTR &= " where  tb1.NENDO between '" & DNEOS10QuoteLiteral(g開始年度) & "' and '" & DNEOS10QuoteLiteral(g終了年度) & "'" &
                         "   and   tb1.TCD=" & Integer.Parse(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ).ToString &
                         "   and   tb1.HCD=" & Integer.Parse(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ).ToString &
                         " and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " &
@@ -167,7 +167,7 @@ Partial Public Class FPDCLASSnH30
     ''' Doubles single quotes so the value stays inside a SQL string literal. Nothing is returned
     ''' unchanged.
     ''' </summary>
-    Private Shared Function QuoteLiteral_123(value As String) As String
+    Private Shared Function DNEOS10QuoteLiteral(value As String) As String
         If value Is Nothing Then
             Return value
         End If

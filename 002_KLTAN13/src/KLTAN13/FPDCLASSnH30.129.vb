@@ -10,10 +10,10 @@ Partial Public Class FPDCLASSnH30
         ' The prefecture and insurer codes are spliced into the SQL unquoted, so they are first
         ' reduced to plain integer text. A non-numeric or empty prefecture code throws here,
         ' before the Try, so the message does not get the method name.
-        gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = ToNumericLiteral_129(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
+        gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = DNEOSK02ToNumericLiteral(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
         ' An empty insurer code means the query does not filter by HCD.
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ <> "" Then
-            gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = ToNumericLiteral_129(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ)
+            gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = DNEOSK02ToNumericLiteral(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ)
         End If
 
         Dim dr As System.Data.Odbc.OdbcDataReader = Nothing
@@ -151,9 +151,9 @@ Partial Public Class FPDCLASSnH30
     ''' </summary>
     Public Function DNEOSK03(ByVal g開始年度 As String, ByVal g終了年度 As String, ByVal gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As String, ByVal gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As String) As Boolean
 
-        gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = ToNumericLiteral_129(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
+        gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = DNEOSK02ToNumericLiteral(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ <> "" Then
-            gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = ToNumericLiteral_129(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ)
+            gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = DNEOSK02ToNumericLiteral(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ)
         End If
 
         Dim dr As System.Data.Odbc.OdbcDataReader = Nothing
@@ -262,9 +262,9 @@ Partial Public Class FPDCLASSnH30
     ''' </summary>
     Public Function DNEOSK04(ByVal g開始年度 As String, ByVal g終了年度 As String, ByVal gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As String, ByVal gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As String) As Boolean
 
-        gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = ToNumericLiteral_129(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
+        gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = DNEOSK02ToNumericLiteral(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ <> "" Then
-            gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = ToNumericLiteral_129(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ)
+            gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = DNEOSK02ToNumericLiteral(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ)
         End If
 
         Dim dr As System.Data.Odbc.OdbcDataReader = Nothing
@@ -375,9 +375,9 @@ Partial Public Class FPDCLASSnH30
     ''' </summary>
     Public Function DNEOSK05(ByVal g開始年度 As String, ByVal g終了年度 As String, ByVal gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As String, ByVal gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As String) As Boolean
 
-        gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = ToNumericLiteral_129(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
+        gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = DNEOSK02ToNumericLiteral(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ <> "" Then
-            gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = ToNumericLiteral_129(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ)
+            gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = DNEOSK02ToNumericLiteral(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ)
         End If
 
         Dim dr As System.Data.Odbc.OdbcDataReader = Nothing
@@ -482,7 +482,7 @@ Partial Public Class FPDCLASSnH30
     ''' Accepts optional surrounding whitespace and a leading sign under the invariant culture. For
     ''' example, " 07" becomes "7". Text that is not an integer, or does not fit in a Long, throws.
     ''' </summary>
-    Private Function ToNumericLiteral_129(ByVal value As String) As String
+    Private Function DNEOSK02ToNumericLiteral(ByVal value As String) As String
         Return Long.Parse(value, System.Globalization.NumberStyles.Integer, System.Globalization.CultureInfo.InvariantCulture).ToString(System.Globalization.CultureInfo.InvariantCulture)
     End Function
 

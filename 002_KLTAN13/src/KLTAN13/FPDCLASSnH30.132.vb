@@ -23,14 +23,14 @@ Partial Public Class FPDCLASSnH30
             ' Single quotes are doubled so the year bounds stay inside their string literals.
             ' BETWEEN includes both end years.
             strSQL += " where " & " tb1.NENDO between '" & Replace(g開始年度, "'", "''") & "' and '" & Replace(g終了年度, "'", "''") & "' "
-            strSQL += "  and   tb1.TCD=" & ToSqlInteger_132(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
+            strSQL += "  and   tb1.TCD=" & DNEOSK14ToSqlInteger(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
             strSQL += " and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) "
             strSQL += " and   (select N_FPD from 報告マスタ where TCD=tb1.TCD  "
             strSQL += " and   HCD=tb1.HCD)=1"
         Else
             strSQL += " where " & " tb1.NENDO between '" & Replace(g開始年度, "'", "''") & "' and '" & Replace(g終了年度, "'", "''") & "' "
-            strSQL += "  and   tb1.TCD=" & ToSqlInteger_132(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
-            strSQL += "   and   tb1.HCD=" & ToSqlInteger_132(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ)
+            strSQL += "  and   tb1.TCD=" & DNEOSK14ToSqlInteger(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
+            strSQL += "   and   tb1.HCD=" & DNEOSK14ToSqlInteger(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ)
             strSQL += " and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) "
             strSQL += " and   (select N_FPD from 報告マスタ where TCD=tb1.TCD  "
             strSQL += " and   HCD=tb1.HCD)=1 "
@@ -160,14 +160,14 @@ Partial Public Class FPDCLASSnH30
         strSQL += " from NENE県 as tb1 "
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "" Then
             strSQL += " where " & " tb1.NENDO between '" & Replace(g開始年度, "'", "''") & "' and '" & Replace(g終了年度, "'", "''") & "' "
-            strSQL += "  and   tb1.TCD=" & ToSqlInteger_132(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
+            strSQL += "  and   tb1.TCD=" & DNEOSK14ToSqlInteger(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
             strSQL += " and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) "
             strSQL += " and   (select N_FPD from 報告マスタ where TCD=tb1.TCD  "
             strSQL += " and   HCD=tb1.HCD)=1"
         Else
             strSQL += " where " & " tb1.NENDO between '" & Replace(g開始年度, "'", "''") & "' and '" & Replace(g終了年度, "'", "''") & "' "
-            strSQL += "  and   tb1.TCD=" & ToSqlInteger_132(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
-            strSQL += "   and   tb1.HCD=" & ToSqlInteger_132(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ)
+            strSQL += "  and   tb1.TCD=" & DNEOSK14ToSqlInteger(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
+            strSQL += "   and   tb1.HCD=" & DNEOSK14ToSqlInteger(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ)
             strSQL += " and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) "
             strSQL += " and   (select N_FPD from 報告マスタ where TCD=tb1.TCD  "
             strSQL += " and   HCD=tb1.HCD)=1 "
@@ -260,7 +260,7 @@ Partial Public Class FPDCLASSnH30
     ''' non-numeric input throws FormatException, and anything beyond the Long range throws
     ''' OverflowException.
     ''' </summary>
-    Private Shared Function ToSqlInteger_132(ByVal value As String) As String
+    Private Shared Function DNEOSK14ToSqlInteger(ByVal value As String) As String
         Return Long.Parse(value, System.Globalization.NumberStyles.Integer, System.Globalization.CultureInfo.InvariantCulture).ToString(System.Globalization.CultureInfo.InvariantCulture)
     End Function
 

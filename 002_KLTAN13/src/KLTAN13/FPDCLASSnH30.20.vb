@@ -36,14 +36,14 @@ Partial Public Class FPDCLASSnH30
         ' out.
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "" Then
             SQLtxt += " where " & _
-                            " tb1.NENDO between '" & SqlText_20(g開始年度) & "' and '" & SqlText_20(g終了年度) & "' " & _
+                            " tb1.NENDO between '" & DNB4OS01SqlText(g開始年度) & "' and '" & DNB4OS01SqlText(g終了年度) & "' " & _
                             "  and   tb1.TCD=" & SqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & "" & _
                             " and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " & _
                             " and   (select N_FPD from 報告マスタ where TCD=tb1.TCD   and   HCD=tb1.HCD)=1" & _
                             " and  (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' and tb1.HCD<>'905' and tb1.HCD<>'906' and tb1.HCD<>'907' and tb1.HCD<>'908' and tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and tb1.HCD<>'913' and tb1.HCD<>'914')"
         Else
             SQLtxt += " where " & _
-                            " tb1.NENDO between '" & SqlText_20(g開始年度) & "' and '" & SqlText_20(g終了年度) & "' " & _
+                            " tb1.NENDO between '" & DNB4OS01SqlText(g開始年度) & "' and '" & DNB4OS01SqlText(g終了年度) & "' " & _
                             "  and   tb1.TCD=" & SqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & " " & _
                             "  and   tb1.HCD=" & SqlNumber(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & "" & _
                             " and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " & _
@@ -162,7 +162,7 @@ Partial Public Class FPDCLASSnH30
         Return True
     End Function
 
-    Private Shared Function SqlText_20(ByVal value As String) As String
+    Private Shared Function DNB4OS01SqlText(ByVal value As String) As String
         ' Null becomes an empty string, and single quotes are doubled to stay inside the quoted
         ' literal.
         Return If(value, "").Replace("'", "''")

@@ -38,15 +38,15 @@ Namespace KLTAN13
                 ' Single quotes in the year strings are doubled because the years are quoted
                 ' literals. The prefecture and insurer numbers are reduced to digits instead.
                 SQL = SQL & " where  tb1.NENDO between '" & Replace(g開始年度, "'", "''") & "' and '" & Replace(g終了年度, "'", "''") & "' " & _
-                      "  and   tb1.TCD=" & ToSqlNumber_21(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ).ToString & " " & _
+                      "  and   tb1.TCD=" & DNB4OS03ToSqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ).ToString & " " & _
                       "and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " & _
                       " " & _
                       "and   (select N_FPD from 報告マスタ where TCD=tb1.TCD   and   HCD=tb1.HCD)=1 " & _
                       "and  (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' and tb1.HCD<>'905' and tb1.HCD<>'906' and tb1.HCD<>'907' and tb1.HCD<>'908' and tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and tb1.HCD<>'913' and tb1.HCD<>'914')"
             Else
                 SQL = SQL & " where  tb1.NENDO between '" & Replace(g開始年度, "'", "''") & "' and '" & Replace(g終了年度, "'", "''") & "' " & _
-                      "  and   tb1.TCD=" & ToSqlNumber_21(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ).ToString & " " & _
-                      "  and   tb1.HCD=" & ToSqlNumber_21(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ).ToString & " " & _
+                      "  and   tb1.TCD=" & DNB4OS03ToSqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ).ToString & " " & _
+                      "  and   tb1.HCD=" & DNB4OS03ToSqlNumber(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ).ToString & " " & _
                       "and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " & _
                       " " & _
                       "and   (select N_FPD from 報告マスタ where TCD=tb1.TCD   and   HCD=tb1.HCD)=1 " & _
@@ -168,7 +168,7 @@ RTN:
         ''' Keeps only characters for which Char.IsDigit is true, which includes non-ASCII decimal
         ''' digits. Nothing is returned unchanged.
         ''' </summary>
-        Private Shared Function ToSqlNumber_21(ByVal value As String) As String
+        Private Shared Function DNB4OS03ToSqlNumber(ByVal value As String) As String
             If value Is Nothing Then Return Nothing
             Return New String(value.Where(Function(c) Char.IsDigit(c)).ToArray())
         End Function

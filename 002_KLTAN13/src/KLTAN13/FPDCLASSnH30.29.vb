@@ -43,7 +43,7 @@ Partial Public Class FPDCLASSnH30
             ' Years are compared as quoted text, so SqlText doubles any quotes. The prefecture
             ' code is inserted unquoted, which is why SqlNumber accepts digits only.
             sql = sql & " where  tb1.NENDO between '" & SqlText(g開始年度) & "' and '" & SqlText(g終了年度) & "' " _
-                    & "  and   tb1.TCD=" & SqlNumber_29(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) _
+                    & "  and   tb1.TCD=" & DNBOS05SqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) _
                     & " and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " _
                     & " and   (select N_FPD from 報告マスタ where TCD=tb1.TCD   and   HCD=tb1.HCD)=1" _
                     & " and  (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903'" _
@@ -54,8 +54,8 @@ Partial Public Class FPDCLASSnH30
 
         Else
             sql = sql & " where  tb1.NENDO between '" & SqlText(g開始年度) & "' and '" & SqlText(g終了年度) & "' " _
-                    & "  and   tb1.TCD=" & SqlNumber_29(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) _
-                    & "   and   tb1.HCD=" & SqlNumber_29(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) _
+                    & "  and   tb1.TCD=" & DNBOS05SqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) _
+                    & "   and   tb1.HCD=" & DNBOS05SqlNumber(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) _
                     & " and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " _
                     & " and   (select N_FPD from 報告マスタ where TCD=tb1.TCD   and   HCD=tb1.HCD)=1" _
                     & " and  (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903'" _
@@ -173,7 +173,7 @@ Partial Public Class FPDCLASSnH30
     ''' Accepts only ASCII digits after trimming. An empty value, a sign or a decimal point throws
     ''' ArgumentException.
     ''' </summary>
-    Private Shared Function SqlNumber_29(ByVal value As String) As String
+    Private Shared Function DNBOS05SqlNumber(ByVal value As String) As String
         Dim v As String = value.Trim()
         If v.Length = 0 Then
             Throw New ArgumentException("数値ではありません: " & value)

@@ -41,9 +41,9 @@ Partial Public Class FPDCLASSnH30
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "" Then '全国有 
             sql += _
             " where " & _
-            " tb1.NENDO between " & SqlText_36(g開始年度) & " and " & SqlText_36(g終了年度) & "  " & _
+            " tb1.NENDO between " & DNBOS14SqlText(g開始年度) & " and " & DNBOS14SqlText(g終了年度) & "  " & _
             " and " & _
-            "  tb1.TCD=" & SqlNumber_36(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & _
+            "  tb1.TCD=" & DNBOS14SqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & _
             " and " & _
             "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " & _
             " and " & _
@@ -55,11 +55,11 @@ Partial Public Class FPDCLASSnH30
         Else '保険者指定
             sql += _
             " where " & _
-            " tb1.NENDO between " & SqlText_36(g開始年度) & " and " & SqlText_36(g終了年度) & "  " & _
+            " tb1.NENDO between " & DNBOS14SqlText(g開始年度) & " and " & DNBOS14SqlText(g終了年度) & "  " & _
             " and " & _
-            "  tb1.TCD=" & SqlNumber_36(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & _
+            "  tb1.TCD=" & DNBOS14SqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & _
             "   and " & _
-            "  tb1.HCD=" & SqlNumber_36(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & _
+            "  tb1.HCD=" & DNBOS14SqlNumber(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & _
             " and " & _
             "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " & _
             " and " & _
@@ -321,11 +321,11 @@ Partial Public Class FPDCLASSnH30
     ''' Wraps the value in single quotes and doubles any embedded quote, so O'Neil becomes
     ''' 'O''Neil'. Nothing becomes ''.
     ''' </summary>
-    Private Shared Function SqlText_36(ByVal value As String) As String
+    Private Shared Function DNBOS14SqlText(ByVal value As String) As String
         Return "'" & If(value, "").Replace("'", "''") & "'"
     End Function
 
-    Private Shared Function SqlNumber_36(ByVal value As String) As String
+    Private Shared Function DNBOS14SqlNumber(ByVal value As String) As String
         ' Throws FormatException on empty or non-numeric input and OverflowException beyond the
         ' Long range. The result keeps digits and sign only, so " 07" becomes 7.
         Return Long.Parse(value, System.Globalization.NumberStyles.Integer, System.Globalization.CultureInfo.InvariantCulture).ToString(System.Globalization.CultureInfo.InvariantCulture)

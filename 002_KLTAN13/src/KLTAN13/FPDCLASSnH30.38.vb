@@ -14,7 +14,7 @@ Partial Public Class FPDCLASSnH30
     ''' number unquoted; for example " 013" gives "13". Empty, decimal, grouped or out-of-range text
     ''' throws, and Nothing throws on Trim.
     ''' </summary>
-    Private Shared Function SqlNumber_38(ByVal value As String) As String
+    Private Shared Function DNBOS17SqlNumber(ByVal value As String) As String
         Return Long.Parse(value.Trim(), NumberStyles.AllowLeadingSign, CultureInfo.InvariantCulture).ToString(CultureInfo.InvariantCulture)
     End Function
 
@@ -63,7 +63,7 @@ Partial Public Class FPDCLASSnH30
         ' the comparison NULL, so that insurer is dropped.
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "" Then
             s += " where  tb1.NENDO between '" & SqlText(g開始年度) & "' and '" & SqlText(g終了年度) & "' " &
-                        "  and   tb1.TCD=" & SqlNumber_38(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) &
+                        "  and   tb1.TCD=" & DNBOS17SqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) &
                         " and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " &
                         " and   (select N_FPD from 報告マスタ where TCD=tb1.TCD   and   HCD=tb1.HCD)=1 " &
                         "and  (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' " &
@@ -73,8 +73,8 @@ Partial Public Class FPDCLASSnH30
         Else
             ' Same filters as above, narrowed to one insurer. Change both branches together.
             s += " where  tb1.NENDO between '" & SqlText(g開始年度) & "' and '" & SqlText(g終了年度) & "' " &
-                    "  and   tb1.TCD=" & SqlNumber_38(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) &
-                    "   and   tb1.HCD=" & SqlNumber_38(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) &
+                    "  and   tb1.TCD=" & DNBOS17SqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) &
+                    "   and   tb1.HCD=" & DNBOS17SqlNumber(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) &
                     " and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " &
                     " and   (select N_FPD from 報告マスタ where TCD=tb1.TCD   and   HCD=tb1.HCD)=1 " &
                     "and  (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' " &

@@ -33,7 +33,7 @@ Partial Public Class FPDCLASSnH30
             w_SQL = w_SQL & " where " &
                       " tb1.NENDO between '" & SqlText(g開始年度) & "'" &
                       " and '" & SqlText(g終了年度) & "'" &
-                      "   and   tb1.TCD=" & SqlNumber_6(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & " and " &
+                      "   and   tb1.TCD=" & DNAOS02SqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & " and " &
                       "  EXISTS(SELECT HCD FROM 保険者マスタ" &
                                    " WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " &
                       " and  " &
@@ -45,8 +45,8 @@ Partial Public Class FPDCLASSnH30
             w_SQL = w_SQL & " where " &
                       " tb1.NENDO between '" & SqlText(g開始年度) & "'" &
                       " and '" & SqlText(g終了年度) & "'" &
-                      "   and   tb1.TCD=" & SqlNumber_6(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & "   and   " &
-                      "tb1.HCD=" & SqlNumber_6(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & " and " &
+                      "   and   tb1.TCD=" & DNAOS02SqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & "   and   " &
+                      "tb1.HCD=" & DNAOS02SqlNumber(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & " and " &
                       "  EXISTS(SELECT HCD FROM 保険者マスタ" &
                                    " WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " &
                       " and  " &
@@ -184,7 +184,7 @@ Partial Public Class FPDCLASSnH30
     End Function
 
 
-    Private Shared Function SqlNumber_6(ByVal value As String) As String
+    Private Shared Function DNAOS02SqlNumber(ByVal value As String) As String
         Dim n As Long
         ' NumberStyles.Integer allows surrounding whitespace and a leading sign. The value is
         ' rewritten from the parsed Long, so "007" becomes "7". Text that is not an integer raises

@@ -54,7 +54,7 @@ Partial Public Class FPDCLASSnH30
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "" Then
             sqlstr += " where " _
                   + " tb1.NENDO between '" & Replace(g開始年度, "'", "''") & "' and '" & Replace(g終了年度, "'", "''") & "'" _
-                  + "   and   tb1.TCD=" + ToSqlInteger_68(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) + " and" _
+                  + "   and   tb1.TCD=" + DNCOS03ToSqlInteger(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) + " and" _
                   + "   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " _
                   + "  and   (select N_FPD from 報告マスタ where TCD=tb1.TCD " _
                   + "  and   HCD=tb1.HCD)=1" _
@@ -67,8 +67,8 @@ Partial Public Class FPDCLASSnH30
         Else
             sqlstr += " where " _
                   + " tb1.NENDO between '" & Replace(g開始年度, "'", "''") & "' and '" & Replace(g終了年度, "'", "''") & "'" _
-                  + "   and   tb1.TCD=" + ToSqlInteger_68(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) + "" _
-                  + "   and   tb1.HCD=" + ToSqlInteger_68(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) + " and" _
+                  + "   and   tb1.TCD=" + DNCOS03ToSqlInteger(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) + "" _
+                  + "   and   tb1.HCD=" + DNCOS03ToSqlInteger(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) + " and" _
                   + "   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " _
                   + "  and   (select N_FPD from 報告マスタ where TCD=tb1.TCD " _
                   + "  and   HCD=tb1.HCD)=1" _
@@ -228,7 +228,7 @@ Partial Public Class FPDCLASSnH30
     ''' "13". An empty or non-numeric value throws FormatException, and one beyond the Long range
     ''' throws OverflowException.
     ''' </summary>
-    Private Function ToSqlInteger_68(ByVal value As String) As String
+    Private Function DNCOS03ToSqlInteger(ByVal value As String) As String
         Return Long.Parse(value, System.Globalization.NumberStyles.Integer, System.Globalization.CultureInfo.InvariantCulture) _
             .ToString(System.Globalization.CultureInfo.InvariantCulture)
     End Function

@@ -37,7 +37,7 @@ Partial Public Class FPDCLASSnH30
 			Sql = Sql & " where " & _
 				" tb1.NENDO between '" & Replace(g開始年度, "'", "''") & "' and '" & Replace(g終了年度, "'", "''") & "' " & _
 				"  and " & _
-				"  tb1.TCD=" & ToNumericLiteral_79(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & _
+				"  tb1.TCD=" & DNCOS17ToNumericLiteral(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & _
 				" and " & _
 				"  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " & _
 				" and " & _
@@ -50,9 +50,9 @@ Partial Public Class FPDCLASSnH30
 			Sql = Sql & " where " & _
 				" tb1.NENDO between '" & Replace(g開始年度, "'", "''") & "' and '" & Replace(g終了年度, "'", "''") & "' " & _
 				"  and " & _
-				"  tb1.TCD=" & ToNumericLiteral_79(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & " " & _
+				"  tb1.TCD=" & DNCOS17ToNumericLiteral(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & " " & _
 				"  and " & _
-				"  tb1.HCD=" & ToNumericLiteral_79(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & _
+				"  tb1.HCD=" & DNCOS17ToNumericLiteral(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & _
 				" and " & _
 				"  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " & _
 				" and " & _
@@ -169,7 +169,7 @@ EexitH:
 	''' Only text that parses as a Long reaches the SQL, and leading zeros are dropped, so "013"
 	''' becomes 13. Any other text throws ArgumentException.
 	''' </summary>
-	Private Shared Function ToNumericLiteral_79(ByVal value As String) As String
+	Private Shared Function DNCOS17ToNumericLiteral(ByVal value As String) As String
 		Dim n As Long
 		If Not Long.TryParse(value, System.Globalization.NumberStyles.Integer, System.Globalization.CultureInfo.InvariantCulture, n) Then
 			Throw New ArgumentException("DNCOS17 invalid numeric code: " & value)

@@ -44,7 +44,7 @@ Partial Public Class FPDCLASSnH30
             sql &= " where " _
                 & " tb1.NENDO between '" & SqlText(g開始年度) & "' and '" & SqlText(g終了年度) & "' " _
                 & "  and " _
-                & "  tb1.TCD=" & SqlNumber_80(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) _
+                & "  tb1.TCD=" & DNCOS18SqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) _
                 & " and " _
                 & "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " _
                 & " and " _
@@ -55,9 +55,9 @@ Partial Public Class FPDCLASSnH30
             sql &= " where " _
                 & " tb1.NENDO between '" & SqlText(g開始年度) & "' and '" & SqlText(g終了年度) & "' " _
                 & "  and " _
-                & "  tb1.TCD=" & SqlNumber_80(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & " " _
+                & "  tb1.TCD=" & DNCOS18SqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & " " _
                 & "  and " _
-                & "  tb1.HCD=" & SqlNumber_80(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) _
+                & "  tb1.HCD=" & DNCOS18SqlNumber(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) _
                  & " and " _
                 & "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " _
                 & " and " _
@@ -183,7 +183,7 @@ Partial Public Class FPDCLASSnH30
     ''' The result is placed in SQL unquoted, so it must be non-empty and contain only ASCII digits
     ''' after trimming. Anything else throws ArgumentException before any query is run.
     ''' </summary>
-    Private Shared Function SqlNumber_80(ByVal value As String) As String
+    Private Shared Function DNCOS18SqlNumber(ByVal value As String) As String
         Dim v As String = If(value, "").Trim()
         If v.Length = 0 Then Throw New ArgumentException("DNCOS18 invalid code")
         For Each c As Char In v

@@ -48,7 +48,7 @@ Partial Public Class FPDCLASSnH30
             sql = sql & " where " _
                     & " tb1.NENDO between '" & SqlText(g開始年度) & "' and '" & SqlText(g終了年度) & "' " _
                     & "  and " _
-                    & "  tb1.TCD=" & SqlNumber_87(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString) _
+                    & "  tb1.TCD=" & DNCOS26SqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString) _
                     & " and " _
                     & "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " _
                     & " and " _
@@ -74,9 +74,9 @@ Partial Public Class FPDCLASSnH30
             sql = sql & " where " _
         & " tb1.NENDO between '" & SqlText(g開始年度) & "' and '" & SqlText(g終了年度) & "' " _
         & "  and " _
-        & "  tb1.TCD=" & SqlNumber_87(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString) & " " _
+        & "  tb1.TCD=" & DNCOS26SqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString) & " " _
         & "  and " _
-        & "  tb1.HCD=" & SqlNumber_87(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString) _
+        & "  tb1.HCD=" & DNCOS26SqlNumber(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString) _
         & " and " _
         & "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " _
         & " and " _
@@ -218,7 +218,7 @@ SUCCEED:
     ''' Accepted text is returned unchanged, including any sign or surrounding whitespace allowed by
     ''' NumberStyles.Integer.
     ''' </summary>
-    Private Shared Function SqlNumber_87(ByVal value As String) As String
+    Private Shared Function DNCOS26SqlNumber(ByVal value As String) As String
         Dim n As Long
         If Not Long.TryParse(value, System.Globalization.NumberStyles.Integer, System.Globalization.CultureInfo.InvariantCulture, n) Then
             Throw New ArgumentException("数値ではありません")

@@ -43,7 +43,7 @@ Partial Public Class FPDCLASSnH30
             sql += " where " _
                 & " tb1.NENDO between '" & Replace(g開始年度, "'", "''") & "' and '" & Replace(g終了年度, "'", "''") & "' " _
                 & "  and " _
-                & "  tb1.TCD=" & ToSqlIntegerLiteral_98(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & " " _
+                & "  tb1.TCD=" & DNCOS39ToSqlIntegerLiteral(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & " " _
                 & "and " _
                 & "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " _
                 & " and " _
@@ -58,9 +58,9 @@ Partial Public Class FPDCLASSnH30
             sql += " where " _
                 & " tb1.NENDO between '" & Replace(g開始年度, "'", "''") & "' and '" & Replace(g終了年度, "'", "''") & "' " _
                 & "  and " _
-                & "  tb1.TCD=" & ToSqlIntegerLiteral_98(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & " " _
+                & "  tb1.TCD=" & DNCOS39ToSqlIntegerLiteral(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & " " _
                 & "  and " _
-                & "  tb1.HCD=" & ToSqlIntegerLiteral_98(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & " " _
+                & "  tb1.HCD=" & DNCOS39ToSqlIntegerLiteral(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & " " _
                 & "and " _
                 & "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " _
                 & " and " _
@@ -192,7 +192,7 @@ Partial Public Class FPDCLASSnH30
     ''' Empty or non-numeric input throws FormatException and Nothing throws on Trim. Example: " 07"
     ''' becomes "7".
     ''' </summary>
-    Private Shared Function ToSqlIntegerLiteral_98(value As String) As String
+    Private Shared Function DNCOS39ToSqlIntegerLiteral(value As String) As String
         Return Long.Parse(value.Trim(), Globalization.NumberStyles.Integer, Globalization.CultureInfo.InvariantCulture).ToString(Globalization.CultureInfo.InvariantCulture)
     End Function
 

@@ -46,16 +46,16 @@ Partial Public Class FPDCLASSg    'CLASS
         ' G_FPD subquery must yield at most one row per TCD/HCD pair.
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = "" Then
             sql = sql & " where " &
-                " tb1.TUKI between '" & SqlTextLiteral_10(g開始年月) & "' and '" & SqlTextLiteral_10(g終了年月) & "'   and " &
-                "  tb1.TCD=" & SqlNumberLiteral_10(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & " and " & _
+                " tb1.TUKI between '" & DGCOS02SqlTextLiteral(g開始年月) & "' and '" & DGCOS02SqlTextLiteral(g終了年月) & "'   and " &
+                "  tb1.TCD=" & DGCOS02SqlNumberLiteral(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & " and " & _
                 "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " & _
                 " and   (select G_FPD from 報告マスタ where  TCD=tb1.TCD   and   HCD=tb1.HCD)=1 and " & _
                 " (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' and tb1.HCD<>'905' and tb1.HCD<>'906' and tb1.HCD<>'907' and tb1.HCD<>'908' and tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and tb1.HCD<>'913' and tb1.HCD<>'914')"
         Else
             sql = sql & " where " &
-                " tb1.TUKI between '" & SqlTextLiteral_10(g開始年月) & "' and '" & SqlTextLiteral_10(g終了年月) & "'   and " &
-                "  tb1.TCD=" & SqlNumberLiteral_10(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & "   and " &
-                "  tb1.HCD=" & SqlNumberLiteral_10(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & " and " & _
+                " tb1.TUKI between '" & DGCOS02SqlTextLiteral(g開始年月) & "' and '" & DGCOS02SqlTextLiteral(g終了年月) & "'   and " &
+                "  tb1.TCD=" & DGCOS02SqlNumberLiteral(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) & "   and " &
+                "  tb1.HCD=" & DGCOS02SqlNumberLiteral(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) & " and " & _
                 "  EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " & _
                 " and   (select G_FPD from 報告マスタ where  TCD=tb1.TCD   and   HCD=tb1.HCD)=1 and " & _
                 " (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' and tb1.HCD<>'905' and tb1.HCD<>'906' and tb1.HCD<>'907' and tb1.HCD<>'908' and tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and tb1.HCD<>'913' and tb1.HCD<>'914') "
@@ -225,11 +225,11 @@ Partial Public Class FPDCLASSg    'CLASS
     ''' Doubling quotes keeps the value inside its quoted SQL literal. Nothing becomes an empty
     ''' string.
     ''' </summary>
-    Private Shared Function SqlTextLiteral_10(ByVal value As String) As String
+    Private Shared Function DGCOS02SqlTextLiteral(ByVal value As String) As String
         Return If(value, "").Replace("'", "''")
     End Function
 
-    Private Shared Function SqlNumberLiteral_10(ByVal value As String) As String
+    Private Shared Function DGCOS02SqlNumberLiteral(ByVal value As String) As String
         ' Only a plain integer reaches the SQL, e.g. "013" becomes "13". Empty or non-numeric
         ' input throws before the query runs, and so does a value beyond the Long range.
         Return Long.Parse(value, Globalization.NumberStyles.Integer, Globalization.CultureInfo.InvariantCulture).ToString(Globalization.CultureInfo.InvariantCulture)

@@ -54,7 +54,7 @@ Partial Public Class FPDCLASSg
             ' equal to "" here, so it takes this branch too. Both branches keep only insurers that
             ' exist in 保険者マスタ and have G_FPD = 1, and they exclude HCD 901 to 914.
             SQLtxt += " where  tb1.TUKI between '" & Replace(g開始年月, "'", "''") & "' and '" & Replace(g終了年月, "'", "''") & "'  " &
-                " and   tb1.TCD=" & ToNumericLiteral_14(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) &
+                " and   tb1.TCD=" & DGCOS39ToNumericLiteral(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) &
                 " and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " &
                 " and   (select G_FPD from 報告マスタ where  TCD=tb1.TCD   and   HCD=tb1.HCD)=1" &
                 " and  (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' and tb1.HCD<>'905' and tb1.HCD<>'906' and tb1.HCD<>'907' and tb1.HCD<>'908' and tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and tb1.HCD<>'913' and tb1.HCD<>'914')"
@@ -62,8 +62,8 @@ Partial Public Class FPDCLASSg
             ' BETWEEN includes both end months. The month strings are only quote-escaped, so they
             ' must be in the same format as TUKI.
             SQLtxt += " where  tb1.TUKI between '" & Replace(g開始年月, "'", "''") & "' and '" & Replace(g終了年月, "'", "''") & "'  " &
-            " and   tb1.TCD=" & ToNumericLiteral_14(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) &
-            "   and   tb1.HCD=" & ToNumericLiteral_14(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) &
+            " and   tb1.TCD=" & DGCOS39ToNumericLiteral(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ) &
+            "   and   tb1.HCD=" & DGCOS39ToNumericLiteral(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ) &
             " and   EXISTS(SELECT HCD FROM 保険者マスタ WHERE HCD =  tb1.HCD and TCD=tb1.TCD) " &
             " and   (select G_FPD from 報告マスタ where  TCD=tb1.TCD   and   HCD=tb1.HCD)=1" &
             " and  (tb1.HCD<>'901' and tb1.HCD<>'902' and tb1.HCD<>'903' and tb1.HCD<>'904' and tb1.HCD<>'905' and tb1.HCD<>'906' and tb1.HCD<>'907' and tb1.HCD<>'908' and tb1.HCD<>'909' and tb1.HCD<>'910' and tb1.HCD<>'911' and tb1.HCD<>'912' and tb1.HCD<>'913' and tb1.HCD<>'914') "
@@ -244,7 +244,7 @@ Partial Public Class FPDCLASSg
     ''' character outside 0-9 (sign, decimal point, inner space) throws ArgumentException. Leading
     ''' zeros are kept, e.g. " 013 " gives "013".
     ''' </summary>
-    Private Shared Function ToNumericLiteral_14(ByVal value As String) As String
+    Private Shared Function DGCOS39ToNumericLiteral(ByVal value As String) As String
         Dim s As String = If(value, "").Trim()
         If s.Length = 0 Then
             Throw New ArgumentException("数値ではありません: " & value)

@@ -16,8 +16,8 @@ Partial Public Class FPDCLASSnH30
 
         ' The years go inside quoted literals, so their quotes are doubled. The prefecture and
         ' insurer codes go in unquoted, so they must parse as integers.
-        g開始年度 = QuoteSqlText_20(g開始年度)
-        g終了年度 = QuoteSqlText_20(g終了年度)
+        g開始年度 = DNBOS23QuoteSqlText(g開始年度)
+        g終了年度 = DNBOS23QuoteSqlText(g終了年度)
         gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = FormatSqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
         ' An empty insurer code means all insurers, and it must skip FormatSqlNumber, which throws
         ' on empty text.
@@ -186,8 +186,8 @@ Partial Public Class FPDCLASSnH30
                             ByVal gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ As String,
                             ByVal gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ As String) As Boolean
 
-        g開始年度 = QuoteSqlText_20(g開始年度)
-        g終了年度 = QuoteSqlText_20(g終了年度)
+        g開始年度 = DNBOS23QuoteSqlText(g開始年度)
+        g終了年度 = DNBOS23QuoteSqlText(g終了年度)
         gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = FormatSqlNumber(gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ)
         If gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ <> "" Then
             gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = FormatSqlNumber(gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ)
@@ -323,7 +323,7 @@ Partial Public Class FPDCLASSnH30
     ''' Doubles single quotes for use inside a single-quoted SQL literal, so "a'b" becomes "a''b".
     ''' Nothing is returned unchanged.
     ''' </summary>
-    Private Shared Function QuoteSqlText_20(ByVal value As String) As String
+    Private Shared Function DNBOS23QuoteSqlText(ByVal value As String) As String
         If value Is Nothing Then
             Return value
         End If
