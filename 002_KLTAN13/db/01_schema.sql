@@ -23,7 +23,7 @@
 -- Names are unquoted like the code's SQL (PostgreSQL folds ASCII letters only).
 -- Keys: a primary key where the code's UPDATE/DELETE WHERE and its update-else-insert steps keep one
 -- row per key and no key column is ever NULL. The status and 有無 tables have none: monthly rows
--- there carry TUKI with NENDO NULL and yearly rows NENDO with TUKI NULL (FDGTMENU3.4, FDNTMENU4.5,
+-- there carry TUKI with NENDO NULL and yearly rows NENDO with TUKI NULL (FDGTMENU3.FDGTAN作, FDNTMENU4.FDNTAN作4,
 -- NanClass). The totals and 一覧表 tables have none: the code refills them (事V14作成 inserts again).
 
 -- ---------------------------------------------------------------------------------------------
@@ -93,7 +93,7 @@ CREATE TABLE GENGO2 (
   PRIMARY KEY (SDATE)
 );
 
--- Names of the 一覧表 groups, left-joined by the prints (ClsPrint.27: dkb.名称, ckb.名称).
+-- Names of the 一覧表 groups, left-joined by the prints (ClsPrint's 事V/事N prints: dkb.名称, ckb.名称).
 CREATE TABLE 大区分M (
   大区分 integer,
   名称 varchar,
@@ -108,7 +108,7 @@ CREATE TABLE 中区分M (
 );
 
 -- One row of offsets that turn the era years/months of exchange files into western ones
--- (NAN.aspx NANFD作, FDGTMENU3.4 FDGTAN作, LanvotroClass, FPDCLASSnH30.DIWKTXT).
+-- (NAN.aspx NANFD作, FDGTMENU3.FDGTAN作, LanvotroClass, FPDCLASSnH30.DIWKTXT).
 CREATE TABLE WORK変数 (
   和暦西暦変換変数 integer,
   和暦西暦変数年 integer,
@@ -116,7 +116,7 @@ CREATE TABLE WORK変数 (
   和暦西暦変数月 integer
 );
 
--- The files read from the network share (FDGTMENU3.5/FDNTMENU4.4: one row per file; 読込Ｆ = 1 once
+-- The files read from the network share (FDGTMENU3/FDNTMENU4 県読込処理: one row per file; 読込Ｆ = 1 once
 -- read). NENDOW/TUKIW hold the file's own era text.
 CREATE TABLE ﾈｯﾄﾜｰｸＦ (
   NENDO date,
@@ -138,7 +138,7 @@ CREATE TABLE ﾈｯﾄﾜｰｸＦ (
 -- ---------------------------------------------------------------------------------------------
 
 -- Progress of each insurer's work: DIV 1 基礎 (by TUKI), 2 monthly (by TUKI), 3 annual (by NENDO).
--- The menus (TKMENU, TGMENU, TN) paint the steps from these flags; CHKOK/FDGTMENU3.4/FDNTMENU4.5
+-- The menus (TKMENU, TGMENU, TN) paint the steps from these flags; CHKOK/FDGTMENU3/FDNTMENU4
 -- set them. ﾁｪｯｸ日付/印刷日付 are written as '" & Date.Today & "'; the times as ToLongTimeString().
 CREATE TABLE 東単状況F (
   NENDO date,
@@ -163,7 +163,7 @@ CREATE TABLE 東単状況F (
 
 -- Which forms of an insurer hold data: one row per TUKI (monthly groups) or NENDO (annual groups),
 -- TCD, HCD and DIV (the group: 10-15, 20-25, 30-35); FLGnn = 1 when form nn has data, TOTAL their
--- count (TGMENU.4 reads flg01..flg34, FDGTMENU3.4 reads TOTAL, the pages Refer2 one FLGnn).
+-- count (TGMENU.Prs_有無Set reads flg01..flg34, FDGTMENU3 reads TOTAL, the pages Refer2 one FLGnn).
 CREATE TABLE 東単有無表 (
   NENDO date,
   TUKI date,
@@ -208,7 +208,7 @@ CREATE TABLE 東単有無表 (
 );
 
 -- The prefecture side's progress per insurer: DIV 'G' monthly (by TUKI), 'N' annual (by NENDO),
--- 'B' (by TUKI) (LanvotroClass GS作/GS画/HT作, NanClass NS作/NS画, FDGTMENU3.2, FDNTMENU4).
+-- 'B' (by TUKI) (LanvotroClass GS作/GS画/HT作, NanClass NS作/NS画, FDGTMENU3, FDNTMENU4).
 CREATE TABLE 状況F (
   NENDO date,
   TUKI date,
@@ -232,7 +232,7 @@ CREATE TABLE 状況F (
   報告時間 varchar
 );
 
--- The same for the prefecture as a whole (HCD 0), DIV 'G'/'N' (LanvotroClass GSK作/GSKCL, nan.2).
+-- The same for the prefecture as a whole (HCD 0), DIV 'G'/'N' (LanvotroClass GSK作/GSKCL, NanClass NSK作/NSKCL).
 CREATE TABLE 状況県F (
   NENDO date,
   TUKI date,
@@ -321,7 +321,7 @@ CREATE TABLE log情報 (
 -- Errors
 -- ---------------------------------------------------------------------------------------------
 
--- Check results listed by ERR画面 (OBVATRA/ERR_), C_02 and ERR印2 (ClsPrint.27): TCHECK writes one row
+-- Check results listed by ERR様, C_02 and ERR印2 (ClsPrint.ERR印2_Print): TCHECK writes one row
 -- per check made (ERRCHK of ClsCheckTan), replacing the insurer's rows; 左辺/右辺 are the two sides as
 -- formatted text ("#,0"), 正誤 ○ (passed) or × (failed), KBN the form number.
 CREATE TABLE ERR (
@@ -2225,7 +2225,7 @@ CREATE TABLE X3一覧表 (
 );
 
 -- Schema part B: monthly forms, their work tables and the file-exchange tables.
--- Columns are those the code in src/KLTAN13 and src/OBVATRA reads or writes on them.
+-- Columns are those the code in src/KLTAN13 reads or writes on them.
 -- Text columns are varchar: the Refer copies take a column for text only when its ODBC type name
 -- holds char/date/time. Figures are numeric DEFAULT 0: rows are first made with their key columns
 -- only and the code then adds the values it reads back. PKSEQ is the key where the code updates

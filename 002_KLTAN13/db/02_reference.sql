@@ -29,12 +29,12 @@ INSERT INTO 運用環境 (SYSTEM, NETSELECT, NETREPORT, NETWORK) VALUES (1, NULL
 
 -- Offsets from era years/months in exchange files to western ones.
 --   和暦西暦変換変数 1988: era years of 20 and above are 平成 (NAN.aspx: "平成だと1988"; 20 + 1988 = 2008)
---   和暦西暦変数年   2018: era years below 20 are 令和 (NAN.aspx/nan.2: used when NENDO < 20; 5 + 2018 = 2023)
---   和暦西暦変数月用 198800: yyMM of 2104 and above are 平成 (FDGTMENU3.4/LanvotroClass: 3104 + 198800 = 201904)
+--   和暦西暦変数年   2018: era years below 20 are 令和 (NanClass: used when NENDO < 20; 5 + 2018 = 2023)
+--   和暦西暦変数月用 198800: yyMM of 2104 and above are 平成 (FDGTMENU3/LanvotroClass: 3104 + 198800 = 201904)
 --   和暦西暦変数月   201800: yyMM below 2104 are 令和 (0105 + 201800 = 201905)
 INSERT INTO WORK変数 (和暦西暦変換変数, 和暦西暦変数年, 和暦西暦変数月用, 和暦西暦変数月)
   VALUES (1988, 2018, 198800, 201800);
 
 -- 大区分M/中区分M: no rows. Only the 一覧表 prints read them, through left joins for the group
--- names (ClsPrint.27), so a missing name prints empty; the code fixes no names for the groups.
+-- names (ClsPrint's 事V/事N prints), so a missing name prints empty; the code fixes no names for the groups.
 -- 報告マスタ rows belong to each insurer (TCD, HCD): see example_data.sql.

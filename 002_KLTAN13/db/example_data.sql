@@ -13,7 +13,7 @@ INSERT INTO 都道府県ﾏｽﾀ (TCD, TNM) VALUES (13, '東京都');
 
 -- TMENU and the menus show HNM by HCD. HCD 0 is the prefecture's own row (GSK集/NSK集 read
 -- HCD = 0); 1-299 are the insurers whose reports start three months back, 300-887 those that
--- start two months back (ClsPrint.27) and that the 'B' status rows cover (LanvotroClass.HT作).
+-- start two months back (ClsPrint's 事V/事N prints) and that the 'B' status rows cover (LanvotroClass.HT作).
 -- SEL = 1: chosen for the batch runs (CHKOK, NanClass). OLDHCD 0: the prints show HCD.
 -- DIV: the one-digit code the exchange files carry for an insurer.
 INSERT INTO 保険者マスタ (TCD, HCD, OLDHCD, DIV, SEL, TNM, HNM) VALUES
