@@ -108,7 +108,7 @@ CREATE TABLE 中区分M (
 );
 
 -- One row of offsets that turn the era years/months of exchange files into western ones
--- (NAN.aspx NANFD作, FDGTMENU3.FDGTAN作, LanvotroClass, FPDCLASSnH30.DIWKTXT).
+-- (NanClass.NANFD作, FDGTMENU3.FDGTAN作, LanvotroClass, FPDCLASSnH30.DIWKTXT).
 CREATE TABLE WORK変数 (
   和暦西暦変換変数 integer,
   和暦西暦変数年 integer,
@@ -138,7 +138,7 @@ CREATE TABLE ﾈｯﾄﾜｰｸＦ (
 -- ---------------------------------------------------------------------------------------------
 
 -- Progress of each insurer's work: DIV 1 基礎 (by TUKI), 2 monthly (by TUKI), 3 annual (by NENDO).
--- The menus (TKMENU, TGMENU, TN) paint the steps from these flags; CHKOK/FDGTMENU3/FDNTMENU4
+-- The menus (TKMENU, TGMENU, TNMENU) paint the steps from these flags; CHKOK/FDGTMENU3/FDNTMENU4
 -- set them. ﾁｪｯｸ日付/印刷日付 are written as '" & Date.Today & "'; the times as ToLongTimeString().
 CREATE TABLE 東単状況F (
   NENDO date,

@@ -28,7 +28,7 @@ INSERT INTO GENGO2 (SDATE, EDATE, ADDNEN) VALUES ('010501', '991231', 2018);
 INSERT INTO 運用環境 (SYSTEM, NETSELECT, NETREPORT, NETWORK) VALUES (1, NULL, NULL, NULL);
 
 -- Offsets from era years/months in exchange files to western ones.
---   和暦西暦変換変数 1988: era years of 20 and above are 平成 (NAN.aspx: "平成だと1988"; 20 + 1988 = 2008)
+--   和暦西暦変換変数 1988: era years of 20 and above are 平成 (NanClass.NANFD作: "平成だと1988"; 20 + 1988 = 2008)
 --   和暦西暦変数年   2018: era years below 20 are 令和 (NanClass: used when NENDO < 20; 5 + 2018 = 2023)
 --   和暦西暦変数月用 198800: yyMM of 2104 and above are 平成 (FDGTMENU3/LanvotroClass: 3104 + 198800 = 201904)
 --   和暦西暦変数月   201800: yyMM below 2104 are 令和 (0105 + 201800 = 201905)

@@ -8,7 +8,7 @@
 --   klparam=user01,13,1,2024/04/01,2023/01/01,0,0,0,1
 -- The insurer names are made up.
 
--- TMENU/TKMENU/TGMENU/TN show TNM by TCD.
+-- TMENU/TKMENU/TGMENU/TNMENU show TNM by TCD.
 INSERT INTO 都道府県ﾏｽﾀ (TCD, TNM) VALUES (13, '東京都');
 
 -- TMENU and the menus show HNM by HCD. HCD 0 is the prefecture's own row (GSK集/NSK集 read

@@ -83,7 +83,7 @@ Public Class TCHECKTests
                 db.ExecuteSql5("INSERT INTO 入所老人年 (NENDO, TCD, HCD, W5, W51, W4) VALUES (?, ?, ?, 10, 7, 0)", New Object() {#1/1/2023#, TCD, HCD})
                 db.ExecuteSql5("INSERT INTO 入所老人 (NENDO, TUKI, TCD, HCD, W5) VALUES (?, ?, ?, ?, 10)", New Object() {#1/1/2023#, #7/1/2023#, TCD, HCD})
 
-                ' 年報（TN）：入老CHK年4 の EW00001（W5 = W51 + W4）が ×、ERR様 は年報（gskbn1 が G でない）
+                ' 年報（TNMENU）：入老CHK年4 の EW00001（W5 = W51 + W4）が ×、ERR様 は年報（gskbn1 が G でない）
                 開く("T3", #1/1/2023#, #7/1/2023#, "TNMENU.aspx")
                 結果へ("N")
                 Assert.Equal(1L, 件数(db, " AND 正誤 = '×'"))
