@@ -264,7 +264,7 @@ Public Class frmExeSql
         GetHokenMst = Nothing
 
         Try
-            Cn_txt = "DSN=" & "kl000" & ";USER ID=kokuho;PASSWORD=YOUR_PASSWORD;"
+            Cn_txt = "DSN=" & "kl000" & ";"
             Con = New OdbcConnection(Cn_txt)
             Con.Open()
             SQLCm = Con.CreateCommand()
@@ -297,9 +297,9 @@ Public Class frmExeSql
     Private Sub SetSQL(strDSN As String)
         Dim LogMsg As String = ""
 
-        ' Only the DSN changes between runs; the user and password are fixed. If the connection
+        ' Only the DSN changes between runs; the user and password are the DSN's. If the connection
         ' fails, no file runs for this DSN, ErrFlg is set, and the caller goes on.
-        Cn_txt = "DSN=" & strDSN & ";USER ID=kokuho;PASSWORD=YOUR_PASSWORD;"
+        Cn_txt = "DSN=" & strDSN & ";"
 
 
         Try

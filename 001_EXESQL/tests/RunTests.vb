@@ -7,7 +7,7 @@ Imports System.Windows.Forms
 ' PostgreSQL database kokuho). ExeSql.ini is written where the program reads it, beside
 ' Application.StartupPath (under the xunit runner, the runner's folder) and removed afterwards.
 Public Class RunTests
-    Private Const DSN As String = "DSN=kl001;USER ID=kokuho;PASSWORD=YOUR_PASSWORD;"
+    Private Const DSN As String = "DSN=kl001;"
     Private ReadOnly 作業 As String = Path.Combine(Path.GetTempPath(), "exesql_test_" & Guid.NewGuid().ToString("N"))
     Private ReadOnly SQLフォルダ As String = Path.Combine(作業, "SQL実行フォルダ")
     Private ReadOnly ログフォルダ As String = Path.Combine(作業, "ログ")

@@ -21,7 +21,7 @@ Public Class AnnualFileTests
         Dim db As New OdbcDbIf
         Directory.CreateDirectory(dir)
         Thread.CurrentThread.CurrentCulture = New CultureInfo("ja-JP")
-        db.Connect("kokuho", "kokuho", "kokuho", -1)
+        db.Connect("kokuho")
         Try
             Cleanup(db)
             db.ExecuteSql5("INSERT INTO 保険者マスタ (TCD, HCD, OLDHCD, DIV, SEL) VALUES (?, ?, 0, 1, 0)", New Object() {TCD, HCD})
@@ -82,8 +82,8 @@ Public Class AnnualFileTests
     Public Sub 年報Ｕ表の出力は選んだ都道府県の保険者だけを出す()
         Dim db As New OdbcDbIf
         Dim fd As New FPDCLASSnH30
-        db.Connect("kokuho", "kokuho", "kokuho", -1)
-        fd.db.Connect("kokuho", "kokuho", "kokuho", -1)
+        db.Connect("kokuho")
+        fd.db.Connect("kokuho")
         Try
             ' 同じ保険者番号 987 が都道府県 99 と 98 にある
             For Each t As Integer In {TCD, TCD - 1}
@@ -110,8 +110,8 @@ Public Class AnnualFileTests
     Public Sub 年報の作成年キーは行ごとに集計日付か年度から作る()
         Dim db As New OdbcDbIf
         Dim fd As New FPDCLASSnH30
-        db.Connect("kokuho", "kokuho", "kokuho", -1)
-        fd.db.Connect("kokuho", "kokuho", "kokuho", -1)
+        db.Connect("kokuho")
+        fd.db.Connect("kokuho")
         Try
             Cleanup(db)
             db.ExecuteSql5("INSERT INTO 保険者マスタ (TCD, HCD, OLDHCD, DIV, SEL) VALUES (?, ?, 0, 1, 0)", New Object() {TCD, HCD})

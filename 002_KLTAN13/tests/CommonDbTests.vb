@@ -6,7 +6,7 @@ Public Class CommonDbTests
 
     Private Function Db() As OdbcDbIf
         Dim wDb As New OdbcDbIf
-        wDb.Connect("kokuho", "kokuho", "kokuho", -1)
+        wDb.Connect("kokuho")
         Return wDb
     End Function
 

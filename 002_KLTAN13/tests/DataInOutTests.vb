@@ -27,7 +27,7 @@ Public Class DataInOutTests
 
     Public Sub New()
         Directory.CreateDirectory(作業)
-        db.Connect("kokuho", "kokuho", "kokuho", -1)
+        db.Connect("kokuho")
         片付け()
         db.ExecuteSql5("INSERT INTO 保険者マスタ (TCD, HCD, OLDHCD, DIV, SEL, HNM) VALUES (?, ?, 0, 1, 0, 'テスト')", New Object() {TCD, HCD})
         db.ExecuteSql5("INSERT INTO 報告マスタ (TCD, HCD, G_FPD, N_FPD) VALUES (?, ?, 1, 1)", New Object() {TCD, HCD})

@@ -37,7 +37,7 @@ Public Class NET読選Tests
     <Fact>
     Public Sub 年報の県読込で選んだ報告だけ読込Fを1にしてFDNTMENU4へ戻る()
         Using db As New OdbcDbIf
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             Try
                 ' 前に選ばれたままの行（ファイルはもう無い）は選択から外れる
                 db.ExecuteSql5("INSERT INTO ﾈｯﾄﾜｰｸＦ (NENDO, TCD, HCD, DIV, 圧縮ファイル, 読込Ｆ) VALUES ('2018/01/01', ?, 965, 'N', 'dn999652018.lzh', 1)", New Object() {TCD})
@@ -63,7 +63,7 @@ Public Class NET読選Tests
     <Fact>
     Public Sub 月報の県読込で選んだ報告の月の行を読込F1にしてFDGTMENU3へ戻る()
         Using db As New OdbcDbIf
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             Try
                 Dim pg As NET読選G = 開く(Of NET読選G)({"dg99966201904.lzh", "dn999632019.lzh"})
                 PageHarness.Invoke(pg, "読込_Click", pg, EventArgs.Empty)

@@ -45,7 +45,7 @@ Public Class TCHECKTests
     <Fact>
     Public Sub 月報のチェックは入所老人の誤りをERRに入れ直した行では出さない()
         Using db As New OdbcDbIf
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             片付け(db)
             Try
                 ' 前月（6 月）と当月（7 月）：W5 = W51 + W4、当月の W4・W5・W52 は前月以下 → どのチェックも ○
@@ -77,7 +77,7 @@ Public Class TCHECKTests
     <Fact>
     Public Sub 年報のチェックは年度の表を見て月報チェックは月報の表を見ない()
         Using db As New OdbcDbIf
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             片付け(db)
             Try
                 db.ExecuteSql5("INSERT INTO 入所老人年 (NENDO, TCD, HCD, W5, W51, W4) VALUES (?, ?, ?, 10, 7, 0)", New Object() {#1/1/2023#, TCD, HCD})

@@ -13,7 +13,7 @@ Public Class TDMENUTests
     <Fact>
     Public Sub 事N作成と事N301更新で別表Nの月の値がN一覧表に入る()
         Using db As New OdbcDbIf
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             Try
                 db.ExecuteSql5("INSERT INTO 別表N (NENDO, TUKI, TCD, HCD, DIV, 区分, N_2, N_3, N_4, N_5) VALUES (?, ?, ?, ?, 0, 0, 11, 12, 13, 14)",
                                New Object() {#1/1/2019#, #4/1/2019#, TCD, HCD})

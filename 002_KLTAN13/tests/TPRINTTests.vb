@@ -64,7 +64,7 @@ Public Class TPRINTTests
     Public Sub 年報で選んだ二つの様式が一つのPDFになる()
         Const HCD As Integer = 851
         Using db As New OdbcDbIf
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             Try
                 db.ExecuteSql5("INSERT INTO 別表V年 (NENDO, TCD, HCD, 区分, V_1) VALUES (?, ?, ?, 0, 1234)", New Object() {#1/1/2019#, TCD, HCD})
                 db.ExecuteSql5("INSERT INTO 別表M年 (NENDO, TCD, HCD, 区分, M_1) VALUES (?, ?, ?, 0, 5678)", New Object() {#1/1/2019#, TCD, HCD})
@@ -87,7 +87,7 @@ Public Class TPRINTTests
     Public Sub 月報の一括印刷は前年分を前年度の行で刷る()
         Const HCD As Integer = 852
         Using db As New OdbcDbIf
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             Try
                 ' 2023/05 の別表Ｖ：前年分（年度 2022）と当年分（年度 2023）
                 db.ExecuteSql5("INSERT INTO 別表V (NENDO, TUKI, TCD, HCD, DIV, 区分, V_1) VALUES (?, ?, ?, ?, 0, 0, 111)", New Object() {#1/1/2022#, #5/1/2023#, TCD, HCD})
@@ -117,7 +117,7 @@ Public Class TPRINTTests
     Public Sub チェック結果の詳細は一つの様式を全エラー2はバツの行だけを刷る()
         Const HCD As Integer = 853
         Using db As New OdbcDbIf
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             Try
                 ' 2024/07 の月報はチェック済み（東単状況F の DIV 2 が ﾁｪｯｸF = 1）、ERR に 給付別表Ｖ表（１）の × と入所老人Ｗ表の ○・×
                 db.ExecuteSql5("INSERT INTO 東単状況F (NENDO, TUKI, TCD, HCD, DIV, ﾁｪｯｸF) VALUES (?, ?, ?, ?, 2, 1)", New Object() {#1/1/2024#, #7/1/2024#, TCD, HCD})

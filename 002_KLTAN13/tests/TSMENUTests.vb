@@ -15,7 +15,7 @@ Public Class TSMENUTests
     <Fact>
     Public Sub 集V前と集V集計50で別表Vの期間の和が別表集Vに入る()
         Using db As New OdbcDbIf
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             Try
                 ' 3・4・5 月の行：V_3 は期間（4～5 月）の和、V_1 は一月前へずらした期間（3～4 月）の和になる
                 For Each r As Object() In {New Object() {#3/1/2019#, 1D, 10D}, New Object() {#4/1/2019#, 2D, 20D}, New Object() {#5/1/2019#, 4D, 30D}}
@@ -58,7 +58,7 @@ Public Class TSMENUTests
     <Fact>
     Public Sub 集V集計51と61は保険者ごとに自分の明細だけを引く()
         Using db As New OdbcDbIf
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             Try
                 ' 二つの保険者の別表集Ｖ（V_3 1000）と 4 月の別表Ｖ（V_3 300）：どちらも 700 になる
                 For Each h As Integer In {HCD, HCD + 1}
@@ -96,7 +96,7 @@ Public Class TSMENUTests
     <Fact>
     Public Sub 集U集計01と02は区分ごとの和をその区分の別表集Uの行に入れる()
         Using db As New OdbcDbIf
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             Try
                 ' 区分 0 と 1 の別表Ｕ（5・6 月）。別表集Ｕの行は集U前が区分 0 を、ここで区分 1 を作る
                 For Each r As Object() In {New Object() {#5/1/2024#, 0, 1D}, New Object() {#6/1/2024#, 0, 2D}, New Object() {#5/1/2024#, 1, 10D}, New Object() {#6/1/2024#, 1, 20D}}
@@ -137,7 +137,7 @@ Public Class TSMENUTests
     <Fact>
     Public Sub 集V印刷22は集計の前に押しても画面の区分の行をPDFにする()
         Using db As New OdbcDbIf
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             Try
                 db.ExecuteSql5("INSERT INTO 別表集V (TCD, HCD, DIV, 区分, V_1) VALUES (?, ?, 0, 1, 4321)", New Object() {TCD, HCD})
 

@@ -15,7 +15,7 @@ Public Class TTENKITests
     Private ReadOnly db As New OdbcDbIf
 
     Public Sub New()
-        db.Connect("kokuho", "kokuho", "kokuho", -1)
+        db.Connect("kokuho")
         片付け()
     End Sub
 

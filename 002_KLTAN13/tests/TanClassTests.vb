@@ -32,7 +32,7 @@ Public Class TanClassTests
 
     Private Function SQL(ByVal pSql As String, ByVal ParamArray pValues() As Object) As DataTable
         Using db As New OdbcDbIf
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             If pSql.StartsWith("SELECT") Then Return db.ExecuteSql(pSql, pValues)
             db.ExecuteSql5(pSql, pValues)
             Return Nothing
@@ -159,7 +159,7 @@ Public Class TanClassTests
         Assert.Equal(0D, CDec(dt.Rows(0)("V_1")))
         Dim upd As Integer
         Using db As New OdbcDbIf
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             upd = db.ExecuteSql5("UPDATE 別表V SET V_1 = 5, UPDCHK = 'x' WHERE TCD = 99 AND HCD = 261 AND 区分 = 2 AND UPDCHK = ?", New Object() {dt.Rows(0)("UPDCHK")})
         End Using
         Assert.Equal(1, upd)

@@ -13,7 +13,7 @@ Public MustInherit Class TestDb
 
     Protected Sub New(ParamArray 表() As String)
         Me.表 = 表
-        db.Connect("kokuho", "kokuho", "kokuho")
+        db.Connect("kokuho")
         片付け()
     End Sub
 

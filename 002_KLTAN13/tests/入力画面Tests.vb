@@ -43,7 +43,7 @@ Public Class 入力画面Tests
     <Fact>
     Public Sub 基礎のV表は行を表示し登録で更新してV1更新02で再計算する()
         Using db As New OdbcDbIf
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             Try
                 For Each r As Object() In {New Object() {"V01_01", 1, "VN1_101"}, New Object() {"V01_05", 5, "VN1_501"}, New Object() {"V04_01", 1, "VN4_101"}, New Object() {"V04_02", 3, "VN4_631"}}
                     db.ExecuteSql5("INSERT INTO " & CStr(r(0)) & " (NENDO, TUKI, TCD, HCD, DIV, 区分, UPDCHK, " & CStr(r(2)) & ") VALUES (?, ?, ?, ?, ?, 0, 'a', 10)",
@@ -72,7 +72,7 @@ Public Class 入力画面Tests
     <Fact>
     Public Sub 年報の別表V年は行を表示し登録で更新する()
         Using db As New OdbcDbIf
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             Try
                 db.ExecuteSql5("INSERT INTO 別表V年 (NENDO, TCD, HCD, DIV, 区分, UPDCHK, V_45) VALUES (?, ?, ?, 0, 0, 'a', 10)", New Object() {#1/1/2017#, TCD, HCD})
                 db.ExecuteSql5("INSERT INTO 別表N年 (NENDO, TCD, HCD, DIV, 区分, UPDCHK, N_12) VALUES (?, ?, ?, 0, 5, 'a', 10)", New Object() {#1/1/2017#, TCD, HCD})

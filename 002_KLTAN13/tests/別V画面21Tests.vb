@@ -38,7 +38,7 @@ Public Class 別V画面21Tests
     <Fact>
     Public Sub 行を表示し登録は別表Vを更新して再計算し古いUPDCHKの登録は拒む()
         Using db As New OdbcDbIf
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             db.ExecuteSql5("DELETE FROM 別表V WHERE TCD = ? AND HCD = ?", New Object() {TCD, HCD})
             Try
                 db.ExecuteSql5("INSERT INTO 別表V (NENDO, TUKI, TCD, HCD, DIV, 区分, UPDCHK, V_1, V_12, V_901) VALUES (?, ?, ?, ?, 0, 0, ?, ?, ?, ?)",

@@ -87,7 +87,7 @@ Public Class CHKOK
             ' Monthly rows are DIV 2 and keyed by TUKI; TNS更 handles yearly rows, DIV 3, keyed by
             ' NENDO.
             strSQL &= "  WHERE TUKI = '" & gTUKI & "' AND TCD=" & gTCD & " AND ((HCD=" & gHCD & " AND " & g選択 & "=0) OR ((SELECT SEL FROM 保険者マスタ WHERE TCD=t1.TCD AND HCD=t1.HCD)=1 AND " & g選択 & "=1)) AND t1.DIV=2 AND t1.HCD between " & gSTRHCD & " AND " & gENDHCD
-            cn.Connect("kokuho", "kokuho", "kokuho", -1)
+            cn.Connect("kokuho")
             dr = cn.ExecuteSql2(strSQL, -1)
             If dr.HasRows Then
                 While dr.Read
@@ -134,7 +134,7 @@ Public Class CHKOK
             strSQL = ""
             strSQL &= " SELECT * FROM 東単状況F as t1"
             strSQL &= "  WHERE NENDO = '" & gNENDO & "' AND TCD=" & gTCD & " AND ((HCD=" & gHCD & " AND " & g選択 & "=0) OR ((SELECT SEL FROM 保険者マスタ WHERE TCD=t1.TCD AND HCD=t1.HCD)=1 AND " & g選択 & "=1)) AND t1.DIV=3 AND t1.HCD between " & gSTRHCD & " AND " & gENDHCD
-            cn.Connect("kokuho", "kokuho", "kokuho", -1)
+            cn.Connect("kokuho")
             dr = cn.ExecuteSql2(strSQL, -1)
             If dr.HasRows Then
                 While dr.Read

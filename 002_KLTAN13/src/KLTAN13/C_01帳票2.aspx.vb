@@ -79,7 +79,7 @@ Public Class C_01帳票2
         mySQL = Sql_Select_Set()
         Try
             'DB接続
-            odb.Connect("kokuho", "kokuho", "<db-password>", -1)
+            odb.Connect("kokuho")
 
             ds = odb.ExecuteSql3(mySQL, -1)
 

@@ -229,7 +229,7 @@ Partial Public Class C_01画面2
         Data_Set = False
         Sql = Sql_Select_Set() '１レコード読み
         Try
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             dr = db.ExecuteSql2(Sql, -1)
             ' Only the first row is read, and any further matching rows are ignored.
             If dr.HasRows = True Then

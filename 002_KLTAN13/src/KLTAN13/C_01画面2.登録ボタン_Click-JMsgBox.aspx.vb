@@ -142,7 +142,7 @@ Partial Public Class C_01画面2
         Array.Copy(gupdchk, updchk, 9)
 
         Try
-            Cn.Connect("kokuho", "kokuho", "kokuho")
+            Cn.Connect("kokuho")
             Cn.BeginTransaction()
 
             Call Data_Update(Cn)
@@ -286,7 +286,7 @@ Partial Public Class C_01画面2
                             "DIV = " & LOG_DIV, "") = 0 Then
                 ' The connection is opened only when a delete is needed.
                 Try
-                    Cn.Connect("kokuho", "kokuho", "kokuho")
+                    Cn.Connect("kokuho")
                     Cn.ExecuteSql5(DelSQL)
                 Finally
                     Cn.Disconnect()

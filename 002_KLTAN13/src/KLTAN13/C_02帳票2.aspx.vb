@@ -72,7 +72,7 @@ Public Class C_02帳票2
         Dim sql As String
         sql = Sql_Select_Set()
         Try
-            cn.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1) '2021/3/31
+            cn.Connect("kokuho") '2021/3/31
             ds = cn.ExecuteSql3(sql, -1) '2021/3/31
 
             ' Clears any report definition and data sources left from an earlier load before the
@@ -356,7 +356,7 @@ Public Class ERR印2
         Dim sql As String
         sql = Sql_Select_Set()
         Try
-            cn.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1) '2021/3/31
+            cn.Connect("kokuho") '2021/3/31
             ds = cn.ExecuteSql3(sql, -1) '2021/3/31
 
             ReportViewer1.Reset()

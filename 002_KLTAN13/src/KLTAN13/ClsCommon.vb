@@ -62,7 +62,7 @@ Public Class ClsCommon
 
     Private Function OpenDb(ByVal pDsn As String) As OdbcDbIf
         Dim wDb As New OdbcDbIf
-        wDb.Connect(If(pDsn = "", gDsn, pDsn), "kokuho", "<password>", -1)
+        wDb.Connect(If(pDsn = "", gDsn, pDsn))
         Return wDb
     End Function
 

@@ -56,7 +56,7 @@ Public Class ClsCommon2
 
         Try
 
-            wDb.Connect(gDsn, "kokuho", "<password>", -1)
+            wDb.Connect(gDsn)
 
             rs = wDb.ExecuteSql2(wSql, -1)
 
@@ -106,7 +106,7 @@ Public Class ClsCommon2
 
             Try
 
-                wDb.Connect(gDsn, "kokuho", "<password>", -1)
+                wDb.Connect(gDsn)
 
                 rs = wDb.ExecuteSql2(wSql, -1)
 
@@ -148,7 +148,7 @@ Public Class ClsCommon2
 
         Try
 
-            wDb.Connect(gDsn, "kokuho", "<password>", -1)
+            wDb.Connect(gDsn)
 
             rs = wDb.ExecuteSql2(wSql, -1)
 
@@ -185,7 +185,7 @@ Public Class ClsCommon2
 
         Try
 
-            wDb.Connect(gDsn, "kokuho", "<password>", -1)
+            wDb.Connect(gDsn)
 
             rs = wDb.ExecuteSql2(wSql, -1)
 

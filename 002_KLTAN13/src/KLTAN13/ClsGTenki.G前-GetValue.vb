@@ -296,7 +296,7 @@ Exit1:
 
         Try
 
-            myDB.Connect("kokuho", "kokuho", "kokuho", -1)
+            myDB.Connect("kokuho")
             myReader = myDB.ExecuteSql2(SQL, -1)
 
             If myReader.HasRows Then
@@ -347,7 +347,7 @@ Exit1:
 
         Try
 
-            myDB.Connect("kokuho", "kokuho", "kokuho", -1)
+            myDB.Connect("kokuho")
             myReader = myDB.ExecuteSql2(SQL, -1)
 
             If myReader.HasRows Then

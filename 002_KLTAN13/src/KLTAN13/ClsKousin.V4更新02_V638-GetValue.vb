@@ -306,7 +306,7 @@ Partial Public Class ClsKousin
         End If
         sql += ";"
         Try
-            db.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
+            db.Connect("kokuho")
             myReader = db.ExecuteSql2(sql, -1)
 
             If myReader.HasRows = True Then

@@ -25,7 +25,7 @@ Partial Public Class ClsKousing
     Public Function Open() As Boolean
         Open = False
         Try
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             Open = True
         Catch ex As Exception
             Throw New Exception("Open " & ex.Message, ex)

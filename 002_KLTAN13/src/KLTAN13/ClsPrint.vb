@@ -49,7 +49,7 @@ Partial Public Class ClsPrint
             PdfPath = ConfigurationManager.AppSettings("PdfPath")
             PdfUrl = ConfigurationManager.AppSettings("PdfUrl")
 
-            db.Connect(gdsn, "YOUR_DB_USER", "YOUR_DB_PASSWORD", -1)
+            db.Connect(gdsn)
             ConFlg = True
 
             Open = True

@@ -170,7 +170,7 @@ Partial Public Class ClsSumm
         strSqlStmt = strSqlStmt & ";"
 
         Try
-            myDb.Connect("kokuho", "kokuho", "YOUR_PASSWORD", -1)
+            myDb.Connect("kokuho")
 
             hOdbcDataReader = myDb.ExecuteSql2(strSqlStmt, -1)
             If hOdbcDataReader.HasRows = True Then
@@ -216,7 +216,7 @@ Partial Public Class ClsSumm
         strSqlStmt = strSqlStmt & ";"
 
         Try
-            myDb.Connect("kokuho", "kokuho", "YOUR_PASSWORD", -1)
+            myDb.Connect("kokuho")
 
             hOdbcDataReader = myDb.ExecuteSql2(strSqlStmt, -1)
             If hOdbcDataReader.HasRows = True Then

@@ -30,7 +30,7 @@ Namespace KLTAN13
             ' the cause is kept as InnerException.
             Open = False
             Try
-                db.Connect("kokuho", "kokuho", "kokuho", -1)
+                db.Connect("kokuho")
                 ' Set only after Connect returns, so a failed connect leaves it False.
                 ConFlg = True
                 Open = True

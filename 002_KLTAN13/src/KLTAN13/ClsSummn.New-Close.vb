@@ -14,7 +14,7 @@ Partial Public Class ClsSummn
     Public Function Open() As Boolean
         Open = False
         Try
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             Open = True
         Catch ex As Exception
             Throw New Exception("Open " & ex.Message, ex)

@@ -145,7 +145,7 @@ Partial Public Class ClsSummn
         Try
             ' This opens its own connection per call instead of using db, and closes it after the
             ' read.
-            db2.Connect("kokuho", "kokuho", "kokuho", -1)
+            db2.Connect("kokuho")
             dbADR = db2.ExecuteSql2(strSql, -1)
             If dbADR.HasRows Then
                 dbADR.Read()
@@ -185,7 +185,7 @@ Partial Public Class ClsSummn
         strSql = strSql & ";"
 
         Try
-            db2.Connect("kokuho", "kokuho", "kokuho", -1)
+            db2.Connect("kokuho")
             dbADR = db2.ExecuteSql2(strSql, -1)
             If dbADR.HasRows Then
                 dbADR.Read()

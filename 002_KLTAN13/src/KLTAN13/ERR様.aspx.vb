@@ -115,7 +115,7 @@ Public Class ERR様
 
         Try
             ' DBへ接続
-            odbclib.Connect("kokuho", "kokuho", "PASSWORD_PLACEHOLDER", -1)
+            odbclib.Connect("kokuho")
             Rd = odbclib.ExecuteSql2(Sqlstr, -1)
 
             ' With no rows, every slot stays empty and disabled.

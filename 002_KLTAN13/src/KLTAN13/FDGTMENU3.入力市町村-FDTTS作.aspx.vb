@@ -297,7 +297,7 @@ Partial Public Class FDGTMENU3
             ' This uses the same row selection as FDTTS作, so both methods process the same months.
             SQL &= " SELECT * FROM SRTWKDSP"
             SQL &= "  WHERE SEL=1 AND YMKIND='1'"
-            odbc.Connect("kokuho", "kokuho", "kokuho", -1)
+            odbc.Connect("kokuho")
             dr = odbc.ExecuteSql2(SQL, -1)
             If dr.HasRows Then
                 Do While dr.Read()
@@ -361,7 +361,7 @@ Partial Public Class FDGTMENU3
             SQL = ""
             SQL &= " SELECT * FROM SRTWKDSP"
             SQL &= "  WHERE SEL=1 AND YMKIND='1'"
-            odbc.Connect("kokuho", "kokuho", "kokuho", -1)
+            odbc.Connect("kokuho")
             dr = odbc.ExecuteSql2(SQL, -1)
             If dr.HasRows Then
                 Do While dr.Read()

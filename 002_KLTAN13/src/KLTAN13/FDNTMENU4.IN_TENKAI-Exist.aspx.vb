@@ -588,7 +588,7 @@ Partial Public Class FDNTMENU4
             ' okflg is set only after Connect succeeds, so Finally disconnects only a connection
             ' that opened. stn is set only after BeginTransaction, so Catch rolls back only a
             ' transaction that began.
-            CN.Connect("kokuho", "kokuho", "kokuho")
+            CN.Connect("kokuho")
             okflg = True
             CN.BeginTransaction()
             stn = True
@@ -671,7 +671,7 @@ Partial Public Class FDNTMENU4
             sql &= " SELECT * FROM SRTWKDSP"
             sql &= "  WHERE SEL=1 AND YMKIND='2'"
 
-            CN.Connect("kokuho", "kokuho", "kokuho")
+            CN.Connect("kokuho")
             okflg = True
             CN.BeginTransaction()
             ' Every UPDATE and INSERT below, for all selected rows, runs inside this one

@@ -289,7 +289,7 @@ Partial Public Class FDNTMENU4
 
             ' From here on, NETF_CR, the file load and IN_TENKAI share one transaction, so a
             ' failure anywhere before the commit rolls all of them back.
-            FPDC.db.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
+            FPDC.db.Connect("kokuho")
             CONNECT_SW = True
 
             FPDC.db.BeginTransaction()
@@ -477,7 +477,7 @@ Partial Public Class FDNTMENU4
             波書込パス = WORKPATH & FNAME
             波書込ファイル = New StreamWriter(波書込パス, True, Enc)
 
-            FPDC.db.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
+            FPDC.db.Connect("kokuho")
 
             CONNECT_SW = True
 

@@ -211,7 +211,7 @@ Partial Public Class FDNTMENU4
             ReDim Preserve td.keys4(0)
             ReDim Preserve td.keys5(0)
 
-            td.db.Connect("kokuho", "kokuho", "kokuho", -1)
+            td.db.Connect("kokuho")
             TDflg = True
 
             '事業年報Ａ表

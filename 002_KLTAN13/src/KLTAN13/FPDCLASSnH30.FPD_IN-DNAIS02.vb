@@ -14,7 +14,7 @@ Partial Public Class FPDCLASSnH30
 
             ' DIWKTXT queries WORK変数 and 保険者マスタ through db, so the connection is opened before the
             ' read.
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
 
             Select Case g事業
                 Case "月報"

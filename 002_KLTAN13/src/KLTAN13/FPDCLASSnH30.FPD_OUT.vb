@@ -20,7 +20,7 @@ Partial Public Class FPDCLASSnH30
             DCNT = 0
 
             'データベース開く
-            db.Connect("kokuho", "kokuho", "<DB_PASSWORD>", -1)
+            db.Connect("kokuho")
 
             ' No other report type is handled. For any other value the method falls through to the
             ' DCNT check and returns False.

@@ -211,7 +211,7 @@ Partial Public Class F_01画面2
         strSQL = Sql_Select_Set()
 
         Try
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             targetReader = db.ExecuteSql2(strSQL, -1)
             If targetReader.HasRows = True Then
                 targetReader.Read()

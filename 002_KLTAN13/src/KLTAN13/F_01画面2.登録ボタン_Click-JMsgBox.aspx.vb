@@ -143,7 +143,7 @@ Partial Public Class F_01画面2
         Try
 
             '***** データベースに接続
-            cn.Connect("kokuho", "kokuho", "<DB_PASSWORD>", -1)
+            cn.Connect("kokuho")
             ' The update, the recalculations and Data_Set share this transaction. Nothing is
             ' committed unless every step succeeds.
             cn.BeginTransaction()
@@ -292,7 +292,7 @@ Partial Public Class F_01画面2
                 ' A separate connection with no transaction, so the delete does not wait on any
                 ' other step.
                 Try
-                    Cn.Connect("kokuho", "kokuho", "<DB_PASSWORD>", -1)
+                    Cn.Connect("kokuho")
                     Cn.ExecuteSql5(Sqlstr, -1)
                 Finally
                     Cn.Disconnect()

@@ -300,7 +300,7 @@ Partial Public Class F_02画面2
         strSQLCmd = Sql_Select_Set()
 
         Try
-            db.Connect("kokuho", "kokuho", "<password>", -1)
+            db.Connect("kokuho")
             dbDataReader = db.ExecuteSql2(strSQLCmd, -1)
 
             ' When no row matches, the boxes keep their empty defaults. When several rows match,

@@ -119,7 +119,7 @@ Partial Public Class F_02画面2
 
         Try
 
-            cn.Connect("kokuho", "kokuho", "kokuho", -1)
+            cn.Connect("kokuho")
 
             cn.BeginTransaction()
 
@@ -254,7 +254,7 @@ Partial Public Class F_02画面2
             If cm.Refer2("東単有無表", pgID, "TUKI ='" & gﾈﾝｹﾞﾂ & "'" & " And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & sMode, "") = 0 Then
 
                 Try
-                    cn.Connect("kokuho", "kokuho", "kokuho", -1)
+                    cn.Connect("kokuho")
 
                     cn.ExecuteSql5(strSQL, -1)
 

@@ -75,7 +75,7 @@ Public Class F_11帳票2
         sql1 = Sql_Select_Set()
 
         Try
-            con1.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
+            con1.Connect("kokuho")
 
             ds = con1.ExecuteSql3(sql1, -1)
 

@@ -59,7 +59,7 @@ Public Class F_12帳票2
         sql = Sql_Select_Set()
 
         Try
-            oDbIf.Connect("kokuho", "kokuho", "kokuho", -1)
+            oDbIf.Connect("kokuho")
             ds = oDbIf.ExecuteSql3(sql, -1)
             ' Reset clears any earlier report definition and data sources before a new one is set.
             ReportViewer1.Reset()

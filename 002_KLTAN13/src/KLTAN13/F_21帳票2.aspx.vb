@@ -67,7 +67,7 @@ Public Class F_21帳票2
         C_DbIf = New OdbcDbIf
         C_sql = Sql_Select_Set()
         Try
-            C_DbIf.Connect("kokuho", "kokuho", "kokuho", -1)        '接続コ－ル
+            C_DbIf.Connect("kokuho")        '接続コ－ル
             C_DSet = C_DbIf.ExecuteSql3(C_sql, -1)                  'SQL実行
             'ﾚﾎﾟｰﾄビューワークリア
             ReportViewer1.Reset()

@@ -62,7 +62,7 @@ Public Class F_22帳票2
         strsql = Sql_Select_Set()
 
         Try
-            MainLM.Connect("kokuho", "kokuho", "kokuho", -1)
+            MainLM.Connect("kokuho")
             ds = MainLM.ExecuteSql3(strsql, -1)
             '------------------------------------
             ReportViewer1.Reset()

@@ -95,7 +95,7 @@ Public Class KB_1印刷
         sSelect = Sql_Select_Set()
 
         Try
-            Call db_handle.Connect("kokuho", "kokuho", "kokuho", -1)
+            Call db_handle.Connect("kokuho")
             'DataSet
             ds_ReportDataSource = db_handle.ExecuteSql3(sSelect, -1)
 

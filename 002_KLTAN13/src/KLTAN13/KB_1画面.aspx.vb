@@ -531,7 +531,7 @@ Partial Public Class KB_1画面
 
         Try
 
-            db.Connect("kokuho", "kokuho", "<db-password>", -1)             'KOKUHO_DBへの接続
+            db.Connect("kokuho")             'KOKUHO_DBへの接続
 
             dr = db.ExecuteSql2(Sql, -1)                                        'SELECT実行
 

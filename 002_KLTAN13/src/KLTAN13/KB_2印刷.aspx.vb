@@ -72,7 +72,7 @@ Partial Public Class KB_2印刷
         Try
 
 
-            cn.Connect("kokuho", "kokuho", "<db-password>", -1)
+            cn.Connect("kokuho")
             ds = cn.ExecuteSql3(MySQL, -1)
 
 

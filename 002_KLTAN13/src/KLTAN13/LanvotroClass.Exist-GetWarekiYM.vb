@@ -177,7 +177,7 @@ Partial Public Class LanvotroClass
 
         Try
 
-            db.Connect("kokuho", "kokuho", "YOUR_PASSWORD", -1)
+            db.Connect("kokuho")
             x = db.ExecuteSql2(sql, -1)
             If x.HasRows Then
                 x.Read()

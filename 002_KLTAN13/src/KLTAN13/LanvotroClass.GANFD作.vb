@@ -21,7 +21,7 @@ Partial Public Class LanvotroClass
         Dim 年度条件() As Integer = {0, 1, 0, 0, 1, 0, 2, 2, 0, 0, 0, 0, 0, 0, 1, 2, 0, 0}
 
         Try
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             Dim dt As DataTable = db.ExecuteSql("SELECT * FROM SRTWKDSP WHERE SEL = 1 AND YMKIND = '1'", New Object() {})
             For Each dr As DataRow In dt.Rows
                 Dim YM As DateTime

@@ -28,7 +28,7 @@ Partial Public Class LanvotroClass
             wSQL &= " SELECT * FROM 保険者マスタ as t1"
             wSQL &= "  WHERE TCD  = " & gTCD
             wSQL &= "    AND HCD  = " & gHCD
-            db.Connect("kokuho", "kokuho", "<password>", -1)
+            db.Connect("kokuho")
             wDbRead = db.ExecuteSql2(wSQL, -1)
             If wDbRead.HasRows = True Then
                 ' If several master rows share this TCD and HCD, each pass builds the same

@@ -25,7 +25,7 @@ Partial Public Class LanvotroClass : Inherits System.Web.UI.Page
             strsql += "  WHERE TCD=" & gTCD & " AND HCD=0"
 
             'SQL実行
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             OdbcDtReader = db.ExecuteSql2(strsql, -1)
 
             If OdbcDtReader.HasRows Then
@@ -228,7 +228,7 @@ Partial Public Class LanvotroClass : Inherits System.Web.UI.Page
             strsql += "  WHERE TUKI = '" & gTUKI & "' AND TCD=" & gTCD & " AND HCD=0 AND DIV='G'"
 
             'SQL実行
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             OdbcDtReader = db.ExecuteSql2(strsql, -1)
 
             If OdbcDtReader.HasRows Then
@@ -292,7 +292,7 @@ Partial Public Class LanvotroClass : Inherits System.Web.UI.Page
             strsql += "  WHERE TUKI = '" & gTUKI & "' AND TCD=" & gTCD & " AND ((HCD=" & gHCD & " AND " & g選択 & "=0) OR ((SELECT SEL FROM 保険者マスタ WHERE TCD=t1.TCD AND HCD=t1.HCD)=1 AND " & g選択 & "=1)) AND t1.DIV='G' AND t1.HCD between " & gSTRHCD & " AND " & gENDHCD
 
             'SQL実行
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             OdbcDtReader = db.ExecuteSql2(strsql, -1)
 
             If OdbcDtReader.HasRows Then
@@ -351,7 +351,7 @@ Partial Public Class LanvotroClass : Inherits System.Web.UI.Page
             strsql += "  WHERE TUKI = '" & gTUKI & "' AND TCD=" & gTCD & " AND ((HCD=" & gHCD & " AND " & g選択 & "=0) OR ((SELECT SEL FROM 保険者マスタ WHERE TCD=t1.TCD AND HCD=t1.HCD)=1 AND " & g選択 & "=1)) AND t1.DIV='G' AND t1.HCD between " & gSTRHCD & " AND " & gENDHCD
 
             'SQL実行
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             OdbcDtReader = db.ExecuteSql2(strsql, -1)
 
             If OdbcDtReader.HasRows Then
@@ -419,7 +419,7 @@ ByVal gFLG As Integer) As Boolean
             strsql += "  WHERE TUKI = '" & gTUKI & "' AND TCD=" & gTCD & " AND HCD=" & gHCD & " AND t1.DIV='G'"
 
             'SQL実行
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             OdbcDtReader = db.ExecuteSql2(strsql, -1)
             If OdbcDtReader.HasRows Then
                 '読込み 
@@ -512,7 +512,7 @@ ByVal gFLG As Integer) As Boolean
 
 
             'SQL実行
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             OdbcDtReader = db.ExecuteSql2(strsql, -1)
             If OdbcDtReader.HasRows Then
                 '読込み 
@@ -570,7 +570,7 @@ ByVal gFLG As Integer) As Boolean
             strsql += "  WHERE t1.TUKI between '" & gSTUKI & "' AND '" & gETUKI & "' AND TCD=" & gTCD & " AND ((HCD = " & gHCD & " AND " & g選択 & " = 0) Or ((SELECT SEL FROM 保険者マスタ WHERE TCD=t1.TCD And HCD=t1.HCD) = 1 AND " & g選択 & " = 1)) AND t1.DIV='G' AND t1.HCD between 1 AND 887"
 
             'SQL実行
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             OdbcDtReader = db.ExecuteSql2(strsql, -1)
             If OdbcDtReader.HasRows Then
                 '読込み 
@@ -644,7 +644,7 @@ ByVal gFLG As Integer) As Boolean
             strsql += "  WHERE t1.TCD = " & gTCD & " AND ((HCD = " & gHCD & " AND " & g選択 & " = 0) Or  (t1.SEL = 1 AND " & g選択 & " = 1)) AND t1.HCD <> 0 AND t1.HCD<>888 AND t1.HCD<>999 AND NOT EXISTS(SELECT HCD FROM 状況F WHERE TUKI ='" & gTUKI & "' AND TCD=t1.TCD AND HCD=t1.HCD AND DIV='G')"
 
             'SQL実行
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             OdbcDtReader = db.ExecuteSql2(strsql, -1)
 
             If OdbcDtReader.HasRows Then

@@ -36,7 +36,7 @@ Partial Public Class LanvotroClass
             ' calls never duplicate a (TUKI, TCD, HCD, 'G') row.
             SQL += " AND NOT EXISTS(SELECT HCD FROM 状況F WHERE TUKI ='" & gTUKI & "' AND TCD=t1.TCD AND HCD=t1.HCD AND DIV='G')"
             SQL += ";"
-            db.Connect("kokuho", "YOUR_DB_PASSWORD", "kokuho", -1)
+            db.Connect("kokuho")
             dr = db.ExecuteSql2(SQL, -1)
             If dr.HasRows Then
                 While dr.Read
@@ -135,7 +135,7 @@ Partial Public Class LanvotroClass
             ' matches no row.
             SQL += "         ((SELECT SEL FROM 保険者マスタ WHERE TCD=t1.TCD AND HCD=t1.HCD)=1 AND " & g選択 & " = 1))"
 
-            db.Connect("kokuho", "YOUR_DB_PASSWORD", "kokuho", -1)
+            db.Connect("kokuho")
             dr = db.ExecuteSql2(SQL, -1)
             If dr.HasRows Then
                 While dr.Read

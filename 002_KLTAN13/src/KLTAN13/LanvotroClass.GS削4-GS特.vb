@@ -150,7 +150,7 @@ Partial Public Class LanvotroClass
             sql &= "  WHERE t1.TUKI = '" & gTUKI & "' AND t1.TCD = " & gTCD & " AND ((t1.HCD = " & gHCD & " AND " & g選択 & "  = 0) OR ((SELECT SEL FROM 保険者マスタ WHERE TCD=t1.TCD AND HCD=t1.HCD)=1 AND " & g選択 & "=1))  AND t1.DIV='G' AND t1.HCD<>0 AND t1.HCD<>888 AND t1.HCD<>999 "
             ' The db field is connected here and disposed in Finally, even when Connect fails. It
             ' must therefore hold a usable instance before every call to these methods.
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             Call db.ExecuteSql5(sql, -1)
         Catch ex As Exception
             Throw New Exception("GS前 " & ex.Message, ex)
@@ -176,7 +176,7 @@ Partial Public Class LanvotroClass
             ' already have one for gTUKI, so calling this again adds no duplicates.
             sql &= "  WHERE t1.TCD = " & gTCD & " AND ((HCD = " & gHCD & " AND " & g選択 & " = 0) Or  (t1.SEL = 1 AND " & g選択 & " = 1)) AND t1.HCD >= 300 AND t1.HCD <= 887 " & _
                    " AND NOT EXISTS(SELECT HCD FROM 状況F WHERE TUKI ='" & gTUKI & "' AND TCD=t1.TCD AND HCD=t1.HCD AND DIV='B')"
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             ODR = db.ExecuteSql2(sql, -1)
 
             If ODR.HasRows = True Then
@@ -252,7 +252,7 @@ Partial Public Class LanvotroClass
             ' This uses the same selection rules as GS前, but for DIV 'B' rows with insurer codes
             ' 300 to 887.
             sql &= "  WHERE t1.TUKI = '" & gTUKI & "' AND t1.TCD = " & gTCD & " AND ((t1.HCD = " & gHCD & " AND " & g選択 & "  = 0) OR ((SELECT SEL FROM 保険者マスタ WHERE TCD=t1.TCD AND HCD=t1.HCD)=1 AND " & g選択 & "=1))  AND t1.DIV='B' AND t1.HCD >=300 AND t1.HCD <= 887 "
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             Call db.ExecuteSql5(sql, -1)
         Catch ex As Exception
             Throw New Exception("HT前 " & ex.Message, ex)
@@ -276,7 +276,7 @@ Partial Public Class LanvotroClass
             sql &= " SELECT * FROM 状況F as t1"
             ' This works on the single insurer gHCD, with no SEL-based selection.
             sql &= "  WHERE TUKI = '" & gTUKI & "' AND TCD=" & gTCD & " AND HCD=" & gHCD & " AND t1.DIV='B'"
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             ODR = db.ExecuteSql2(sql, -1)
 
             If ODR.HasRows = True Then
@@ -341,7 +341,7 @@ Partial Public Class LanvotroClass
             ' HCD must lie between gSTRHCD and gENDHCD inclusive, so a start above the end stamps
             ' nothing. Only the print date and time are written, and 印刷F is left as it is.
             sql &= "  WHERE TUKI = '" & gTUKI & "' AND TCD=" & gTCD & " AND ((HCD=" & gHCD & " AND " & g選択 & "=0) OR ((SELECT SEL FROM 保険者マスタ WHERE TCD=t1.TCD AND HCD=t1.HCD)=1 AND " & g選択 & "=1)) AND t1.DIV='B' AND t1.HCD between " & gSTRHCD & " AND " & gENDHCD
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             ODR = db.ExecuteSql2(sql, -1)
 
             If ODR.HasRows = True Then
@@ -382,7 +382,7 @@ Partial Public Class LanvotroClass
             sql &= "   SET 集計F = 1"
             ' This uses the same selection as GS前 on DIV 'G' rows, but sets only 集計F.
             sql &= "  WHERE t1.TUKI = '" & gTUKI & "' AND t1.TCD = " & gTCD & " AND ((t1.HCD = " & gHCD & " AND " & g選択 & "  = 0) OR ((SELECT SEL FROM 保険者マスタ WHERE TCD=t1.TCD AND HCD=t1.HCD)=1 AND " & g選択 & "=1))  AND t1.DIV='G' AND t1.HCD<>0 AND t1.HCD<>888 AND t1.HCD<>999 "
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             Call db.ExecuteSql5(sql, -1)
         Catch ex As Exception
             Throw New Exception("GS特 " & ex.Message, ex)

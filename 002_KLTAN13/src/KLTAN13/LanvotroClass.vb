@@ -39,7 +39,7 @@ Partial Public Class LanvotroClass
             SqlString += " SELECT * FROM SRTWKDSP"
             SqlString += "  WHERE SEL=1 AND YMKIND='1'"
 
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             dr = db.ExecuteSql2(SqlString, -1)
             If dr.HasRows Then
 
@@ -237,7 +237,7 @@ Partial Public Class LanvotroClass
             ' row, so gHCD only decides whether clearing happens.
             SqlString += "   AND t2.HCD  = " & gHCD
 
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             dr = db.ExecuteSql2(SqlString, -1)
 
             If dr.HasRows Then
@@ -296,7 +296,7 @@ Partial Public Class LanvotroClass
         GSKCLF = False
         Dim cc As New ClsCommon
         Try
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             SqlString = ""
             SqlString += " SELECT t1.*,t2.SEL"
             SqlString += "  FROM 状況県F  As t1"
@@ -370,7 +370,7 @@ Partial Public Class LanvotroClass
             SqlString += "   AND t1.TUKI = '" & gTUKI & "'"
             SqlString += "   AND t1.DIV  = 'G'"
 
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             dr = db.ExecuteSql2(SqlString, -1)
             If dr.HasRows Then
                 While dr.Read
@@ -430,7 +430,7 @@ Partial Public Class LanvotroClass
             SqlString += "   AND t1.TUKI = '" & gTUKI & "'"
             SqlString += "   AND t1.DIV  = 'G'"
 
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             dr = db.ExecuteSql2(SqlString, -1)
             If dr.HasRows Then
                 While dr.Read
@@ -493,7 +493,7 @@ Partial Public Class LanvotroClass
             ' drops the row.
             SqlString += "   AND (SELECT G_ADD FROM 報告マスタ WHERE TCD=t1.TCD AND HCD=t1.HCD)<>0"
 
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             dr = db.ExecuteSql2(SqlString, -1)
 
             If dr.HasRows Then
@@ -581,7 +581,7 @@ Partial Public Class LanvotroClass
             SqlString += "   AND TCD  = " & gTCD
             SqlString += "   AND DIV  = 'G'"
 
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             dr = db.ExecuteSql2(SqlString, -1)
             If dr.HasRows Then
                 While dr.Read
@@ -743,7 +743,7 @@ Partial Public Class LanvotroClass
             ' month, no HCD 0 row is inserted, so repeated calls do not add a second one.
             SqlString += "    AND NOT EXISTS(SELECT TCD FROM 状況県F WHERE TUKI='" & gTUKI & "' AND TCD=t1.TCD AND DIV='G')"
 
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             dr = db.ExecuteSql2(SqlString, -1)
             If dr.HasRows Then
 

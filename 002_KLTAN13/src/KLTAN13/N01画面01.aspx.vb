@@ -201,7 +201,7 @@ Partial Public Class N01画面01
         'ＳＱＬ文の編集（テーブルリード）
         Sql = Sql_Select_Set()
         Try
-            Db.Connect("kokuho", "kokuho", "<PASSWORD>", -1)
+            Db.Connect("kokuho")
             '画面の入力項目に情報を表示（データ有りの場合）
             Rs = Db.ExecuteSql2(Sql, -1)
             ' With no row, the boxes keep their markup values and the session stamps are not
@@ -1039,7 +1039,7 @@ Partial Public Class N01画面01
             Try
                 ' One connection and one transaction cover both updates, the recalculation and the
                 ' re-read.
-                Db.Connect("kokuho", "kokuho", "<PASSWORD>", -1)
+                Db.Connect("kokuho")
                 Db.BeginTransaction()
                 '入力画面に表示している内容で国保連データファイル送信用ワークテーブルを更新
                 Call Data_Update(Db)
@@ -1149,7 +1149,7 @@ Partial Public Class N01画面01
             ' row there is found through kbnDiv, not through 区分.
             If cm.Refer2("東単有無表", sc, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & kbnDiv, "") = 0 Then
                 Try
-                    Db.Connect("kokuho", "kokuho", "<PASSWORD>", -1)        '接続
+                    Db.Connect("kokuho")        '接続
                     Db.ExecuteSql5(dsql, -1)
                 Finally
                     Db.Disconnect()

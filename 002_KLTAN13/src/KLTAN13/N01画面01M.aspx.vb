@@ -213,7 +213,7 @@ Public Class N01画面01M
         Try
 
             'データベースのオープン
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
 
             'SELECT文の発行（結果をラベルに表示）
             Rs = db.ExecuteSql2(SqlStr, -1)
@@ -1097,7 +1097,7 @@ Public Class N01画面01M
             Try
 
                 'データベースのオープン
-                db.Connect("kokuho", "kokuho", "kokuho", -1)
+                db.Connect("kokuho")
 
                 'ﾄﾗﾝｻﾞｸｼｮﾝの開始
                 db.BeginTransaction()
@@ -1220,7 +1220,7 @@ Public Class N01画面01M
             If nenedo = 0 Then
 
                 Try
-                    db.Connect("kokuho", "kokuho", "kokuho", -1)
+                    db.Connect("kokuho")
                     db.ExecuteSql5(SQLtext, -1)
                 Finally
                     db.Disconnect()

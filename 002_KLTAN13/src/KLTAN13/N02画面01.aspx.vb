@@ -215,7 +215,7 @@ Partial Public Class N02画面01
         Data_Set = False
         strSQL = Sql_Select_Set()
         Try
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             rs = db.ExecuteSql2(strSQL, -1)
             ' Only the first row is used. The key is prefecture, insurer, month, 区分 and DIV.
             If rs.HasRows = True Then
@@ -990,7 +990,7 @@ Partial Public Class N02画面01
 
 
                 '追加共通処理
-                db.Connect("kokuho", "kokuho", "kokuho", -1)
+                db.Connect("kokuho")
                 ' Everything from here to CommitTransaction shares this transaction. Data_Update
                 ' and Data_Set(db) signal failure only by throwing, and their return values are
                 ' ignored, so any failure lands in the Catch and rolls back the whole save.
@@ -1113,7 +1113,7 @@ Partial Public Class N02画面01
                         " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ &
                         " And DIV = " & wMenu, "") = 0 Then
                 Try
-                    db.Connect("kokuho", "kokuho", "kokuho", -1)
+                    db.Connect("kokuho")
                     db.ExecuteSql5(sSQL_Del_1, -1)
                 Finally
                     db.Disconnect()

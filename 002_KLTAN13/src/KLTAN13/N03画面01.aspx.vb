@@ -213,7 +213,7 @@ Partial Public Class N03画面01
 
         strSQL = Sql_Select_Set()
         Try
-            Call MyDB.Connect("kokuho", "kokuho", "<password>", -1)
+            Call MyDB.Connect("kokuho")
             Rd = MyDB.ExecuteSql2(strSQL, -1)
 
             ' At most the first row is used. With no row, Gamen_Set is skipped, so the controls
@@ -993,7 +993,7 @@ Partial Public Class N03画面01
         Array.Copy(gupdchk, tmpupdchk, 9)
 
         Try
-            Call MyDB.Connect("kokuho", "kokuho", "<password>", -1)
+            Call MyDB.Connect("kokuho")
             Call MyDB.BeginTransaction()
 
             'ヘッダの更新
@@ -1104,7 +1104,7 @@ Partial Public Class N03画面01
             ' gives 13.
             If cm.Refer2("東単有無表", W_Flg, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ.ToString & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ.ToString & " And DIV = " & W_Kbn, "") = 0 Then
                 Try
-                    MyDB.Connect("kokuho", "kokuho", "<password>", -1)
+                    MyDB.Connect("kokuho")
                     Call MyDB.ExecuteSql5(str, -1)
                 Finally
                     Call MyDB.Disconnect()

@@ -207,7 +207,7 @@ Public Class N03画面02
 
         sql = Sql_Select_Set()
         Try
-            Cn.Connect("kokuho", "kokuho", "kokuho")
+            Cn.Connect("kokuho")
             Rs = Cn.ExecuteSql2(sql)
             If Rs.HasRows Then
                 Rs.Read()
@@ -1002,7 +1002,7 @@ Public Class N03画面02
 
         Try
 
-            db.Connect("kokuho", "kokuho", "kokuho")
+            db.Connect("kokuho")
             ' The update, N3更新2 and the reread share one transaction. Commit runs only after all
             ' three succeed.
             db.BeginTransaction()
@@ -1120,7 +1120,7 @@ Public Class N03画面02
                         " And DIV = " & sTukikan)
             If kekka = 0 Then
                 Try
-                    db1.Connect("kokuho", "kokuho", "kokuho")
+                    db1.Connect("kokuho")
                     db1.ExecuteSql5(sqlstr1)
                 Finally
                     db1.Disconnect()

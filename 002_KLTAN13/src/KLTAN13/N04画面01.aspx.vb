@@ -233,7 +233,7 @@ Public Class N04画面01
         strsql = Sql_Select_Set()
 
         Try
-            DB.Connect("kokuho", "kokuho", "<db-password>", -1)
+            DB.Connect("kokuho")
             Rs = DB.ExecuteSql2(strsql, -1)
 
             ' Only the first row is read.
@@ -1051,7 +1051,7 @@ Public Class N04画面01
         Array.Copy(gupdchk, wGupdchk, 9)                                            '更新キー情報を退避
         Try
             '処理開始宣言
-            DB.Connect("kokuho", "kokuho", "<db-password>", -1)
+            DB.Connect("kokuho")
             DB.BeginTransaction()
 
             Data_Update(DB)                                                         'データ更新
@@ -1164,7 +1164,7 @@ Public Class N04画面01
             ' only the cancel is logged.
             If cm.Refer2("東単有無表", wFld, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & wNenkan, "") = 0 Then
                 Try
-                    DB.Connect("kokuho", "kokuho", "<db-password>", -1)
+                    DB.Connect("kokuho")
                     ' Both DELETE statements go in one batch, on a connection with no transaction
                     ' around them.
                     DB.ExecuteSql5(strsql, -1)

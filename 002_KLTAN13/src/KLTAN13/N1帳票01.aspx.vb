@@ -77,7 +77,7 @@ Partial Public Class N1帳票01
         '主テーブル抽出
         str = Sql_Select_Set()
         Try
-            dbc.Connect("kokuho", "kokuho", "kokuho", -1)
+            dbc.Connect("kokuho")
 
             dtds = dbc.ExecuteSql3(str, -1)
 

@@ -81,7 +81,7 @@ Public Class N2帳票01
 
         Try
             '接続処理
-            odbc.Connect("kokuho", "kokuho", "kokuho", -1)
+            odbc.Connect("kokuho")
 
             ds = odbc.ExecuteSql3(sql, -1)
 

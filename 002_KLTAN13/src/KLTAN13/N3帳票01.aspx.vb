@@ -70,7 +70,7 @@ Public Class N3帳票01
 
         Try
 
-            odbcDB.Connect("kokuho", "kokuho", "kokuho", -1)
+            odbcDB.Connect("kokuho")
             ds = odbcDB.ExecuteSql3(sSql, -1)
 
             ' Reset drops the earlier report definition and data sources. Without it, Add would

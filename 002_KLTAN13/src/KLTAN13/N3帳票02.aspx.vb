@@ -81,7 +81,7 @@ Public Class N3帳票02
 
         Try
             'データベースに接続する
-            dbaccess.Connect("kokuho", "kokuho", "kokuho", -1)
+            dbaccess.Connect("kokuho")
 
             'データセット作成
             ds = dbaccess.ExecuteSql3(strsql, -1)

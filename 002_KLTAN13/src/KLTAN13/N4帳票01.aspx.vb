@@ -76,7 +76,7 @@ Public Class N4帳票01
         strSQL = Sql_Select_Set()
 
         Try
-            ODBC.Connect("kokuho", "kokuho", "<password>", -1)
+            ODBC.Connect("kokuho")
             dsDATA = ODBC.ExecuteSql3(strSQL, -1)
 
             ' Reset clears any earlier report definition and data sources before the new path and

@@ -52,7 +52,7 @@ Public Class NET読選
         Dim db As New OdbcDbIf
         Dim sel As New List(Of String)
         Try
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             db.BeginTransaction()
             db.ExecuteSql5("UPDATE ﾈｯﾄﾜｰｸＦ SET 読込Ｆ = 0 WHERE TCD = ? AND DIV = 'N'", New Object() {gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ})
             For Each li As ListItem In 選択.Items

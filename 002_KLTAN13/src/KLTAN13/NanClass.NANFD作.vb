@@ -28,7 +28,7 @@ Partial Public Class NanClass
             sqlstr += "  WHERE SEL=1 AND YMKIND='2'"
             ' The connection opened here is closed and disposed in Finally on both the success and
             ' the exception path.
-            Call db.Connect("kokuho", "kokuho", "YOUR_PASSWORD", -1)
+            Call db.Connect("kokuho")
             dr = db.ExecuteSql2(sqlstr, -1)
 
             If dr.HasRows Then

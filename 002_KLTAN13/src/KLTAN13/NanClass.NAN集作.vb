@@ -23,7 +23,7 @@ Partial Public Class NanClass
             strSQL += "  WHERE TCD  = " & gTCD
             strSQL += "    AND HCD  = " & gHCD
 
-            Call db.Connect("kokuho", "kokuho", "kokuho", -1)
+            Call db.Connect("kokuho")
             r = db.ExecuteSql2(strSQL, -1)
             If r.HasRows Then
                 Do While r.Read

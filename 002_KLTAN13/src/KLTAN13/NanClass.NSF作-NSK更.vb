@@ -31,7 +31,7 @@ Partial Public Class NanClass
             SqlStr = ""
             SqlStr &= " SELECT * FROM SRTWKDSP"
             SqlStr &= "  WHERE SEL=1 AND YMKIND='2'"
-            db.Connect("kokuho", "kokuho", "<db-password>", -1)
+            db.Connect("kokuho")
             dbRED = db.ExecuteSql2(SqlStr, -1)
             If dbRED.HasRows Then
                 Do While dbRED.Read
@@ -236,7 +236,7 @@ Partial Public Class NanClass
             SqlStr &= "   AND t1.TCD = t2.TCD"
             ' gHCD only picks the 報告マスタ row. The update targets each 状況県F row by its own HCD.
             SqlStr &= "   AND t2.HCD  = " & gHCD
-            db.Connect("kokuho", "kokuho", "<db-password>", -1)
+            db.Connect("kokuho")
             dbRED = db.ExecuteSql2(SqlStr, -1)
             If dbRED.HasRows Then
                 Do While dbRED.Read
@@ -287,7 +287,7 @@ Partial Public Class NanClass
 
         '初期処理
         Try
-            db.Connect("kokuho", "kokuho", "<db-password>", -1)
+            db.Connect("kokuho")
             SqlStr = ""
             SqlStr &= " SELECT t1.*,t2.SEL"
             SqlStr &= "  FROM 状況県F  As t1"
@@ -354,7 +354,7 @@ Partial Public Class NanClass
             ' Only the HCD = 0 row is stamped. Its flags are left as they are.
             SqlStr &= "   AND t1.HCD   = 0"
             SqlStr &= "   AND t1.DIV   = 'N'"
-            db.Connect("kokuho", "kokuho", "<db-password>", -1)
+            db.Connect("kokuho")
             dbRED = db.ExecuteSql2(SqlStr, -1)
             If dbRED.HasRows Then
                 Do While dbRED.Read
@@ -401,7 +401,7 @@ Partial Public Class NanClass
             SqlStr &= "   AND t1.TCD  = " & gTCD
             SqlStr &= "   AND t1.HCD  = 0"
             SqlStr &= "   AND t1.DIV  = 'N'"
-            db.Connect("kokuho", "kokuho", "<db-password>", -1)
+            db.Connect("kokuho")
             dbRED = db.ExecuteSql2(SqlStr, -1)
             If dbRED.HasRows Then
                 Do While dbRED.Read
@@ -452,7 +452,7 @@ Partial Public Class NanClass
             ' which the database rejects.
             SqlStr &= "   AND (SELECT N_ADD FROM 報告マスタ WHERE TCD=t1.TCD AND HCD=t1.HCD)<>0"
 
-            db.Connect("kokuho", "kokuho", "<db-password>", -1)
+            db.Connect("kokuho")
             dbRED = db.ExecuteSql2(SqlStr, -1)
             If dbRED.HasRows Then
                 SqlStr = ""
@@ -521,7 +521,7 @@ Partial Public Class NanClass
             SqlStr &= " WHERE NENDO = '" & gNENDO & "'"
             SqlStr &= "   AND TCD  = " & gTCD
             SqlStr &= "   AND DIV  = 'N'"
-            db.Connect("kokuho", "kokuho", "<db-password>", -1)
+            db.Connect("kokuho")
             dbRED = db.ExecuteSql2(SqlStr, -1)
             If dbRED.HasRows Then
                 Do While dbRED.Read

@@ -28,7 +28,7 @@ Partial Public Class NanClass
             ' prefecture inserts nothing. If TCD is missing from 都道府県ﾏｽﾀ, nothing is inserted and
             ' True is still returned.
             SQLstr &= "    AND NOT EXISTS(SELECT TCD FROM 状況県F WHERE NENDO='" & gNENDO & "' AND TCD=t1.TCD AND DIV='N')"
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             '対象データの獲得
             dr = db.ExecuteSql2(SQLstr, -1)
             If dr.HasRows = True Then
@@ -116,7 +116,7 @@ Partial Public Class NanClass
             '提供データ選択
             SQLstr &= "  WHERE TCD=" & gTCD & " AND HCD=0"
 
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             '対象データの獲得
             dr = db.ExecuteSql2(SQLstr, -1)
             If dr.HasRows = True Then
@@ -256,7 +256,7 @@ Partial Public Class NanClass
             SQLstr &= "    AND HCD   = " & 0
             SQLstr &= "    AND DIV   = 'N'"
 
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             '対象データの獲得
             dr = db.ExecuteSql2(SQLstr, -1)
             If dr.HasRows = True Then
@@ -319,7 +319,7 @@ Partial Public Class NanClass
             ' gSTRHCD and gENDHCD inclusive. The subquery must return at most one row per TCD and
             ' HCD.
             SQLstr &= "  WHERE NENDO = '" & gNENDO & "' AND TCD=" & gTCD & " AND ((HCD=" & gHCD & " AND " & g選択 & "=0)" & " OR " & "((SELECT SEL FROM 保険者マスタ WHERE TCD=t1.TCD AND HCD=t1.HCD)=1 AND " & g選択 & "=1))" & " AND t1.DIV='N' AND t1.HCD between " & gSTRHCD & " And " & gENDHCD
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             dr = db.ExecuteSql2(SQLstr, -1)
 
 
@@ -372,7 +372,7 @@ Partial Public Class NanClass
             SQLstr = ""
             SQLstr &= " SELECT * FROM 状況F as t1"
             SQLstr &= "  WHERE NENDO = '" & gNENDO & "' AND TCD=" & gTCD & " AND ((HCD=" & gHCD & " AND " & g選択 & "=0)" & " OR " & "((SELECT SEL FROM 保険者マスタ WHERE TCD=t1.TCD AND HCD=t1.HCD)=1 AND " & g選択 & "=1))" & " AND t1.DIV='N' AND t1.HCD between " & gSTRHCD & " And " & gENDHCD
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             dr = db.ExecuteSql2(SQLstr, -1)
 
             If dr.HasRows = True Then
@@ -452,7 +452,7 @@ Partial Public Class NanClass
 
             SQLstr &= " SELECT * FROM 状況F as t1"
             SQLstr &= "  WHERE NENDO = '" & gNENDO & "' AND TCD=" & gTCD & " AND ((HCD=" & gHCD & " AND " & g選択 & "=0)" & " OR " & "((SELECT SEL FROM 保険者マスタ WHERE TCD=t1.TCD AND HCD=t1.HCD)=1 AND " & g選択 & "=1))" & " AND t1.DIV='N' AND t1.HCD between " & gSTRHCD & " And " & gENDHCD
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             dr = db.ExecuteSql2(SQLstr, -1)
 
             If dr.HasRows = True Then
@@ -533,7 +533,7 @@ Partial Public Class NanClass
             SQLstr = SQLstr & "    AND t1.TCD  =" & gTCD
             SQLstr = SQLstr & "    AND t1.HCD=" & gHCD
             SQLstr = SQLstr & "    AND t1.DIV='N'"
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             dr = db.ExecuteSql2(SQLstr, -1)
             If dr.HasRows = True Then
                 Do While dr.Read()
@@ -580,7 +580,7 @@ Partial Public Class NanClass
             ' never reset here.
             SQLstr = SQLstr & "  WHERE t1.NENDO = '" & gNENDO & "'" & " AND t1.TCD = " & gTCD & " AND ((HCD = " & gHCD & " AND " & g選択 & " = 0)" & " Or ((SELECT SEL FROM 保険者マスタ WHERE TCD=t1.TCD And HCD=t1.HCD) = 1 AND " & g選択 & " = 1)) AND t1.DIV='N' AND t1.HCD between 1 AND 887"
 
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             dr = db.ExecuteSql2(SQLstr, -1)
             If dr.HasRows = True Then
                 Do While dr.Read()

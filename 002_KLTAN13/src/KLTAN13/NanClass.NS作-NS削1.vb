@@ -31,7 +31,7 @@ Partial Public Class NanClass
             ' again adds no duplicates.
             sSql += "  WHERE t1.TCD = " & gTCD & " AND ((HCD = " & gHCD & " AND " & g選択 & " = 0) Or  (t1.SEL = 1 AND " & g選択 & " = 1)) AND t1.HCD <> 0 AND t1.HCD<>888 AND t1.HCD<>999 AND NOT EXISTS(SELECT HCD FROM 状況F WHERE NENDO ='" & gNENDO & "' AND TCD=t1.TCD AND HCD=t1.HCD AND DIV='N')"
 
-            db.Connect("kokuho", "kokuho", "YOUR_PASSWORD", -1)
+            db.Connect("kokuho")
             dr = db.ExecuteSql2(sSql, -1)
             If dr.HasRows = True Then
                 Do While dr.Read
@@ -141,7 +141,7 @@ Partial Public Class NanClass
             sSql += " AND NOT EXISTS(SELECT HCD FROM 状況F WHERE NENDO ='" & gNENDO & "' AND TCD=t1.TCD AND HCD=t1.HCD AND DIV='N')"
             sSql += ";"
 
-            db.Connect("kokuho", "kokuho", "YOUR_PASSWORD", -1)
+            db.Connect("kokuho")
             dr = db.ExecuteSql2(sSql, -1)
             If dr.HasRows = True Then
                 Do While dr.Read
@@ -234,7 +234,7 @@ Partial Public Class NanClass
             ' per TCD and HCD, as a second row makes the query fail.
             sSql += "         ((SELECT SEL FROM 保険者マスタ WHERE TCD=t1.TCD AND HCD=t1.HCD)=1 AND " & g選択 & " = 1))"
 
-            db.Connect("kokuho", "kokuho", "YOUR_PASSWORD", -1)
+            db.Connect("kokuho")
             dr = db.ExecuteSql2(sSql, -1)
             If dr.HasRows = True Then
                 Do While dr.Read

@@ -42,7 +42,7 @@ Partial Public Class NanClass
                                                   "WHERE TCD=t1.TCD AND HCD=t1.HCD) =1" &
                                               " AND " & g選択 & "=1) "
 
-            db.Connect("kokuho", "kokuho", "<password>", -1)
+            db.Connect("kokuho")
             ' The updates below run on this same connection while this reader is still open and
             ' being read.
             OdrD = db.ExecuteSql2(strSQL, -1)

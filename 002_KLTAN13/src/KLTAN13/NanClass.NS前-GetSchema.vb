@@ -22,7 +22,7 @@ Partial Public Class NanClass
             Sql += "   SET 前処理F = 1"
             Sql += "      ,画面F   = 1"
             Sql += "  WHERE t1.NENDO = '" & gNENDO & "' AND t1.TCD = " & gTCD & " AND ((t1.HCD = " & gHCD & " AND " & g選択 & "  = 0) OR ((SELECT SEL FROM 保険者マスタ WHERE TCD=t1.TCD AND HCD=t1.HCD)=1 AND " & g選択 & "=1))  AND t1.DIV='N' AND t1.HCD<>0 AND t1.HCD<>888 AND t1.HCD<>999 "
-            db.Connect("kokuho", "kokuho", "kokuho")
+            db.Connect("kokuho")
             db.ExecuteSql5(Sql)
         Catch ex As Exception
             Throw New Exception("NS前 " & ex.Message, ex)
@@ -45,7 +45,7 @@ Partial Public Class NanClass
             Sql += " UPDATE 状況F as t1"
             Sql += "   SET 集計F = 1"
             Sql += "  WHERE t1.NENDO = '" & gNENDO & "' AND t1.TCD = " & gTCD & " AND ((t1.HCD = " & gHCD & " AND " & g選択 & "  = 0) OR ((SELECT SEL FROM 保険者マスタ WHERE TCD=t1.TCD AND HCD=t1.HCD)=1 AND " & g選択 & "=1))  AND t1.DIV='N' AND t1.HCD<>0 AND t1.HCD<>888 AND t1.HCD<>999 "
-            db.Connect("kokuho", "kokuho", "kokuho")
+            db.Connect("kokuho")
             db.ExecuteSql5(Sql)
         Catch ex As Exception
             Throw New Exception("NS特 " & ex.Message, ex)
@@ -168,7 +168,7 @@ Partial Public Class NanClass
         Dim Sql As String = ""
         Sql = "Select * FROM GENGO Where SDATE <= '" & pDate.Replace("'", "''") & "' AND EDATE >= '" & pDate.Replace("'", "''") & "';"
         Try
-            dBase2.Connect("kokuho", "kokuho", "kokuho")
+            dBase2.Connect("kokuho")
             ds2 = dBase2.ExecuteSql2(Sql)
             If ds2.HasRows Then
                 ds2.Read()
@@ -234,8 +234,8 @@ Public Class OdbcDbIf2
     ''' データベースに接続します
     ''' </summary>
     ''' <param name="dsn">ODBC接続文字列</param>
-    ''' <param name="uid"></param>
-    ''' <param name="pas"></param>
+    ''' <param name="uid">省略時は DSN に設定したユーザー</param>
+    ''' <param name="pas">省略時は DSN に設定したパスワード</param>
     ''' <param name="ctm">コネクションタイムアウト</param>
     ''' <remarks>
     ''' 以下に例外へのハンドリングを行っています<br/>
@@ -243,8 +243,8 @@ Public Class OdbcDbIf2
     ''' System.Exceptionをスロー
     ''' </remarks>
     Public Sub Connect(Optional ByVal dsn As String = "kokuho", _
-                       Optional ByVal uid As String = "kokuho", _
-                       Optional ByVal pas As String = "kokuho", _
+                       Optional ByVal uid As String = "", _
+                       Optional ByVal pas As String = "", _
                        Optional ByVal ctm As Integer = -1)
         Dim cClsComT As New ClsCommon
 
@@ -255,8 +255,8 @@ Public Class OdbcDbIf2
 
             Dim myConnectionString As String = ""           'コネクションストリング
             myConnectionString = myConnectionString + ";DSN=" + dsn
-            myConnectionString = myConnectionString + ";UID=" + uid
-            myConnectionString = myConnectionString + ";PWD=" + pas
+            If uid <> "" Then myConnectionString = myConnectionString + ";UID=" + uid
+            If pas <> "" Then myConnectionString = myConnectionString + ";PWD=" + pas
             If ctm > -1 Then                                'コネクションタイムアウト
                 myConnectionString = myConnectionString + ";Connect Timeout=" + ctm.ToString
             End If

@@ -46,7 +46,7 @@ Partial Public Class NanClass
             sSQL += "    AND HCD <> 888"
             sSQL += "    AND HCD <> 999"
 
-            Call db.Connect("kokuho", "kokuho", "kokuho", -1)
+            Call db.Connect("kokuho")
             dr = db.ExecuteSql2(sSQL, -1)
 
             ' With no matching rows nothing is updated, and the function still returns True.
@@ -279,7 +279,7 @@ Partial Public Class NanClass
             ' DIV=2 row for this year is skipped, not duplicated.
             sSQL += " AND NOT EXISTS(SELECT HCD FROM 月年有無表 WHERE NENDO='" & gNENDO & "' AND TCD=t1.TCD AND HCD=t1.HCD AND DIV=2)"
 
-            Call db.Connect("kokuho", "kokuho", "kokuho", -1)
+            Call db.Connect("kokuho")
             dr = db.ExecuteSql2(sSQL, -1)
 
             If dr.HasRows Then
@@ -437,7 +437,7 @@ Partial Public Class NanClass
             sSQL += " AND NOT EXISTS(SELECT HCD FROM 月年有無表 WHERE NENDO ='" & gNENDO & "' AND TCD=t1.TCD AND HCD=t1.HCD AND DIV=2)"
             sSQL += ";"
 
-            Call db.Connect("kokuho", "kokuho", "kokuho", -1)
+            Call db.Connect("kokuho")
             dr = db.ExecuteSql2(sSQL, -1)
 
             If dr.HasRows Then

@@ -78,7 +78,7 @@ Partial Public Class TCHECK
 
         If gP <> "T2" And gP <> "T3" And gP <> "T4" Then Return False
         Try
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             chk.dbj = db
             chk.gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ = tcd
             chk.gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ = hcd
@@ -141,7 +141,7 @@ Partial Public Class TCHECK
     ''' <summary>この保険者の ERR の × の行</summary>
     Private Function Err_Read() As DataTable
         Using db As New OdbcDbIf
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             Return db.ExecuteSql("SELECT 様式, ERRCD AS ""ERRCD"", 左辺, 右辺, 正誤 FROM ERR WHERE TCD = ? AND HCD = ? AND 正誤 = '×' ORDER BY KBN, ERRCD",
                                  New Object() {gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ, gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ})
         End Using

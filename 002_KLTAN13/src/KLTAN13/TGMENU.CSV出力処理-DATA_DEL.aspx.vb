@@ -275,7 +275,7 @@ Partial Public Class TGMENU
             sql = sql & " WHERE " & pCond
         End If
         sql = sql & ";"
-        db.Connect("kokuho", "kokuho", "kokuho", -1)
+        db.Connect("kokuho")
 
         Try
             readSchool = db.ExecuteSql2(sql, -1)
@@ -396,7 +396,7 @@ Partial Public Class TGMENU
                 SQL = SQL & "Delete From 別表V Where 区分 <> 0 And NENDO ='" & Left(gﾈﾝｹﾞﾂ, 4) & "/01/01' And TUKI ='" & Left(gﾈﾝｹﾞﾂ, 4) & "/04/01';"
             End If
 
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             db.ExecuteSql(SQL, -1)
             db.Disconnect()
 

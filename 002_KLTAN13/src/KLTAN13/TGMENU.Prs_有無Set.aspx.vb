@@ -180,7 +180,7 @@ Partial Public Class TGMENU
 
         Try
 
-            Lodbc.Connect("kokuho", "kokuho", "kokuho", -1)
+            Lodbc.Connect("kokuho")
             '読込
             myReader = Lodbc.ExecuteSql2(mySql, -1)
 

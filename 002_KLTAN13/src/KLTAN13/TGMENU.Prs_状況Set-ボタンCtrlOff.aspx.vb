@@ -36,7 +36,7 @@ Partial Public Class TGMENU
         Next
 
         Try
-            db.Connect("kokuho", "kokuho", "kokuho", -1)   'DBオープン
+            db.Connect("kokuho")   'DBオープン
             dbOpen = True
             Dr = db.ExecuteSql2(SqlTxt, -1)     'ｽｷｯﾌﾟは指定なし
             ' Only the first matching row is read. Any further rows with the same TUKI, TCD, HCD

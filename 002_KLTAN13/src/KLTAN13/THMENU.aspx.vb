@@ -405,7 +405,7 @@ Public Class THMENU
         enendo = 日付文字列(Trim(EYY.Text) + "/01/01")
 
         Try
-            cn.Connect("kokuho", "kokuho", "kokuho", -1) 'DB接続
+            cn.Connect("kokuho") 'DB接続
             ' Every delete, log write and status update below runs inside this one transaction, so
             ' a failure at any step rolls back the tables already cleared in this click.
             cn.BeginTransaction()

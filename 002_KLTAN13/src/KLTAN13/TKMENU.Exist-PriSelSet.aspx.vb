@@ -28,7 +28,7 @@ Partial Public Class TKMENU
             strSQL = strSQL & " WHERE " & pCond
         End If
         strSQL = strSQL & ";"
-        DB.Connect("kokuho", "DB_USER", "DB_PASSWORD", -1)
+        DB.Connect("kokuho")
         Try
             Dim myReader As OdbcDataReader
             myReader = DB.ExecuteSql2(strSQL, -1)

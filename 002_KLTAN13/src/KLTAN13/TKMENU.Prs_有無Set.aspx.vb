@@ -142,7 +142,7 @@ Partial Public Class TKMENU
 
         Try
 
-            DB.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
+            DB.Connect("kokuho")
             myReader = DB.ExecuteSql2(strSQL, -1)
 
             ' With no matching row, every label is set to red 無, whichever mode is selected.

@@ -36,7 +36,7 @@ Partial Public Class TKMENU
         Next
 
         Try
-            odbc.Connect("kokuho", "kokuho", "kokuho", -1)
+            odbc.Connect("kokuho")
             ' Marks that the connection is open. Finally disconnects only while this is True, and
             ' the normal path sets it back to False after its own disconnect, so the connection is
             ' never closed twice.

@@ -402,7 +402,7 @@ Public Class TNMENU
             g有無f1(wValue) = 0
         Next
         Try
-            db_handle.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
+            db_handle.Connect("kokuho")
             wdr = db_handle.ExecuteSql2(wstrSQL, -1)
             If wdr.HasRows Then
                 wdr.Read()
@@ -490,7 +490,7 @@ Public Class TNMENU
             g状況f(wValue) = 0
         Next
         Try
-            db_handle.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
+            db_handle.Connect("kokuho")
             wpConnect = True
             wdr = db_handle.ExecuteSql2(wstrSQL, -1)
             If wdr.HasRows Then
@@ -1242,7 +1242,7 @@ Public Class TNMENU
         End If
         wstrSQL = wstrSQL & ";"
 
-        cn.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
+        cn.Connect("kokuho")
         Try
             Dim dr As OdbcDataReader
 

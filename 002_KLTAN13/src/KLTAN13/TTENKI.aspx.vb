@@ -105,7 +105,7 @@ Partial Public Class TTENKI
 
     Private Function 当月行(ByVal pTBL As String) As DataTable
         Using db As New OdbcDbIf
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             Return db.ExecuteSql("SELECT DISTINCT NENDO, 区分 FROM " & pTBL & " WHERE TUKI = ? AND TCD = ? AND HCD = ?",
                                  New Object() {pm.gﾈﾝｹﾞﾂ, pm.gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ, pm.gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ})
         End Using

@@ -94,7 +94,7 @@ Public Class TanClass
     Public Function TTAN作(ByVal g選択 As Integer, ByVal gDATE As Date, ByVal gTCD As Integer, ByVal gHCD As Integer, ByVal gDIV As Integer) As Boolean
         Dim wKey As String = If(gDIV >= 30, "NENDO", "TUKI")
         Try
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             For Each wHCD As Integer In 対象HCD(g選択, gTCD, gHCD)
                 If 件数("SELECT COUNT(*) FROM 東単有無表 WHERE " & wKey & " = ? AND TCD = ? AND HCD = ? AND DIV = ?", gDATE, gTCD, wHCD, gDIV) = 0 Then
                     有無表作(wKey, gDATE, gTCD, wHCD, gDIV)
@@ -129,7 +129,7 @@ Public Class TanClass
     Private Function 状況作(ByVal pName As String, ByVal pDIV As Integer, ByVal pDATE As Date, ByVal gTCD As Integer, ByVal gHCD As Integer, ByVal g選択 As Integer) As Boolean
         Dim wKey As String = If(pDIV = 3, "NENDO", "TUKI")
         Try
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             For Each wHCD As Integer In 対象HCD(g選択, gTCD, gHCD)
                 If 件数("SELECT COUNT(*) FROM 東単状況F WHERE " & wKey & " = ? AND TCD = ? AND HCD = ? AND DIV = ?", pDATE, gTCD, wHCD, pDIV) = 0 Then
                     db.ExecuteSql5("INSERT INTO 東単状況F (" & wKey & ", TCD, HCD, DIV, 前処理F, 画面F, 更新F, ﾁｪｯｸF, ﾁｪｯｸ未F, 印刷F, 集計F, ＦＤF, 完了F)" &
@@ -169,7 +169,7 @@ Public Class TanClass
 
     Private Function 状況更新(ByVal pName As String, ByVal pSql As String, ByVal pValues() As Object) As Boolean
         Try
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             db.ExecuteSql5(pSql, pValues)
         Catch ex As Exception
             Throw New Exception(pName & " " & ex.Message, ex)
@@ -183,7 +183,7 @@ Public Class TanClass
                           ByVal gTCD As Integer, ByVal gHCD As Integer, ByVal gDIV As Integer, ByRef pCount As Integer) As Boolean
         Dim wKey As String = If(gDIV >= 30, "NENDO", "TUKI")
         Try
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             For Each wHCD As Integer In 対象HCD(g選択, gTCD, gHCD)
                 Dim wSql As String = "UPDATE 東単有無表 SET "
                 Dim wPrm As New List(Of Object)

@@ -365,7 +365,7 @@ Partial Public Class V01画面02
 
         Try
             ' This overload opens and closes its own connection.
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             dr = db.ExecuteSql2(strＳQL, -1)
 
             ' Only the first row is read. An empty result leaves every field as set above, and the

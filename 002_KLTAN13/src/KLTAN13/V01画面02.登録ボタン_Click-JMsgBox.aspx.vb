@@ -163,7 +163,7 @@ Partial Public Class V01画面02
         Array.Copy(gupdchk, SaveUpdChkFlg, 9)
         Try
             '同一テーブルに複数同時接続すると、共有違反になって接続できないため、最初に接続する
-            objDb.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
+            objDb.Connect("kokuho")
 
             objDb.BeginTransaction()                                            '更新処理前にトランザクションスタート
 
@@ -260,7 +260,7 @@ Partial Public Class V01画面02
 
             If cm.Refer2("東単有無表", updwaku, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & div, "") = 0 Then
                 Try
-                    objDb.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
+                    objDb.Connect("kokuho")
                     objDb.ExecuteSql5(WT_SQLWHF, -1)
                 Finally
                     objDb.Disconnect()

@@ -307,7 +307,7 @@ Partial Public Class V01画面02M
 
         Try
             'Connect
-            db1.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
+            db1.Connect("kokuho")
 
             'ExecuteSqlを実行
             dr = db1.ExecuteSql2(strSQL, -1)

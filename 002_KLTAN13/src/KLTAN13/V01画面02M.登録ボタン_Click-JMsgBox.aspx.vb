@@ -165,7 +165,7 @@ Partial Public Class V01画面02M
         ' Finally always disconnects, whether the commit or the rollback path ran.
         Try
             ' データベースオープン
-            cn.Connect("kokuho", "kokuho", "kokuho", -1)
+            cn.Connect("kokuho")
 
             ' トランザクション開始
             cn.BeginTransaction()
@@ -304,7 +304,7 @@ Partial Public Class V01画面02M
             'キャンセルの場合末入力とする
             If cm.Refer2("東単有無表", w_flg, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & w_div, "") = 0 Then
                 Try
-                    cn.Connect("kokuho", "kokuho", "kokuho", -1)
+                    cn.Connect("kokuho")
                     cn.ExecuteSql5(sql, -1)
                 Finally
                     cn.Disconnect()

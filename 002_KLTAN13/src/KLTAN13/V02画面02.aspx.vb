@@ -256,7 +256,7 @@ Partial Public Class V02画面02
 
         Try
             '明細表示
-            odbc.Connect("kokuho", "kokuho", "<db-password>", -1)
+            odbc.Connect("kokuho")
             dcmd = odbc.ExecuteSql2(sqlstr, -1)
 
             ' Only the first row is used. With no rows the fields keep their current values and

@@ -172,7 +172,7 @@ Partial Public Class V02画面02
         Try
 
             'DB接続
-            dbsql.Connect("kokuho", "kokuho", "kokuho", -1)
+            dbsql.Connect("kokuho")
 
             '---------------------------
             'トランザクション制御：開始
@@ -316,7 +316,7 @@ Partial Public Class V02画面02
             If cm.Refer2("東単有無表", sFlg, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & _
                          " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & iDiv, "") = 0 Then
                 Try
-                    db.Connect("kokuho", "kokuho", "kokuho", -1)
+                    db.Connect("kokuho")
                     db.ExecuteSql5(StrSql, -1)
                 Finally
                     db.Disconnect()

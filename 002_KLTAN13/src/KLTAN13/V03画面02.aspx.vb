@@ -277,7 +277,7 @@ Partial Public Class V03画面02
 
         Try
 
-            ｃOdbcDbIf.Connect("kokuho", "kokuho", "<db-password>", -1)
+            ｃOdbcDbIf.Connect("kokuho")
 
             dbReader = ｃOdbcDbIf.ExecuteSql2(sql, -1)
 

@@ -183,7 +183,7 @@ Partial Public Class V03画面02
         Try
 
             ' The connection is opened per click and closed in Finally on both paths.
-            odb.Connect("kokuho", "kokuho", "kokuho", -1)
+            odb.Connect("kokuho")
             odb.BeginTransaction()
 
             'データ更新処理
@@ -315,7 +315,7 @@ Partial Public Class V03画面02
             If Ret = 0 Then
                 'SQL文実行
                 Try
-                    odb.Connect("kokuho", "kokuho", "kokuho", -1)
+                    odb.Connect("kokuho")
                     ' This is a single statement on its own connection with no transaction; it is not
                     ' part of any save.
                     odb.ExecuteSql5(sql, -1)

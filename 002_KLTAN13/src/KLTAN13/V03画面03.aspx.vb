@@ -277,7 +277,7 @@ Partial Public Class V03画面03
 
         Try
             '   DBオープン（保険者台帳DB）
-            Db_con.Connect("kokuho", "kokuho", "kokuho", -1)
+            Db_con.Connect("kokuho")
 
             '   SELECT実行
             dbReader = Db_con.ExecuteSql2(strSQL, -1)

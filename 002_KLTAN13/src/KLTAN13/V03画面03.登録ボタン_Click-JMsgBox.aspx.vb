@@ -166,7 +166,7 @@ Partial Public Class V03画面03
         Array.Copy(gupdchk, buf1, 9)            'Add 2020/02/17
         '---[ 登録処理 ]-------------------------------------------------------
         Try
-            objDB.Connect("kokuho", "kokuho", "kokuho", -1)
+            objDB.Connect("kokuho")
             objDB.BeginTransaction()
 
             Data_Update(objDB)
@@ -288,7 +288,7 @@ Partial Public Class V03画面03
             ' connection with no transaction.
             If chk = 0 Then
                 Try
-                    objDB.Connect("kokuho", "kokuho", "kokuho", -1)
+                    objDB.Connect("kokuho")
                     objDB.ExecuteSql5(updstr, -1)
                 Finally
                     objDB.Disconnect()

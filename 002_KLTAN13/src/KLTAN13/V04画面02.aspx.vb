@@ -294,7 +294,7 @@ Partial Public Class V04画面02
 
         Try
             ' データベースに接続する
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
 
             ' SELECT処理実行
             odbReader = db.ExecuteSql2(strSQL, -1)

@@ -326,7 +326,7 @@ Partial Public Class V04画面02
         Array.Copy(gupdchk, save_updchk, 9)
 
         Try
-            cn.Connect("kokuho", "kokuho", "kokuho", -1)
+            cn.Connect("kokuho")
 
             'データベーストランザクション開始
             cn.BeginTransaction()
@@ -480,7 +480,7 @@ Partial Public Class V04画面02
             ' kept and only the cancel is logged.
             If ID = 0 Then
                 Try
-                    cn.Connect("kokuho", "kokuho", "kokuho", -1)
+                    cn.Connect("kokuho")
                     cn.ExecuteSql5(Sql_Delete_Str1, -1)
                 Finally
                     cn.Disconnect()

@@ -81,7 +81,7 @@ Public Class V1帳票02
 
         Try
 
-            OdbcDB.Connect("kokuho", "kokuho", "<DB_PASSWORD>", -1)
+            OdbcDB.Connect("kokuho")
 
 
             dstbl = OdbcDB.ExecuteSql3(ddw, -1)

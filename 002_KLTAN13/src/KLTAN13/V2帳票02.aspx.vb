@@ -71,7 +71,7 @@ Public Class V2帳票02
 
         Try
 
-            objDb.Connect("kokuho", "kokuho", "DB_PASSWORD_PLACEHOLDER", -1)
+            objDb.Connect("kokuho")
 
             ds = objDb.ExecuteSql3(strSql, -1)
 

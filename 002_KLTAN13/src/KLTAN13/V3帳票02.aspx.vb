@@ -65,7 +65,7 @@ Public Class V3帳票02
         'SQLｻｸｾｲ
         strSql = Sql_Select_Set()
         Try
-            OdbcAccess.Connect("kokuho", "kokuho", "<db-password>", -1)
+            OdbcAccess.Connect("kokuho")
 
             ds = OdbcAccess.ExecuteSql3(strSql, -1)
 

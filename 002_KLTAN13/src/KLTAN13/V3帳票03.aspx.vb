@@ -77,7 +77,7 @@ Public Class V3帳票03
         '''''''''''''''''''''''''''''''
 
         Try
-            cl_OdbcDbIf.Connect("kokuho", "kokuho", "kokuho", -1)
+            cl_OdbcDbIf.Connect("kokuho")
             objDataset = cl_OdbcDbIf.ExecuteSql3(strsql, -1)
 
             ' Reset clears any earlier report definition and data sources, so the Add below leaves

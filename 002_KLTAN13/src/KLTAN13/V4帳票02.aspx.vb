@@ -67,7 +67,7 @@ Public Class V4帳票02
         strSQL = Sql_Select_Set()
 
         Try
-            Oracle.Connect("kokuho", "kokuho", "<password>", -1)
+            Oracle.Connect("kokuho")
             Ds = Oracle.ExecuteSql3(strSQL, -1)
             '-------------------------------------------------
             'V4帳票02

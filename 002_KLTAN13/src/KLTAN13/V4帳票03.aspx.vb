@@ -67,7 +67,7 @@ Public Class V4帳票03
 
         Try
             ''DB
-            Call Odbc.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
+            Call Odbc.Connect("kokuho")
             ds = Odbc.ExecuteSql3(sqlst, -1)
 
             ' Reset clears the previous report definition and data sources, so the Add below

@@ -67,7 +67,7 @@ Public Class 事N印刷減免
         sqlstr = Sql_Select_Set()
 
         Try
-            Db.Connect("kokuho", "kokuho", "YOUR_PASSWORD")
+            Db.Connect("kokuho")
             ds = Db.ExecuteSql3(sqlstr)
 
             'reportタグへ設定するため

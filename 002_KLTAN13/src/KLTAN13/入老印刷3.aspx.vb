@@ -64,7 +64,7 @@ Public Class 入老印刷3
         sql = Sql_Select_Set()                              'SQL設定
 
         Try
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             ds = db.ExecuteSql3(sql, -1)            'SQL文実行、テーブル作成
 
             ' Reset clears any earlier report definition and data sources before the path and data

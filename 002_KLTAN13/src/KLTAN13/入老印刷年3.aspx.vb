@@ -67,7 +67,7 @@ Public Class 入老印刷年3
         sql = Sql_Select_Set()
 
         Try
-            Call dba.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
+            Call dba.Connect("kokuho")
 
             ds = dba.ExecuteSql3(sql, -1)
 

@@ -152,7 +152,7 @@ Public Class 入老画面3
         sCn = Sql_Select_Set()
         Try
 
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             Rd = db.ExecuteSql2(sCn, -1)
 
             ' With no row, Gamen_Set is not called: the boxes keep their markup values and gupdchk
@@ -714,7 +714,7 @@ Public Class 入老画面3
         ' still in the database.
         Array.Copy(gupdchk, BackupUpdchk, 9)
         Try
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             db.BeginTransaction()
 
             ' These steps run in one transaction: the row update, the totals rebuild on the same
@@ -804,7 +804,7 @@ Public Class 入老画面3
             ' 0.
             If cm.Refer2("東単有無表", 入所計Flg, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & CStr(iDiv), "") = 0 Then
                 Try
-                    db.Connect("kokuho", "kokuho", "kokuho", -1)
+                    db.Connect("kokuho")
 
                     db.ExecuteSql5(strsql2, -1)
 

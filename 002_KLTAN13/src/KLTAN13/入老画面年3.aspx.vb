@@ -170,7 +170,7 @@ Public Class 入老画面年3
         strSQL = Sql_Select_Set()
 
         Try
-            db.Connect("kokuho", "<db-user>", "<db-password>", -1)
+            db.Connect("kokuho")
 
             myReader = db.ExecuteSql2(strSQL, -1)
 
@@ -764,7 +764,7 @@ Public Class 入老画面年3
 
 
         Try
-            db.Connect("kokuho", "<db-user>", "<db-password>", -1)
+            db.Connect("kokuho")
             db.BeginTransaction()
 
 
@@ -866,7 +866,7 @@ Public Class 入老画面年3
                             " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ &
                             " And DIV = " & wsDIV, "") = 0 Then
                 Try
-                    db.Connect("kokuho", "<db-user>", "<db-password>", -1)
+                    db.Connect("kokuho")
                     db.ExecuteSql5(sqlstr, -1)
                 Finally
                     db.Disconnect()

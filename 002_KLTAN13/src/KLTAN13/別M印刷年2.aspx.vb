@@ -66,7 +66,7 @@ Public Class 別M印刷年2
 
         strSql = Sql_Select_Set()
         Try
-            objOutDbIf.Connect("kokuho", "kokuho", "DB_PASSWORD_PLACEHOLDER", -1)
+            objOutDbIf.Connect("kokuho")
             ds1 = objOutDbIf.ExecuteSql3(strSql, -1)
             ' Clears any report path and data sources left from an earlier load before new ones
             ' are added.

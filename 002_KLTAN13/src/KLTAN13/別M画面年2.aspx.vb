@@ -218,7 +218,7 @@ Partial Public Class 別M画面年2
 
         Try
 
-            Call db1.Connect("kokuho", "kokuho", "kokuho", -1)
+            Call db1.Connect("kokuho")
 
             dr = db1.ExecuteSql2(Sql, -1)
 

@@ -162,7 +162,7 @@ Partial Public Class 別M画面年2
 
         Try
 
-            odbc.Connect("kokuho", "kokuho", "kokuho", -1)
+            odbc.Connect("kokuho")
             ' トランザクション開始
             odbc.BeginTransaction()
 
@@ -285,7 +285,7 @@ Partial Public Class 別M画面年2
             If cm.Refer2("東単有無表", codeDIV, "NENDO ='" & gﾈﾝﾄﾞ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & menuNo, "") = 0 Then
 
                 Try
-                    odbc.Connect("kokuho", "kokuho", "kokuho", -1)
+                    odbc.Connect("kokuho")
                     odbc.ExecuteSql5(sqlcmd, -1)
                 Finally
                     odbc.Disconnect()

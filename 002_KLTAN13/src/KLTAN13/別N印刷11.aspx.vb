@@ -83,7 +83,7 @@ Public Class 別N印刷11
 
         Try
 
-            objDb.Connect("kokuho", "kokuho", "<db-password>", -1)
+            objDb.Connect("kokuho")
             klds = objDb.ExecuteSql3(sqlstr, -1)
 
             '保険者マスタ印刷

@@ -95,7 +95,7 @@ Public Class 別N印刷12
         Dim sqlstr As String = Sql_Select_Set()                               'SQL文（KOKUHO.接続）
 
         Try
-            dbKokuho.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)     'KOKUHO.DBへ接続
+            dbKokuho.Connect("kokuho")     'KOKUHO.DBへ接続
             ds = dbKokuho.ExecuteSql3(sqlstr, -1)                                     'レポートデータ取得
 
             ' Reset clears any earlier report definition and data sources, so DataSet1 is added

@@ -68,7 +68,7 @@ Public Class 別N印刷21
         strSql = Sql_Select_Set()
         Try
             '接続確立  DB1に接続します
-            Odbc.Connect("kokuho", "kokuho", "<db-password>", -1)
+            Odbc.Connect("kokuho")
             Ds1 = Odbc.ExecuteSql3(strSql, -1)
 
             'LocalReportをリセット

@@ -67,7 +67,7 @@ Public Class 別N印刷22
         strSQL = Sql_Select_Set()
 
         Try
-            dbif.Connect("seltaria", "seltaria", "DB_PASSWORD", -1)
+            dbif.Connect("seltaria")
 
             'データセット取得
             dst = dbif.ExecuteSql3(strSQL, -1)

@@ -70,7 +70,7 @@ Public Class 別N印刷31
 
         Try
             'DB接続
-            dbif.Connect("kokuho", "kokuho", "kokuho", -1)
+            dbif.Connect("kokuho")
             ' If no row matches, table 0 is empty and the report still renders.
             ds = dbif.ExecuteSql3(sSelectSql, -1)
 

@@ -70,7 +70,7 @@ Public Class 別N印刷32
 
         Try
             'DB接続
-            dbif.Connect("kokuho", "kokuho", "kokuho", -1)
+            dbif.Connect("kokuho")
             ds = dbif.ExecuteSql3(sSelectSql, -1)
 
             ' Reset clears earlier definitions and data sources, so only the DataSet1 added below

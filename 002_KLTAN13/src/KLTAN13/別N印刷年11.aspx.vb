@@ -69,7 +69,7 @@ Public Class 別N印刷年11
         sqlSELECT = Sql_Select_Set()
 
         Try
-            odbDB.Connect("kokuho", "kokuho", "kokuho", -1)
+            odbDB.Connect("kokuho")
             ds = odbDB.ExecuteSql3(sqlSELECT, -1)
 
             ' Reset clears any earlier report state, so the single data source added below is the

@@ -68,7 +68,7 @@ Partial Public Class 別N印刷年12
 
         Try
             '１．データベースに接続
-            dbif.Connect("kokuho", "kokuho", "kokuho", -1)
+            dbif.Connect("kokuho")
 
             '２．データベースの内容を読み込む
             ds = dbif.ExecuteSql3(strsql, -1)

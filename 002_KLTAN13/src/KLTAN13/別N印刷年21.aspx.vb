@@ -70,7 +70,7 @@ Partial Public Class 別N印刷年21
 
 
         Try
-            jj1.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
+            jj1.Connect("kokuho")
 
             Ds = jj1.ExecuteSql3(sSQL_S, -1)
 

@@ -66,7 +66,7 @@ Public Class 別N印刷年22
         strSQL = Me.Sql_Select_Set()
 
         Try
-            dbif.Connect("kokuho", "kokuho", "<password>", -1)
+            dbif.Connect("kokuho")
             dbds = dbif.ExecuteSql3(strSQL, -1)
 
             'ReportViewer1のレポートオブジェクト設定

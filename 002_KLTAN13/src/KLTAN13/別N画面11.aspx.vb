@@ -207,7 +207,7 @@ Public Class 別N画面11
         'SQL生成
         strSQL = Sql_Select_Set()
         Try
-            db.Connect("kokuho", "kokuho", "DB_PASSWORD_PLACEHOLDER", -1)
+            db.Connect("kokuho")
             rs = db.ExecuteSql2(strSQL, -1)
             'データがある場合は、フィールドにセット
             If rs.HasRows Then
@@ -1228,7 +1228,7 @@ Public Class 別N画面11
         ' gupdchk and saveupdchk.
         Array.Copy(gupdchk, saveupdchk, 9)
         Try
-            db.Connect("kokuho", "kokuho", "DB_PASSWORD_PLACEHOLDER", -1)
+            db.Connect("kokuho")
             ' The update, the reload and the commit share one transaction, so a conflict or a
             ' reload failure leaves the table unchanged.
             db.BeginTransaction()
@@ -1306,7 +1306,7 @@ Update_Exit:
             ' month, prefecture, insurer and DIV rstat. The cancel is logged either way.
             If cm.Refer2("東単有無表", cTableName, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & rstat, "") = 0 Then
                 Try
-                    db.Connect("kokuho", "kokuho", "DB_PASSWORD_PLACEHOLDER", -1)
+                    db.Connect("kokuho")
                     db.ExecuteSql5(sql, -1)
                 Finally
                     db.Disconnect()

@@ -192,7 +192,7 @@ Public Class 別N画面12
         Buff = Sql_Select_Set()
 
         Try
-            db1.Connect("kokuho", "kokuho", "kokuho", -1)
+            db1.Connect("kokuho")
 
             'データリーダー取得
             OL_Rd = db1.ExecuteSql2(Buff, -1)
@@ -1093,7 +1093,7 @@ Public Class 別N画面12
         Array.Copy(gupdchk, SaveUpdChk, 9)
 
         Try
-            db1.Connect("kokuho", "kokuho", "kokuho", -1)
+            db1.Connect("kokuho")
             db1.BeginTransaction()          'トランザクション開始
 
             Data_Update(db1)
@@ -1181,7 +1181,7 @@ Public Class 別N画面12
             ' logged.
             If cm.Refer2("東単有無表", sKBN, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & gKISAI, "") = 0 Then
                 Try
-                    db1.Connect("kokuho", "kokuho", "kokuho", -1)
+                    db1.Connect("kokuho")
                     db1.ExecuteSql5(sql, -1)
                 Finally
                     db1.Disconnect()

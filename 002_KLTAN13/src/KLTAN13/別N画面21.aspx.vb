@@ -238,7 +238,7 @@ Public Class 別N画面21
         strSQL = Sql_Select_Set()
 
         Try
-            db1.Connect("kokuho", "kokuho", "DB_PASSWORD", -1)
+            db1.Connect("kokuho")
             Rd = db1.ExecuteSql2(strSQL, -1)
 
             If Rd.HasRows = True Then
@@ -1273,7 +1273,7 @@ Public Class 別N画面21
             Array.Copy(gupdchk, chkary, 9)
             '別N別表Nデータ更新
             Try
-                db.Connect("kokuho", "kokuho", "DB_PASSWORD", -1)
+                db.Connect("kokuho")
                 db.BeginTransaction()
                 'データ更新
                 Data_Update(db)
@@ -1364,7 +1364,7 @@ Public Class 別N画面21
             If cm.Refer2("東単有無表", gFlgKbn, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & wDiv, "") <> 0 Then
             Else
                 Try
-                    dbObj.Connect("kokuho", "kokuho", "DB_PASSWORD", -1)
+                    dbObj.Connect("kokuho")
                     dbObj.ExecuteSql5(TukiSelect, -1)
                 Finally
                     dbObj.Disconnect()

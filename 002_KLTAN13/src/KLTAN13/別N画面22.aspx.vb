@@ -253,7 +253,7 @@ Public Class 別N画面22
         sql = Sql_Select_Set()
 
         Try
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
 
             'データ読込
             dr = db.ExecuteSql2(sql, -1)
@@ -1457,7 +1457,7 @@ Public Class 別N画面22
         Array.Copy(gupdchk, updchk, 9)
 
         Try
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
 
             db.BeginTransaction()
 
@@ -1640,7 +1640,7 @@ Public Class 別N画面22
             ' The lookup uses this month, prefecture and insurer, with DIV set to tNenKbn.
             If cm.Refer2("東単有無表", sFlg, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & tNenKbn, "") = 0 Then
                 Try
-                    db.Connect("kokuho", "kokuho", "kokuho", -1)
+                    db.Connect("kokuho")
                     db.ExecuteSql5(sSQL, -1)
                 Finally
                     db.Disconnect()

@@ -206,7 +206,7 @@ Partial Public Class 別N画面31
 
         strsql = Sql_Select_Set() 'Sql文獲得
         Try
-            db.Connect("kokuho", "kokuho", "<password>", -1) '接続
+            db.Connect("kokuho") '接続
 
             dr = db.ExecuteSql2(strsql, -1) 'SQL実行
             If dr.HasRows = True Then 'データある

@@ -140,7 +140,7 @@ Partial Public Class 別N画面31
         If Gamen_Check() = True Then
             Array.Copy(gupdchk, PrevUpdChk, 9)
             Try
-                oDb.Connect("kokuho", "kokuho", "<DB_PASSWORD>", -1)
+                oDb.Connect("kokuho")
 
                 oDb.BeginTransaction()
 
@@ -229,7 +229,7 @@ Partial Public Class 別N画面31
 
             If cm.Refer2("東単有無表", sKey, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & lDiv, "") = 0 Then
                 Try
-                    oDb.Connect("kokuho", "kokuho", "<DB_PASSWORD>", -1)
+                    oDb.Connect("kokuho")
                     oDb.ExecuteSql5(SQL_Work, -1)
                 Finally
                     oDb.Disconnect()

@@ -202,7 +202,7 @@ Public Class 別N画面32
         strSQL = Sql_Select_Set()
         Try
             '対象レコードの取得
-            db.Connect("kokuho", "kokuho", "DB_PASSWORD", -1)
+            db.Connect("kokuho")
             Rd = db.ExecuteSql2(strSQL, -1)
 
             '取得成功（データあり）の場合
@@ -1153,7 +1153,7 @@ Public Class 別N画面32
 
         'トランザクション開始
         Try
-            db.Connect("kokuho", "kokuho", "DB_PASSWORD", -1)
+            db.Connect("kokuho")
             ' The update, the recalculation and the re-read share one transaction, so a failure in
             ' any of them rolls back all three.
             db.BeginTransaction()
@@ -1251,7 +1251,7 @@ Public Class 別N画面32
                                             " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ &
                                             " And DIV = " & iDiv, "") = 0 Then
                 Try
-                    db.Connect("kokuho", "kokuho", "DB_PASSWORD", -1)
+                    db.Connect("kokuho")
                     db.ExecuteSql5(strSQL, -1)
                 Finally
                     'データベース切断

@@ -221,7 +221,7 @@ Public Class 別N画面年11
 
         Try
 
-            db_edit.Connect("kokuho", "kokuho", "kokuho", -1)
+            db_edit.Connect("kokuho")
             sdr = db_edit.ExecuteSql2(strsql, -1)
 
             ' Only the first row is used; the key is expected to select at most one row.
@@ -1318,7 +1318,7 @@ Public Class 別N画面年11
 
             Try
 
-                objDb.Connect("kokuho", "kokuho", "kokuho", -1)
+                objDb.Connect("kokuho")
                 ' The UPDATE and the reread both go through objDb between BeginTransaction and
                 ' CommitTransaction, so a failure in either rolls back both. Clearing
                 ' 戻るボタン.OnClientClick after the commit marks the page as saved. This removes the confirm
@@ -1428,7 +1428,7 @@ Public Class 別N画面年11
                 ' Reached only when the FLG02 value for this DIV is 0; any other value keeps the
                 ' row. The cancel is logged in both cases.
                 Try
-                    db_.Connect("kokuho", "kokuho", "kokuho", -1)
+                    db_.Connect("kokuho")
                     db_.ExecuteSql5(strSql, -1)
                 Finally
                     db_.Disconnect()

@@ -219,7 +219,7 @@ Public Class 別N画面年12
         Try
 
             'ＤＢオープン（データセット用コネクションオープン）
-            db.Connect("kokuho", "kokuho", "<db-password>", -1)
+            db.Connect("kokuho")
             'クエリー実行
             Rd = db.ExecuteSql2(SQLcmd, -1)
             'データが存在したら画面にセット
@@ -1185,7 +1185,7 @@ Public Class 別N画面年12
             Array.Copy(gupdchk, updChkWk, 9)
 
             Try
-                db.Connect("kokuho", "kokuho", "<db-password>", -1)
+                db.Connect("kokuho")
                 db.BeginTransaction() 'トランザクション開始
 
                 '送付先データ更新処理
@@ -1296,7 +1296,7 @@ Public Class 別N画面年12
                                         " And DIV = " & div, "") = 0 Then
                 'テーブルのみの中止ならtanのみでOK
                 Try
-                    db.Connect("kokuho", "kokuho", "<db-password>", -1)
+                    db.Connect("kokuho")
                     db.ExecuteSql5(SQLcmd, -1)
                 Finally
                     db.Disconnect()

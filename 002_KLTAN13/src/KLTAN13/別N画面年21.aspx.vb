@@ -249,7 +249,7 @@ Public Class 別N画面年21
 
         '▽データベース接続(Connect)
         Try
-            db.Connect("kokuho", "kokuho", "DB_PASSWORD", -1)
+            db.Connect("kokuho")
 
             '   ▽データベースからデータを取得する(SELECT)
             RecData = db.ExecuteSql2(Sql, -1)
@@ -1474,7 +1474,7 @@ Public Class 別N画面年21
             ' can put the session lock state back exactly.
             Array.Copy(gupdchk, bakupd, 9)
             Try
-                db.Connect("kokuho", "kokuho", "DB_PASSWORD", -1)
+                db.Connect("kokuho")
                 db.BeginTransaction()
 
                 ' The steps run in this order: update under the lock, reload the row on the same
@@ -1588,7 +1588,7 @@ Public Class 別N画面年21
             ' DIV is zero. Any other value keeps the row.
             If tougouno = 0 Then
                 Try
-                    DB.Connect("kokuho", "kokuho", "DB_PASSWORD", -1)
+                    DB.Connect("kokuho")
                     DB.ExecuteSql5(SQLString, -1)
                 Finally
                     DB.Disconnect()

@@ -193,7 +193,7 @@ Public Class 別N画面年22
 
         strSQL = Sql_Select_Set()
         Try
-            db_private.Connect("kokuho", "kokuho", "DB_PASSWORD", -1)
+            db_private.Connect("kokuho")
             myReader = db_private.ExecuteSql2(strSQL, -1)
 
             If myReader.HasRows Then
@@ -1157,7 +1157,7 @@ Public Class 別N画面年22
             Array.Copy(gupdchk, updchk_tmp, 9)        'チェック用に更新前のタイムスタンプを入れておく
 
             Try
-                db_private.Connect("kokuho", "kokuho", "DB_PASSWORD", -1)
+                db_private.Connect("kokuho")
                 ' The update and the re-read run on one connection inside one transaction, so the
                 ' re-read sees this request's own uncommitted update, including its new stamp.
                 db_private.BeginTransaction()
@@ -1238,7 +1238,7 @@ Public Class 別N画面年22
             ' category outside 0 to 5 leaves div at 0.
             If cm.Refer2("東単有無表", fname, "NENDO ='" & gﾈﾝﾄﾞ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & div, "") = 0 Then
                 Try
-                    db_private.Connect("kokuho", "kokuho", "DB_PASSWORD", -1)
+                    db_private.Connect("kokuho")
                     db_private.ExecuteSql5(strSQL1, -1)
                 Finally
                     db_private.Disconnect()

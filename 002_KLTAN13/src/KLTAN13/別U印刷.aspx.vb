@@ -62,7 +62,7 @@ Public Class 別U印刷
         sqlstr = Sql_Select_Set()
 
         Try
-            dbif.Connect("kokuho", "kokuho", "kokuho")        ' ODBCオープン
+            dbif.Connect("kokuho")        ' ODBCオープン
             ds = dbif.ExecuteSql3(sqlstr)                       ' SELECT実行
 
             ' Reset clears the report path and data sources before they are set again.

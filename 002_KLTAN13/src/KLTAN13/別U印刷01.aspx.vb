@@ -77,7 +77,7 @@ Public Class 別U印刷01
 
         Try
             '実行時のコード
-            db_DAL.Connect("kokuho", "kokuho", "kokuho")
+            db_DAL.Connect("kokuho")
             ds = db_DAL.ExecuteSql3(strSQL)
 
             ReportViewer1.Reset()

@@ -86,7 +86,7 @@ Public Class 別U印刷年
         Try
 
             'データベース接続
-            dbIf.Connect("kokuho", "kokuho", "kokuho", -1)
+            dbIf.Connect("kokuho")
 
             'データ取得
             ds = dbIf.ExecuteSql3(strSql, -1)

@@ -63,7 +63,7 @@ Public Class 別U印刷年01
         Dim sql As String = Sql_Select_Set()
 
         Try
-            rv.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
+            rv.Connect("kokuho")
 
             ds = rv.ExecuteSql3(sql, -1)
 

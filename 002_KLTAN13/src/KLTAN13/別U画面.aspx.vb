@@ -191,7 +191,7 @@ Partial Class 別U画面
 
         Try
             '接続
-            Call db.Connect("kokuho", "kokuho", "kokuho", -1)
+            Call db.Connect("kokuho")
 
             'ＳＱＬ発行
             dbReader = db.ExecuteSql2(strSQL, -1)
@@ -1027,7 +1027,7 @@ Partial Class 別U画面
 
         Try
             '接続
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             ' The update, the recalculation and the reload happen in one transaction on one
             ' connection, committed only at the end.
             db.BeginTransaction()
@@ -1117,7 +1117,7 @@ Partial Class 別U画面
             Dim sql As String = "Delete From 別表U Where TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = 0 And 区分 = " & gikbn1 & ";"
             If cm.Refer2("東単有無表", wFLG, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & div, "") = 0 Then
                 Try
-                    Call db.Connect("kokuho", "kokuho", "kokuho", -1)
+                    Call db.Connect("kokuho")
                     Call db.ExecuteSql5(sql, -1)
                 Finally
                     Call db.Disconnect()

@@ -201,7 +201,7 @@ nextCtl:
         strSQL = Sql_Select_Set()
 
         Try
-            db.Connect("kokuho", "kokuho", "<db-password>", -1)
+            db.Connect("kokuho")
             Rd = db.ExecuteSql2(strSQL, -1)
             If Rd.HasRows() Then
                 Rd.Read()
@@ -1118,7 +1118,7 @@ nextCtl:
             ' handler below can put them back.
             Array.Copy(gupdchk, wGupdchk, 9)
             Try
-                db.Connect("kokuho", "kokuho", "<db-password>", -1)
+                db.Connect("kokuho")
                 db.BeginTransaction()
 
                 ' Data_Update throws when the concurrency match fails. After the commit, the
@@ -1226,7 +1226,7 @@ nextCtl:
             '東単月報の有無を調べる
             If cm.Refer2("東単有無表", skbn, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & ibuf, "") = 0 Then
                 Try
-                    db.Connect("kokuho", "kokuho", "<db-password>", -1)
+                    db.Connect("kokuho")
                     db.ExecuteSql5(sSQL, -1)
                 Finally
                     db.Disconnect()

@@ -209,7 +209,7 @@ Public Class 別U画面02
         Data_Set = False
         sSql = Sql_Select_Set() '給付費等請求書
         Try
-            db.Connect("kokuho", "kokuho", "kokuho", -1)                     'DB接続
+            db.Connect("kokuho")                     'DB接続
             rs = db.ExecuteSql2(sSql, -1)
 
             ' With no row, nothing on the screen changes and the function still returns True. With
@@ -1160,7 +1160,7 @@ Public Class 別U画面02
         Array.Copy(gupdchk, bakupdchk, 9)
 
         Try
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             ' Data_Update and Data_Set(db) run inside this one transaction, and ClsKousing is
             ' built on the same db. A failure in any step ends in the rollback below.
             db.BeginTransaction()
@@ -1260,7 +1260,7 @@ Public Class 別U画面02
             ' other value keeps the row.
             If cm.Refer2("東単有無表", pTable, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & WDIV, "") = 0 Then
                 Try
-                    db.Connect("kokuho", "kokuho", "kokuho", -1)
+                    db.Connect("kokuho")
                     db.ExecuteSql5(sSql, -1)                         'DB更新処理
                 Finally
                     db.Disconnect()

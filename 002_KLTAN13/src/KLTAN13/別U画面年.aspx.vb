@@ -176,7 +176,7 @@ Public Class 別U画面年
         strSQL = Sql_Select_Set()
 
         Try
-            db.Connect("kokuho", "kokuho", "DB_PASSWORD", -1)
+            db.Connect("kokuho")
             objReader = db.ExecuteSql2(strSQL, -1)
 
             ' When no row exists, the fields keep their markup values and the session stamps are
@@ -989,7 +989,7 @@ Public Class 別U画面年
             Try
                 '=== データベースの接続 ===
                 'トランザクション開始
-                db.Connect("kokuho", "kokuho", "DB_PASSWORD", -1)
+                db.Connect("kokuho")
                 ' The update and the reload share one transaction, so a conflict or a read error
                 ' leaves the row as it was.
                 db.BeginTransaction()
@@ -1085,7 +1085,7 @@ Public Class 別U画面年
 
             If cm.Refer2("東単有無表", strChkList, "NENDO ='" & gﾈﾝﾄﾞ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & intDiv, "") = 0 Then
                 Try
-                    db.Connect("kokuho", "kokuho", "DB_PASSWORD", -1)
+                    db.Connect("kokuho")
                     db.ExecuteSql5(strDelSQL, -1)
                 Finally
                     db.Disconnect()

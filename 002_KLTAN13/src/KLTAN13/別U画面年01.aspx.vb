@@ -206,7 +206,7 @@ Public Class 別U画面年01
         strSQL = Sql_Select_Set()
 
         Try
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             'SELECT実行
             rd = db.ExecuteSql2(strSQL, -1)
 
@@ -1117,7 +1117,7 @@ Public Class 別U画面年01
         Array.Copy(gupdchk, wkupdchk, 9)
         Try
             ' The back-button confirm is cleared right after the commit, marking the page as saved.
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             'トランザクション開始
             db.BeginTransaction()
 
@@ -1217,7 +1217,7 @@ Public Class 別U画面年01
                 & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ _
                 & " And DIV = " & div, "") = 0 Then
                 Try
-                    db.Connect("kokuho", "kokuho", "kokuho", -1)
+                    db.Connect("kokuho")
                     db.ExecuteSql5(strSQL, -1)
                 Finally
                     db.Disconnect()

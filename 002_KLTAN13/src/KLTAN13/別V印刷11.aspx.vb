@@ -75,7 +75,7 @@ Public Class 別V印刷11
         sql1 = Sql_Select_Set()
 
         Try
-            dba1.Connect("kokuho", "kokuho", "<password>", -1)
+            dba1.Connect("kokuho")
             '帳簿用データ読込
             ds1 = dba1.ExecuteSql3(sql1, -1)
 

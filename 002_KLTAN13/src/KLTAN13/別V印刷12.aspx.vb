@@ -80,7 +80,7 @@ Partial Public Class 別V印刷12
         strSQL = Sql_Select_Set()
 
         Try
-            MyDB.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
+            MyDB.Connect("kokuho")
             ds = MyDB.ExecuteSql3(strSQL, -1)
 
             '帳票用ReportViewerコントロール指定

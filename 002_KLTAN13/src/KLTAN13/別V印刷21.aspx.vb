@@ -69,7 +69,7 @@ Public Class 別V印刷21
         strSQL = Sql_Select_Set()
 
         Try
-            cCom.Connect("kokuho", "kokuho", "kokuho", -1)
+            cCom.Connect("kokuho")
             ds1 = cCom.ExecuteSql3(strSQL, -1)
 
             'ビューワの状態をリセット

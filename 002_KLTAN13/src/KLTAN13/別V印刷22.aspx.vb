@@ -67,7 +67,7 @@ Public Class 別V印刷22
         Sql1 = Sql_Select_Set()
 
         Try
-            db1.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
+            db1.Connect("kokuho")
             ds = db1.ExecuteSql3(Sql1, -1)
 
             ' Reset clears any earlier report definition and data sources before this one is

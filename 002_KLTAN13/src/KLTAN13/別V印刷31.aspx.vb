@@ -71,7 +71,7 @@ Partial Public Class 別V印刷31
 
         Try
             ''コネクション作成
-            objDB.Connect("kokuho", "kokuho", "kokuho", -1)
+            objDB.Connect("kokuho")
 
             ''データセット取得
             ds = objDB.ExecuteSql3(strSQL, -1)

@@ -68,7 +68,7 @@ Public Class 別V印刷32
 
         Try
             'データベースへ接続
-            dbm.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
+            dbm.Connect("kokuho")
 
             ' データセット取得
             dst = dbm.ExecuteSql3(strsql, -1)

@@ -71,7 +71,7 @@ Public Class 別V印刷年11
         ssql = Sql_Select_Set()
         Try
             'データベース接続
-            mdb.Connect("kokuho", "kokuho", "DB_PASSWORD_PLACEHOLDER", -1)
+            mdb.Connect("kokuho")
             'メインデータ取得
             ds = mdb.ExecuteSql3(ssql, -1)
 

@@ -66,7 +66,7 @@ Public Class 別V印刷年12
         sql = Sql_Select_Set()
         Try
             'DBオープン
-            dbif.Connect("kokuho", "kokuho", "kokuho", -1)
+            dbif.Connect("kokuho")
             ds = dbif.ExecuteSql3(sql, -1)
 
             ' Reset clears any earlier report state before the path and data source are set.

@@ -85,7 +85,7 @@ Public Class 別V印刷年21
         Dim strSQL As String = Sql_Select_Set()
         Try
             'データベース接続
-            db_access.Connect("kokuho", "kokuho", "kokuho", -1)
+            db_access.Connect("kokuho")
 
             ds = db_access.ExecuteSql3(strSQL, -1)
 

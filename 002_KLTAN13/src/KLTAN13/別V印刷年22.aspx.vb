@@ -70,7 +70,7 @@ Public Class 別V印刷年22
         Dim strSQL As String = Sql_Select_Set()
 
         Try
-            db_handle.Connect("kokuho", "kokuho", "kokuho", -1)
+            db_handle.Connect("kokuho")
             myDs = db_handle.ExecuteSql3(strSQL, -1)
             ReportViewer1.Reset()
             ' The template is read from the application root. The data source name "DataSet1" has

@@ -230,7 +230,7 @@ Partial Public Class 別V画面11
         Try
             ' This overload opens and closes its own connection, unlike the overload that takes
             ' db.
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             '      実行
             dr = db.ExecuteSql2(SQLstr, -1)
 

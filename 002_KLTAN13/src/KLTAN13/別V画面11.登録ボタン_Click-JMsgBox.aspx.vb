@@ -129,7 +129,7 @@ Partial Public Class 別V画面11
             '２重登録チェック用のデータを取得
             Array.Copy(gupdchk, wupdchk, 9)
             Try
-                odb.Connect("kokuho", "kokuho", "kokuho", -1)
+                odb.Connect("kokuho")
                 odb.BeginTransaction()
 
                 'データの更新
@@ -232,7 +232,7 @@ Partial Public Class 別V画面11
                                          "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & intDiv, "") = 0 Then
                 '別表Ｖ表が、１度も更新せずにキャンセルされた場合、別表Vに他帳票で作成されたデータを削除する予防処理
                 Try
-                    ODBIF.Connect("kokuho", "kokuho", "kokuho", -1)
+                    ODBIF.Connect("kokuho")
                     ODBIF.ExecuteSql5(strSQL, -1)
                 Finally
                     ODBIF.Disconnect()

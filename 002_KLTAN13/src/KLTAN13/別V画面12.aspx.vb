@@ -247,7 +247,7 @@ Public Class 別V画面12
         Try
 
             'データベースに接続
-            db1.Connect("kokuho", "kokuho", "<password>", -1)
+            db1.Connect("kokuho")
             '抽出ＳＱＬ実行()
             Rs = db1.ExecuteSql2(sql, -1)
             'データ有れば取得
@@ -1159,7 +1159,7 @@ Public Class 別V画面12
         Try
 
             'データベースに接続
-            db1.Connect("kokuho", "kokuho", "<password>", -1)
+            db1.Connect("kokuho")
 
             'トランザクション開始
             db1.BeginTransaction()
@@ -1280,7 +1280,7 @@ Public Class 別V画面12
             ' this month, prefecture, insurer and DIV.
             If cm.Refer2("東単有無表", CLM, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & DIV, "") = 0 Then
                 Try
-                    db.Connect("kokuho", "kokuho", "<password>", -1)
+                    db.Connect("kokuho")
                     db.ExecuteSql5(sql, -1)
                 Finally
                     db.Disconnect()

@@ -201,7 +201,7 @@ Partial Public Class 別V画面21
         SQLstr = Sql_Select_Set()
 
         Try
-            db.Connect("kokuho", "kokuho", "kokuho", -1)
+            db.Connect("kokuho")
             '      実行
             dr = db.ExecuteSql2(SQLstr, New Object() {gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ, gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ, gﾈﾝｹﾞﾂ, gﾈﾝﾄﾞ, gikbn1, gdiv})
 

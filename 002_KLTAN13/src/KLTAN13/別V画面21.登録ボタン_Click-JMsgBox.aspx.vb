@@ -121,7 +121,7 @@ Partial Public Class 別V画面21
             ' throws.
             Array.Copy(gupdchk, oldupdchk, 9)
             Try
-                cn.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
+                cn.Connect("kokuho")
                 cn.BeginTransaction()
                 ' The update, the recalculation and the reload all use this one connection and
                 ' transaction. A failure in any of them rolls back all three.
@@ -215,7 +215,7 @@ Partial Public Class 別V画面21
             'レコードがなかった場合に同じ帳票で保険者が違うケースにて一つ目は空のまま保存でき二つめは保存できない現象が発生する為
             If lCnt = 0 Then
                 Try
-                    cn.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
+                    cn.Connect("kokuho")
                     cn.ExecuteSql5(cmd, -1)
                 Finally
                     cn.Disconnect()

@@ -230,7 +230,7 @@ Public Class 別V画面22
         SQLStr = Sql_Select_Set()
 
         Try
-            cn.Connect("kokuho", "kokuho", "kokuho", -1)
+            cn.Connect("kokuho")
             rs = cn.ExecuteSql2(SQLStr, -1)
             If (rs.HasRows) Then
                 'データ取得
@@ -1199,7 +1199,7 @@ Public Class 別V画面22
         Array.Copy(gupdchk, tmp_updchk, 9)
 
         Try
-            cn.Connect("kokuho", "kokuho", "kokuho", -1)
+            cn.Connect("kokuho")
 
             cn.BeginTransaction()
 
@@ -1309,7 +1309,7 @@ Public Class 別V画面22
 
             If cm.Refer2("東単有無表", strFLG, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & tc, "") = 0 Then
                 Try
-                    cn.Connect("kokuho", "kokuho", "kokuho", -1)
+                    cn.Connect("kokuho")
                     cn.ExecuteSql5(WSet, -1)
                 Finally
                     cn.Disconnect()

@@ -212,7 +212,7 @@ Partial Public Class 別V画面31
         strSQL = Sql_Select_Set()
 
         Try
-            cnDB.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
+            cnDB.Connect("kokuho")
             accdb1 = cnDB.ExecuteSql2(strSQL, -1)
             ' The filter is expected to match one row; only the first row read is shown.
             If accdb1.HasRows = True Then

@@ -122,7 +122,7 @@ Partial Public Class 別V画面31
         Array.Copy(gupdchk, saveUpdChk, 9)
 
         Try
-            cn.Connect("kokuho", "kokuho", "<password>", -1)
+            cn.Connect("kokuho")
 
             cn.BeginTransaction()
 
@@ -201,7 +201,7 @@ Partial Public Class 別V画面31
             ''契約等が存在するかチェック(地単)
             If cm.Refer2("東単有無表", wFLG02, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & wDIV, "") = 0 Then
                 Try
-                    cn.Connect("kokuho", "kokuho", "<password>", -1)
+                    cn.Connect("kokuho")
                     ''別表Ｖ（区分）の削除
                     cn.ExecuteSql5(strDelDecision, -1)
                 Finally

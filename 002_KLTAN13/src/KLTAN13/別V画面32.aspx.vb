@@ -246,7 +246,7 @@ Partial Public Class 別V画面32
         strSQL = Sql_Select_Set()
 
         Try
-            db1.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
+            db1.Connect("kokuho")
             dr = db1.ExecuteSql2(strSQL, -1)
 
             ' With no saved row, the boxes keep their markup values and the function still reports

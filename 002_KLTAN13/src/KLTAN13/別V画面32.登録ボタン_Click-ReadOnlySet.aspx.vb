@@ -133,7 +133,7 @@ Partial Public Class 別V画面32
             ' before the Try starts.
             Array.Copy(gupdchk, csavechk, 9)
             Try
-                cn.Connect("kokuho", "kokuho", "<db-password>", -1)
+                cn.Connect("kokuho")
                 cn.BeginTransaction()
 
                 Data_Update(cn)
@@ -227,7 +227,7 @@ Partial Public Class 別V画面32
             If cm.Refer2("東単有無表", sF, "TUKI ='" & gﾈﾝｹﾞﾂ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ &
                 " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & iDIV, "") = 0 Then
                 Try
-                    cnUpdate.Connect("kokuho", "kokuho", "<db-password>", -1)
+                    cnUpdate.Connect("kokuho")
                     cnUpdate.ExecuteSql5(sUpdate, -1)
                 Finally
                     cnUpdate.Disconnect()

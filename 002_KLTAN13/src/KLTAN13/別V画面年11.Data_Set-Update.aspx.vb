@@ -18,7 +18,7 @@ Partial Public Class 別V画面年11
         ssql = Sql_Select_Set() 'SELECT文生成
 
         Try
-            cn.Connect("kokuho", "kokuho", "DB_PASSWORD", -1) 'DB接続
+            cn.Connect("kokuho") 'DB接続
             'SQL文発行
             dr = cn.ExecuteSql2(ssql, -1)
             If dr.HasRows() = True Then

@@ -173,7 +173,7 @@ Partial Public Class 別V画面年11
         System.Array.Copy(gupdchk, sUpdchk, 9)
 
         Try
-            dbAccess.Connect("kokuho", "kokuho", "kokuho", -1)
+            dbAccess.Connect("kokuho")
             dbAccess.BeginTransaction()
 
             Data_Update(dbAccess)
@@ -250,7 +250,7 @@ Partial Public Class 別V画面年11
             If Ret = 0 Then
 
                 Try
-                    dbAccess.Connect("kokuho", "kokuho", "kokuho", -1)
+                    dbAccess.Connect("kokuho")
                     dbAccess.ExecuteSql5(sSQL, -1)
                 Finally
                     dbAccess.Disconnect()

@@ -247,7 +247,7 @@ Public Class 別V画面年12
         Sql = Sql_Select_Set()             'SQL生成
 
         Try
-            odbc_db.Connect("kokuho", "kokuho", "kokuho", -1)        'DB接続
+            odbc_db.Connect("kokuho")        'DB接続
             Rs = odbc_db.ExecuteSql2(Sql, -1)                'SQL実行
 
             ' At most one row is expected for the key. Only the first row is read.
@@ -1081,7 +1081,7 @@ Public Class 別V画面年12
             ' restore the stamp that was read at load time.
             Array.Copy(gupdchk, MotoUpd, 9)
             Try
-                db.Connect("kokuho", "kokuho", "kokuho", -1)         'DB接続
+                db.Connect("kokuho")         'DB接続
 
                 db.BeginTransaction()                           'トランザクション開始
                 Data_Update(db)                                 '更新処理
@@ -1161,7 +1161,7 @@ Public Class 別V画面年12
             ' A row whose flag is nonzero is kept.
             If (cm.Refer2("東単有無表", chkkey, "NENDO ='" & gﾈﾝﾄﾞ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & div, "") = 0) Then
                 Try
-                    odbc_db.Connect("kokuho", "kokuho", "kokuho", -1)          'DB接続
+                    odbc_db.Connect("kokuho")          'DB接続
                     odbc_db.ExecuteSql5(strDel, -1)
                 Finally
                     odbc_db.Disconnect()                            'DB切断

@@ -190,7 +190,7 @@ Partial Public Class 別V画面年21
 
         Try
             '都道府県ﾏｽﾀ・画面項目ﾌｧｲﾙMERGE(LEFT JOIN)読込
-            db.Connect("kokuho", "kokuho", "DB_PASSWORD_PLACEHOLDER", -1)
+            db.Connect("kokuho")
             dr = db.ExecuteSql2(sql, -1)
 
             'データ設定

@@ -109,7 +109,7 @@ Partial Public Class 別V画面年21
             Array.Copy(gupdchk, updchk, 9)
 
             Try
-                objdb.Connect("kokuho", "kokuho", "kokuho", -1)
+                objdb.Connect("kokuho")
                 objdb.BeginTransaction()
                 Data_Update(objdb)
                 Data_Set(objdb)
@@ -176,7 +176,7 @@ Partial Public Class 別V画面年21
 
             If cm.Refer2("東単有無表", keyFLG, "NENDO ='" & gﾈﾝﾄﾞ & "' And TCD = " & gﾄﾄﾞｳﾌｹﾝﾊﾞﾝｺﾞｳ & " And HCD = " & gﾎｹﾝｼｬﾊﾞﾝｺﾞｳ & " And DIV = " & div, "") = 0 Then
                 Try
-                    objdb.Connect("kokuho", "kokuho", "kokuho", -1)
+                    objdb.Connect("kokuho")
                     objdb.ExecuteSql5(sql, -1)
                 Finally
                     objdb.Disconnect()

@@ -254,7 +254,7 @@ Public Class 別V画面年22
 
         Try
             'OdbcDBクラスのオブジェクト作成して接続
-            Db.Connect("kokuho", "kokuho", "kokuho", -1)
+            Db.Connect("kokuho")
             Rd = Db.ExecuteSql2(DDL, -1)
 
             ' With no row, the boxes keep their markup values and the stamps are not refreshed. A
@@ -1076,7 +1076,7 @@ Public Class 別V画面年22
             Array.Copy(gupdchk, old_UpdChk, 9)
             Try
                 'OdbcDBクラスのオブジェクト作成して接続
-                db.Connect("kokuho", "kokuho", "kokuho", -1)
+                db.Connect("kokuho")
                 'トランザクション開始
                 db.BeginTransaction()
 
@@ -1178,7 +1178,7 @@ Public Class 別V画面年22
                                 & " And DIV = " & div, "") = 0 Then
                 'OdbcDBクラスのオブジェクト作成して接続
                 Try
-                    db.Connect("kokuho", "kokuho", "kokuho", -1)
+                    db.Connect("kokuho")
                     'SQL(DDL)実行
                     db.ExecuteSql5(Ddl, -1)
                 Finally

@@ -71,7 +71,7 @@ Public Class 集N印刷12
         Dim sql = Sql_Select_Set()
 
         Try
-            dbW.Connect("kokuho", "kokuho", "kokuho", -1)
+            dbW.Connect("kokuho")
             Ds = dbW.ExecuteSql3(sql, -1)
 
             'レポートの指定

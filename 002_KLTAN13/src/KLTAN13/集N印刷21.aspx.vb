@@ -88,7 +88,7 @@ Public Class 集N印刷21
 
         Try
 
-            db1.Connect("kokuho", "kokuho", "kokuho", -1)
+            db1.Connect("kokuho")
 
             dsu = db1.ExecuteSql3(sql, -1)
 

@@ -78,7 +78,7 @@ Public Class 集N印刷31
 
 
         Try
-            buDbClass.Connect("kokuho", "kokuho", "kokuho", -1)
+            buDbClass.Connect("kokuho")
             p_Dst = buDbClass.ExecuteSql3(v_sql, -1)
 
             ReportViewer1.Reset()

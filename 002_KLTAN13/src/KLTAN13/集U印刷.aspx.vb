@@ -87,7 +87,7 @@ Partial Public Class 集U印刷
 
         Try
 
-            objDbIf.Connect("kokuho", "kokuho", "kokuho", -1)
+            objDbIf.Connect("kokuho")
             ds = objDbIf.ExecuteSql3(mySql, -1)
 
             ReportViewer1.Reset()

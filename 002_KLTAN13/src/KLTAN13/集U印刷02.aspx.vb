@@ -72,7 +72,7 @@ Public Class 集U印刷02
         sSql = Sql_Select_Set()
 
         Try
-            odf.Connect("kokuho", "kokuho", "kokuho", -1)
+            odf.Connect("kokuho")
             ds = odf.ExecuteSql3(sSql, -1)
 
             ' Clears any earlier report definition and data sources before the path and data are

@@ -77,7 +77,7 @@ Public Class 集V印刷12
         Dim strsql As String = Sql_Select_Set()
 
         Try
-            wodb.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
+            wodb.Connect("kokuho")
             wds = wodb.ExecuteSql3(strsql, -1)
 
             ' Reset clears any earlier report definition and data sources before the path is set.

@@ -79,7 +79,7 @@ Public Class 集V印刷21
 
         Try
             '接続 
-            odbc.Connect("kokuho", "kokuho", "kokuho", -1)
+            odbc.Connect("kokuho")
 
             'データセット取得（Readerで読み込む)
             ds10 = odbc.ExecuteSql3(strsql, -1)

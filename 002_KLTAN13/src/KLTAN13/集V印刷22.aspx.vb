@@ -71,7 +71,7 @@ Public Class 集V印刷22
 
         Try
             '接続
-            da.Connect("kokuho", "kokuho", "kokuho", -1)
+            da.Connect("kokuho")
 
             'SQL文実行
             ds = da.ExecuteSql3(strsql, -1)

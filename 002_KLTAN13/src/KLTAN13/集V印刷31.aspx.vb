@@ -79,7 +79,7 @@ Public Class 集V印刷31
         'クエリを作成する
         sql = Sql_Select_Set()
         Try
-            odbcDB.Connect("kokuho", "kokuho", "PASSWORD_PLACEHOLDER", -1)
+            odbcDB.Connect("kokuho")
             ds = odbcDB.ExecuteSql3(sql, -1)
 
             ReportViewer1.Reset()

@@ -77,7 +77,7 @@ Public Class 集V印刷32
         SQLtext = Sql_Select_Set()
 
         Try
-            Db1.Connect("kokuho", "kokuho", "YOUR_DB_PASSWORD", -1)
+            Db1.Connect("kokuho")
             DataSet1 = Db1.ExecuteSql3(SQLtext, -1)
 
             ' Reset clears the previous report definition and data sources, so the Add below does
