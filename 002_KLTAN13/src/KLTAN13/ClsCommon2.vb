@@ -262,6 +262,16 @@ Public Class ClsCommon2
 
     End Function
 
+    ''' <summary>設定 pFolderKey のフォルダの中のファイル pPath の完全パスを返します（フォルダの外なら例外）</summary>
+    Public Function FolderFile(ByVal pFolderKey As String, ByVal pPath As String) As String
+        Dim wFolder As String = Path.GetFullPath(ConfigurationManager.AppSettings(pFolderKey).Replace("\", "/")) + Path.DirectorySeparatorChar
+        Dim wPath As String = Path.GetFullPath(pPath.Replace("\", "/"))
+        If Not wPath.StartsWith(wFolder) Then
+            Throw New Exception("フォルダの外のファイルは扱えません。")
+        End If
+        Return wPath
+    End Function
+
     Public Function TaskWrite(ByVal pResult As String, ByVal pFile As String) As Boolean
 
         Dim reValue As Boolean = False

@@ -114,7 +114,7 @@ Partial Public Class FDGTMENU3
                     Dim LocalDir As String
                     LocalDir = ConfigurationManager.AppSettings("UpPath")
 
-                    File.Copy(Me.DWPATH.Value, LocalDir & "\" & Me.DWNAME.Value, True)
+                    File.Copy(cm.FolderFile("WorkPath", Me.DWPATH.Value), cm.FolderFile("UpPath", LocalDir & "\" & Me.DWNAME.Value), True)
 
                     GS.GS完(CInt(TTCD), CInt(HHCD), FROM_p, TO_p)
                     TS.TTS完2(FROM_p, TO_p, CInt(TTCD), CInt(HHCD))
@@ -181,7 +181,7 @@ Partial Public Class FDGTMENU3
                     Response.ContentType = "application/octet-stream"
                     Response.ContentEncoding = System.Text.Encoding.GetEncoding("shift_jis")
                     Response.AddHeader("content-disposition", "attachment; filename=" & HttpUtility.UrlEncode(FILENM))
-                    Response.TransmitFile(PATHNM)
+                    Response.TransmitFile(cm.FolderFile("WorkPath", PATHNM))
                     Response.Flush()
                     Response.SuppressContent = True
                     GS.GS完(CInt(TTCD), CInt(HHCD), FROM_p, TO_p)

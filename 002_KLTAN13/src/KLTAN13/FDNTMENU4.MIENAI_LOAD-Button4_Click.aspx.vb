@@ -743,7 +743,7 @@ Partial Public Class FDNTMENU4
                     Dim UPDAT As String = ConfigurationManager.AppSettings("UpPath")
 
                     'ネットワーク報告
-                    System.IO.File.Copy(DWPATH.Value, UPDAT + "\" + DWNAME.Value, True)
+                    System.IO.File.Copy(cm.FolderFile("WorkPath", DWPATH.Value), cm.FolderFile("UpPath", UPDAT + "\" + DWNAME.Value), True)
                     'ネットワーク報告
                     Call cls06.NS完(STR_TCD, STR_HCD, KEY_DATE)
                     Call cls07.TNS完2(KEY_DATE, STR_TCD, STR_HCD)
@@ -788,7 +788,7 @@ Partial Public Class FDNTMENU4
 
                         .ContentEncoding = System.Text.Encoding.GetEncoding("shift_jis")
                         .AddHeader("content-disposition", "attachment; filename=" + HttpUtility.UrlEncode(data))
-                        .TransmitFile(PATH)
+                        .TransmitFile(cm.FolderFile("WorkPath", PATH))
                         .Flush()
                         .SuppressContent = True
                     End With

@@ -312,7 +312,7 @@ Partial Public Class TGMENU
                     .ContentType = "application/octet-stream"
                     .ContentEncoding = Encoding.GetEncoding("shift_jis")
                     .AddHeader("content-disposition", "attachment; filename=" + System.Web.HttpUtility.UrlEncode(fnl))
-                    .TransmitFile(fpl)
+                    .TransmitFile(cm.FolderFile("WorkPath", fpl))
                     .Flush()
                     .SuppressContent = True
                 End With

@@ -210,7 +210,7 @@ Partial Public Class TKMENU
                 res.ContentType = "application/octet-stream"
                 res.ContentEncoding = System.Text.Encoding.GetEncoding("shift_jis")
                 res.AddHeader("content-disposition", "attachment; filename=" + HttpUtility.UrlEncode(Csv_Name))
-                res.TransmitFile(Save_Path)
+                res.TransmitFile(cm.FolderFile("WorkPath", Save_Path))
                 res.Flush()
                 res.SuppressContent = True
 
