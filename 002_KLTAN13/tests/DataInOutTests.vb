@@ -20,7 +20,7 @@ Public Class DataInOutTests
 
     Private Const TCD As Integer = 99
     Private Const HCD As Integer = 886
-    Private Shared ReadOnly 表() As String = {"GETUA0", "NENA0", "CC_01", "V01_01", "月年有無表", "状況F", "東単有無表", "東単状況F",
+    Private Shared ReadOnly 表() As String = {"GETUA0", "NENA0", "別表N", "別表N年", "入所老人年", "CC_01", "V01_01", "月年有無表", "状況F", "東単有無表", "東単状況F",
                                               "SRTWKDSP", "ﾈｯﾄﾜｰｸＦ", "報告マスタ", "保険者マスタ"}
     Private ReadOnly 作業 As String = Path.Combine(Path.GetTempPath(), "inout_" & Guid.NewGuid().ToString("N"))
     Private ReadOnly db As New OdbcDbIf
@@ -139,6 +139,41 @@ Public Class DataInOutTests
         出して読む(pg, "NENA0", "年FMENU1_FILE", "dn" & TCD & HCD & "2018.lzh")
         Assert.Equal("「事業年報」データ入力処理が完了しました。", 欄(pg, "MSG_STR").Value)
         同じ行(元, 行の値("NENA0", "n0a"))
+    End Sub
+
+    ''' <summary>県の読込：市町村が出した dg….lzh を UpPath に置き、ﾈｯﾄﾜｰｸＦ で選ばれたものを県読込処理が表へ書く</summary>
+    <Fact>
+    Public Sub 月報の出力ファイルを県読込処理で読むと別表Nの行が戻る()
+        db.ExecuteSql5("INSERT INTO 別表N (NENDO, TUKI, TCD, HCD, DIV, 区分, CHKKEY, SEL, N_2, N_3) VALUES ('2019/01/01', '2019/04/01', ?, ?, 0, 0, ?, 0, 12, 13)",
+                       New Object() {TCD, HCD, "2019201904" & TCD & HCD & "00"})
+        Dim pg As FDGTMENU3 = 開く(Of FDGTMENU3)(#4/1/2019#, #1/1/2019#)
+        CType(pg.FindControl("月報Ｎ表"), CheckBox).Checked = True
+        Assert.True(CBool(PageHarness.Invoke(pg, "出力市町村")), 欄(pg, "MSG_STR").Value)
+        ConfigurationManager.AppSettings.Set("UpPath", 作業) : ConfigurationManager.AppSettings.Set("CompPath", 作業 & "/comp")
+        Directory.CreateDirectory(作業 & "/comp")
+        File.Copy(欄(pg, "DWPATH").Value, 作業 & "/" & 欄(pg, "DWNAME").Value)
+        db.ExecuteSql5("INSERT INTO ﾈｯﾄﾜｰｸＦ (TUKI, TCD, HCD, DIV, 圧縮ファイル, 読込Ｆ) VALUES ('2019/04/01', ?, ?, 'G', ?, 1)", New Object() {TCD, HCD, 欄(pg, "DWNAME").Value})
+        db.ExecuteSql5("UPDATE 別表N SET N_2 = 0, N_3 = 0 WHERE TCD = ? AND HCD = ?", New Object() {TCD, HCD})
+
+        PageHarness.Invoke(pg, "県読込処理")
+
+        Assert.Equal("「事業月報」データ入力処理が完了しました。", 欄(pg, "MSG_STR").Value)
+        Dim dt As DataTable = db.ExecuteSql("SELECT N_2, N_3 FROM 別表N WHERE TCD = ? AND HCD = ?", New Object() {TCD, HCD})
+        Assert.Equal({12D, 13D}, {CDec(dt.Rows(0)(0)), CDec(dt.Rows(0)(1))})
+    End Sub
+
+    <Fact>
+    Public Sub 年報の出力ファイルを入力すると別表N年の行が戻り入所老人年の行も読める()
+        db.ExecuteSql5("INSERT INTO 別表N年 (NENDO, TCD, HCD, DIV, 区分, CHKKEY, SEL, N_2, N_3) VALUES ('2018/01/01', ?, ?, 0, 0, ?, 0, 12, 13)",
+                       New Object() {TCD, HCD, "2018000000" & TCD & HCD & "00"})
+        db.ExecuteSql5("INSERT INTO 入所老人年 (NENDO, TCD, HCD, DIV, CHKKEY, SEL, W1, W4) VALUES ('2018/01/01', ?, ?, 1, ?, 0, 21, 24)",
+                       New Object() {TCD, HCD, "2018000000" & TCD & HCD & "00"})
+        Dim pg As FDNTMENU4 = 開く(Of FDNTMENU4)(#6/1/2018#, #1/1/2018#)
+        CType(pg.FindControl("年報Ｎ表"), CheckBox).Checked = True : CType(pg.FindControl("年報Ｗ表"), CheckBox).Checked = True
+        出して読む(pg, "別表N年", "年FMENU1_FILE", "dn" & TCD & HCD & "2018.lzh")
+        Assert.Equal("「事業年報」データ入力処理が完了しました。", 欄(pg, "MSG_STR").Value)
+        Dim dt As DataTable = db.ExecuteSql("SELECT N_2, N_3 FROM 別表N年 WHERE TCD = ? AND HCD = ?", New Object() {TCD, HCD})
+        Assert.Equal({12D, 13D}, {CDec(dt.Rows(0)(0)), CDec(dt.Rows(0)(1))})
     End Sub
 
     ''' <summary>メニューの CSV 出力：Button3 が 処理＝出力処理 で CSV を作り、処理＝ダウンロード でその置き場所を渡す</summary>

@@ -57,7 +57,7 @@ Partial Public Class FPDCLASSg
                 sql += ",N_83 = " + 別表NS(x, 89)
                 sql += ",N_84 = " + 別表NS(x, 90)
                 sql += ",N_85 = " + 別表NS(x, 91)
-                sql += ",N_200 =  '" + 別表NS(x, 106).Replace("'", "''") + "'"
+                sql += ",N_200 =  '" + Replace(別表NS(x, 106), "'", "''") + "'"
                 sql += ",N_102 = " + 別表NS(x, 108)
                 sql += ",N_103 = " + 別表NS(x, 109)
                 sql += ",N_104 = " + 別表NS(x, 110)
@@ -92,9 +92,9 @@ Partial Public Class FPDCLASSg
                 sql += ",N_106A = " + 別表NS(x, 139)
                 sql += ",N_107A = " + 別表NS(x, 140)
                 sql += ",N_900 = " + If(dt.ToString("yyyyMMdd") >= "20020601", DateTime.Parse(HIdukeWA(dt, -3, "M")).ToString("MM"), DateTime.Parse(HIdukeWA(dt, -2, "M")).ToString("MM"))
-                sql += ",N_901 =  '" + 別表NS(x, 142).Replace("'", "''") + "'"
-                sql += ",N_902 =  '" + 別表NS(x, 143).Replace("'", "''") + "'"
-                sql += ",N_903 =  '" + 別表NS(x, 144).Replace("'", "''") + "'"
+                sql += ",N_901 =  '" + Replace(別表NS(x, 142), "'", "''") + "'"
+                sql += ",N_902 =  '" + Replace(別表NS(x, 143), "'", "''") + "'"
+                sql += ",N_903 =  '" + Replace(別表NS(x, 144), "'", "''") + "'"
                 sql += ",SEL = " + 別表NS(x, 145)
 
                 sql += ",N_1 = 0"
@@ -361,7 +361,7 @@ Partial Public Class FPDCLASSg
                     sql += "," & 別表NS(x, 89)
                     sql += "," & 別表NS(x, 90)
                     sql += "," & 別表NS(x, 91)
-                    sql += ", '" + 別表NS(x, 106).Replace("'", "''") + "'"
+                    sql += ", '" + Replace(別表NS(x, 106), "'", "''") + "'"
                     sql += "," & 別表NS(x, 108)
                     sql += "," & 別表NS(x, 109)
                     sql += "," & 別表NS(x, 110)
@@ -396,9 +396,9 @@ Partial Public Class FPDCLASSg
                     sql += "," & 別表NS(x, 139)
                     sql += "," & 別表NS(x, 140)
                     sql += "," & If(dt.ToString("yyyyMMdd") >= "20020601", DateTime.Parse(HIdukeWA(dt, -3, "M")).ToString("MM"), DateTime.Parse(HIdukeWA(dt, -2, "M")).ToString("MM"))
-                    sql += ", '" + 別表NS(x, 142).Replace("'", "''") + "'"
-                    sql += ", '" + 別表NS(x, 143).Replace("'", "''") + "'"
-                    sql += ", '" + 別表NS(x, 144).Replace("'", "''") + "'"
+                    sql += ", '" + Replace(別表NS(x, 142), "'", "''") + "'"
+                    sql += ", '" + Replace(別表NS(x, 143), "'", "''") + "'"
+                    sql += ", '" + Replace(別表NS(x, 144), "'", "''") + "'"
                     sql += "," & 別表NS(x, 145)
                     sql += ",0"
                     sql += ",0"

@@ -238,7 +238,7 @@ Partial Public Class FPDCLASSnH30
                 wrk_str = wrk_str & ",N_85 = " & 別表NS(gh, 91)
                 ' N_200 and N_901 to N_903 are quoted and stored as text, unlike the other N_
                 ' columns.
-                wrk_str = wrk_str & ",N_200 =  '" & 別表NS(gh, 106).Replace("'", "''") & "'"
+                wrk_str = wrk_str & ",N_200 =  '" & Replace(別表NS(gh, 106), "'", "''") & "'"
                 wrk_str = wrk_str & ",N_102 = " & 別表NS(gh, 108)
                 wrk_str = wrk_str & ",N_103 = " & 別表NS(gh, 109)
                 wrk_str = wrk_str & ",N_104 = " & 別表NS(gh, 110)
@@ -272,9 +272,9 @@ Partial Public Class FPDCLASSnH30
                 wrk_str = wrk_str & ",N_105A = " & 別表NS(gh, 138)
                 wrk_str = wrk_str & ",N_106A = " & 別表NS(gh, 139)
                 wrk_str = wrk_str & ",N_107A = " & 別表NS(gh, 140)
-                wrk_str = wrk_str & ",N_901 =  '" & 別表NS(gh, 142).Replace("'", "''") & "'"
-                wrk_str = wrk_str & ",N_902 =  '" & 別表NS(gh, 143).Replace("'", "''") & "'"
-                wrk_str = wrk_str & ",N_903 =  '" & 別表NS(gh, 144).Replace("'", "''") & "'"
+                wrk_str = wrk_str & ",N_901 =  '" & Replace(別表NS(gh, 142), "'", "''") & "'"
+                wrk_str = wrk_str & ",N_902 =  '" & Replace(別表NS(gh, 143), "'", "''") & "'"
+                wrk_str = wrk_str & ",N_903 =  '" & Replace(別表NS(gh, 144), "'", "''") & "'"
                 wrk_str = wrk_str & ",SEL = " & 別表NS(gh, 145)
                 ' Every save resets N_1 through N_900 to 0, so whatever was stored there before is
                 ' cleared even when the record already existed.
@@ -546,7 +546,7 @@ Partial Public Class FPDCLASSnH30
                     wrk_str = wrk_str & "," & 別表NS(gh, 89)
                     wrk_str = wrk_str & "," & 別表NS(gh, 90)
                     wrk_str = wrk_str & "," & 別表NS(gh, 91)
-                    wrk_str = wrk_str & ", '" & 別表NS(gh, 106).Replace("'", "''") & "'"
+                    wrk_str = wrk_str & ", '" & Replace(別表NS(gh, 106), "'", "''") & "'"
                     wrk_str = wrk_str & "," & 別表NS(gh, 108)
                     wrk_str = wrk_str & "," & 別表NS(gh, 109)
                     wrk_str = wrk_str & "," & 別表NS(gh, 110)
@@ -584,9 +584,9 @@ Partial Public Class FPDCLASSnH30
                     wrk_str = wrk_str & "," & 別表NS(gh, 138)
                     wrk_str = wrk_str & "," & 別表NS(gh, 139)
                     wrk_str = wrk_str & "," & 別表NS(gh, 140)
-                    wrk_str = wrk_str & ", '" & 別表NS(gh, 142).Replace("'", "''") & "'"
-                    wrk_str = wrk_str & ", '" & 別表NS(gh, 143).Replace("'", "''") & "'"
-                    wrk_str = wrk_str & ", '" & 別表NS(gh, 144).Replace("'", "''") & "'"
+                    wrk_str = wrk_str & ", '" & Replace(別表NS(gh, 142), "'", "''") & "'"
+                    wrk_str = wrk_str & ", '" & Replace(別表NS(gh, 143), "'", "''") & "'"
+                    wrk_str = wrk_str & ", '" & Replace(別表NS(gh, 144), "'", "''") & "'"
                     wrk_str = wrk_str & "," & 別表NS(gh, 145)               'SEL
                     ' Sixty-nine zero literals, one for each column from N_1 through N_900 in the
                     ' column list. The count must stay equal to that list or the INSERT fails. The

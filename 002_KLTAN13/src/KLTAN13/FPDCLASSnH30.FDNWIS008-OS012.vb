@@ -55,9 +55,9 @@ Partial Public Class FPDCLASSnH30
                 strSQL &= ",W34 = " & 入所老人S(i, 41)
                 strSQL &= ",W35 = " & 入所老人S(i, 42)
                 strSQL &= ",W37 = " & 入所老人S(i, 45)
-                strSQL &= ",W901 =  '" & 入所老人S(i, 73).Replace("'", "''") & "'"
-                strSQL &= ",W902 =  '" & 入所老人S(i, 74).Replace("'", "''") & "'"
-                strSQL &= ",W903 =  '" & 入所老人S(i, 75).Replace("'", "''") & "'"
+                strSQL &= ",W901 =  '" & Replace(入所老人S(i, 73), "'", "''") & "'"
+                strSQL &= ",W902 =  '" & Replace(入所老人S(i, 74), "'", "''") & "'"
+                strSQL &= ",W903 =  '" & Replace(入所老人S(i, 75), "'", "''") & "'"
                 strSQL &= ",SEL = " & 入所老人S(i, 76)
                 strSQL &= ",W900 = 0"
                 strSQL &= " WHERE NENDO = '" & 入所老人S(i, 0) & "'"
@@ -146,9 +146,9 @@ Partial Public Class FPDCLASSnH30
                     strSQL &= "," & 入所老人S(i, 41)
                     strSQL &= "," & 入所老人S(i, 42)
                     strSQL &= "," & 入所老人S(i, 45)
-                    strSQL &= ", '" & 入所老人S(i, 73).Replace("'", "''") & "'"
-                    strSQL &= ", '" & 入所老人S(i, 74).Replace("'", "''") & "'"
-                    strSQL &= ", '" & 入所老人S(i, 75).Replace("'", "''") & "'"
+                    strSQL &= ", '" & Replace(入所老人S(i, 73), "'", "''") & "'"
+                    strSQL &= ", '" & Replace(入所老人S(i, 74), "'", "''") & "'"
+                    strSQL &= ", '" & Replace(入所老人S(i, 75), "'", "''") & "'"
                     strSQL &= "," & 入所老人S(i, 76)
                     strSQL &= ",0"
                     strSQL &= ")"
