@@ -117,7 +117,10 @@ Public Class frmExeSql
         End If
 
         Me.Cursor = Cursors.WaitCursor
+        btnExe.Enabled = False
 
+        Dim OrgDsn As String = txtDSN.Text
+        Dim OrgSql As String = txtSQL.Text
         Try
             Dim Strdsn As String
 
@@ -157,8 +160,7 @@ Public Class frmExeSql
                 'SQL用パスセット
                 txtDSN.Text = "klkyo"
                 ' SetSQL takes its folder from txtSQL rather than a parameter, so this must be set
-                ' before the call. Both boxes keep these values after the run, even when txtDSN
-                ' was locked by the command line.
+                ' before the call. Both boxes get the user's values back after the run.
                 txtSQL.Text = KlkyoSql
 
                 lblMess.Text = " 実行！"
@@ -175,13 +177,18 @@ Public Class frmExeSql
 
 
         Catch ex As Exception
+            OutPutLog(1, ex.ToString, swErr)
+            ErrFlg = True
         Finally
+            txtDSN.Text = OrgDsn
+            txtSQL.Text = OrgSql
             ' Closed here, before the DeleteFile call below, so the error log is not held open
             ' when it is removed.
             swErr.Close()
         End Try
 
         Me.Cursor = Cursors.Default
+        btnExe.Enabled = True
 
         lblDSN.Text = ""
         lblSQL.Text = ""
@@ -393,7 +400,7 @@ Public Class frmExeSql
                     End If
 
                     If RFlg = False Then
-                        Sql_Read = Sql_Read & SqlTxt & " "
+                        Sql_Read = Sql_Read & SqlTxt & vbCrLf
                     End If
 
                     If SqlTxt.IndexOf("*/") >= 0 Then

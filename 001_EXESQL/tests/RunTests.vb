@@ -31,8 +31,9 @@ Public Class RunTests
     End Sub
 
     ' Starts the form with ExeSql.ini pointing at the test folders, checks the boxes show them,
-    ' clicks 実行 with DSN kl001 and returns how many message boxes had to be closed.
-    Private Function 実行() As Integer
+    ' clicks 実行 with DSN kl001 (and, with 再実行, once more while it runs), checks the boxes
+    ' still show kl001 and the folder afterwards and returns how many message boxes had to be closed.
+    Private Function 実行(Optional 再実行 As Boolean = False) As Integer
         Directory.CreateDirectory(ログフォルダ)
         Dim ini As String = Application.StartupPath & "\ExeSql.ini"
         File.WriteAllText(ini, "[SET]" & vbCrLf & "SQL_PATH=" & SQLフォルダ & vbCrLf & "LOG_PATH=" & ログフォルダ & vbCrLf)
@@ -44,6 +45,7 @@ Public Class RunTests
                                    m.Close()
                                    closed += 1
                                Next
+                               If 再実行 Then 再実行 = False : CType(Ctl(f, "btnExe"), Button).PerformClick()
                            End Sub
         Try
             f.Show()
@@ -53,6 +55,8 @@ Public Class RunTests
             Ctl(f, "txtDSN").Text = "kl001"
             t.Start()
             CType(Ctl(f, "btnExe"), Button).PerformClick()
+            Assert.Equal("kl001", Ctl(f, "txtDSN").Text)
+            Assert.Equal(SQLフォルダ, Ctl(f, "txtSQL").Text)
         Finally
             t.Dispose()
             f.Close()
@@ -69,20 +73,26 @@ Public Class RunTests
     <Fact>
     Public Sub RunsEveryFileOfTheFolderOnTheDsn()
         DB実行("CREATE TABLE exesql_test_run (hcd varchar(10), memo text)")
+        ' The klkyo folder beside the program runs second, on the DSN klkyo.
+        Dim klkyo As String = Path.Combine(Application.StartupPath, "klkyosql")
         Try
+            ' The first file takes long enough for the second click to come while the run goes on.
+            SQL書込("00_待機.sql", "SELECT pg_sleep(0.5)")
             SQL書込("01_登録.sql", "/* 登録テスト" & vbCrLf & "   this line is no SQL" & vbCrLf & "*/" & vbCrLf &
-                    "INSERT INTO exesql_test_run" & vbCrLf & "VALUES ('@@HCD', '一件目');" & vbCrLf)
+                    "-- 一件目" & vbCrLf & "INSERT INTO exesql_test_run" & vbCrLf & "VALUES ('@@HCD', '一件目');" & vbCrLf)
             SQL書込("sub\02_登録.sql", "INSERT INTO exesql_test_run VALUES ('@@HCD', '二件目')")
-            Assert.Equal(0, 実行())
+            Directory.CreateDirectory(klkyo)
+            File.WriteAllText(Path.Combine(klkyo, "03_登録.sql"), "INSERT INTO exesql_test_run VALUES ('@@HCD', '三件目')", Encoding.GetEncoding("Shift_JIS"))
+            Assert.Equal(0, 実行(True))
 
             Dim rows As New List(Of String)
             Using con As New OdbcConnection(DSN)
                 con.Open()
-                Using r = New OdbcCommand("SELECT hcd || ':' || memo FROM exesql_test_run ORDER BY memo", con).ExecuteReader()
+                Using r = New OdbcCommand("SELECT hcd || ':' || memo FROM exesql_test_run ORDER BY hcd, memo", con).ExecuteReader()
                     While r.Read() : rows.Add(r.GetString(0)) : End While
                 End Using
             End Using
-            Assert.Equal({"001:一件目", "001:二件目"}, rows)
+            Assert.Equal({"001:一件目", "001:二件目", "kyo:三件目"}, rows)
             Dim log As String = ログ("Log")
             Assert.Contains("01_登録.sql", log)
             Assert.Contains("02_登録.sql", log)
@@ -90,6 +100,7 @@ Public Class RunTests
         Finally
             DB実行("DROP TABLE IF EXISTS exesql_test_run")
             Directory.Delete(作業, True)
+            If Directory.Exists(klkyo) Then Directory.Delete(klkyo, True)
         End Try
     End Sub
 

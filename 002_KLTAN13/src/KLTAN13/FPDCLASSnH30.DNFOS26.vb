@@ -11,7 +11,8 @@ Partial Public Class FPDCLASSnH30
     ''' <summary>
     ''' Appends one fixed-width line per matching row to ary and its sort keys to keys1-keys5, for
     ''' years between the two bounds in one prefecture. An empty insurer code takes every reporting
-    ''' insurer of that prefecture. Returns True when no rows match; failures are rethrown.
+    ''' insurer of that prefecture. Returns True when it ends, whether or not rows match; failures
+    ''' are rethrown.
     ''' </summary>
     Public Function DNFOS26(
      ByVal g開始年度 As String,
